@@ -1,0 +1,99 @@
+namespace CYVADOR {
+    public class S2F33_Proc
+    {
+		public static int S2F33_r_proc(ref DSHMSG smsg,int trid)
+		{
+			int rsp = 0,ecode = 0;
+			DSHMSG rmsg = new DSHMSG();
+			TRP_LIST	I2F33info = new TRP_LIST();
+			TRP_INFO reinfo = new TRP_INFO();
+
+			rsp = class_S2F33.DecodeS2F33(ref smsg, ref I2F33info);
+
+			if (rsp == 0)
+			{
+				if (I2F33info.count == 0) {
+					EngAPI.M_RP.init(EngAPI.M_RP.max_count);
+				}
+				else {
+					for(int i = 0;i < I2F33info.count;i++){
+
+						//RPID에 대하여  
+						uint rpid = I2F33info.rp_list[i].rpid;
+					
+						//No V page -삭제
+						if (I2F33info.rp_list[i].count == 0) {
+							EngAPI.M_RP.delete(rpid);
+							continue;
+						}
+
+                        //RPID없는거는 할당.
+						TRP_INFO pRpt = EngAPI.M_RP.get_TRP_INFO(rpid);
+                        if (pRpt == null)
+                        {
+                            EngAPI.M_RP.allocate_id(rpid);
+                            reinfo.name = "RP_" + rpid.ToString();
+                        }
+                        else
+                        {
+                            reinfo.name = pRpt.name;
+                        }
+
+
+						//vid count
+						reinfo.v_count = I2F33info.rp_list[i].count;	
+
+						//vid, name 할당
+						if(reinfo.v_count > 0)	
+						{
+							reinfo.vid_list = new uint[reinfo.v_count];
+						}
+						reinfo.vname_list = new string[reinfo.v_count];
+
+						//vid에 대하여 
+						for(int j = 0; j < I2F33info.rp_list[i].count; j++)
+						{
+							//rid,vID에 기능 확인(vid가 존재하는지 확인)
+							TV_INFO pVid = class_V.get_TV_INFO(I2F33info.rp_list[i].vid_list[j]);
+							if(pVid == null)
+							{
+								//리포트 정의 오류 
+								ecode = 1;
+								break;
+							}
+
+
+							//get vname
+							reinfo.vid_list[j] = I2F33info.rp_list[i].vid_list[j];
+							reinfo.vname_list[j] = pVid.name;
+						}
+
+						//invalid vid count
+						if (ecode == 1) {
+							break;
+						}
+
+						//Report 정의에 추가
+						EngAPI.M_RP.set(rpid, reinfo);
+
+						//Report 정의 변경
+						class_Report.v_change = 1;
+					}
+
+				}
+			}
+			else
+			{
+				ecode = 1;
+			}
+
+			
+			class_S2F33.EncodeS2F34(ref rmsg,ecode);
+            rsp = EngAPI.SendResponse(ref rmsg, (uint)trid);
+
+			I2F33info.clear();
+			
+			return rsp;
+		}
+	}
+}

@@ -1,0 +1,228 @@
+using System;
+
+namespace CYVADOR
+{
+    public class class_S14F11
+    {
+        private static int BUFF_SIZE = 8192;
+
+        public static int DecodeS14F11(ref DSHMSG smsg, ref TCJ_INFO info)
+        {
+            IntPtr data_buffer;
+
+           
+            if(info == null)
+            {
+                info = new TCJ_INFO();
+            }
+            else
+            {
+                info.clear();
+            }
+
+            data_buffer = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9070);
+            int ret = 0;
+            HSMS.D_InitItemGet(ref smsg);
+
+
+            info.objspec_flag = -1;
+
+            ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+
+            if (ret >= 0)
+            {
+                //캐리어 스펙
+                ret = HSMS.D_GetITEM_A(ref smsg, ref info.objspec);
+
+                if (ret >= 0)
+                {
+                    //CJ 옵션 검색
+                    info.objspec_flag = 1;
+                    info.objtype_flag = 1;
+                    ret = class_OBJ_lib.DecodeObject(ref smsg, ref info);
+                }
+            }
+
+            //free
+            PRILAVEL_Malloc.FreeMemory(data_buffer);
+
+            if (ret < 0)
+            {
+                info.clear();
+                return -1;
+            }
+
+            return 0;
+
+        }
+
+        public static int EncodeS14F12(ref DSHMSG smsg, TOBJ_S14_ERR_INFO erS14info)
+        {
+
+            TCJ_INFO info = erS14info.cj_info;
+            TERR_INFO_LIST err_list = erS14info.err_list;
+
+
+            int ret = 0;
+
+            HSMS_LIB.setup_DSHMSG(ref smsg, 14, 12, 0, BUFF_SIZE);
+
+
+            ret = HSMS.D_PutITEM_L(ref smsg, 2);
+
+            if (ret >= 0)
+                ret = class_OBJ_lib.EncodeObjAttr(ref smsg, info);
+
+            if (ret >= 0)
+            {
+                ret = HSMS.D_PutITEM_L(ref smsg, 2);
+
+                ret = HSMS.D_PutItem(ref smsg, 41, ref erS14info.objack, 1);
+
+                if (ret >= 0)
+                {
+                    ret = HSMS.D_PutITEM_L(ref smsg, erS14info.err_list.err_count);
+
+                    for (int i = 0; i < erS14info.err_list.err_count; i++)
+                    {
+                        ret = HSMS.D_PutItem(ref smsg, 41, ref err_list.err_list[i].errcode, 1);
+
+                        if (ret < 0)
+                        {
+                            break;
+                        }
+
+
+                        ret = HSMS.D_PutITEM_A(ref smsg, err_list.err_list[i].errtext);
+
+                        if (ret < 0)
+                        {
+                            break;
+                        }
+
+                    }
+                }
+
+            }
+            
+
+            if (ret < 0)
+            {
+                HSMS_LIB.free_DSHMSG(ref smsg);
+                return -1;
+            }
+
+            return 0;
+
+        }
+
+
+        public static int EncodeS14F11(ref DSHMSG smsg, TCJ_INFO info)
+        {
+            int ret = 0;
+
+            HSMS_LIB.setup_DSHMSG(ref smsg, 14, 11, 1, BUFF_SIZE);
+
+
+            ret = HSMS.D_PutITEM_L(ref smsg, 2);
+            if (ret >= 0)
+                ret = HSMS.D_PutITEM_A(ref smsg, info.objspec);
+            if (ret >= 0)
+                ret = class_OBJ_lib.EncodeObjAttr(ref smsg, info);
+
+            if (ret < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                return -1;
+            }
+
+            return 0;
+        }
+
+        public static int DecodeS14F12(ref DSHMSG smsg, ref TOBJ_S14_ERR_INFO erS14info)
+        {
+            int ret = 0;
+            
+
+            erS14info.clear();
+
+            erS14info.cj_info = new TCJ_INFO();
+            
+            HSMS.D_InitItemGet(ref smsg);
+
+            ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+
+            if (ret >= 0)
+            {
+                ret = class_OBJ_lib.DecodeObject(ref smsg, ref erS14info.cj_info);
+
+                if (ret >= 0)
+                {
+                    ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+
+                    if (ret >= 0)
+                    {
+                        ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.objack, 1);
+
+
+                        if (ret >= 0)
+                        {
+                            //err_count
+                            ret = HSMS.D_GetITEM_L(ref smsg);
+
+                            if (ret >= 0)
+                            {
+                                int errcnt = ret;
+
+
+                                erS14info.err_list = new TERR_INFO_LIST();
+                                erS14info.err_list.err_count = errcnt;
+
+                                erS14info.err_list.err_list = new TERR_INFO[ret];
+
+                                for (int i = 0; i < errcnt; i++)
+                                {
+                                    erS14info.err_list.err_list[i] = new TERR_INFO();
+
+                                    ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);
+
+                                    if (ret < 0)
+                                        break;
+
+                                    ret = HSMS.D_GetITEM_A(ref smsg, ref erS14info.err_list.err_list[i].errtext);
+
+                                    if (ret < 0)
+                                        break;
+
+
+
+                                }
+
+
+                            }
+                        }
+
+
+                    }
+
+                }
+
+
+
+            }
+            
+
+            if (ret < 0)
+            {
+                erS14info.clear();
+                return -1;
+            }
+
+            return 0;
+        }
+
+        
+    }
+
+
+}

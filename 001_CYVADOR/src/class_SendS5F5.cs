@@ -1,0 +1,173 @@
+using System;
+using CYVADOR.class_struct;
+using System.Runtime.InteropServices;
+using CYVADOR.MsgSendReq;
+using CYVADOR.HSMS_func;
+using CYVADOR.EngAPI;
+
+using PRILAVEL.DebugTool5;
+
+
+namespace CYVADOR
+{
+    /// <summary>
+    /// Sends S5F5 (alarm list request) and decodes S5F6 into a TAL_S5F6_LIST.
+    /// </summary>
+    public class class_SendS5F5
+    {
+
+        /// <summary>
+        /// S5F5을 전송한다. 프로그램 내부 함수가 callback함수를 호출하는 방식이므로 callback_type, save_ptr가 생성되고 
+        /// 할당되며 이는 callback 함수에서 해제해야 한다.
+        /// </summary>
+        /// <param name="info">전송하고자 하는 정보</param>
+        /// <param name="save_ptr">callback 함수에 전달할 정보가 저장된 메모리 포인터(load save struct - class_struct.S5F5_save)</param>
+        /// <returns>
+        /// 성공하면 0, 
+        /// 실패하면 음수, 
+        /// 에러발생시 HST_REG_ERR.. 
+        /// </returns>
+        public int SendS5F5(TAL_S5F5_INFO info, IntPtr save_ptr)
+        {
+
+            DSHMSG smsg = new DSHMSG(); // 크기 초기화
+            int r = class_S5F5.EncodeS5F5(ref smsg, info); // 인코딩한다.
+            if (r < 0) return -1;
+            // On failure the caller still owns save_ptr.
+            r = SendS5F5_go(ref smsg, save_ptr);
+            return r;
+        } // public int SendS5F5(TAL_S5F5_INFO info, IntPtr save_ptr)
+        /// <summary>
+        /// S5F5을 전송한다. 프로그램 내부 함수가 callback함수를 호출하는 방식이므로 save_type, save_para가 자동으로 생성된다.
+        /// </summary>
+        /// <param name="info">전송하고자 하는 정보</param>
+        /// <param name="callback">콜백 함수 포인터</param>
+        /// <param name="upara">콜백 함수에 전달할 사용자 정보</param>
+        /// <returns>
+        /// 성공하면 0, 
+        /// 실패하면 음수, 
+        /// 에러발생시 HST_REG_ERR.. 
+        /// </returns>
+        public int SendS5F5(TAL_S5F5_INFO info, class_CALLBACK.callback_S5F6 callback, uint upara)
+        {
+            DSHMSG smsg = new DSHMSG(); // 크기 초기화
+            int r = class_S5F5.EncodeS5F5(ref smsg, info); // 인코딩한다.
+            if (r < 0) return -1;
+            // callback 정보 생성 -------
+            TS5F5_save ssave = new TS5F5_save();
+            ssave.callback_app = callback;
+            ssave.upara = upara;
+            // Unmanaged storage for the callback settings, freed by callback_S5F5 on success.
+            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ssave), 9639);
+            Marshal.StructureToPtr(ssave, save_ptr, false);
+            // 메시지 전송
+            r = SendS5F5_go(ref smsg, save_ptr);
+            // Freed only on failure, to avoid a double free with the callback.
+            if (r < 0) PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return r;
+        }
+        /// <summary>
+        /// S5F5을 전송한다.호출하는 쪽에 콜백페이지가 있으므로 save_ptr는 생성하지 않고 NULL로 전달하고
+        /// 별도 해제해야 할 메모리는 없다.
+        /// </summary>
+        /// <param name="smsg">전달할 메시지가 저장된 참조 포인터</param>
+        /// <param name="save_ptr">cyvador에서 콜백 함수를 호출하는 방식에서는 이 포인터가 callback 함수에 전달된다. 
+        /// 그러나 dll 콜백함수를 호출하는 방식에서는 콜백 함수에 전달되지 않으며
+        /// 대신 콜백함수에서 사용할 메모리 포인터를 전달해야 한다.</param>
+        /// <returns>성공하면 0을, 실패하면 음수, 에러발생시 HST_REG_ERR.. 을 리턴한다.</returns>
+        public int SendS5F5_go(ref DSHMSG smsg, IntPtr save_ptr)
+        {
+            // The request message is freed after send_req regardless of the result.
+            int r = MsgSendReq.MsgSendReq.send_req(ref smsg, IntPtr.Zero, PRILAVEL_Malloc.prilavelMSG_Owner_Application, cback_S5F5, save_ptr);
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            return r;
+        } // public int SendS5F5_go(ref DSHMSG smsg, IntPtr save_ptr)
+        /// <summary>
+        /// S5F5에 대한 S5F6을 받으면 호출됨. S5F5의 callback 함수에서 호출된다.
+        /// </summary>
+        /// <param name="rsmsg">받은 메시지에 대한 참조포인터</param>
+        /// <param name="end_status">에러 상태</param>
+        /// <param name="save_ptr">SendS5F5에서 save_type에 명시된 경우에만 의미가 있으며, 그렇지 않으면 NULL이다.
+        /// S5F5_save를 저장할 수 있는 메모리가 s5f5_save_save_ptr에 명시된 위치(IntPtr)에 저장됨.
+        /// </param>
+        /// <returns>성공하면 0, 실패하면 음수, 콜백함수의 반환값</returns>
+        private static class_CALLBACK.callback_send_rsp cback_S5F5 = new class_CALLBACK.callback_send_rsp(callback_S5F5);
+        public static int callback_S5F5(ref DSHMSG rsmsg, int end_status, IntPtr save_ptr)
+        {
+            int r = 0;
+            // A fresh list on every call; on error the callback receives it empty or partly
+            // filled.
+            TAL_S5F6_LIST list = new TAL_S5F6_LIST();
+            TS5F5_save ssave;
+            // save_ptr must hold a TS5F5_save; it is read before the status check.
+            ssave = (TS5F5_save)Marshal.PtrToStructure(save_ptr, typeof(TS5F5_save));
+            if (end_status >= 0)
+            { // S5F5.S5F6 정보 받음. 메시지 해석
+                r = class_S5F5.DecodeS5F6(ref rsmsg, ref list);
+                if (r < 0)
+                {
+                    // Decode failure becomes end_status -1.
+                    end_status = -1;
+                }
+            }
+            if (ssave.callback_class == null)
+            {
+                ssave.callback_app.Invoke(end_status, list, ssave.upara);
+            }
+            else
+            {
+                ssave.callback_class.Invoke(end_status, list, save_ptr);
+            }
+            // Freed after the callback; the callback must not keep save_ptr.
+            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return 0;
+        } // public static int callback_S5F5()
+        /// <summary>
+        /// S5F5을 전송하고 S5F6을 받을 때까지 기다림. 
+        /// save_ptr는 프로그램내부에서 callback함수를 실행하는 방식을 쓰지 않으므로 
+        /// callback함수에 전달할 정보가 없고 NULL로 전달된다.
+        /// 그러므로 send_req 호출시 callback함수 호출방식이 DSHMSG_RSP_DLL_OFF이어야만 한다.
+        /// </summary>
+        /// <param name="info">전송하고자 하는 정보</param>
+        /// <param name="list">성공하면 list를 채움, 그렇지 않으면 정해지지 않음</param>
+        /// <returns>성공하면 0, 실패하면 음수, 에러발생시 HST_REG_ERR등 비트가 설정된 에러코드
+        /// </returns>
+        public int SendS5F5_wait(TAL_S5F5_INFO info, ref TAL_S5F6_LIST list)
+        {
+            // The list is reset before any validation, so even an early -1 return leaves the
+            // caller with an empty list.
+            if (list == null)
+            {
+                list = new TAL_S5F6_LIST();
+            }
+            else
+            {
+                list.clear();
+            }
+            int r = 0;
+            if (info == null) return -1;
+            DSHMSG smsg;
+            DSHMSG rsmsg; // response message
+            smsg = new DSHMSG(); // 크기 초기화
+            rsmsg = new DSHMSG();
+            // 메시지 생성 ------
+            r = class_S5F5.EncodeS5F5(ref smsg, info); // 인코딩한다.
+            if (r < 0) return -1;
+            // Reply buffer, always freed before return.
+            IntPtr r_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9609);
+            // 메시지 전송 --------
+            r = MsgSendReq.MsgSendReq.send_req(ref smsg, r_ptr, PRILAVEL_Malloc.prilavelMSG_Owner_Application, null, IntPtr.Zero);
+            if (r >= 0)
+            { // 정상 수신 시 문장 해석 -------
+                rsmsg = (DSHMSG)Marshal.PtrToStructure(r_ptr, typeof(DSHMSG));
+                r = class_S5F5.DecodeS5F6(ref rsmsg, ref list);
+                // Freed only on success, when a reply exists.
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
+            }
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            PRILAVEL_Malloc.FreeMemory(r_ptr);
+            return r;
+        }
+    } // public class class_SendS5F5
+
+} // namespace CYVADOR

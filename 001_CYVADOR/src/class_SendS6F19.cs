@@ -1,0 +1,111 @@
+namespace CYVADOR
+{
+    using System;
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Sends an individual report request for a report id and returns the decoded report content.
+    /// </summary>
+    public class class_SendS6F19
+    {
+        public const int BUFF_SIZE = 1024;
+        private static class_CALLBACK.callback_send_rsp cback_S6F19 = new class_CALLBACK.callback_send_rsp(class_SendS6F19.callback_S6F19);
+
+        public int SendS6F19(uint rpid, nint save_ptr)
+        {
+            DSHMSG smsg = new DSHMSG();
+            int num = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (num < 0)
+            {
+                return -1;
+            }
+            num = this.SendS6F19_go(ref smsg, save_ptr);
+            return num;
+        }
+
+        public int SendS6F19(uint rpid, class_CALLBACK.callback_S6F20 callback, uint upara)
+        {
+            DSHMSG smsg = new DSHMSG();
+            int num = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (num < 0)
+            {
+                return -1;
+            }
+            class_struct.TS6F19_save ts = new class_struct.TS6F19_save();
+            ts.callback_app = callback;
+            ts.upara = upara;
+            // The report id is kept with the callback because the reply decoder needs it to fill
+            // the content.
+            ts.rpid = rpid;
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
+            Marshal.StructureToPtr(ts, p, false);
+            num = this.SendS6F19_go(ref smsg, p);
+            if (num < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(p);
+            }
+            return num;
+        }
+
+        public int SendS6F19_go(ref DSHMSG smsg, nint save_ptr)
+        {
+            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 9, cback_S6F19, save_ptr);
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            return num;
+        }
+
+        public static int callback_S6F19(ref DSHMSG rsmsg, int end_status, nint save_ptr)
+        {
+            int num = 0;
+            TRP_CONTENT info = new TRP_CONTENT();
+            class_struct.TS6F19_save ts = (class_struct.TS6F19_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F19_save));
+            if (end_status >= 0)
+            {
+                // Decoding uses the report id saved at send time, not a value from the reply.
+                num = class_S6F19.DecodeS6F20(ref rsmsg, ts.rpid, ref info);
+                if (num < 0)
+                {
+                    end_status = -1;
+                }
+            }
+            if (ts.callback_class == null)
+            {
+                ts.callback_app(end_status, info, ts.upara);
+            }
+            else
+            {
+                ts.callback_class(end_status, info, save_ptr);
+            }
+            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return 0;
+        }
+
+        public int SendS6F19_wait(uint rpid, ref TRP_CONTENT info)
+        {
+            int num = 0;
+            // A null output object is rejected before any message is built.
+            if (info == null)
+            {
+                return -1;
+            }
+            DSHMSG smsg = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
+            num = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (num < 0)
+            {
+                return -1;
+            }
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
+            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
+            if (num >= 0)
+            {
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
+                num = class_S6F19.DecodeS6F20(ref rsmsg, rpid, ref info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
+            }
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            PRILAVEL_Malloc.FreeMemory(p);
+            return num;
+        }
+    }
+}

@@ -1,0 +1,61 @@
+namespace CYVADOR
+{
+    using System;
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Sends an already encoded message and reports the single acknowledge item from the reply to a
+    /// callback.
+    /// </summary>
+    public class class_SendS6F1_EXT
+    {
+        private static class_CALLBACK.callback_send_rsp cback_S6F1 = new class_CALLBACK.callback_send_rsp(class_SendS6F1_EXT.callback_S6F1);
+
+        public int SendS6F1(ref DSHMSG smsg, class_CALLBACK.callback_ack callback, uint upara)
+        {
+            TS6F1_save ts_save = new TS6F1_save();
+            ts_save.callback = callback;
+            ts_save.upara = upara;
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts_save), 0x247B);
+            Marshal.StructureToPtr(ts_save, p, false);
+            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 1, cback_S6F1, p);
+            // The caller's message is freed here whether or not the send succeeded.
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            if (num < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(p);
+            }
+            return num;
+        }
+
+        private static int callback_S6F1(ref DSHMSG rsmsg, int end_status, nint save_ptr)
+        {
+            TS6F1_save ts_save = (TS6F1_save) Marshal.PtrToStructure(save_ptr, typeof(TS6F1_save));
+            // On a failed exchange the callback is not called at all, only the save block is
+            // freed.
+            if (end_status >= 0)
+            {
+                HSMS.D_InitItemGet(ref rsmsg);
+                int num = 0;
+                int p = 0;
+                num = HSMS.D_GetItem(ref rsmsg, (int) 8, ref p, (int) 1);
+                if (num < 0)
+                {
+                    end_status = -1;
+                }
+                ts_save.callback(end_status, p, ts_save.upara);
+            }
+            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return 0;
+        }
+
+        /// <summary>
+        /// Save block kept in unmanaged memory between send and reply; it must stay marshalable.
+        /// </summary>
+        public struct TS6F1_save
+        {
+            public uint upara;
+            public class_CALLBACK.callback_ack callback;
+        }
+    }
+}

@@ -1,0 +1,95 @@
+namespace CYVADOR
+{
+    using System;
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Sends a spool data reset request and reports the host acknowledge.
+    /// </summary>
+    public class class_SendS6F23
+    {
+        private static class_CALLBACK.callback_send_rsp cback_S6F23 = new class_CALLBACK.callback_send_rsp(class_SendS6F23.callback_S6F23);
+
+        public int SendS6F23(int rsdc, nint save_ptr)
+        {
+            DSHMSG smsg = new DSHMSG();
+            // The encoder result is not checked, so the message is sent whatever the encoder
+            // returns.
+            class_S6F23.EncodeS6F23(ref smsg, rsdc);
+            int num = this.SendS6F23_go(ref smsg, save_ptr);
+            return num;
+        }
+
+        public int SendS6F23(int rsdc, class_CALLBACK.callback_S6F24 callback, uint upara)
+        {
+            DSHMSG smsg = new DSHMSG();
+            class_S6F23.EncodeS6F23(ref smsg, rsdc);
+            class_struct.TS6F23_save ts = new class_struct.TS6F23_save();
+            ts.callback_app = callback;
+            ts.upara = upara;
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x258A);
+            Marshal.StructureToPtr(ts, p, false);
+            int num = this.SendS6F23_go(ref smsg, p);
+            if (num < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(p);
+            }
+            return num;
+        }
+
+        public int SendS6F23_go(ref DSHMSG smsg, nint save_ptr)
+        {
+            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 9, cback_S6F23, save_ptr);
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            return num;
+        }
+
+        private static int callback_S6F23(ref DSHMSG rsmsg, int end_status, nint save_ptr)
+        {
+            int status = 0;
+            // The acknowledge starts at 1, so a failed exchange reports 1 rather than 0 to the
+            // callback.
+            int num2 = 1;
+            class_struct.TS6F23_save ts = (class_struct.TS6F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F23_save));
+            if (end_status >= 0)
+            {
+                HSMS.D_InitItemGet(ref rsmsg);
+                // Only the first item of the reply is read as the acknowledge.
+                status = HSMS.D_GetItem(ref rsmsg, (int) 8, ref num2, (int) 1);
+                if (status < 0)
+                {
+                    end_status = -1;
+                }
+            }
+            if (ts.callback_class == null)
+            {
+                ts.callback_app(end_status, num2, ts.upara);
+            }
+            else
+            {
+                ts.callback_class(end_status, num2, save_ptr);
+            }
+            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return 0;
+        }
+
+        public int SendS6F23_wait(int rsdc, ref int ack)
+        {
+            DSHMSG smsg = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
+            // Encoder result is not checked here either; the send status decides the outcome.
+            class_S6F23.EncodeS6F23(ref smsg, rsdc);
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
+            int num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
+            if (num >= 0)
+            {
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
+                num = class_S6F23.DecodeS6F24(ref rsmsg, ref ack);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
+            }
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            PRILAVEL_Malloc.FreeMemory(p);
+            return num;
+        }
+    }
+}

@@ -1,0 +1,100 @@
+namespace CYVADOR
+{
+    using System.Runtime.InteropServices;
+
+    /// <summary>
+    /// Sends a delete request for a list of process programs and reports the host acknowledge.
+    /// </summary>
+    public class class_SendS7F17
+    {
+        private static class_CALLBACK.callback_send_rsp cback_S7F17 = new class_CALLBACK.callback_send_rsp(class_SendS7F17.callback_rsp);
+
+        public int SendS7F17(TPPID_LIST list, nint save_ptr)
+        {
+            int num;
+            DSHMSG smsg = new DSHMSG();
+            // The encoder result is ignored in the asynchronous forms, but the waiting form
+            // rejects a failed encode.
+            class_S7F17.EncodeS7F17(ref smsg, list);
+            num = this.SendS7F17_go(ref smsg, save_ptr);
+            return num;
+        }
+
+        public int SendS7F17(TPPID_LIST list, class_CALLBACK.callback_S7F18 callback, uint upara)
+        {
+            int num;
+            DSHMSG smsg = new DSHMSG();
+            class_S7F17.EncodeS7F17(ref smsg, list);
+            class_struct.TS7F17_save ts = new class_struct.TS7F17_save();
+            ts.callback_app = callback;
+            ts.upara = upara;
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
+            Marshal.StructureToPtr(ts, p, false);
+            num = this.SendS7F17_go(ref smsg, p);
+            if (num < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(p);
+            }
+            return num;
+        }
+
+        public int SendS7F17_go(ref DSHMSG smsg, nint save_ptr)
+        {
+            int num = MsgSendReq.send_req(ref smsg, (nint) 0, (int) 9, cback_S7F17, save_ptr);
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            return num;
+        }
+
+        private static int callback_rsp(ref DSHMSG rsmsg, int end_status, nint save_ptr)
+        {
+            // Read as TTYPE_ACK_save while the sender stored TS7F17_save; the shared fields must
+            // keep matching layout.
+            class_struct.TTYPE_ACK_save ts = (class_struct.TTYPE_ACK_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TTYPE_ACK_save));
+            int num = 0;
+            int p = 0;
+            if (end_status >= 0)
+            {
+                // Item reading is reset before the reply is passed to the decoder.
+                HSMS.D_InitItemGet(ref rsmsg);
+                num = class_S7F17.DecodeS7F18(ref rsmsg, ref p);
+                if (num < 0)
+                {
+                    end_status = -1;
+                }
+            }
+            if (ts.callback_class == null)
+            {
+                ts.callback_app(end_status, p, ts.upara);
+            }
+            else
+            {
+                ts.callback_class(end_status, p, save_ptr);
+            }
+            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            return 0;
+        }
+
+        public int SendS7F17_wait(TPPID_LIST list, ref int ack7)
+        {
+            DSHMSG smsg = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
+            int num = class_S7F17.EncodeS7F17(ref smsg, list);
+            // In this form an encode failure returns -1 before any buffer is allocated.
+            if (num < 0)
+            {
+                return -1;
+            }
+            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
+            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
+            if (num >= 0)
+            {
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
+                num = class_S7F17.DecodeS7F18(ref rsmsg, ref ack7);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
+            }
+            HSMS_LIB.free_DSHMSG(ref smsg);
+            PRILAVEL_Malloc.FreeMemory(p);
+            return num;
+        }
+    }
+}

@@ -1,0 +1,73 @@
+using System;
+namespace CYVADOR
+{
+    class class_restore_PP
+    {
+
+        public static int BUFF_SIZE = 0x10000;
+
+        public static int restore_info(int flag)
+        {
+            if(class_backup.get_restore_flag(5) == 0)
+                return 0;
+
+            int r = 0;
+
+            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7060);
+
+            DSHMSG smsg = new DSHMSG();
+
+            smsg.buffer = buff;
+            string fname;
+        
+            /* generate real backup file name if there are two backup versions */
+            fname = class_backup.get_effective_backup_file(5);
+
+            if(fname == "")
+            {
+                r = 0;
+                goto return_here;
+            }
+
+            r = class_restore_lib.read_backup_file(fname, ref smsg);
+
+            if(r<0)
+                goto return_here;
+
+            HSMS.D_InitItemGet(ref smsg);
+
+            int count = class_restore_lib.get_id_count(ref smsg);
+
+            if(count < 0)
+            {
+                r = -1;
+                goto return_here;
+            }            
+
+            for(int i=0;i<count;i++)
+            {
+                TPP_INFO info=new TPP_INFO();
+
+                r = class_PP_lib.DecodeTPP_INFO(ref smsg, ref info);
+
+                if(r < 0)
+                    break;
+
+
+                if(flag!=0)
+                {
+                    r = class_PP_lib.restore_backup_data(info);
+                }
+
+                info.Dispose();
+            }//end-of-for
+
+        return_here:
+            PRILAVEL_Malloc.FreeMemory(buff);
+
+            if(r < 0)
+                return -1;
+            return r;
+        }
+    }
+}

@@ -1,0 +1,94 @@
+using System;
+namespace CYVADOR
+{
+    class class_restore_RP
+    {
+        public static int BUFF_SIZE = 0x10000;
+
+        public static int restore_info(int flag)
+        {
+            if(class_backup.get_restore_flag(3) == 0)
+                return 0;
+
+            int r = 0;
+
+            int count;
+
+            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7060);
+
+            DSHMSG smsg = new DSHMSG();
+
+            smsg.buffer = buff;   
+
+            string fname;
+        
+            /* generate real backup file name if there are two backup versions */
+            fname = class_backup.get_effective_backup_file(3);
+
+            if(fname == "")
+            {
+                r = 0;
+                goto return_here;
+            }
+
+            r= class_restore_lib.read_backup_file(fname, ref smsg);
+
+            if(r < 0)
+                goto return_here;
+
+            HSMS.D_InitItemGet(ref smsg);
+
+            int id_count = class_restore_lib.get_id_count(ref smsg);
+
+            if(id_count < 0)
+            {
+                r = -1;
+                goto return_here;
+            }            
+
+            count = EngAPI.M_RP.get_id_count();
+
+
+            if(count != id_count)
+            {
+                r = -1;
+                goto return_here;
+            }
+
+
+            UInt32[] ce_i= new UInt32[count];
+            
+            EngAPI.M_RP.get_id_list(ce_i, count);         
+
+            for(int i=0;i<count;i++)
+            {
+                TRP_INFO info=new TRP_INFO();
+
+                r = class_RP_lib.DecodeTRP_INFO(ref smsg, ref info);
+                if(r < 0)
+                    break;
+
+                if(info.rpid!= ce_i[i])
+                {
+                    r = -1;
+                    break; /* M_RP data could be changed */
+                }
+
+                if(flag!=0)
+                {
+                    r = class_RP_lib.restore_backup_data(info);
+                }
+
+                info.Dispose();
+            }//end-of-for
+
+        return_here:
+            PRILAVEL_Malloc.FreeMemory(buff);
+
+            if(r < 0)
+                return -1;
+            return r;
+
+        }
+    }
+}

@@ -1,0 +1,11 @@
+using System.Windows.Forms;
+
+namespace CYVADOR
+{
+    /// <summary>
+    /// Empty class with no members.
+    /// </summary>
+    class HsmsLibPlaceholder
+    {
+    }
+}

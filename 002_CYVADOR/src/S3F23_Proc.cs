@@ -1,0 +1,22 @@
+namespace CYVADOR
+{
+    public class S3F23_Proc
+    {
+        public static int S3F23_r_proc(ref DSHMSG smsg, int trid)
+        {
+            DSHMSG msg = default(DSHMSG);
+            int num = 0;
+            int num2 = 0;
+            TPORTG_INFO tportg_info = new TPORTG_INFO();
+            TCACT_ERR_INFO info2 = new TCACT_ERR_INFO();
+            num2 = class_S3F23.DecodeS3F23(ref smsg, ref tportg_info);
+            if (num2 < 0)
+            {
+                num = 1;
+                info2.caack = num;
+            }
+            class_S3F23.EncodeS3F24(ref msg, info2);
+            return EngAPI.SendResponse(ref msg, (uint) trid);
+        }
+    }
+}

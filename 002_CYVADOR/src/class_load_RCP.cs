@@ -1,0 +1,246 @@
+using System;
+
+using System.Windows.Forms;
+
+
+namespace CYVADOR
+{
+    /// <summary>
+    /// Builds a recipe from configuration records: identity, body, and a list of attributes, each
+    /// with an id, format, size and data.
+    /// </summary>
+    public class class_load_RCP
+    {
+
+        private static TRCP_INFO rcp_info = null;
+
+        public static int load_rcp(int cmd, string vname, uint xid, string cmd_buff, int str_size, byte[] ch_buf, ref int pos, ref string err_cmt)
+        {
+            rcp_info = new TRCP_INFO();
+
+            string sstr;
+
+            int ret = 0, hval = 0;
+            int i;
+            int current_cmd = 0;
+            int tmp_vid = 0;
+            int para_pos = 0;
+            int tmp_size = 0;
+            int cmdn;
+            // Holds the text of the last parameter-data record (42). Format and size records that
+            // follow apply it to the current attribute.
+            string bin_data = "";
+            int bin_int;
+            while (true)
+            {
+                if (pos >= str_size)
+                {
+                    ret = 0;
+                    break;
+                }
+                OutLine(ch_buf, pos, str_size);
+
+				sstr = class_str.get_str_from_ch(ch_buf, ref pos, 4, str_size);
+				if(sstr == "") 
+				{
+					ret = -1;
+					err_cmt =  "command not found";
+					break;
+				}
+
+                cmdn = class_vconf.identify_sub_cmd(sstr);
+                if (cmdn < 0)
+                {
+                    ret = -1;
+                    err_cmt =  "command parameter name error";
+                    break;
+                }
+
+                //----------
+                IntPtr ptr = IntPtr.Zero;
+                Int32 v4bind;
+
+                switch (cmdn)
+                {
+                    case 0:
+                        ret = class_str.get_hexdata_from_str( ch_buf, ref pos, 8, str_size, ref hval);
+						if(ret < 0)
+						{
+							break;
+						}
+						sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
+						if(sstr == "") 
+						{
+							ret = -1;
+							err_cmt =  "command not found";
+						}
+						else
+						{
+							rcp_info.name = (string)sstr.Trim();
+						}
+						break;
+                    case 1:
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+						if(ret < 0)
+						{
+							break;
+						}
+						sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
+						if(sstr == "") 
+						{
+							ret = -1;
+							err_cmt =  "command not found";
+                        }
+                        else
+                        {
+                            rcp_info.rcpid = (string)sstr.Trim();
+                            rcp_info.name = rcp_info.rcpid;
+                        }
+						break;
+                    case 2://format
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+                        if (ret < 0)
+                        {
+                            err_cmt = "command form length error";
+                            ret = -1;
+                        }
+                        else
+                        {
+                            // Format and size apply only after a parameter-data record has set
+                            // current_cmd to 42. They go to the most recent attribute, tmp_vid.
+                            if (current_cmd == 42)
+                                rcp_info.attr_list[tmp_vid].format = (Int32)hval;
+                        }
+						break;
+                    case 3://size
+						ret = class_str.get_hexdata_from_str( ch_buf, ref pos, 8, str_size, ref hval);
+						if(ret < 0)
+						{
+                            err_cmt = "command form length error";
+                            ret = -1;
+                        }
+                        else
+                        {
+                            if (current_cmd == 42) { 
+                                rcp_info.attr_list[tmp_vid].asize = (Int32)hval;
+                                // The attribute data is converted using the format stored so far,
+                                // so a format record must come before the size record. Otherwise
+                                // the earlier or default format is used.
+                                rcp_info.attr_list[tmp_vid].attrdata = class_data_lib.StringToFormatData(bin_data, rcp_info.attr_list[tmp_vid].format);
+                            }
+                        }
+                        break;
+                    case 40:
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+                        if (ret < 0)
+                        {
+                            break;
+                        }
+                        else
+                        {
+
+                            sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
+
+                            if (sstr == "")
+                            {
+                                ret = -1;
+                                err_cmt = "command not found";
+
+                            }
+                            else
+                            {
+                                rcp_info.rcpbody = (string)sstr.Trim();
+                            }
+                        }
+                        break;
+
+                    case 6://入力status 体構造判定
+
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+						if(ret < 0)
+						{
+							break;
+                        }
+						tmp_size = (int)hval;
+                        // Starting a parameter block resets the slot index. Each following 41
+                        // record then adds one attribute, from slot 0.
+                        tmp_vid = -1;
+                        break;
+                    case 41://parameter
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+                        if (ret < 0)
+                        {
+                            break;
+                        }
+                        tmp_vid++;
+
+                        if (tmp_vid == 0)
+                        {
+                            rcp_info.attr_list = new TRCP_ATTR[0];
+                        }
+                        // The array grows by para_count, while the slot written is tmp_vid. The
+                        // two agree only while every attribute id reads successfully.
+                        Array.Resize(ref rcp_info.attr_list, rcp_info.para_count + 1);
+                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
+                        if (sstr == "")
+                        {
+                            ret = -1;
+                            err_cmt = "command not found";
+                        }
+                        else
+                        {
+                            rcp_info.attr_list[tmp_vid] = new TRCP_ATTR();
+                            rcp_info.attr_list[tmp_vid].attrid = sstr;
+                            
+                            rcp_info.para_count++;
+
+                        }
+
+                        break;
+                    case 42://parameter data
+                        ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
+                        if (ret < 0)
+                        {
+                            break;
+                        }
+
+                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
+                        if (sstr == "")
+                        {
+                            ret = -1;
+                            err_cmt = "command not found";
+                        }
+                        else
+                        {
+                            bin_data = sstr;
+                            current_cmd = cmdn;
+                        }
+                        break;
+                    default:
+                        break;
+                }
+                if (ret < 0)
+                {
+                    break;
+                }
+
+            }
+            if (ret == 0)
+            {
+                ret = EngAPI.M_RCP.set(rcp_info.rcpid, rcp_info);
+            }
+
+
+
+
+
+            return 0;
+        }
+
+        public static void OutLine(byte[] buff, int pos, int len)
+        {
+
+
+        }
+    }
+}

@@ -1,0 +1,14 @@
+using CYVADOR;
+
+namespace PrinoRix
+{
+/// <summary>
+/// Has no members.
+/// </summary>
+class disp_s14f19
+{
+	
+
+}
+
+}

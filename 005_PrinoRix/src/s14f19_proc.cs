@@ -1,0 +1,10 @@
+using System.Windows.Forms;
+
+using CYVADOR; 				// Engine Lir
+
+namespace PrinoRix
+{
+	class s14f19_proc
+	{
+	}
+}

@@ -1,0 +1,18 @@
+using CYVADOR;
+
+namespace PrinoRix
+{
+    class s1f15_proc
+    {
+        public static void s1f15(uint trid, ref DSHMSG smsg)
+        {
+            // The offline request is always acknowledged with 0; the request body is not read.
+            DshLog.log(" S1F15 : Offline Request\n");
+            int sts = 0;
+            int ack = 0;
+            DSHMSG rmsg = new DSHMSG();
+            sts = class_S1F15.EncodeS1F16(ref rmsg, ack);
+            sts = EngAPI.SendResponse(ref rmsg, trid);
+        }
+    }
+}

@@ -1,0 +1,61 @@
+using System;
+using CYVADOR;
+
+namespace PrinoRix
+{
+    class s3f23_proc
+    {
+        //------------------------------------------------------------------
+        private static void OutLog(string str)
+        {
+            DshLog.log(str + "\n");
+        }
+        //------------------------------------------------------------------
+        //-----　S3F23: Port Group Action Send          	Received
+        //------------------------------------------------------------------
+        public static void s3f23(uint trid, ref DSHMSG smsg)
+        {   
+            OutLog(" S3F23 : Port Group Action  Received");
+            int aack = 0;
+            DSHMSG rmsg = new DSHMSG();
+            int sts = 0;
+            TPORTG_INFO portg_info = new TPORTG_INFO();
+            TCACT_ERR_INFO cact_err_info = new TCACT_ERR_INFO();
+            string error_obj = "";
+            
+            sts = class_S3F23.DecodeS3F23(ref smsg, ref portg_info);
+            if (sts < 0)
+            {
+                aack = 1;
+                cact_err_info.caack = aack;
+                error_obj = "Decode error";
+            }
+            else
+            {
+                //**** TEST Intensional Error *****
+                aack = formAckSet.get_ack_data(8);
+                if (aack != 0)
+                {
+                    error_obj = "Intentional error";
+                }
+            }
+
+            if (aack != 0)
+            {
+                cact_err_info.err_count = 1;
+                for (int i = 0; i < cact_err_info.err_count; i++)
+                {
+                    // A single error entry is added with code 3; caack is set only on decode
+                    // failure.
+                    cact_err_info.add_err(i + 3, error_obj);
+                }
+            }
+
+            class_S3F23.EncodeS3F24(ref rmsg, cact_err_info);		//*** ENCODES S3F24 ***
+            sts = EngAPI.SendResponse(ref rmsg, trid);
+
+            portg_info.Dispose();
+            cact_err_info.Dispose();
+        }
+    }
+}
