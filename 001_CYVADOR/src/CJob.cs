@@ -996,7 +996,7 @@ namespace CYVADOR
         {
             if (asize > 0)
             {
-                PRILAVEL_Malloc.FreeMemory(value);
+                DSH_Malloc.FreeMemory(value);
                 value = IntPtr.Zero;
             }
 
@@ -1008,7 +1008,7 @@ namespace CYVADOR
 
         /// <summary>
         /// value takes whatever PtrToFormatData returns for fmt and size, and clear later releases
-        /// it through PRILAVEL_Malloc.FreeMemory.
+        /// it through DSH_Malloc.FreeMemory.
         /// </summary>
         public void set(string name, int format, IntPtr value, int size)
         {
@@ -1073,7 +1073,7 @@ namespace CYVADOR
 		{
 			if (asize > 0)
 			{
-				PRILAVEL_Malloc.FreeMemory(value);
+				DSH_Malloc.FreeMemory(value);
 				value = IntPtr.Zero;
 			}
 			
@@ -1319,7 +1319,7 @@ namespace CYVADOR
             cpname = null;
             if(cpval != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(cpval);
+                DSH_Malloc.FreeMemory(cpval);
                 cpval = IntPtr.Zero;
             }
             

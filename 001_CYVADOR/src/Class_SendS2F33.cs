@@ -66,7 +66,7 @@ namespace CYVADOR
 
             // Ownership of this block passes to callback_S2F33 once the send succeeds, and it is
             // freed there.
-            tsave_ptr = PRILAVEL_Malloc.AllocMem(
+            tsave_ptr = DSH_Malloc.AllocMem(
                             Marshal.SizeOf(ts2f33_save),
                             9321);
 
@@ -82,7 +82,7 @@ namespace CYVADOR
             // A failed send means no callback will come, so the block is freed here instead.
             if (rc < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(tsave_ptr);
+                DSH_Malloc.FreeMemory(tsave_ptr);
             }
 
             return rc;
@@ -163,7 +163,7 @@ namespace CYVADOR
 
             // The callback must not keep save_ptr, because it is released right after the callback
             // returns.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return 0;
         }
@@ -204,7 +204,7 @@ namespace CYVADOR
             size = Marshal.SizeOf(smsg);
 
             // MSG_TIME_INDEX ì¡°?.. async?? ë©”ì„¸ì§€ ë‚´ë¶€?? ë²„ë‚‘?¥í•˜ë„ë¡ ?˜ì? ?Šìœ¼ë¯€ë¡?ë¯¸ë¦¬ ?¬ê¸°?ë‹¹
-            res_ptr = PRILAVEL_Malloc.AllocMem(size, 9604);
+            res_ptr = DSH_Malloc.AllocMem(size, 9604);
 
             rc = MsgSendReq.send_req(
                         ref smsg,          // ref DSHMSG smsg,
@@ -228,7 +228,7 @@ namespace CYVADOR
 
             HSMS_LIB.free_DSHMSG(ref smsg);
 
-            PRILAVEL_Malloc.FreeMemory(res_ptr);
+            DSH_Malloc.FreeMemory(res_ptr);
 
             return rc;
         }

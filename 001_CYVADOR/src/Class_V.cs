@@ -188,7 +188,7 @@ namespace CYVADOR
                     set_v_change_flag(vinfo.categ, 1);      //set change_flag = 1 
 
                     //check old value 
-                    if (vinfo.last_value != (IntPtr)0) PRILAVEL_Malloc.FreeMemory(vinfo.last_value);
+                    if (vinfo.last_value != (IntPtr)0) DSH_Malloc.FreeMemory(vinfo.last_value);
 
                     // The snapshot has to be taken from vinfo.value here, before line 163 frees
                     // that buffer. Moving it later would copy from freed memory.
@@ -201,7 +201,7 @@ namespace CYVADOR
 
             // The old buffer is released and the field zeroed before the store. The store
             // therefore always starts from an empty value and never sees the previous one.
-            PRILAVEL_Malloc.FreeMemory(vinfo.value);
+            DSH_Malloc.FreeMemory(vinfo.value);
             vinfo.value = (IntPtr)0;
             ret=vinfo.set_value(value);
 
@@ -258,10 +258,10 @@ namespace CYVADOR
             int ret = 0;
             // The temporary unmanaged copy is freed right after set_value returns. The stored
             // value therefore has to be independent of t.
-            IntPtr t = PRILAVEL_Malloc.StrToTasmMem(value, 2521);
+            IntPtr t = DSH_Malloc.StrToTasmMem(value, 2521);
             string ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(t);
             ret=set_value(id, t);
-            PRILAVEL_Malloc.FreeMemory(t);
+            DSH_Malloc.FreeMemory(t);
             return ret;
         }
 
@@ -269,12 +269,12 @@ namespace CYVADOR
         public static int set_value(uint id, bool value)
         {
             // A bool is written as a single byte holding 0 or 1.
-            IntPtr iptr = PRILAVEL_Malloc.AllocMem(1, 7300);
+            IntPtr iptr = DSH_Malloc.AllocMem(1, 7300);
             byte data = Convert.ToByte(value);
             class_data_lib.set_value_to_ptr(ref iptr, data);
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
         public static int set_value(uint id, sbyte value)
@@ -285,7 +285,7 @@ namespace CYVADOR
 
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
         public static int set_value(uint id, byte value)
@@ -303,7 +303,7 @@ namespace CYVADOR
 
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
         public static int set_value(uint id, ushort value)
@@ -319,7 +319,7 @@ namespace CYVADOR
 
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
         public static int set_value(uint id, uint value)
@@ -336,7 +336,7 @@ namespace CYVADOR
 
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
         public static int set_value(uint id, ulong value)
@@ -354,7 +354,7 @@ namespace CYVADOR
 
             int ret = set_value(id, iptr);
 
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
 
@@ -365,7 +365,7 @@ namespace CYVADOR
             class_data_lib.set_value_to_ptr(ref iptr, value);
 
             int ret = set_value(id, iptr);
-            PRILAVEL_Malloc.FreeMemory(iptr);
+            DSH_Malloc.FreeMemory(iptr);
             return ret;
         }
 
@@ -1209,7 +1209,7 @@ namespace CYVADOR
             // therefore reads a 2-byte buffer for this variable.
             IntPtr ival = class_data_lib.set_value_to_ptr((short)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1220,7 +1220,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((byte)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1232,7 +1232,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((short)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1243,7 +1243,7 @@ namespace CYVADOR
             // The ushort is widened to a 4-byte int buffer before the range check.
             IntPtr ival = class_data_lib.set_value_to_ptr((int)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1255,7 +1255,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((int)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1266,7 +1266,7 @@ namespace CYVADOR
             // The uint is widened to an 8-byte long buffer before the range check.
             IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1278,7 +1278,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1289,7 +1289,7 @@ namespace CYVADOR
             // The cast keeps the ulong's bit pattern in an 8-byte buffer.
             IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1301,7 +1301,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((float)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }
@@ -1312,7 +1312,7 @@ namespace CYVADOR
 
             IntPtr ival = class_data_lib.set_value_to_ptr((double)val);
             int ret = check_value(id, ival);
-            PRILAVEL_Malloc.FreeMemory(ival);
+            DSH_Malloc.FreeMemory(ival);
 
             return ret;
         }

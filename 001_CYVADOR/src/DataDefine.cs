@@ -509,9 +509,9 @@ namespace CYVADOR
             IntPtr strptr;
             if (value == null)
                 value = "";
-            strptr = PRILAVEL_Malloc.StrToTasmMem(value, 3010);
+            strptr = DSH_Malloc.StrToTasmMem(value, 3010);
             add_para(pname, 16, class_str.get_str_byte_length(value), strptr);
-            PRILAVEL_Malloc.FreeMemory(strptr);
+            DSH_Malloc.FreeMemory(strptr);
         }
         /// <summary>
         /// The array grows by one per call, so list.Length always equals count.
@@ -588,7 +588,7 @@ namespace CYVADOR
             size = 0;
             if (value != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(value);
+                DSH_Malloc.FreeMemory(value);
                 value = IntPtr.Zero;
             }
         }
@@ -672,9 +672,9 @@ namespace CYVADOR
             IntPtr strptr;
             if (value == null)
                 value = "";
-            strptr = PRILAVEL_Malloc.StrToTasmMem(value, 3010);
+            strptr = DSH_Malloc.StrToTasmMem(value, 3010);
             add_para(pname, 16, class_str.get_str_byte_length(value), strptr);
-            PRILAVEL_Malloc.FreeMemory(strptr);
+            DSH_Malloc.FreeMemory(strptr);
         }
         public void add_para(String name, int format, int size, IntPtr val)
         {

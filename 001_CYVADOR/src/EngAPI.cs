@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;			// for DLL import
 using System.Threading;
 using System.Text;
 using Microsoft.Win32;
-using Quavitro;
+using QuaviTro;
 using System.Diagnostics;	// プロセス起動用に追加
 
 namespace CYVADOR
@@ -80,7 +80,8 @@ namespace CYVADOR
         static int step_no = 0;                 // on going process step
 
         // ~ thread manage flag ( for debug )
-        static int control_side = 1;            // flag for control_host or equip side
+        public static int control_side = 1;     // flag for control_host or equip side
+        public static int edit_mode = 0;        // 0 full engine, else definitions only (CalvoNor)
                                                 // variable mdln & softrev
 
         public static string EQ_mdln = "";
@@ -151,9 +152,20 @@ namespace CYVADOR
         /// product_type indexes type_name, so the type constants 0 to 3 must stay in step with the
         /// array order.
         /// </summary>
-        public static string get_engine_type()
-        {
+        public static string engine_type
+        { get {
             return type_name[product_type];
+        } }
+        public const int CWBIT_OFF = 0;
+
+        public static int get_edit_mode()
+        {
+            return edit_mode;
+        }
+
+        public static void set_edit_mode(int mode)
+        {
+            edit_mode = mode;
         }
 
         //
@@ -251,7 +263,7 @@ namespace CYVADOR
                 return;
             }
 
-            PRILAVEL_Malloc.init();
+            DSH_Malloc.init();
 
             mem_init_flag = 1;
         }
@@ -263,12 +275,33 @@ namespace CYVADOR
         /// </summary>
         public static void term_PRILAVEL_Malloc()
         {
-            PRILAVEL_Malloc.term();
+            DSH_Malloc.term();
         }
 
-        public static string get_SN()
+        public static string SN
+        { get {
+            return QuaviTro.class_SN.sn;
+        } }
+
+        // the variable objects, also for the definition editor (edit_mode)
+        public static void Create_Var()
         {
-            return Quavitro.class_SN.sn;
+            M_EC = new class_EC(max_ecid);
+            M_SV = new class_SV(max_svid);
+            M_DV = new class_DV(max_dvid);
+            M_AL = new class_AL(max_alid);
+            M_RP = new class_Report(max_rpid);
+            M_CE = new class_CE(max_ceid);
+            M_PP = new class_PP(max_ppid);
+            M_FPP = new class_FPP(max_fppid);
+            M_RCP = new class_RCP(max_rcpid);
+            M_PRJ = new class_PRJ(max_prjid);
+            M_CJ = new class_CJ(max_cjid);
+            M_CAR = new class_CAR(max_carid);
+            M_SUBST = new class_SUBST(max_substid);
+            M_SPOOL = new class_Spool();
+
+            M_TRACE = new class_TRACE(max_traceid);
         }
 
         public EngAPI()
@@ -414,7 +447,7 @@ namespace CYVADOR
             OutLog_x("---------------------------------------------------------------");
 
             OutLog_x("** FenriRex-64 - Gem Communication Engine Start" );
-            OutLog_x("             SN = " + get_SN() );
+            OutLog_x("             SN = " + SN );
             OutLog_x("---------------------------------------------------------------");
 
             // 3. init
@@ -445,22 +478,7 @@ namespace CYVADOR
             // 5. setup object base memebers
             step_no = 2;
 
-            M_EC = new class_EC(max_ecid);
-            M_SV = new class_SV(max_svid);
-            M_DV = new class_DV(max_dvid);
-            M_AL = new class_AL(max_alid);
-            M_RP = new class_Report(max_rpid);
-            M_CE = new class_CE(max_ceid);
-            M_PP = new class_PP(max_ppid);
-            M_FPP = new class_FPP(max_fppid);
-            M_RCP = new class_RCP(max_rcpid);
-            M_PRJ = new class_PRJ(max_prjid);
-            M_CJ = new class_CJ(max_cjid);
-            M_CAR = new class_CAR(max_carid);
-            M_SUBST = new class_SUBST(max_substid);
-            M_SPOOL = new class_Spool();
-
-            M_TRACE = new class_TRACE(max_traceid);
+            Create_Var();
             TraceMonitor.init_tr_mon_tab(max_traceid);
 
             M_TMGR_S.init();
@@ -623,7 +641,7 @@ namespace CYVADOR
             //
             if (product_type == PRODUCT_TYPE)
             {
-                ret = PrilavelLockStar.check_protect_key();
+                ret = DshLockStar.check_protect_key();
                 if (ret != 0)
                 {
                     err_msg = " !!! USB protect key not connected";
@@ -688,7 +706,7 @@ namespace CYVADOR
 
                             if (i == 2)
                             {
-                                ptr = PRILAVEL_Malloc.AllocMem(10, 344444);
+                                ptr = DSH_Malloc.AllocMem(10, 344444);
                                 Marshal.Copy(b, 0, ptr, 4);
                             }
                             Thread.Sleep(100);
@@ -778,8 +796,8 @@ namespace CYVADOR
 
             // for Bug
             Thread.Sleep(10);
-            PRILAVEL_Malloc.dump_memory_leak();
-            PRILAVEL_Malloc.term();
+            DSH_Malloc.dump_memory_leak();
+            DSH_Malloc.term();
             mem_init_flag = 0;
         }
 
@@ -895,21 +913,21 @@ namespace CYVADOR
         // return  1 not ready state
         // sample coding to check whether host is connected or not.
         //
-        public static int get_HSMS_state()
-        {
+        public static int HSMS_state
+        { get {
             if (config.comm_device != 0 ) // not HSMS device
             {
                 return -1;
             }
 
             return HSMS.D_CheckReady((int)config.comm_device);
-        }
+        } }
 
         //
         // get current communication state if possible
         //
-        public static int get_GEM_comm_state()
-        {
+        public static int GEM_comm_state
+        { get {
             uint svid = 0;
             byte s = 0;
 
@@ -926,7 +944,7 @@ namespace CYVADOR
             }
 
             return s;
-        }
+        } }
 
         //
         // set current event state
@@ -948,11 +966,11 @@ namespace CYVADOR
         //
         // about wait time for S1F0 due to secs restriction ( just for debug )
         //
-        private static uint rsp_sent_wait_time = 0;
+        public static uint rsp_sent_wait_time = 0;
 
         public static void set_rsp_sent_wait_time(uint t)
         {
-            rsp_sent_wait_time = 0;
+            rsp_sent_wait_time = t;
         }
 
         public static uint get_rsp_sent_wait_time()
@@ -989,7 +1007,7 @@ namespace CYVADOR
         //
         static int mdln_size = 6;
         static int softrev_size = 6;
-        static int mdln_len_free = 0;
+        public static int mdln_len_free = 0;
         static int softrev_len_free = 0;
 
         public static void set_mdln_len_free(int flag)
@@ -1230,9 +1248,9 @@ namespace CYVADOR
         private static class_CALLBACK.callback_rsp_end cback 
             = new class_CALLBACK.callback_rsp_end(callback);
 
-        public static void set_ev_handler(class_CALLBACK.PrilavelMsgPollEventHandler handler)
+        public static class_CALLBACK.DshMsgPollEventHandler ev_handler
         {
-            MsgPassReq.set_ev_handler(handler);
+            set { MsgPassReq.set_ev_handler(value); }
         }
 
 
@@ -1243,7 +1261,7 @@ namespace CYVADOR
         /// </summary>
         public static int poll_primary_message(ref int trid, ref DSHMSG smsg)
         {
-            IntPtr ptr_t = HSMS.prilavel_to_ptr(ref smsg);
+            IntPtr ptr_t = HSMS.dsh_to_ptr(ref smsg);
 
             if (ptr_t == IntPtr.Zero)
             {
@@ -1278,7 +1296,7 @@ namespace CYVADOR
             // free ( to avoid memory leak )
             HSMS_LIB.free_DSHMSG(ref xx);
             // release list data
-            PRILAVEL_Malloc.FreeMemory(info.smsg_ptr);
+            DSH_Malloc.FreeMemory(info.smsg_ptr);
 
             return 1;
         }
@@ -1338,13 +1356,10 @@ namespace CYVADOR
         //
         //   S1F13 send ON/OFF
         // 
-        public static void set_S1F13_send(int x)
+        public static int S1F13_send
         {
-            config.s1f13_send = x;
-        }
-        public static int get_S1F13_send()
-        {
-            return config.s1f13_send;
+            set { config.s1f13_send = value; }
+            get { return config.s1f13_send; }
         }
 
 

@@ -13,6 +13,7 @@ namespace CYVADOR
     public class class_struct
     {
         public class_struct(){}
+        public enum E_MEM_KIND { SECS = 9101, SECS2 = 9102 }
 
         public struct TS1F11_save
         { public uint    upara;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
-using PRILAVEL_SRV;
 
 	namespace CYVADOR
 	{
@@ -45,7 +44,7 @@ using PRILAVEL_SRV;
 			public String[] capt;			// Captured 데이터, SV or DV만 해당(?) - TVAL에서 Update
 			public IntPtr old_min;			// Old min (backup)
 			public IntPtr old_max;			// Old max (backup)
-			public PRILAVEL_C.class_DateTime tstamp;	// Last update PM time
+			public class_DateTime tstamp;	// Last update PM time
 			public bool valid;				// Valid flag
 			private bool disposed;
 
@@ -106,37 +105,37 @@ using PRILAVEL_SRV;
 				// Dispose(), never frees a buffer twice.
 				if (value != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 					value = IntPtr.Zero;
 				}
 				if (nominal != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(nominal);
+					DSH_Malloc.FreeMemory(nominal);
 					nominal = IntPtr.Zero;
 				}
 				if (min != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(min);
+					DSH_Malloc.FreeMemory(min);
 					min = IntPtr.Zero;
 				}
 				if (max != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(max);
+					DSH_Malloc.FreeMemory(max);
 					max = IntPtr.Zero;
 				}
 				if (last_value != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(last_value);
+					DSH_Malloc.FreeMemory(last_value);
 					last_value = IntPtr.Zero;
 				}
 				if (old_min != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(old_min);
+					DSH_Malloc.FreeMemory(old_min);
 					old_min = IntPtr.Zero;
 				}
 				if (old_max != IntPtr.Zero)
 				{
-					PRILAVEL_Malloc.FreeMemory(old_max);
+					DSH_Malloc.FreeMemory(old_max);
 					old_max = IntPtr.Zero;
 				}
 
@@ -153,11 +152,11 @@ using PRILAVEL_SRV;
 					for (int i = 0; i < limit.limitid_count; i++)
 					{
 						if (limit.limitid_list[i].lowerdb != IntPtr.Zero) {
-							PRILAVEL_Malloc.FreeMemory(limit.limitid_list[i].lowerdb);
+							DSH_Malloc.FreeMemory(limit.limitid_list[i].lowerdb);
 							limit.limitid_list[i].lowerdb = IntPtr.Zero;
 						}
 						if (limit.limitid_list[i].upperdb != IntPtr.Zero) {
-							PRILAVEL_Malloc.FreeMemory(limit.limitid_list[i].upperdb);
+							DSH_Malloc.FreeMemory(limit.limitid_list[i].upperdb);
 							limit.limitid_list[i].upperdb = IntPtr.Zero;
 						}
 					}
@@ -217,7 +216,7 @@ using PRILAVEL_SRV;
 				}
 				else
 				{
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				
 					int nele = 0;
 					nele = HSMS_LIB.get_data_fmt_size(format);
@@ -239,7 +238,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 // value is passed by ref, so set_value_to_ptr can replace the pointer freed just
@@ -253,7 +252,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -266,7 +265,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -278,7 +277,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -290,7 +289,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -302,7 +301,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -314,7 +313,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -325,7 +324,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -338,7 +337,7 @@ using PRILAVEL_SRV;
 
                 if (value != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(value);
+                    DSH_Malloc.FreeMemory(value);
                 }
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -351,7 +350,7 @@ using PRILAVEL_SRV;
 
                 if (value != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(value);
+                    DSH_Malloc.FreeMemory(value);
                 }
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -363,7 +362,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -375,7 +374,7 @@ using PRILAVEL_SRV;
                     return -1;
 
 				if (value != IntPtr.Zero) {
-					PRILAVEL_Malloc.FreeMemory(value);
+					DSH_Malloc.FreeMemory(value);
 				}
 
                 return class_data_lib.set_value_to_ptr(ref value, val);
@@ -976,7 +975,7 @@ using PRILAVEL_SRV;
 			}
 
 			public void clear() {
-				PRILAVEL_Malloc.FreeMemory(value);
+				DSH_Malloc.FreeMemory(value);
 				value = IntPtr.Zero;
 			}
         }
@@ -1100,7 +1099,7 @@ using PRILAVEL_SRV;
             {
                 if (value != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(value);
+                    DSH_Malloc.FreeMemory(value);
                     value = IntPtr.Zero;
                 }
                 // V_L_list.clear frees each child's value buffer. The reference is then dropped
@@ -1259,7 +1258,7 @@ using PRILAVEL_SRV;
 					{
                         if (list[i].value != IntPtr.Zero)
                         {
-                            PRILAVEL_Malloc.FreeMemory(list[i].value);
+                            DSH_Malloc.FreeMemory(list[i].value);
                             list[i].value = IntPtr.Zero;
                         }
                     }
@@ -1492,18 +1491,18 @@ using PRILAVEL_SRV;
 
                 if (ecmax != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(ecmax);
+                    DSH_Malloc.FreeMemory(ecmax);
                     ecmax = IntPtr.Zero;
                 }
 
                 if (ecmin != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(ecmin);
+                    DSH_Malloc.FreeMemory(ecmin);
                     ecmin = IntPtr.Zero;
                 }
                 if (nominal != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(nominal);
+                    DSH_Malloc.FreeMemory(nominal);
                     nominal = IntPtr.Zero;
                 }
 

@@ -36,7 +36,7 @@ namespace CYVADOR
 		private static int stop_req_flag = 0;
 		private static int active_flag = 0;
 
-		private static class_CALLBACK.PrilavelMsgPollEventHandler ev_handler;
+		public static class_CALLBACK.DshMsgPollEventHandler ev_handler;
 
 		private static void get_mutex()
 		{
@@ -70,7 +70,7 @@ namespace CYVADOR
 
 			// Each message is marshalled into its own CoTaskMem block of Marshal.SizeOf(DSHMSG)
 			// bytes; tag 1500 identifies these blocks in leak reports.
-			IntPtr ptr_DSHMSG = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 1500);
+			IntPtr ptr_DSHMSG = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 1500);
 			Marshal.StructureToPtr(smsg_copy, ptr_DSHMSG, false);
 			msg_info.smsg_ptr = ptr_DSHMSG;
 			msg_info.trid = trid;
@@ -101,7 +101,7 @@ namespace CYVADOR
 			return active_flag;
 		}
 
-		public static void set_ev_handler(class_CALLBACK.PrilavelMsgPollEventHandler handler)
+		public static void set_ev_handler(class_CALLBACK.DshMsgPollEventHandler handler)
 		{
 			ev_handler = handler;
 		}
@@ -142,7 +142,7 @@ namespace CYVADOR
 					else
 					{
 						smsg = (DSHMSG)Marshal.PtrToStructure(msg_info.smsg_ptr, typeof(DSHMSG));
-						dshmsg = HSMS.prilavel_to_ptr(ref smsg);
+						dshmsg = HSMS.dsh_to_ptr(ref smsg);
 						if (dshmsg == IntPtr.Zero)
 						{
 							EngAPI.OutLog("!!! PollPassThread() -2- smsg_ptr = null detect, ignore this one");
@@ -153,7 +153,7 @@ namespace CYVADOR
 							// are freed, so the handler must not keep smsg.
 							ev_handler(msg_info.trid, ref smsg);
 
-							PRILAVEL_Malloc.FreeMemory(msg_info.smsg_ptr);
+							DSH_Malloc.FreeMemory(msg_info.smsg_ptr);
 							HSMS_LIB.free_DSHMSG(ref smsg);
 						}
 					}

@@ -99,14 +99,14 @@ namespace CYVADOR
             int rtcd;
 
             /* check HSMS connection */
-            rtcd = EngAPI.get_HSMS_state();
+            rtcd = EngAPI.HSMS_state;
             if (rtcd != 0)
             {
                 return -1;
             }
 
             /* check GEM connection */
-            rtcd = EngAPI.get_GEM_comm_state();
+            rtcd = EngAPI.GEM_comm_state;
             if (rtcd != 5)
             {
                 return -1;
@@ -125,7 +125,7 @@ namespace CYVADOR
             int rtcd;
 
             /* check HSMS connection */
-            rtcd = EngAPI.get_HSMS_state();
+            rtcd = EngAPI.HSMS_state;
             if (rtcd != 0)
             {
                 return -1;

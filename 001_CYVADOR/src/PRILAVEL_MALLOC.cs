@@ -11,8 +11,9 @@ namespace CYVADOR
     /// Tracks CoTaskMem blocks in a fixed table of MAX_SLOT slots. Free slot numbers wait in
     /// q_list, and hash_addr_x maps an address to its slot, so leaks can be listed.
     /// </summary>
-    public class PRILAVEL_Malloc
+    public class DSH_Malloc
     {
+        public enum EXMALLOC_RESULT { S2F15_PROC = 9201 }
         struct ADDR_X_TAB
         {
             public int busy;
@@ -21,7 +22,7 @@ namespace CYVADOR
             public int tag;
         }
 
-        private static PRILAVEL_Malloc.ADDR_X_TAB[] addr_x_list;
+        private static DSH_Malloc.ADDR_X_TAB[] addr_x_list;
         private static Queue<int> q_list;
         public static StreamWriter strmW;
 
@@ -300,13 +301,13 @@ namespace CYVADOR
             return ptr;
         }
 
-        public static int get_malloc_busy_count()
-        {
+        public static int malloc_busy_count
+        { get {
             get_mutex();
             int flag = busy_count;
             rls_mutex();
             return flag;
-        }
+        } }
 
         public static void OutPutMmeoryLeak()
         {

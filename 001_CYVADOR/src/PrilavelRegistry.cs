@@ -33,7 +33,7 @@ namespace CYVADOR {
 		/// starts the popup program at most once per day and returns -1 only if that start fails.
 		/// </summary>
 		public static int check_deve_type_registry() {
-			String snstr = Quavitro.class_SN.sn;
+			String snstr = QuaviTro.class_SN.sn;
 			char[] ec = snstr.ToCharArray();
 			int succ = PRILAVEL_CheckRegistry(IX_FENRIREX, ec);
 			EngAPI.OutLog(" PRILAVEL_CheckRegistry() ei=" + succ.ToString());
@@ -54,7 +54,7 @@ namespace CYVADOR {
 			return 0;
 		}
 		public static int check_product_ext_type_registry() {
-			String snstr = Quavitro.class_SN.sn;
+			String snstr = QuaviTro.class_SN.sn;
 			char[] ec = snstr.ToCharArray();
 			int succ = PRILAVEL_CheckRegistry(IX_FENRIREX_EXT, ec);
 			EngAPI.OutLog(" PRILAVEL_CheckRegistry() ei=" + succ.ToString());
@@ -96,7 +96,7 @@ namespace CYVADOR {
 				}
 			}
 			// 64-byte buffer that receives the text used as e_day.
-			IntPtr cks = PRILAVEL_Malloc.AllocMem(64, (int)HW_EXCEPTION.T_DSHDR_DEF);
+			IntPtr cks = DSH_Malloc.AllocMem(64, (int)HW_EXCEPTION.T_DSHDR_DEF);
 			int ck = PRILAVEL_CheckTrialRegistry(IX_FENRIREX, K_PERIOD, cks);
 			e_day = Marshal.PtrToStringAnsi(cks);
 			if(ck == 0) {
@@ -141,7 +141,7 @@ namespace CYVADOR {
 			} else {
 				ei = ck;
 			}
-			PRILAVEL_Malloc.FreeMemory(cks);
+			DSH_Malloc.FreeMemory(cks);
 			return ei;
 		}
 

@@ -1,4 +1,3 @@
-using PRILAVEL_MEM_ENG;
 
 namespace CYVADOR
 {

@@ -137,12 +137,12 @@ namespace CYVADOR
                         continue;
 
                     // upper limit
-                    lmt_list.limit_list[i].limitid_list[j].upperdb = PRILAVEL_Malloc.AllocMem(8, 9200); // for 64-bit data type : I64, U64, F64
+                    lmt_list.limit_list[i].limitid_list[j].upperdb = DSH_Malloc.AllocMem(8, 9200); // for 64-bit data type : I64, U64, F64
                     ret = HSMS.D_GetItem(ref smsg, format, lmt_list.limit_list[i].limitid_list[j].upperdb, 1);
                     if (ret < 0)
                         break;
                     // lower limit
-                    lmt_list.limit_list[i].limitid_list[j].lowerdb = PRILAVEL_Malloc.AllocMem(8, 9201); // for 64-bit data type : I64, U64, F64
+                    lmt_list.limit_list[i].limitid_list[j].lowerdb = DSH_Malloc.AllocMem(8, 9201); // for 64-bit data type : I64, U64, F64
                     ret = HSMS.D_GetItem(ref smsg, format, lmt_list.limit_list[i].limitid_list[j].lowerdb, 1);
                     if (ret < 0)
                         break;
@@ -232,7 +232,7 @@ namespace CYVADOR
             // smsg afterwards.
             if (ret < 0)
             {   // Sending Fail => Free Malloc Memory
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 
@@ -323,7 +323,7 @@ namespace CYVADOR
 
             if (ret < 0)
             {   // Sending Fail => Free Malloc Memory
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 

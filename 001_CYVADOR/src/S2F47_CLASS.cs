@@ -190,7 +190,7 @@ namespace CYVADOR
 
             if (ret < 0)
             {   // Sending Fail => Free Malloc Memory
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 
@@ -214,7 +214,7 @@ namespace CYVADOR
             IntPtr temp;
             // The scratch buffer is BUFF_SIZE bytes, so each single value read into it must fit in
             // that size.
-            temp = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 2550); // for temp array
+            temp = DSH_Malloc.AllocMem(BUFF_SIZE, 2550); // for temp array
             ret = HSMS.D_GetITEM_L(ref smsg);  // <L n>
             if (ret >= 0) // Get List count ?
             {
@@ -310,7 +310,7 @@ namespace CYVADOR
                 }
             }
             // The scratch buffer is freed on every path, before the check of the result.
-            PRILAVEL_Malloc.FreeMemory(temp);
+            DSH_Malloc.FreeMemory(temp);
             if (ret < 0)
             {
                 rsp_list.clear();

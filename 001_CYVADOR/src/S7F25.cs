@@ -103,7 +103,7 @@ namespace CYVADOR
             //S7F26: {FPPID MDLN SOFTREV CCODE_COUNT{CCODE{PARA_COUNT{PARA}}}}
 
             int ret, para_count, ccode_fmt, ccode_size, i, j;
-            IntPtr mp_buf = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9220);
+            IntPtr mp_buf = DSH_Malloc.AllocMem(BUFF_SIZE, 9220);
 
             ret = HSMS.D_GetITEM_LX(ref smsg, 4);
             if (ret >= 0)
@@ -170,7 +170,7 @@ namespace CYVADOR
             }
 
 
-            PRILAVEL_Malloc.FreeMemory(mp_buf);
+            DSH_Malloc.FreeMemory(mp_buf);
 
             if (ret < 0)
             {

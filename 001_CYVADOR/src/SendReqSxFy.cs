@@ -44,7 +44,7 @@ namespace CYVADOR
             class_struct.TSendReq_save save_data = new class_struct.TSendReq_save();
             save_data.callback_app = callback;
             save_data.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_data), 9221);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_data), 9221);
             Marshal.StructureToPtr(save_data, save_ptr, false);
             int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 13,
                 cback_send_req, save_ptr);
@@ -66,14 +66,14 @@ namespace CYVADOR
 
             else save_data.callback_class(end_status, ref rsmsg, save_ptr);
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return 0;
         }
         public static int SendRequest_wait(ref DSHMSG smsg, ref DSHMSG rmsg)
         {
 
-            IntPtr rsmsg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9222);
+            IntPtr rsmsg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9222);
             HSMS_LIB.free_DSHMSG(ref rmsg);
 
             int ret = MsgSendReq.send_req(ref smsg, rsmsg_ptr, 13,
@@ -87,7 +87,7 @@ namespace CYVADOR
             }
 
 
-            PRILAVEL_Malloc.FreeMemory(rsmsg_ptr);
+            DSH_Malloc.FreeMemory(rsmsg_ptr);
 
             return ret;
         }

@@ -695,7 +695,7 @@ namespace CYVADOR
             {
                 if (val_ptr != System.IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(val_ptr);
+                    DSH_Malloc.FreeMemory(val_ptr);
                 }
             }
             else
@@ -712,7 +712,7 @@ namespace CYVADOR
                 if (next_list[i].fmt == 0)
                     clear_next_link(next_list[i].next_link, next_list[i].next_size);
                 else if (next_list[i].val_ptr != System.IntPtr.Zero)
-                    PRILAVEL_Malloc.FreeMemory(next_list[i].val_ptr);
+                    DSH_Malloc.FreeMemory(next_list[i].val_ptr);
             }
         }
     }
@@ -1188,7 +1188,7 @@ namespace CYVADOR
             {
                 if (sv_list[i].sv != System.IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(sv_list[i].sv);
+                    DSH_Malloc.FreeMemory(sv_list[i].sv);
                     sv_list[i].sv = System.IntPtr.Zero;
                 }
                 sv_list[i].format = 0;
@@ -1271,7 +1271,7 @@ namespace CYVADOR
         {
             if (sv != System.IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(sv);
+                DSH_Malloc.FreeMemory(sv);
                 sv = System.IntPtr.Zero;
             }
             format = asize = 0;

@@ -13,7 +13,7 @@ namespace CYVADOR
         /// trid is uint here but int in call_msg_proc and callback_rsp_end, so passing it between
         /// them needs an explicit cast. Under an unchecked cast, 2147483648 becomes -2147483648.
         /// </summary>
-        public delegate void PrilavelMsgPollEventHandler(uint trid, ref DSHMSG smsg);
+        public delegate void DshMsgPollEventHandler(uint trid, ref DSHMSG smsg);
         public delegate void LimitEventHandler(uint vid, string value, int direction);
         /// <summary>
         /// ref lets the handler assign to the caller's DSHMSG variable itself, and the caller sees

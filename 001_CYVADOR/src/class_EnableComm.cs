@@ -42,7 +42,7 @@ namespace CYVADOR
 			{
 				return -1;
 			}
-			int gEM_comm_state = EngAPI.get_GEM_comm_state();
+			int gEM_comm_state = EngAPI.GEM_comm_state;
 			if (gEM_comm_state == 5)
 			{
 				return 1;
@@ -57,7 +57,7 @@ namespace CYVADOR
 
 		public static int class_EnableCommunication(class_CALLBACK.callback_enable callback, uint upara)
 		{
-			int gEM_comm_state = EngAPI.get_GEM_comm_state();
+			int gEM_comm_state = EngAPI.GEM_comm_state;
 			if (gEM_comm_state == 5)
 			{
 				return 1;
@@ -104,12 +104,12 @@ namespace CYVADOR
 			EngAPI.OutLog(" <thread>  GEM communication thread start");
 			while (stop_flag == 0 && enable_busy == 1)
 			{
-				int gEM_comm_state = EngAPI.get_GEM_comm_state();
+				int gEM_comm_state = EngAPI.GEM_comm_state;
 				if (gEM_comm_state == 5)
 				{
 					break;
 				}
-				if ((gEM_comm_state = EngAPI.get_HSMS_state()) != 0)
+				if ((gEM_comm_state = EngAPI.HSMS_state) != 0)
 				{
 					Thread.Sleep(50);
 				}

@@ -1,5 +1,4 @@
 using System;
-using PRILAVEL_DCP;
 using System.Threading;
 
 namespace CYVADOR
@@ -568,7 +567,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			this.ccode_size		= 0;
 
 			if(ccode != IntPtr.Zero)
-				PRILAVEL_Malloc.FreeMemory(ccode);
+				DSH_Malloc.FreeMemory(ccode);
 			ccode = IntPtr.Zero;
 
 			if(para_count > 0)
@@ -587,7 +586,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 
 			// Buffer bytes are the element size of fmt times the element count. For example, 4
 			// elements of a 4-byte format take 16 bytes.
-			this.ccode = PRILAVEL_Malloc.AllocMem(HSMS_LIB.get_data_fmt_size(fmt)*ccode_size, 9010);
+			this.ccode = DSH_Malloc.AllocMem(HSMS_LIB.get_data_fmt_size(fmt)*ccode_size, 9010);
 			return class_data_lib.CopyPtrToFormatData(ref ccode, c_code, ccode_fmt, size);
 		}
        
@@ -595,7 +594,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
         {
 			ccode_fmt = (int)MDLN.LIB.ITEM_TYPE.ASCII;
 			ccode_size = class_str.get_str_byte_length(c_code);
-			ccode = PRILAVEL_Malloc.StrToTasmMem(c_code, 1075);
+			ccode = DSH_Malloc.StrToTasmMem(c_code, 1075);
 			return 0;
 		}
 
@@ -624,7 +623,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			int ret_val = this.add_para(para_tmp);
 
 			// Freed here because the list entry holds its own buffer from PtrToFormatData.
-			PRILAVEL_Malloc.FreeMemory(para_tmp.para);
+			DSH_Malloc.FreeMemory(para_tmp.para);
 			return ret_val;
 		}
 
@@ -736,7 +735,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			para_size = 0;
 
 			if(para != IntPtr.Zero)
-				PRILAVEL_Malloc.FreeMemory(para);
+				DSH_Malloc.FreeMemory(para);
 			para = IntPtr.Zero;
 		}
 
@@ -750,7 +749,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 
 			this.para_fmt = fmt;
 			this.para_size = size;
-			this.para = PRILAVEL_Malloc.AllocMem(HSMS_LIB.get_data_fmt_size(fmt)*this.para_size, 9011);
+			this.para = DSH_Malloc.AllocMem(HSMS_LIB.get_data_fmt_size(fmt)*this.para_size, 9011);
 			return class_data_lib.CopyPtrToFormatData(ref this.para, para, this.para_fmt, size);
 		}
 
@@ -760,7 +759,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 
 			para_fmt = (int)MDLN.LIB.ITEM_TYPE.ASCII;
 			para_size = class_str.get_str_byte_length(para);
-			this.para = PRILAVEL_Malloc.StrToTasmMem(para, 1076);
+			this.para = DSH_Malloc.StrToTasmMem(para, 1076);
 
 			return 0;
 		}
@@ -854,7 +853,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			{
 			int rtn_val=0;
 
-			IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9214);
+			IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 9214);
 
 			rtn_val = HSMS.D_GetITEM_LX(ref smsg, 4);
 			if(rtn_val >= 0) rtn_val=HSMS.D_GetITEM_A(ref smsg, ref info.fppid);
@@ -921,7 +920,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 				}
 			}
 
-			PRILAVEL_Malloc.FreeMemory(buff);
+			DSH_Malloc.FreeMemory(buff);
 
 			if(rtn_val < 0)
 				{

@@ -20,7 +20,7 @@ namespace CYVADOR
                 info.clear();
             }
 
-            data_buffer = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9070);
+            data_buffer = DSH_Malloc.AllocMem(BUFF_SIZE, 9070);
             int ret = 0;
             HSMS.D_InitItemGet(ref smsg);
 
@@ -44,7 +44,7 @@ namespace CYVADOR
             }
 
             //free
-            PRILAVEL_Malloc.FreeMemory(data_buffer);
+            DSH_Malloc.FreeMemory(data_buffer);
 
             if (ret < 0)
             {
@@ -132,7 +132,7 @@ namespace CYVADOR
 
             if (ret < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 

@@ -25,7 +25,7 @@ namespace CYVADOR
             }
 
 
-            data_buffer = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9451);
+            data_buffer = DSH_Malloc.AllocMem(BUFF_SIZE, 9451);
 
             int ret = 0;
             HSMS.D_InitItemGet(ref smsg);
@@ -53,7 +53,7 @@ namespace CYVADOR
             }
 
             //free
-            PRILAVEL_Malloc.FreeMemory(data_buffer);
+            DSH_Malloc.FreeMemory(data_buffer);
 
             if(ret < 0)
             {
@@ -170,7 +170,7 @@ namespace CYVADOR
 
             if(ret < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 

@@ -55,7 +55,7 @@ namespace CYVADOR
 
             IntPtr data;
 
-            data = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9110);
+            data = DSH_Malloc.AllocMem(BUFF_SIZE, 9110);
 
             if(info == null)
                 info = new TRCP_INFO();
@@ -135,7 +135,7 @@ namespace CYVADOR
             }
             
 
-            PRILAVEL_Malloc.FreeMemory(data);
+            DSH_Malloc.FreeMemory(data);
 
             if (ret > 0) ret = 0;
 

@@ -339,7 +339,7 @@ namespace CYVADOR
         public static int Decoder_TRCP_SECNM(ref DSHMSG smsg, ref TRCP_SECNM m_info)
         {
 
-            IntPtr data = PRILAVEL_Malloc.AllocMem(buff_size, 9120);
+            IntPtr data = DSH_Malloc.AllocMem(buff_size, 9120);
 
             int ret = 0;
 
@@ -408,7 +408,7 @@ namespace CYVADOR
                 ret =  -1;
                 for (i = 0; i < n_length; i++)
                 {
-                    PRILAVEL_Malloc.FreeMemory(m_info.attr_list[i].attrdata);
+                    DSH_Malloc.FreeMemory(m_info.attr_list[i].attrdata);
                     m_info.attr_list[i].attrdata = IntPtr.Zero;
                 }
                 
@@ -419,7 +419,7 @@ namespace CYVADOR
             }
 
             //free
-            PRILAVEL_Malloc.FreeMemory(data);
+            DSH_Malloc.FreeMemory(data);
 
             return ret;
             

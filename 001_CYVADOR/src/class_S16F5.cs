@@ -22,7 +22,7 @@ namespace CYVADOR
 				info.clear();
 			}
 
-			IntPtr buffer = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9160);
+			IntPtr buffer = DSH_Malloc.AllocMem(BUFF_SIZE, 9160);
 			uint dsf = 0;
 
 			HSMS.D_InitItemGet(ref smsg);
@@ -85,7 +85,7 @@ namespace CYVADOR
 				}
 			}
 
-			PRILAVEL_Malloc.FreeMemory(buffer);
+			DSH_Malloc.FreeMemory(buffer);
 
 			if (rtn < 0)
 			{
@@ -165,7 +165,7 @@ namespace CYVADOR
 			}
 			if (rtn < 0)
 			{
-				PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+				DSH_Malloc.FreeMemory(smsg.buffer);
 				return -1;
 			}
 			else

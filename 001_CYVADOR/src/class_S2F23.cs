@@ -21,7 +21,7 @@ namespace CYVADOR
 			else 
 				info.clear();
 
-			IntPtr dp = PRILAVEL_Malloc.AllocMem(BUFF_SIZE,
+			IntPtr dp = DSH_Malloc.AllocMem(BUFF_SIZE,
 				(int)data_type.NGTV_SXIF_CLEAR_S2F23_DATA);
 
 
@@ -119,7 +119,7 @@ namespace CYVADOR
 				}
 			}
 
-			PRILAVEL_Malloc.FreeMemory(dp);
+			DSH_Malloc.FreeMemory(dp);
 
 			if (rc < 0) return -1;
 
@@ -236,7 +236,7 @@ namespace CYVADOR
 			}
 			if (rc < 0)
 			{
-				PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+				DSH_Malloc.FreeMemory(smsg.buffer);
 				return -1;
 			}
 			return 0;

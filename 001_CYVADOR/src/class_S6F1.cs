@@ -141,7 +141,7 @@ namespace CYVADOR
             int tr_format = HSMS_LIB.get_data_format(6);
             int smpln_format = HSMS_LIB.get_data_format(7);
             minfo.clear();
-            nint ptr = PRILAVEL_Malloc.AllocMem(1024, 2850);
+            nint ptr = DSH_Malloc.AllocMem(1024, 2850);
             HSMS.D_InitItemGet(ref smsg);                                                       //access start site
             rv = HSMS.D_GetITEM_LX(ref smsg, 4);                                                //L, 4 : TRID, SMPLN, TIME, DATALIST
             if (rv >= 0)
@@ -197,7 +197,7 @@ namespace CYVADOR
                 }
             }
 
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             if (rv < 0)
             {
                 minfo.clear();
@@ -219,11 +219,11 @@ namespace CYVADOR
             if (fmt != SECSType.List)
             {
                 rv = HSMS.get_fmt_data_size(ref smsg, ref bsize, ref scale);                // bsize is 'int'format size
-                vinfo.sv = PRILAVEL_Malloc.AllocMem(scale + 1, 9100);
+                vinfo.sv = DSH_Malloc.AllocMem(scale + 1, 9100);
                 rv = HSMS.D_GetItem(ref smsg, fmt, vinfo.sv, scale);
                 if (rv < 0)
                 {
-                    PRILAVEL_Malloc.FreeMemory(vinfo.sv);
+                    DSH_Malloc.FreeMemory(vinfo.sv);
                     return -1;
                 }
                 vinfo.asize = rv;

@@ -38,7 +38,7 @@ namespace CYVADOR
             rv = HSMS.D_PutItem(ref smsg, SECSType.Binary, ref ack, 1);                  //send ack
             if (rv < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

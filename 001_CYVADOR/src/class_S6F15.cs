@@ -45,7 +45,7 @@ namespace CYVADOR
             int rv = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_CEID_format(), ref ceid, 1);
             if (rv < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

@@ -30,7 +30,7 @@ namespace CYVADOR
             int rv = class_report_lib.encode_rp_info(ref smsg, rpid, 0);
             if (rv < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);                                // clear old buffer
+                DSH_Malloc.FreeMemory(smsg.buffer);                                // clear old buffer
                 HSMS_LIB.setup_DSHMSG(ref smsg, 6, 20, 0, 32);
                 HSMS.D_PutITEM_L(ref smsg, 0);
             }
@@ -46,7 +46,7 @@ namespace CYVADOR
             int rv = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_RPID_format(), ref rpid, 1);
             if (rv < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

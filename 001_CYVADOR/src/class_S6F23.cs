@@ -28,7 +28,7 @@ namespace CYVADOR
             int rv = HSMS.D_PutItem(ref smsg, 41, ref rsdc, 1);
             if (rv < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

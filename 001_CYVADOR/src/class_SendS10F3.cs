@@ -45,14 +45,14 @@ namespace CYVADOR
             class_struct.TS10F3_save save_data = new class_struct.TS10F3_save();
             save_data.callback_app = callback;
             save_data.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_data), 9243);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_data), 9243);
             Marshal.StructureToPtr(save_data, save_ptr, false);
 
             ret = SendS10F3_go(ref smsg, save_ptr);
 
             if (ret < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return ret;
         }
@@ -98,7 +98,7 @@ namespace CYVADOR
             {
                 save_data.callback_class(end_status, ack10, save_ptr);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return 0;
         }
@@ -119,7 +119,7 @@ namespace CYVADOR
             int ret = class_S10F3.EncodeS10F3(ref smsg, tid, text);
             if (ret < 0) return -1;
 
-            IntPtr rsmsg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9253);
+            IntPtr rsmsg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9253);
 
             ret = MsgSendReq.send_req(ref smsg, rsmsg_ptr, 12,
                 null, IntPtr.Zero);
@@ -134,7 +134,7 @@ namespace CYVADOR
             }
 
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(rsmsg_ptr);
+            DSH_Malloc.FreeMemory(rsmsg_ptr);
 
             return ret;
         }

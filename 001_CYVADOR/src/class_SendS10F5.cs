@@ -36,14 +36,14 @@ namespace CYVADOR
             class_struct.TS10F5_save save_data = new class_struct.TS10F5_save();
             save_data.callback_app = callback;
             save_data.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_data), 9245);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_data), 9245);
             Marshal.StructureToPtr(save_data, save_ptr, false);
 
             ret = SendS10F5_go(ref smsg, save_ptr);
 
             if (ret < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return ret;
         }
@@ -89,7 +89,7 @@ namespace CYVADOR
                 save_data.callback_class(end_status, ack10, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -103,7 +103,7 @@ namespace CYVADOR
             int ret = class_S10F5.EncodeS10F5(ref smsg, info);
             if (ret < 0) return -1;
 
-            IntPtr rsmsg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9255);
+            IntPtr rsmsg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9255);
 
             ret = MsgSendReq.send_req(ref smsg, rsmsg_ptr, 12,
                 null, IntPtr.Zero);
@@ -118,7 +118,7 @@ namespace CYVADOR
             }
 
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(rsmsg_ptr);
+            DSH_Malloc.FreeMemory(rsmsg_ptr);
 
             return ret;
         }

@@ -1,9 +1,6 @@
 using System;
-using HSMS_LIB;
 using System.Runtime.InteropServices;
-using DS_MSG;
-using DSHSENG;
-using gi = global::HSMS_LIB.HSMS;
+using gi = CYVADOR.HSMS;
 
 
 namespace CYVADOR
@@ -57,14 +54,14 @@ namespace CYVADOR
             tsave.upara = upara;
             // The context block carries the application callback across the native boundary. After
             // a successful send, callback_S15F13 frees it.
-            System.IntPtr p_save = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F13_save)), 9250);
+            System.IntPtr p_save = DSH_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F13_save)), 9250);
             Marshal.StructureToPtr(tsave, p_save, false);
             res = SendS15F13_go(ref sdmsg, p_save);
             // With a failed send the callback never runs, so freeing the block here is the only
             // release.
             if (res < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p_save);
+                DSH_Malloc.FreeMemory(p_save);
             }
             return (res);
         }
@@ -115,7 +112,7 @@ namespace CYVADOR
                 tsave.callback_class(end_status, info, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return (0);
         }
@@ -145,7 +142,7 @@ namespace CYVADOR
                 return (-1);
 
             // The reply header lands in this buffer. It is released on every path after the send.
-            System.IntPtr rptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9260);
+            System.IntPtr rptr = DSH_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9260);
 
             res = MsgSendReq.send_req(ref sdmsg, rptr, 15, null, System.IntPtr.Zero);
             if (res >= 0)
@@ -155,7 +152,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rdmsg);
             }
             HSMS_LIB.free_DSHMSG(ref sdmsg);
-            PRILAVEL_Malloc.FreeMemory(rptr);
+            DSH_Malloc.FreeMemory(rptr);
             return (res);
         }
 

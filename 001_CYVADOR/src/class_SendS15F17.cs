@@ -1,9 +1,6 @@
 using System;
-using HSMS_LIB;
 using System.Runtime.InteropServices;
-using DS_MSG;
-using DSHSENG;
-using gi = global::HSMS_LIB.HSMS;
+using gi = CYVADOR.HSMS;
 
 namespace CYVADOR
 {
@@ -69,13 +66,13 @@ namespace CYVADOR
             tsave.upara = upara;
             // The context block belongs to callback_S15F17 once send_req succeeds. On failure it
             // is released just below.
-            System.IntPtr p_save = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F17_save)), 9270);
+            System.IntPtr p_save = DSH_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F17_save)), 9270);
             Marshal.StructureToPtr(tsave, p_save, false);
             res = MsgSendReq.send_req(ref sdmsg, System.IntPtr.Zero, 15, cback_S15F17, p_save);
             HSMS_LIB.free_DSHMSG(ref sdmsg);
             if (res < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p_save);
+                DSH_Malloc.FreeMemory(p_save);
             }
             return (res);
         }
@@ -109,7 +106,7 @@ namespace CYVADOR
                 tsave.callback_class(end_status, info, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return (0);
         }
@@ -139,7 +136,7 @@ namespace CYVADOR
                 return (-1);
 
             // The reply header is copied out of this buffer, and the buffer is freed on all paths.
-            System.IntPtr rptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9271);
+            System.IntPtr rptr = DSH_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9271);
 
             res = MsgSendReq.send_req(ref sdmsg, rptr, 15, null, System.IntPtr.Zero);
             if (res >= 0)
@@ -149,7 +146,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rdmsg);
             }
             HSMS_LIB.free_DSHMSG(ref sdmsg);
-            PRILAVEL_Malloc.FreeMemory(rptr);
+            DSH_Malloc.FreeMemory(rptr);
             return (res);
         }
 

@@ -1,9 +1,6 @@
 using System;
-using HSMS_LIB;
 using System.Runtime.InteropServices;
-using DS_MSG;
-using DSHSENG;
-using gi = global::HSMS_LIB.HSMS;
+using gi = CYVADOR.HSMS;
 
 namespace CYVADOR
 {
@@ -61,12 +58,12 @@ namespace CYVADOR
             tsave.upara = upara;
             // The context block carries the application callback. The callback frees it on
             // success, and this method frees it on failure.
-            System.IntPtr p_save = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F3_save)), 9280);
+            System.IntPtr p_save = DSH_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F3_save)), 9280);
             Marshal.StructureToPtr(tsave, p_save, false);
             res = SendS15F3_go(ref sdmsg, p_save);
             if (res < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p_save);
+                DSH_Malloc.FreeMemory(p_save);
             }
             return (res);
         }
@@ -116,7 +113,7 @@ namespace CYVADOR
                 tsave.callback_class(end_status, info, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return (0);
         }
@@ -146,7 +143,7 @@ namespace CYVADOR
 
             // This buffer receives the reply header and is released whether or not the send
             // succeeds.
-            System.IntPtr rptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9281);
+            System.IntPtr rptr = DSH_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9281);
 
             res = MsgSendReq.send_req(ref sdmsg, rptr, 15, null, System.IntPtr.Zero);
             if (res >= 0)
@@ -156,7 +153,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rdmsg);
             }
             HSMS_LIB.free_DSHMSG(ref sdmsg);
-            PRILAVEL_Malloc.FreeMemory(rptr);
+            DSH_Malloc.FreeMemory(rptr);
             return (res);
         }
     }

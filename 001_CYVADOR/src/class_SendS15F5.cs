@@ -1,9 +1,6 @@
 using System;
-using HSMS_LIB;
 using System.Runtime.InteropServices;
-using DS_MSG;
-using DSHSENG;
-using gi = global::HSMS_LIB.HSMS;
+using gi = CYVADOR.HSMS;
 
 namespace CYVADOR
 {
@@ -49,12 +46,12 @@ namespace CYVADOR
             tsave.upara = upara;
             // Once the send succeeds, the callback owns the context block. It is freed here only
             // on failure, when no callback will come.
-            System.IntPtr p_save = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F5_save)), 9290);
+            System.IntPtr p_save = DSH_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F5_save)), 9290);
             Marshal.StructureToPtr(tsave, p_save, false);
             res = SendS15F5_go(ref sdmsg, p_save);
             if (res < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p_save);
+                DSH_Malloc.FreeMemory(p_save);
             }
             return (res);
         }
@@ -105,7 +102,7 @@ namespace CYVADOR
                 tsave.callback_class(end_status, info, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return (0);
         }
@@ -135,7 +132,7 @@ namespace CYVADOR
 
             // The reply header is written here, and the buffer is freed on every path after the
             // send.
-            System.IntPtr rptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9291);
+            System.IntPtr rptr = DSH_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9291);
 
             res = MsgSendReq.send_req(ref sdmsg, rptr, 15, null, System.IntPtr.Zero);
             if (res >= 0)
@@ -145,7 +142,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rdmsg);
             }
             HSMS_LIB.free_DSHMSG(ref sdmsg);
-            PRILAVEL_Malloc.FreeMemory(rptr);
+            DSH_Malloc.FreeMemory(rptr);
             return (res);
         }
 

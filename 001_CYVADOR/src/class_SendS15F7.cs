@@ -1,9 +1,6 @@
 using System;
-using HSMS_LIB;
 using System.Runtime.InteropServices;
-using DS_MSG;
-using DSHSENG;
-using gi = global::HSMS_LIB.HSMS;
+using gi = CYVADOR.HSMS;
 
 namespace CYVADOR
 {
@@ -43,12 +40,12 @@ namespace CYVADOR
             tsave.upara = upara;
             // After a successful send, callback_S15F7 frees this context block. A failed send
             // leaves it to be freed just below.
-            System.IntPtr p_save = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F7_save)), 9300);
+            System.IntPtr p_save = DSH_Malloc.AllocMem(Marshal.SizeOf(typeof(class_struct.TS15F7_save)), 9300);
             Marshal.StructureToPtr(tsave, p_save, false);
             res = SendS15F7_go(ref sdmsg, p_save);
             if (res < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p_save);
+                DSH_Malloc.FreeMemory(p_save);
             }
             return (res);
         }
@@ -98,7 +95,7 @@ namespace CYVADOR
                 tsave.callback_class(end_status, info, save_ptr);
             }
 
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
 
             return (0);
         }
@@ -125,7 +122,7 @@ namespace CYVADOR
                 return (-1);
 
             // This buffer receives the reply header. It is freed on all paths after the send.
-            System.IntPtr rptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9301);
+            System.IntPtr rptr = DSH_Malloc.AllocMem(Marshal.SizeOf(sdmsg), 9301);
 
             res = MsgSendReq.send_req(ref sdmsg, rptr, 15, null, System.IntPtr.Zero);
             if (res >= 0)
@@ -135,7 +132,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rdmsg);
             }
             HSMS_LIB.free_DSHMSG(ref sdmsg);
-            PRILAVEL_Malloc.FreeMemory(rptr);
+            DSH_Malloc.FreeMemory(rptr);
             return (res);
         }
 

@@ -17,7 +17,7 @@ namespace CYVADOR
 
         /// <summary>
         /// The caller supplies save_ptr, which the callback reads as a TS15F9_save block and frees,
-        /// so it must point to memory from PRILAVEL_Malloc.
+        /// so it must point to memory from DSH_Malloc.
         /// </summary>
         public int SendS15F9(string rcpid, IntPtr save_ptr)
         {
@@ -44,13 +44,13 @@ namespace CYVADOR
             class_struct.TS15F9_save structure = new class_struct.TS15F9_save();
             structure.callback_app = callback;
             structure.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(structure), 0x245e);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x245e);
             Marshal.StructureToPtr(structure, save_ptr, false);
             // On a failed send no callback will run, so the saved block is freed here; on success
             // the callback owns it.
             if ((num = this.SendS15F9_go(ref smsg, save_ptr)) < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return num;
         }
@@ -93,7 +93,7 @@ namespace CYVADOR
             }
             // Freed only after the user callback returns, so callback_class may still read
             // save_ptr during the call.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -117,7 +117,7 @@ namespace CYVADOR
                 return -1;
             }
             // Buffer that send_req fills with the reply message when no callback is given.
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(dshmsg), 0x245f);
+            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(dshmsg), 0x245f);
             if ((num = MsgSendReq.send_req(ref dshmsg, ptr, 15, null, IntPtr.Zero)) >= 0)
             {
                 structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
@@ -128,7 +128,7 @@ namespace CYVADOR
             }
             HSMS_LIB.free_DSHMSG(ref dshmsg);
             // Both the request and the reply buffer are freed on every path after the encode step.
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             return num;
         }
     }

@@ -25,7 +25,7 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// save_ptr must be a PRILAVEL_Malloc block laid out as TS16F11_save, since the callback
+        /// save_ptr must be a DSH_Malloc block laid out as TS16F11_save, since the callback
         /// reads and frees it.
         /// </summary>
         public int SendS16F11(TPRJ_INFO info, IntPtr save_ptr)
@@ -63,12 +63,12 @@ namespace CYVADOR
             class_struct.TS16F11_save structure = new class_struct.TS16F11_save();
             structure.callback_app = callback;
             structure.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
             Marshal.StructureToPtr(structure, save_ptr, false);
             // A failed send means the callback never runs, so the block is freed here instead.
             if ((num = this.SendS16F11_go(ref smsg, save_ptr)) < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return num;
         }
@@ -108,7 +108,7 @@ namespace CYVADOR
                 save.callback_class(end_status, prj_info, save_ptr);
             }
             // The saved block is freed only after the user callback returns.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -136,7 +136,7 @@ namespace CYVADOR
                 return -1;
             }
             // send_req writes the reply message into this buffer when no callback is given.
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
+            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
             if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
                 structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
@@ -146,7 +146,7 @@ namespace CYVADOR
             }
             // The request and the reply buffer are released on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             return num;
         }
     }

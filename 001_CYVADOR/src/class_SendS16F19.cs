@@ -11,7 +11,7 @@ namespace CYVADOR
         private static class_CALLBACK.callback_send_rsp cback_S16F19 = new class_CALLBACK.callback_send_rsp(class_SendS16F19.callback_S16F19);
 
         /// <summary>
-        /// save_ptr must be a PRILAVEL_Malloc block in TS16F19_save layout, since the callback
+        /// save_ptr must be a DSH_Malloc block in TS16F19_save layout, since the callback
         /// reads and frees it.
         /// </summary>
         public int SendS16F19(IntPtr save_ptr)
@@ -37,12 +37,12 @@ namespace CYVADOR
             class_struct.TS16F19_save structure = new class_struct.TS16F19_save();
             structure.callback_app = callback;
             structure.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
             Marshal.StructureToPtr(structure, save_ptr, false);
             // If the send fails the callback never runs, so the block is freed here.
             if ((num = this.SendS16F19_go(ref smsg, save_ptr)) < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return num;
         }
@@ -82,7 +82,7 @@ namespace CYVADOR
                 save.callback_class(end_status, prj_state_list, save_ptr);
             }
             // The block is freed only after the user callback returns.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -96,7 +96,7 @@ namespace CYVADOR
                 return -1;
             }
             // This buffer receives the reply message when send_req waits.
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
+            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
             if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
                 structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
@@ -106,7 +106,7 @@ namespace CYVADOR
             }
             // Both buffers are freed on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             return num;
         }
     }

@@ -12,7 +12,7 @@ namespace CYVADOR
         private static class_CALLBACK.callback_send_rsp cback_S16F21 = new class_CALLBACK.callback_send_rsp(class_SendS16F21.callback_S16F21);
 
         /// <summary>
-        /// save_ptr must be a PRILAVEL_Malloc block in TS16F21_save layout, since the callback
+        /// save_ptr must be a DSH_Malloc block in TS16F21_save layout, since the callback
         /// reads and frees it.
         /// </summary>
         public int SendS16F21(IntPtr save_ptr)
@@ -38,12 +38,12 @@ namespace CYVADOR
             class_struct.TS16F21_save structure = new class_struct.TS16F21_save();
             structure.callback_app = callback;
             structure.upara = upara;
-            IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
             Marshal.StructureToPtr(structure, save_ptr, false);
             // A failed send means no callback, so the block is freed here.
             if ((num = this.SendS16F21_go(ref smsg, save_ptr)) < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
             return num;
         }
@@ -79,7 +79,7 @@ namespace CYVADOR
                 save.callback_class(end_status, prj_space, save_ptr);
             }
             // The block is freed only after the user callback returns.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -98,7 +98,7 @@ namespace CYVADOR
                 return -1;
             }
             // send_req writes the reply message into this buffer.
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
+            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
             if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
                 structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
@@ -109,7 +109,7 @@ namespace CYVADOR
             }
             // Both buffers are freed before the status is turned into 0 or -1.
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             if (num >= 0)
             {
                 return 0;

@@ -65,14 +65,14 @@ namespace CYVADOR
             ts.callback_app = callback;
             ts.upara = upara;
             ts.ceid = ceid;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 9340);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 9340);
             Marshal.StructureToPtr(ts, p, false);
             num = this.SendS6F11_go(ref smsg, p);
             // The callback frees the block only after a send is accepted, so a rejected send must
             // free it here or it leaks.
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -113,7 +113,7 @@ namespace CYVADOR
             }
             // The save block is freed after the application callback returns, so the callback must
             // not keep save_ptr.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -137,7 +137,7 @@ namespace CYVADOR
             }
             // Buffer for the reply message; the reply is copied out, decoded, and both messages
             // and the buffer are freed before returning.
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9341);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9341);
             num = MsgSendReq.send_req(ref smsg, p, 8, null, (nint) IntPtr.Zero);
             if (num >= 0)
             {
@@ -147,7 +147,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

@@ -35,12 +35,12 @@ namespace CYVADOR
             class_struct.TS6F15_save ts = new class_struct.TS6F15_save();
             ts.callback_app = callback;
             ts.upara = upara;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
             Marshal.StructureToPtr(ts, p, false);
             num = this.SendS6F15_go(ref smsg, p);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -78,7 +78,7 @@ namespace CYVADOR
                 ts.callback_class(end_status, info, save_ptr);
             }
             // Freed last, after the callback has used the saved fields.
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -98,7 +98,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
             // With no callback and a reply buffer, the request waits for the reply instead of
             // returning at once.
             num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
@@ -109,7 +109,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

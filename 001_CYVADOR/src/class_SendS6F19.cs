@@ -37,12 +37,12 @@ namespace CYVADOR
             // The report id is kept with the callback because the reply decoder needs it to fill
             // the content.
             ts.rpid = rpid;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
             Marshal.StructureToPtr(ts, p, false);
             num = this.SendS6F19_go(ref smsg, p);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -76,7 +76,7 @@ namespace CYVADOR
             {
                 ts.callback_class(end_status, info, save_ptr);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -95,7 +95,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
             num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
             if (num >= 0)
             {
@@ -104,7 +104,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

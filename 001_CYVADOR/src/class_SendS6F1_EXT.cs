@@ -16,14 +16,14 @@ namespace CYVADOR
             TS6F1_save ts_save = new TS6F1_save();
             ts_save.callback = callback;
             ts_save.upara = upara;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts_save), 0x247B);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts_save), 0x247B);
             Marshal.StructureToPtr(ts_save, p, false);
             int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 1, cback_S6F1, p);
             // The caller's message is freed here whether or not the send succeeded.
             HSMS_LIB.free_DSHMSG(ref smsg);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -45,7 +45,7 @@ namespace CYVADOR
                 }
                 ts_save.callback(end_status, p, ts_save.upara);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 

@@ -27,12 +27,12 @@ namespace CYVADOR
             class_struct.TS6F23_save ts = new class_struct.TS6F23_save();
             ts.callback_app = callback;
             ts.upara = upara;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x258A);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x258A);
             Marshal.StructureToPtr(ts, p, false);
             int num = this.SendS6F23_go(ref smsg, p);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -69,7 +69,7 @@ namespace CYVADOR
             {
                 ts.callback_class(end_status, num2, save_ptr);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -79,7 +79,7 @@ namespace CYVADOR
             DSHMSG rsmsg = new DSHMSG();
             // Encoder result is not checked here either; the send status decides the outcome.
             class_S6F23.EncodeS6F23(ref smsg, rsdc);
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
             int num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
             if (num >= 0)
             {
@@ -88,7 +88,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

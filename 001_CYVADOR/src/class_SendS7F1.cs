@@ -52,12 +52,12 @@ namespace CYVADOR
             ts.upara = upara;
             // The reply callback reads this block as TTYPE_ACK_save, so the two layouts must match
             // in the fields it uses.
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2486);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2486);
             Marshal.StructureToPtr(ts, p, false);
             num = this.SendS7F1_go(ref smsg, p);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -94,7 +94,7 @@ namespace CYVADOR
             {
                 ts.callback_class(end_status, p, save_ptr);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -117,7 +117,7 @@ namespace CYVADOR
             }
             // Reply buffer sized to the message structure; it is freed on every path after the
             // send.
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2487);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2487);
             num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
             if (num >= 0)
             {
@@ -126,7 +126,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

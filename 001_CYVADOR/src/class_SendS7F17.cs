@@ -28,12 +28,12 @@ namespace CYVADOR
             class_struct.TS7F17_save ts = new class_struct.TS7F17_save();
             ts.callback_app = callback;
             ts.upara = upara;
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
             Marshal.StructureToPtr(ts, p, false);
             num = this.SendS7F17_go(ref smsg, p);
             if (num < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(p);
             }
             return num;
         }
@@ -70,7 +70,7 @@ namespace CYVADOR
             {
                 ts.callback_class(end_status, p, save_ptr);
             }
-            PRILAVEL_Malloc.FreeMemory(save_ptr);
+            DSH_Malloc.FreeMemory(save_ptr);
             return 0;
         }
 
@@ -84,7 +84,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            nint p = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
+            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
             num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
             if (num >= 0)
             {
@@ -93,7 +93,7 @@ namespace CYVADOR
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
             return num;
         }
     }

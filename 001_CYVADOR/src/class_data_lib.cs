@@ -163,10 +163,10 @@ namespace CYVADOR
             // reference always points to the new allocation afterward.
             if (dptr != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(dptr);
+                DSH_Malloc.FreeMemory(dptr);
             }
 
-            dptr = PRILAVEL_Malloc.AllocMem(fsize * size, 1019);
+            dptr = DSH_Malloc.AllocMem(fsize * size, 1019);
             try
             {
                 switch (fmt)
@@ -205,14 +205,14 @@ namespace CYVADOR
                     case HSMS_DEFINE.VAR_WCHAR:
                         // Text is not copied by size. The preallocated buffer is released and
                         // replaced by one sized to the source's null-terminated ANSI string.
-                        PRILAVEL_Malloc.FreeMemory(dptr);
+                        DSH_Malloc.FreeMemory(dptr);
                         string str = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(sptr);
-                        dptr = PRILAVEL_Malloc.StrToTasmMem(str, 1028);
+                        dptr = DSH_Malloc.StrToTasmMem(str, 1028);
                         break;
                     default:
                         // An unknown format returns -1. The fresh buffer is released, but dptr
                         // still holds its address.
-                        PRILAVEL_Malloc.FreeMemory(dptr);
+                        DSH_Malloc.FreeMemory(dptr);
                         return -1;
                 }
             }
@@ -243,10 +243,10 @@ namespace CYVADOR
             int fsize = HSMS_LIB.get_data_fmt_size(fmt);
             if (dptr != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(dptr);
+                DSH_Malloc.FreeMemory(dptr);
             }
 
-            dptr = PRILAVEL_Malloc.AllocMem(fsize * size, 1010);
+            dptr = DSH_Malloc.AllocMem(fsize * size, 1010);
             try
             {
                 switch (fmt)
@@ -285,14 +285,14 @@ namespace CYVADOR
                     case HSMS_DEFINE.VAR_WCHAR:
                         // Text is not copied by size. The preallocated buffer is released and
                         // replaced by one sized to the source's null-terminated ANSI string.
-                        PRILAVEL_Malloc.FreeMemory(dptr);
+                        DSH_Malloc.FreeMemory(dptr);
                         string str = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(sptr);
-                        dptr = PRILAVEL_Malloc.StrToTasmMem(str, 1029);
+                        dptr = DSH_Malloc.StrToTasmMem(str, 1029);
                         break;
                     default:
                         // An unknown format returns -1. The fresh buffer is released, but dptr
                         // still holds its address.
-                        PRILAVEL_Malloc.FreeMemory(dptr);
+                        DSH_Malloc.FreeMemory(dptr);
                         return -1;
                 }
             }
@@ -602,7 +602,7 @@ namespace CYVADOR
             {
                 if (valptr != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(valptr);
+                    DSH_Malloc.FreeMemory(valptr);
                     valptr = IntPtr.Zero;
                 }
                 return 0;
@@ -614,19 +614,19 @@ namespace CYVADOR
             }
             int fsize = HSMS_LIB.get_data_fmt_size(fmt) * new_size;
 
-            IntPtr tmp_valptr = PRILAVEL_Malloc.AllocMem(fsize, 1011);
+            IntPtr tmp_valptr = DSH_Malloc.AllocMem(fsize, 1011);
             // The element counts here are passed to copy_memory as byte counts.
             if (new_size < curr_size)
             {
                 //  1 BYTE領域のコピー
                 copy_memory(tmp_valptr, valptr, new_size);
-                PRILAVEL_Malloc.FreeMemory(valptr);
+                DSH_Malloc.FreeMemory(valptr);
                 valptr = tmp_valptr;
             }
             else
             {   //  データ完全コピー
                 copy_memory(tmp_valptr, valptr, curr_size);
-                PRILAVEL_Malloc.FreeMemory(valptr);
+                DSH_Malloc.FreeMemory(valptr);
                 valptr = tmp_valptr;
             }
             return ret;
@@ -638,12 +638,12 @@ namespace CYVADOR
         //  文字列をIntPtrへ変換
         public static IntPtr set_value_to_ptr(string value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.StrToTasmMem(value, 1119);
+            IntPtr ptr = DSH_Malloc.StrToTasmMem(value, 1119);
             return ptr; 
         }
         public static IntPtr set_value_to_ptr(byte value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(1, 1112);
+            IntPtr ptr = DSH_Malloc.AllocMem(1, 1112);
             byte[] ch_buf = new byte[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -651,7 +651,7 @@ namespace CYVADOR
         }
         public static IntPtr set_value_to_ptr(bool value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(1, 1112);
+            IntPtr ptr = DSH_Malloc.AllocMem(1, 1112);
             byte[] ch_buf = new byte[1];
             ch_buf[0] = Convert.ToByte(value);
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -659,7 +659,7 @@ namespace CYVADOR
         }
         public static IntPtr set_value_to_ptr(short value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(2, 1113);
+            IntPtr ptr = DSH_Malloc.AllocMem(2, 1113);
             short[] ch_buf = new short[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -667,7 +667,7 @@ namespace CYVADOR
         }
         public static IntPtr set_value_to_ptr(int value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(4, 1114);
+            IntPtr ptr = DSH_Malloc.AllocMem(4, 1114);
             int[] ch_buf = new int[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -676,7 +676,7 @@ namespace CYVADOR
 
         public static IntPtr set_value_to_ptr(long value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(8, 1115);
+            IntPtr ptr = DSH_Malloc.AllocMem(8, 1115);
             long[] ch_buf = new long[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -684,7 +684,7 @@ namespace CYVADOR
         }
         public static IntPtr set_value_to_ptr(float value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(4, 1116);
+            IntPtr ptr = DSH_Malloc.AllocMem(4, 1116);
             float[] ch_buf = new float[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -692,7 +692,7 @@ namespace CYVADOR
         }
         public static IntPtr set_value_to_ptr(double value)
         {
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(8, 1117);
+            IntPtr ptr = DSH_Malloc.AllocMem(8, 1117);
             double[] ch_buf = new double[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, ptr, 1);
@@ -702,12 +702,12 @@ namespace CYVADOR
         //  文字列をIntPtrへ変換
         public static int set_value_to_ptr(ref IntPtr dst_ptr, string value)
         {
-            dst_ptr = PRILAVEL_Malloc.StrToTasmMem(value, 1039);
+            dst_ptr = DSH_Malloc.StrToTasmMem(value, 1039);
             return 0;
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, byte value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(1, 1012); ;
+            dst_ptr = DSH_Malloc.AllocMem(1, 1012); ;
             byte[] ch_buf = new byte[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, dst_ptr, 1);
@@ -715,7 +715,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, sbyte value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(1, 1012);
+            dst_ptr = DSH_Malloc.AllocMem(1, 1012);
             byte[] ch_buf = new byte[1];
             ch_buf[0] = (byte)value;
             Marshal.Copy(ch_buf, 0, dst_ptr, 1);
@@ -723,14 +723,14 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, bool value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(1, 1023);
+            dst_ptr = DSH_Malloc.AllocMem(1, 1023);
             byte b_value = Convert.ToByte(value);
             int ret = set_value_to_ptr(ref dst_ptr, b_value);
             return ret;
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, ushort value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(2, 1013);
+            dst_ptr = DSH_Malloc.AllocMem(2, 1013);
             byte[] ch_buf = new byte[2];
 
             // The value is written low byte first. For example, 0x1234 is stored as 34 12.
@@ -741,7 +741,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, short value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(2, 1013);
+            dst_ptr = DSH_Malloc.AllocMem(2, 1013);
             byte[] ch_buf = new byte[2];
 
             ch_buf[0] = (byte)(value & 0xFF);
@@ -751,7 +751,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, int value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(4, 1014);
+            dst_ptr = DSH_Malloc.AllocMem(4, 1014);
             int[] ch_buf = new int[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, dst_ptr, 1);
@@ -759,7 +759,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, long value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(8, 1015);
+            dst_ptr = DSH_Malloc.AllocMem(8, 1015);
             byte[] ch_buf = new byte[8];
             // The eight bytes are written least significant first. For example, 0x0102030405060708
             // is stored as 08 07 06 05 04 03 02 01.
@@ -777,7 +777,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, float value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(4, 1016);
+            dst_ptr = DSH_Malloc.AllocMem(4, 1016);
             float[] ch_buf = new float[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, dst_ptr, 1);
@@ -785,7 +785,7 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, double value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(8, 1017);
+            dst_ptr = DSH_Malloc.AllocMem(8, 1017);
             double[] ch_buf = new double[1];
             ch_buf[0] = value;
             Marshal.Copy(ch_buf, 0, dst_ptr, 1);
@@ -956,14 +956,14 @@ namespace CYVADOR
                     set_value_to_ptr(ref ptr, long.Parse(data));
                     break;
                 case HSMS_DEFINE.VAR_FLOAT32:
-                    ptr = PRILAVEL_Malloc.AllocMem(4, 7201);
+                    ptr = DSH_Malloc.AllocMem(4, 7201);
                     set_value_to_ptr(ref ptr, float.Parse(data));
                     break;
                 case HSMS_DEFINE.VAR_FLOAT64:
                     set_value_to_ptr(ref ptr, double.Parse(data));
                     break;
                 case HSMS_DEFINE.VAR_CHAR:
-                    ptr = PRILAVEL_Malloc.StrToTasmMem(data, 1037);
+                    ptr = DSH_Malloc.StrToTasmMem(data, 1037);
                     break;
                 default:
                     // An unknown format returns -1 after pos has already been advanced.
@@ -1168,7 +1168,7 @@ namespace CYVADOR
                 case HSMS_DEFINE.VAR_UINT32:
                 case HSMS_DEFINE.VAR_FLOAT32:
                     {
-                        ret = PRILAVEL_Malloc.AllocMem(4 * size, tag);
+                        ret = DSH_Malloc.AllocMem(4 * size, tag);
                         // The allocation above is still 4 * size, but only one 4-byte boolean slot
                         // is copied into it.
                         if (fmt == HSMS_DEFINE.VAR_BOOLEAN)
@@ -1181,14 +1181,14 @@ namespace CYVADOR
                 case HSMS_DEFINE.VAR_ASCII:
                 case HSMS_DEFINE.VAR_BARRY:
                     {
-                        ret = PRILAVEL_Malloc.AllocMem(size, tag);
+                        ret = DSH_Malloc.AllocMem(size, tag);
                         copy_memory(ret, ptr, size);
                         break;
                     }
                 case HSMS_DEFINE.VAR_INT16:
                 case HSMS_DEFINE.VAR_UINT16:
                     {
-                        ret = PRILAVEL_Malloc.AllocMem(2 * size, tag);
+                        ret = DSH_Malloc.AllocMem(2 * size, tag);
                         copy_memory(ret, ptr, 2 * size);
                         break;
                     }
@@ -1197,7 +1197,7 @@ namespace CYVADOR
                 case HSMS_DEFINE.VAR_FLOAT64:
                 case HSMS_DEFINE.VAR_UINT64:
                     {
-                        ret = PRILAVEL_Malloc.AllocMem(8 * size, tag);
+                        ret = DSH_Malloc.AllocMem(8 * size, tag);
                         copy_memory(ret, ptr, 8 * size);
                         break;
                     }
@@ -1210,7 +1210,7 @@ namespace CYVADOR
                         if (data == "")
                             ret = IntPtr.Zero;
                         else
-                            ret = PRILAVEL_Malloc.StrToTasmMem(data, tag);
+                            ret = DSH_Malloc.StrToTasmMem(data, tag);
                         break;
                     }
                 default:
@@ -1255,7 +1255,7 @@ namespace CYVADOR
                         int val = int32_value(str);
                         int[] buf = new int[1];
                         buf[0] = val;
-                        ret = PRILAVEL_Malloc.AllocMem(4, 1032);
+                        ret = DSH_Malloc.AllocMem(4, 1032);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1269,7 +1269,7 @@ namespace CYVADOR
                         // Only the low eight bits of the parsed value are kept. For example, "300"
                         // (0x12C) is stored as 0x2C = 44, and "-1" is stored as 0xFF.
                         buf[0] = (byte)(val & 0xFF);
-                        ret = PRILAVEL_Malloc.AllocMem(1, 1030);
+                        ret = DSH_Malloc.AllocMem(1, 1030);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1281,7 +1281,7 @@ namespace CYVADOR
                         // Only the low sixteen bits are kept. For example, "70000" (0x11170) is
                         // stored as 0x1170 = 4464.
                         buf[0] = (short)(val & 0xFFFF);
-                        ret = PRILAVEL_Malloc.AllocMem(2, 1031);
+                        ret = DSH_Malloc.AllocMem(2, 1031);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1292,7 +1292,7 @@ namespace CYVADOR
                         var val = int64_value(str);
                         long[] buf = new long[1];
                         buf[0] = val;
-                        ret = PRILAVEL_Malloc.AllocMem(8, 1033);
+                        ret = DSH_Malloc.AllocMem(8, 1033);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1301,7 +1301,7 @@ namespace CYVADOR
                         float val = float_value(str);
                         float[] buf = new float[1];
                         buf[0] = val;
-                        ret = PRILAVEL_Malloc.AllocMem(4, 1034);
+                        ret = DSH_Malloc.AllocMem(4, 1034);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1310,7 +1310,7 @@ namespace CYVADOR
                         double val = double_value(str);
                         double[] buf = new double[1];
                         buf[0] = val;
-                        ret = PRILAVEL_Malloc.AllocMem(8, 1035);
+                        ret = DSH_Malloc.AllocMem(8, 1035);
                         Marshal.Copy(buf, 0, ret, 1);
                         break;
                     }
@@ -1318,7 +1318,7 @@ namespace CYVADOR
                 case HSMS_DEFINE.VAR_WCHAR:
                     {
                         string val = str;
-                        ret = PRILAVEL_Malloc.StrToTasmMem(val, 1036);
+                        ret = DSH_Malloc.StrToTasmMem(val, 1036);
                         break;
                     }
                 default:
@@ -1418,7 +1418,7 @@ namespace CYVADOR
                 return IntPtr.Zero;
             // Returns a fresh copy of the null-terminated ANSI string at src_ptr. A null source
             // returns null.
-            IntPtr ptr = PRILAVEL_Malloc.StrToTasmMem(Marshal.PtrToStringAnsi(src_ptr), 1038);
+            IntPtr ptr = DSH_Malloc.StrToTasmMem(Marshal.PtrToStringAnsi(src_ptr), 1038);
             return ptr;
         }
         //  int to ptr

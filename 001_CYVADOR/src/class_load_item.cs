@@ -164,24 +164,24 @@ namespace CYVADOR
             // Each pointer is zeroed after FreeMemory, so a second clear does not free it again.
             if (limit_min != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(limit_min);
+                DSH_Malloc.FreeMemory(limit_min);
                 limit_min = IntPtr.Zero;
             }
             if (limit_max != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(limit_max);
+                DSH_Malloc.FreeMemory(limit_max);
                 limit_max = IntPtr.Zero;
             }
             if (limitid_count > 0)
             {
                 if (limitid_list[0].upperdb != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(limitid_list[0].upperdb);
+                    DSH_Malloc.FreeMemory(limitid_list[0].upperdb);
                     limitid_list[0].upperdb = IntPtr.Zero;
                 }
                 if (limitid_list[0].lowerdb != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(limitid_list[0].lowerdb);
+                    DSH_Malloc.FreeMemory(limitid_list[0].lowerdb);
                     limitid_list[0].lowerdb = IntPtr.Zero;
                 }
             }

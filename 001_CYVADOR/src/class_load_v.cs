@@ -287,8 +287,8 @@ namespace CYVADOR
                             {
                                 // For text formats, nominal and value are separate buffers
                                 // converted with different code types.
-                                v_info.nominal = PRILAVEL_Malloc.StrToTasmMem(str2, CODE_TYPE_EUC);
-                                v_info.value = PRILAVEL_Malloc.StrToTasmMem(str2, CODE_TYPE_SJIS);
+                                v_info.nominal = DSH_Malloc.StrToTasmMem(str2, CODE_TYPE_EUC);
+                                v_info.value = DSH_Malloc.StrToTasmMem(str2, CODE_TYPE_SJIS);
                             }
                             else if (i == DATAFMT_ARRAY)
                             {

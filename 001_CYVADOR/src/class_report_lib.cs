@@ -49,7 +49,7 @@ namespace CYVADOR
 
             if(r < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 smsg.buffer = IntPtr.Zero;
             }
 
@@ -322,7 +322,7 @@ namespace CYVADOR
             {
                 t_info.v_list = new TV_CONTENT[count];
 
-                IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9061);
+                IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 9061);
 
                 for(int i=0;i<count;i++)
                 {
@@ -418,7 +418,7 @@ namespace CYVADOR
                 }//end-of-for
             
         end_of_process:
-                PRILAVEL_Malloc.FreeMemory(buff);
+                DSH_Malloc.FreeMemory(buff);
                 if(r < 0)
                     return -1;
             }//end-of-count

@@ -12,7 +12,7 @@ namespace CYVADOR
 
             int r = 0;
 
-            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7060);
+            IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 7060);
 
             DSHMSG smsg = new DSHMSG();
 
@@ -62,7 +62,7 @@ namespace CYVADOR
             }//end-of-for
 
         return_here:
-            PRILAVEL_Malloc.FreeMemory(buff);
+            DSH_Malloc.FreeMemory(buff);
 
             if(r < 0)
                 return -1;

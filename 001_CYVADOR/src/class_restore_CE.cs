@@ -16,7 +16,7 @@ namespace CYVADOR
 
             int count;
 
-            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7060);
+            IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 7060);
 
             DSHMSG smsg = new DSHMSG();
 
@@ -85,7 +85,7 @@ namespace CYVADOR
             }//end-of-for
 
         return_here:
-            PRILAVEL_Malloc.FreeMemory(buff);
+            DSH_Malloc.FreeMemory(buff);
 
             if(r < 0)
                 return -1;

@@ -15,7 +15,7 @@ namespace CYVADOR
 
             int count;
 
-            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7050);
+            IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 7050);
 
             DSHMSG smsg = new DSHMSG();
 
@@ -70,7 +70,7 @@ namespace CYVADOR
             }
 
         return_here:
-            PRILAVEL_Malloc.FreeMemory(buff);
+            DSH_Malloc.FreeMemory(buff);
 
             if(r < 0)
                 return -1;
@@ -91,7 +91,7 @@ namespace CYVADOR
 
             int count;
 
-            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7050);
+            IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 7050);
 
             DSHMSG smsg = new DSHMSG();
 
@@ -146,7 +146,7 @@ namespace CYVADOR
             }
 
         return_here:
-            PRILAVEL_Malloc.FreeMemory(buff);
+            DSH_Malloc.FreeMemory(buff);
 
             if(r < 0)
                 return -1;
@@ -167,7 +167,7 @@ namespace CYVADOR
 
             int count;
 
-            IntPtr buff = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 7050);
+            IntPtr buff = DSH_Malloc.AllocMem(BUFF_SIZE, 7050);
 
             DSHMSG smsg = new DSHMSG();
 
@@ -222,7 +222,7 @@ namespace CYVADOR
             }
 
         return_here:
-            PRILAVEL_Malloc.FreeMemory(buff);
+            DSH_Malloc.FreeMemory(buff);
 
             if(r < 0)
                 return -1;

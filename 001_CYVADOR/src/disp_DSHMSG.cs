@@ -245,7 +245,7 @@ namespace CYVADOR
 
         private static void disp_A(ref DSHMSG rmsg, ref string msg_str)
         {
-            IntPtr data = PRILAVEL_Malloc.AllocMem(ITEM_BUFF_SIZE + 1, 9080);
+            IntPtr data = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE + 1, 9080);
 
             int r = HSMS.D_GetItem(ref rmsg, rmsg.next, data, ITEM_BUFF_SIZE);
 
@@ -269,12 +269,12 @@ namespace CYVADOR
             {
                 msg_str = msg_str + " ITEM_A get error";
             }
-            PRILAVEL_Malloc.FreeMemory(data);
+            DSH_Malloc.FreeMemory(data);
         }
 
         private static void disp_J(ref DSHMSG rmsg, ref string msg_str)
         {
-            IntPtr data = PRILAVEL_Malloc.AllocMem(ITEM_BUFF_SIZE + 1, 9081);
+            IntPtr data = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE + 1, 9081);
 
             int r = HSMS.D_GetItem(ref rmsg, rmsg.next, data, ITEM_BUFF_SIZE);
 
@@ -298,7 +298,7 @@ namespace CYVADOR
             {
                 msg_str = msg_str + " ITEM_A get error";
             }
-            PRILAVEL_Malloc.FreeMemory(data);
+            DSH_Malloc.FreeMemory(data);
         }
 
         private static void disp_I1(ref DSHMSG rmsg, ref string msg_str)

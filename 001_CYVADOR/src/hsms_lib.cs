@@ -58,6 +58,12 @@ namespace CYVADOR
         public const int X_FMT_ERRCODE = 17;
         public const int X_FMT_CCODE = 18;
         public const int X_FMT_REPGSZ = 19;
+        public const int DSH_FMT_ALID = X_FMT_ALID, DSH_FMT_VID = X_FMT_VID, DSH_FMT_ECID = X_FMT_ECID, DSH_FMT_DVID = X_FMT_DVID, DSH_FMT_SVID = X_FMT_SVID;
+        public const int DSH_FMT_RPID = X_FMT_RPID, DSH_FMT_CEID = X_FMT_CEID, DSH_FMT_DATAID = X_FMT_DATAID, DSH_FMT_U4 = HSMS.ICODE_U4;
+        public const int ITEM_TYPE_LIST = HSMS.ICODE_L, ITEM_TYPE_ASCII = HSMS.ICODE_A;
+        public const int FMT_L = HSMS.ICODE_L, FMT_A = HSMS.ICODE_A, FMT_J = HSMS.ICODE_J, FMT_B = HSMS.ICODE_B, FMT_BOOL = HSMS.ICODE_BOOLEAN;
+        public const int FMT_I1 = HSMS.ICODE_I1, FMT_I2 = HSMS.ICODE_I2, FMT_I4 = HSMS.ICODE_I4, FMT_I8 = HSMS.ICODE_I8, FMT_F4 = HSMS.ICODE_F4, FMT_F8 = HSMS.ICODE_F8;
+        public const int FMT_U1 = HSMS.ICODE_U1, FMT_U2 = HSMS.ICODE_U2, FMT_U4 = HSMS.ICODE_U4, FMT_U8 = HSMS.ICODE_U8, FMT_1B = HSMS.ICODE_B, x_Binary = HSMS.ICODE_B;
 
         public static string get_fmt_name(int icode)
         {

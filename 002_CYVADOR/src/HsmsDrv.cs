@@ -1,8 +1,6 @@
 using System;
 using System.Threading;
 using System.Runtime.InteropServices;
-using EngAPI = CYVADOR.class_ENG_API;
-using HSMS = CYVADOR.HSMS_LIB;
 
 namespace CYVADOR
 {
@@ -170,7 +168,7 @@ namespace CYVADOR
                         {
                             // reply message
                             if (length > 0)
-                                smsg.buffer = PRILAVEL_Malloc.AllocMem(length, 9000);
+                                smsg.buffer = DSH_Malloc.AllocMem(length, 9000);
                             else smsg.buffer = IntPtr.Zero;
                             ret = HSMS.D_Receive(trid, ref smsg);
                             if (ret == 0)
@@ -227,7 +225,7 @@ namespace CYVADOR
                         {
                             // primary message
                             if (length > 0)
-                                smsg.buffer = PRILAVEL_Malloc.AllocMem(length, 9001);
+                                smsg.buffer = DSH_Malloc.AllocMem(length, 9001);
                             else smsg.buffer = IntPtr.Zero;
                             ret = HSMS.D_Receive(trid, ref smsg);
                             if (ret == 0)
@@ -256,10 +254,10 @@ namespace CYVADOR
                                     // respond 
                                     if (smsg.length == 0)
                                     {
-                                        PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                                        DSH_Malloc.FreeMemory(smsg.buffer);
                                         smsg.buffer = IntPtr.Zero;
                                     }
-                                    MsgRecvPri.recv_req(ref smsg, trid);
+                                    MsgRecvReq.recv_req(ref smsg, trid);
                                 }
                                 else
                                 {// off line 

@@ -1,7 +1,5 @@
 using System;
 using System.Windows.Forms;
-using CyvaDor;
-using HSMS_DATA_FORMAT;
 
 namespace CYVADOR
 {

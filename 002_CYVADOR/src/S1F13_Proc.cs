@@ -16,7 +16,7 @@ namespace CYVADOR
 
             msg = new DSHMSG();
 
-            int cstate = EngAPI.get_GEM_comm_state();
+            int cstate = EngAPI.GEM_comm_state;
 
             if ( cstate != (int)GEM_COMM_STATE.COMMUNICATING )
             {

@@ -46,8 +46,8 @@ namespace CYVADOR
                         {
                             // Frees the old unmanaged value before replacing it so the previous
                             // buffer is not leaked.
-                            if ( info.value != IntPtr.Zero ) PRILAVEL_Malloc.FreeMemory ( info.value );
-                            info.value = class_data_lib.PtrToFormatData ( reqlist.list[i].value, info.format, reqlist.list[i].size, (int)PRILAVEL_Malloc.EXMALLOC_RESULT.S2F15_PROC );
+                            if ( info.value != IntPtr.Zero ) DSH_Malloc.FreeMemory ( info.value );
+                            info.value = class_data_lib.PtrToFormatData ( reqlist.list[i].value, info.format, reqlist.list[i].size, (int)DSH_Malloc.EXMALLOC_RESULT.S2F15_PROC );
                             ret = EngAPI.M_EC.set ( info.vid, info );
                             if ( ret < 0 ) m_ack = 1;
                         }

@@ -110,7 +110,7 @@ namespace CYVADOR
             if (ret < 0)
             {
                 // The buffer is released on failure, so the caller must not reuse smsg.
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

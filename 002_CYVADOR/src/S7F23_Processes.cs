@@ -46,7 +46,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
             // One scratch buffer is reused for every code and parameter item and is freed once
             // after the loop.
-            IntPtr temp_ptr = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9214);
+            IntPtr temp_ptr = DSH_Malloc.AllocMem(BUFF_SIZE, 9214);
 
             while (true)
             {
@@ -139,7 +139,7 @@ namespace CYVADOR
                 }
                 break;
             }
-            PRILAVEL_Malloc.FreeMemory(temp_ptr);
+            DSH_Malloc.FreeMemory(temp_ptr);
             if (ret < 0) 
             {
                 // Partly filled data is cleared so that callers never see a half-decoded program.

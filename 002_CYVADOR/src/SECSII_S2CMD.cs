@@ -21,7 +21,7 @@ namespace CYVADOR
             else
                 ec_info.count = 0;
 
-            IntPtr tmpp =  PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9170);
+            IntPtr tmpp =  DSH_Malloc.AllocMem(BUFF_SIZE, 9170);
             int id_format = HSMS_LIB.get_ECID_format();
 
             HSMS.D_InitItemGet(ref smsg);
@@ -73,7 +73,7 @@ namespace CYVADOR
                 break;
             }//while(TRUE) # single exit portion
 
-            PRILAVEL_Malloc.FreeMemory(tmpp);   // free buffer
+            DSH_Malloc.FreeMemory(tmpp);   // free buffer
             if (n < 0)
             {
                 ec_info.clear();  // clear all data in error states
@@ -134,7 +134,7 @@ namespace CYVADOR
 
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else
@@ -458,7 +458,7 @@ namespace CYVADOR
                 list.clear();
 
             HSMS.D_InitItemGet(ref smsg);
-            IntPtr tmpp =  PRILAVEL_Malloc.AllocMem(DATA_SIZE, 2501);
+            IntPtr tmpp =  DSH_Malloc.AllocMem(DATA_SIZE, 2501);
 
             while (true)
             {
@@ -549,7 +549,7 @@ namespace CYVADOR
             {
                 n = 0;
             }
-            PRILAVEL_Malloc.FreeMemory(tmpp);  // free buffer
+            DSH_Malloc.FreeMemory(tmpp);  // free buffer
 
             return n;
         }
@@ -591,7 +591,7 @@ namespace CYVADOR
             n = HSMS.D_PutITEM_A(ref smsg, date_time);    // <A>
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else
@@ -752,7 +752,7 @@ namespace CYVADOR
 
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else
@@ -935,7 +935,7 @@ namespace CYVADOR
 
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else
@@ -1056,7 +1056,7 @@ namespace CYVADOR
 
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else
@@ -1098,7 +1098,7 @@ namespace CYVADOR
             else
                 info.clear();
 
-            IntPtr tmpp =  PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9190);
+            IntPtr tmpp =  DSH_Malloc.AllocMem(BUFF_SIZE, 9190);
 
             HSMS.D_InitItemGet(ref smsg);
 
@@ -1192,7 +1192,7 @@ namespace CYVADOR
                 break;
             }
 
-            PRILAVEL_Malloc.FreeMemory(tmpp);
+            DSH_Malloc.FreeMemory(tmpp);
             return n;
         }
 
@@ -1305,7 +1305,7 @@ namespace CYVADOR
 
             if (n < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             else

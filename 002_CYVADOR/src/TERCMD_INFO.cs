@@ -110,12 +110,12 @@ namespace CYVADOR
             // The unmanaged copy is freed right after the call, so set_para must not keep valp.
             // size is the character count of pval, and 16 is the format passed for string
             // parameters.
-            IntPtr valp = PRILAVEL_Malloc.StrToTasmMem(pval, 2910);
+            IntPtr valp = DSH_Malloc.StrToTasmMem(pval, 2910);
             int size = pval.Length;
             int format = 16;
 
             int ret = this.set_para_case_1(pname, format, size, valp);
-            PRILAVEL_Malloc.FreeMemory(valp);
+            DSH_Malloc.FreeMemory(valp);
 
             return ret;
         }

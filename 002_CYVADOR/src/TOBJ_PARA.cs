@@ -50,7 +50,7 @@ namespace CYVADOR
             {
                 if (val_data.value != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(val_data.value);
+                    DSH_Malloc.FreeMemory(val_data.value);
                     val_data.value = IntPtr.Zero;
                 }
                 // Each freed pointer is set to zero so a second clear does not free it again.
@@ -59,7 +59,7 @@ namespace CYVADOR
                     TDATA_ITEM item = val_data.link_list[i];
                     if (item.value != IntPtr.Zero)
                     {
-                        PRILAVEL_Malloc.FreeMemory(item.value);
+                        DSH_Malloc.FreeMemory(item.value);
                         item.value = IntPtr.Zero;
                     }
                 }
@@ -73,14 +73,14 @@ namespace CYVADOR
                              string value)
         {
             if (value == null) value = "";
-            IntPtr pval = PRILAVEL_Malloc.StrToTasmMem(value, 1350);
+            IntPtr pval = DSH_Malloc.StrToTasmMem(value, 1350);
             // The size passed is the character count of the string, not a byte count.
             this.set_para(name,
                 16,
                 value.Length, pval);
             // The temporary buffer is freed right after set_para returns, so it is only valid
             // during that call.
-            PRILAVEL_Malloc.FreeMemory(pval);
+            DSH_Malloc.FreeMemory(pval);
         }
         public int set_para(string name,
                             int format, int size, IntPtr value)
@@ -113,10 +113,10 @@ namespace CYVADOR
         public int add_link_data(string pval)
         {
             if (pval == null) pval = "";    //! 增加空字符
-            IntPtr ptr = PRILAVEL_Malloc.StrToTasmMem(pval, 1352);
+            IntPtr ptr = DSH_Malloc.StrToTasmMem(pval, 1352);
             int ret = add_link_data(16,
                                     pval.Length, ptr);
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
             return ret;
         }
         public void set_case_3(int size)

@@ -429,7 +429,7 @@ namespace CYVADOR {
         //
         //---------------------------------------------------
         public void clear() {
-            // Releases each parameter's unmanaged value through PRILAVEL_Malloc.FreeMemory. cpval
+            // Releases each parameter's unmanaged value through DSH_Malloc.FreeMemory. cpval
             // is reset to IntPtr.Zero after each release, so calling clear twice frees nothing
             // twice. count and list are kept.
             int i;
@@ -439,7 +439,7 @@ namespace CYVADOR {
             for(i = 0; i < count; i++) {
                 list[i].cpname = null;
                 if(list[i].cpval!=IntPtr.Zero) {
-                    PRILAVEL_Malloc.FreeMemory(list[i].cpval);
+                    DSH_Malloc.FreeMemory(list[i].cpval);
                     list[i].cpval = IntPtr.Zero;
                     list[i].cpval_fmt = 0;
                     list[i].cpval_size = 0;
@@ -497,7 +497,7 @@ namespace CYVADOR {
         /// </summary>
         public void add_para(string pname, string val) {
             IntPtr x1;
-            x1 = PRILAVEL_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
+            x1 = DSH_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
             add_para(pname, 16, (int)class_str.get_str_byte_length(val), x1);
         }
         //---------------------------------------------------
@@ -1892,12 +1892,12 @@ namespace CYVADOR {
             // A null value is registered as an empty string.
             if(value == null) value = "";
             // 文字列の実体へのポインタ
-            x1 = PRILAVEL_Malloc.StrToTasmMem(value, (int)MEMTYPE.MEM_SET_PARA_TAG);
+            x1 = DSH_Malloc.StrToTasmMem(value, (int)MEMTYPE.MEM_SET_PARA_TAG);
             // 文字列情報登録
             add_para(pname, 16, (int)class_str.get_str_byte_length(value), x1);
             // The temporary buffer from StrToTasmMem is freed right after registration. It only
             // needs to live for the add_para call.
-            PRILAVEL_Malloc.FreeMemory(x1);
+            DSH_Malloc.FreeMemory(x1);
         }
         //---------------------------------------------------
         //パラメータ情報の追加
@@ -1939,7 +1939,7 @@ namespace CYVADOR {
             pval = class_data_lib.set_value_to_ptr(val);
             ts = add_link_data(16, l, pval);
             // pval is released after the item has been stored.
-            PRILAVEL_Malloc.FreeMemory(pval);
+            DSH_Malloc.FreeMemory(pval);
             return 0;
         }
         public int add_link_data(int format, int size, IntPtr pval) {

@@ -244,7 +244,7 @@ namespace CYVADOR
         {
             if (info.old_min != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(info.old_min);
+                DSH_Malloc.FreeMemory(info.old_min);
             }
 
             int max_alloc_len = HSMS_LIB.get_data_fmt_size(info.format);
@@ -258,7 +258,7 @@ namespace CYVADOR
         {
             if (info.old_max != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(info.old_max);
+                DSH_Malloc.FreeMemory(info.old_max);
             }
 
             int max_alloc_len = HSMS_LIB.get_data_fmt_size(info.format);

@@ -44,14 +44,14 @@ namespace CYVADOR
             int rtn = 0;
             // Scratch space for one parameter value, so one value can be at most BUFF_SIZE bytes.
             // It is freed on every path after the loop.
-            IntPtr buff_ptr = PRILAVEL_Malloc.AllocMem(BUFF_SIZE,7070);
+            IntPtr buff_ptr = DSH_Malloc.AllocMem(BUFF_SIZE,7070);
             while (true)
             {
                 rtn = HSMS.D_GetITEM_LX(ref smsg, 6);
                 if (rtn < 0) break;
-                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.index);
+                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.index, 1);
                 if (rtn < 0) break;
-                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.state);
+                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.state, 1);
                 if (rtn < 0) break;
                 // Both strings are read before the check, so a failure in either shows up as a
                 // negative rtn.
@@ -91,7 +91,7 @@ namespace CYVADOR
                 rtn = HSMS.D_GetITEM_A(ref smsg, ref info.rcpbody);
                 break;
             }
-            PRILAVEL_Malloc.FreeMemory(buff_ptr);
+            DSH_Malloc.FreeMemory(buff_ptr);
             if (rtn < 0) return -1;
             return 0;
         }

@@ -1,6 +1,4 @@
 using System.Windows.Forms;
-using CyvaDor;
-using HSMS_DATA_FORMAT;
 
 namespace CYVADOR
 {

@@ -11,7 +11,7 @@ namespace CYVADOR
             if (info == null) info = new TCJ_CMD_INFO();
             else info.clear();
 
-            IntPtr ptr = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 9140);
+            IntPtr ptr = DSH_Malloc.AllocMem(BUFF_SIZE, 9140);
             HSMS.D_InitItemGet(ref smsg);
             int rc = 0;
 
@@ -39,7 +39,7 @@ namespace CYVADOR
 
                 break;
             } // while
-            PRILAVEL_Malloc.FreeMemory(ptr);
+            DSH_Malloc.FreeMemory(ptr);
 
             if (rc < 0)
             {
@@ -107,7 +107,7 @@ namespace CYVADOR
 
             if (rc < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

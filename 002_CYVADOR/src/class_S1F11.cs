@@ -66,7 +66,7 @@ namespace CYVADOR
 
             if (rc < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
 

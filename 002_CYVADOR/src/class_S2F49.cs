@@ -16,7 +16,7 @@ namespace CYVADOR
             else
                 info.clear();
 
-            IntPtr tmp = PRILAVEL_Malloc.AllocMem(BUFF_SIZE, 1210);
+            IntPtr tmp = DSH_Malloc.AllocMem(BUFF_SIZE, 1210);
 
             HSMS.D_InitItemGet(ref smsg);
             int rc = 0;
@@ -113,7 +113,7 @@ namespace CYVADOR
                 break;
             }
 
-            PRILAVEL_Malloc.FreeMemory(tmp);
+            DSH_Malloc.FreeMemory(tmp);
 
             if (rc < 0)
             {

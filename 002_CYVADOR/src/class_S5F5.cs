@@ -3,7 +3,6 @@ namespace CYVADOR
     using System;
     using System.Runtime.InteropServices;
 
-    using PRILAVEL_COM_LIB_HSMS;
     
     public class class_S5F5
     {
@@ -21,7 +20,7 @@ namespace CYVADOR
             var count = 0;
             // Allocates MAX_COUNT * 4 bytes, room for 4000 four-byte ids; it is freed after the
             // loop on every path.
-            var mp = PRILAVEL_Malloc.AllocMem(MAX_COUNT * 4, 9452);
+            var mp = DSH_Malloc.AllocMem(MAX_COUNT * 4, 9452);
             // The loop runs once; break is used as an early exit so that mp is always freed
             // afterwards.
             while (true)
@@ -73,7 +72,7 @@ namespace CYVADOR
                     break;
                 }
             }
-            PRILAVEL_Malloc.FreeMemory(mp);
+            DSH_Malloc.FreeMemory(mp);
             return 0;
         }
 
@@ -157,7 +156,7 @@ namespace CYVADOR
             // On failure the message buffer is freed here, so the caller must not free it again.
             if (ret < 0)
             {
-                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
             }
             return 0;

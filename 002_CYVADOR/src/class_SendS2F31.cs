@@ -1,5 +1,4 @@
 using CYVADOR;
-using PRILAVEL_UTIL;
 using System;
 using System.Runtime.InteropServices;
 
@@ -19,7 +18,7 @@ public class class_SendS2F31
 
         /// <summary>
         /// The caller owns save_ptr; the callback reads it as TTYPE_ACK_save and frees it, so it
-        /// must come from PRILAVEL_Malloc.
+        /// must come from DSH_Malloc.
         /// </summary>
         public int SendS2F31(string date_time, IntPtr save_ptr)
         {
@@ -48,7 +47,7 @@ public class class_SendS2F31
                 save_info.callback_app = callback;
                 save_info.upara = upara;
 
-                IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9323);
+                IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9323);
                 Marshal.StructureToPtr(save_info, save_ptr, false);
 
                 st = SendS2F31_go(ref smsg, save_ptr);
@@ -96,7 +95,7 @@ public class class_SendS2F31
                 } else {
                         cinfo.callback_app(end_status, dat_ack, cinfo.upara);
                 }
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
                 return(0);
 
         }
@@ -120,7 +119,7 @@ public class class_SendS2F31
 
                 /* send message and wait for response */
 
-                IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9602);
+                IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9602);
 
                 // A non-null msg_ptr with no callback makes this call wait and leave the reply in
                 // msg_ptr.
@@ -138,7 +137,7 @@ public class class_SendS2F31
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 // The request is freed on every path after encoding, and the reply buffer is freed
                 // whether or not a reply came.
-                PRILAVEL_Malloc.FreeMemory(msg_ptr);
+                DSH_Malloc.FreeMemory(msg_ptr);
 
                 return(st);
         }

@@ -1,5 +1,4 @@
 using CYVADOR;
-using PRILAVEL_UTIL;
 using System;
 using System.Runtime.InteropServices;
 
@@ -96,7 +95,7 @@ public class class_SendS2F35
                 save_info.upara = upara;
 
                 // The callback_S2F35 routine frees this block after notifying the caller.
-                IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+                IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
                 Marshal.StructureToPtr(save_info, save_ptr, false);
 
                 st = SendS2F35_go(ref smsg, save_ptr);
@@ -141,7 +140,7 @@ public class class_SendS2F35
                         cinfo.callback_app(end_status, dat_ack, cinfo.upara);
                 }
 
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
                 return(0);
 
         }
@@ -161,7 +160,7 @@ public class class_SendS2F35
 
                 /* 応答待ちの message を送り、未答をデコードする */
 
-                IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+                IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
 
                 // Blocks until a reply arrives, which is stored in msg_ptr.
                 st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
@@ -177,7 +176,7 @@ public class class_SendS2F35
 
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 // Both buffers are released on every path after encoding.
-                PRILAVEL_Malloc.FreeMemory(msg_ptr);
+                DSH_Malloc.FreeMemory(msg_ptr);
 
                 return(st);
         }

@@ -1,5 +1,4 @@
 using CYVADOR;
-using PRILAVEL_UTIL;
 using System;
 using System.Runtime.InteropServices;
 
@@ -54,7 +53,7 @@ public class class_SendS2F37
 
 
         /// <summary>
-        /// The caller's save_ptr must point to a PRILAVEL_Malloc block laid out as TTYPE_ACK_save,
+        /// The caller's save_ptr must point to a DSH_Malloc block laid out as TTYPE_ACK_save,
         /// because the callback frees it.
         /// </summary>
         public int SendS2F37(TEDER_INFO info, IntPtr save_ptr)
@@ -85,7 +84,7 @@ public class class_SendS2F37
                 save_info.upara = upara;
 
                 // Ownership of this block passes to callback_S2F37, which frees it after it runs.
-                IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+                IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
                 Marshal.StructureToPtr(save_info, save_ptr, false);
 
                 st = SendS2F37_go(ref smsg, save_ptr);
@@ -129,7 +128,7 @@ public class class_SendS2F37
                 } else {
                         cinfo.callback_app(end_status, dat_ack, cinfo.upara);
                 }
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
                 return(0);
 
         }
@@ -149,7 +148,7 @@ public class class_SendS2F37
 
                 /* 応答待ちの message を送り、未答をデコードする */
 
-                IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+                IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
 
                 // Blocks until a reply arrives, which is written into msg_ptr.
                 st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
@@ -165,7 +164,7 @@ public class class_SendS2F37
 
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 // The reply buffer is freed even when no reply was received.
-                PRILAVEL_Malloc.FreeMemory(msg_ptr);
+                DSH_Malloc.FreeMemory(msg_ptr);
 
                 return(st);
         }

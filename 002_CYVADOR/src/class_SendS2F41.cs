@@ -1,5 +1,4 @@
 using CYVADOR;
-using PRILAVEL_UTIL;
 using System;
 using System.Runtime.InteropServices;
 
@@ -47,7 +46,7 @@ public class class_SendS2F41
                 save_info.upara = upara;
     
                 // The callback owns this block once sending starts and frees it after use.
-                IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+                IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
                 Marshal.StructureToPtr(save_info, save_ptr, false);
     
                 st = SendS2F41_go(ref smsg, save_ptr);
@@ -90,7 +89,7 @@ public class class_SendS2F41
                 } else {
                         cinfo.callback_app(end_status, er_info, cinfo.upara);
                 }
-                PRILAVEL_Malloc.FreeMemory(save_ptr);
+                DSH_Malloc.FreeMemory(save_ptr);
                 return(0);
 
          }
@@ -115,7 +114,7 @@ public class class_SendS2F41
     
                 /* 応答待ちの message を送り、未答をデコードする */
     
-                IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+                IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
 
                 // Blocking send; the reply is written into msg_ptr.
                 st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
@@ -131,7 +130,7 @@ public class class_SendS2F41
         
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 // The reply buffer is released whether or not a reply arrived.
-                PRILAVEL_Malloc.FreeMemory(msg_ptr);
+                DSH_Malloc.FreeMemory(msg_ptr);
     
                 return(st);
 

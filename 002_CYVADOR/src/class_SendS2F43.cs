@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using PRILAVEL_UTIL;
 using CYVADOR;
 
 namespace CYVADOR {
@@ -14,7 +13,7 @@ public class class_SendS2F43 {
     private static class_CALLBACK.callback_send_rsp cback_S2F43 = callback_S2F43;
 
     /// <summary>
-    /// save_ptr is freed by the callback and must be a PRILAVEL_Malloc block laid out as
+    /// save_ptr is freed by the callback and must be a DSH_Malloc block laid out as
     /// TS2F43_save.
     /// </summary>
     public int SendS2F43(TSPOOL_INFO info, IntPtr save_ptr) {
@@ -41,7 +40,7 @@ public class class_SendS2F43 {
         save_info.upara = upara;
 
         // Ownership of this block moves to callback_S2F43.
-        IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+        IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
         Marshal.StructureToPtr(save_info, save_ptr, false);
         
         st = SendS2F43_go(ref smsg, save_ptr);
@@ -80,7 +79,7 @@ public class class_SendS2F43 {
                 cinfo.callback_app(end_status, er_info, cinfo.upara);
         }
 
-        PRILAVEL_Malloc.FreeMemory(save_ptr);
+        DSH_Malloc.FreeMemory(save_ptr);
 
         return 0;
     }
@@ -99,7 +98,7 @@ public class class_SendS2F43 {
            return -1;
         }
 
-        IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+        IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
 
         // Waits for the reply, which is written into msg_ptr.
         st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
@@ -112,7 +111,7 @@ public class class_SendS2F43 {
 
         HSMS_LIB.free_DSHMSG(ref smsg);
         // Both buffers are released on every path after encoding.
-        PRILAVEL_Malloc.FreeMemory(msg_ptr);
+        DSH_Malloc.FreeMemory(msg_ptr);
 
         return st;
     }

@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.InteropServices;
-using PRILAVEL_UTIL;
 using CYVADOR;
 
 namespace CYVADOR {
@@ -17,7 +16,7 @@ public class class_SendS2F45 {
                     EAP initiating messages  **************/
 
     public int SendS2F45(TLIMIT_LIST info, IntPtr save_ptr) {
-        // The caller's save_ptr must be a TS2F45_save block from PRILAVEL_Malloc, because the
+        // The caller's save_ptr must be a TS2F45_save block from DSH_Malloc, because the
         // callback frees it.
         DSHMSG smsg = new DSHMSG();
 
@@ -44,7 +43,7 @@ public class class_SendS2F45 {
         save_info.upara = upara;
 
         // The callback frees this block after it has notified the caller.
-        IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+        IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
         Marshal.StructureToPtr(save_info, save_ptr, false);
 
         st = SendS2F45_go(ref smsg, save_ptr);
@@ -82,7 +81,7 @@ public class class_SendS2F45 {
                 cinfo.callback_app(end_status, er_info, cinfo.upara);
         }
 
-        PRILAVEL_Malloc.FreeMemory(save_ptr);
+        DSH_Malloc.FreeMemory(save_ptr);
         return 0;
     }
 
@@ -101,7 +100,7 @@ public class class_SendS2F45 {
            return -1;
         }
 
-        IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+        IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
         // Waits for the reply, which lands in msg_ptr.
         st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
 
@@ -113,7 +112,7 @@ public class class_SendS2F45 {
 
         HSMS_LIB.free_DSHMSG(ref smsg);
         // Both buffers are freed even when the send failed.
-        PRILAVEL_Malloc.FreeMemory(msg_ptr);
+        DSH_Malloc.FreeMemory(msg_ptr);
         return st;
     }
 

@@ -1,5 +1,4 @@
 using CYVADOR;
-using PRILAVEL_UTIL;
 using System;
 using System.Runtime.InteropServices;
 
@@ -42,7 +41,7 @@ public class class_SendS2F47 {
         save_info.upara = upara;
 
         // This block is owned by callback_S2F47 from here on.
-        IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
+        IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save_info), 9321);
         Marshal.StructureToPtr(save_info, save_ptr, false);
 
         st = SendS2F47_go(ref smsg, save_ptr);
@@ -83,7 +82,7 @@ public class class_SendS2F47 {
 	        cinfo.callback_app(end_status, er_info, cinfo.upara);
         }
 
-        PRILAVEL_Malloc.FreeMemory(save_ptr);
+        DSH_Malloc.FreeMemory(save_ptr);
         return 0;
     }
 
@@ -108,7 +107,7 @@ public class class_SendS2F47 {
 
         /* Send a message waiting for response and decode it */
 
-        IntPtr msg_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
+        IntPtr msg_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9605);
 
         // Blocks until the reply is written into msg_ptr.
         st = MsgSendReq.send_req(ref smsg, msg_ptr, 9, null, IntPtr.Zero);
@@ -122,7 +121,7 @@ public class class_SendS2F47 {
 
         HSMS_LIB.free_DSHMSG(ref smsg);
         // The reply buffer is released even if no reply arrived.
-        PRILAVEL_Malloc.FreeMemory(msg_ptr);
+        DSH_Malloc.FreeMemory(msg_ptr);
         return st;
     }
 }

@@ -45,7 +45,7 @@ namespace CYVADOR
 
 			// The saved callback block is unmanaged and is released only by callback_S7F25; if
 			// sending fails, no callback frees it here.
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf(IData), 9370 );
+			IntPtr ptr = DSH_Malloc.AllocMem( Marshal.SizeOf(IData), 9370 );
 			Marshal.StructureToPtr( IData, ptr, false );
 			ret = SendS7F25_go( ref smsg, ptr );
 			return ret;
@@ -103,7 +103,7 @@ namespace CYVADOR
 			
 
 			// Freed only after the user callback returns, so callbacks must not keep save_ptr.
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 			return 0;
 		}
 
@@ -132,7 +132,7 @@ namespace CYVADOR
 
 			/*---	message send	---*/	
 			IntPtr save_ptr;
-			save_ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9371 );
+			save_ptr = DSH_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9371 );
 
 			// A null callback with a reply buffer makes this call wait; the reply is copied into
 			// save_ptr.
@@ -152,7 +152,7 @@ namespace CYVADOR
 				HSMS_LIB.free_DSHMSG( ref rmsg );
 			}
 			HSMS_LIB.free_DSHMSG( ref smsg );
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 
 			return ret;
 		}

@@ -44,7 +44,7 @@ namespace CYVADOR
 			IData.upara = upara;
 
 			// This block is freed only in callback_S7F27, after the user callback has run.
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf(IData), 9380 );
+			IntPtr ptr = DSH_Malloc.AllocMem( Marshal.SizeOf(IData), 9380 );
 			Marshal.StructureToPtr( IData, ptr, false );
 			ret = SendS7F27_go( ref smsg, ptr );
 			return ret;
@@ -98,7 +98,7 @@ namespace CYVADOR
 				IData.callback_class(end_status, ack7, save_ptr);
 			
 
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 			return 0;
 		}
 
@@ -119,7 +119,7 @@ namespace CYVADOR
 
 			/*---	message send	---*/	
 			IntPtr save_ptr;
-			save_ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9381 );
+			save_ptr = DSH_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9381 );
 
 			// Waits for the reply into save_ptr, but the reply is not decoded here; only the send
 			// result is returned.
@@ -132,7 +132,7 @@ namespace CYVADOR
 
 			// Both the message and the buffer are freed on every path after the send.
 			HSMS_LIB.free_DSHMSG( ref smsg );
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 
 			return ret;
 		}

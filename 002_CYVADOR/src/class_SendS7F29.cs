@@ -44,7 +44,7 @@ namespace CYVADOR
 			IData.upara = upara;
 
 			// Ownership passes to callback_S7F29, which frees this after calling back.
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf(IData), 9390 );
+			IntPtr ptr = DSH_Malloc.AllocMem( Marshal.SizeOf(IData), 9390 );
 			Marshal.StructureToPtr( IData, ptr, false );
 			ret = SendS7F29_go( ref smsg, ptr );
 			return ret;
@@ -95,7 +95,7 @@ namespace CYVADOR
 				IData.callback_class(end_status, ack7, save_ptr);
 			
 
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 			return 0;
 		}
 
@@ -117,7 +117,7 @@ namespace CYVADOR
 
 			/*---	message send	---*/	
 			IntPtr save_ptr;
-			save_ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9391 );
+			save_ptr = DSH_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9391 );
 
 			// Blocking send; save_ptr receives the reply message when ret >= 0.
 			ret = MsgSendReq.send_req( ref smsg,
@@ -137,7 +137,7 @@ namespace CYVADOR
 			
 			// The outgoing message and reply buffer are released regardless of the outcome.
 			HSMS_LIB.free_DSHMSG( ref smsg );
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 
 			return ret;
 		}

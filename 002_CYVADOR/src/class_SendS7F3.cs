@@ -52,7 +52,7 @@ namespace CYVADOR
 			IData.callback_app = callback;
 			IData.upara = upara;
 			// The callback block is freed in callback_S7F3 once the reply is processed.
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf(IData), 9400 );
+			IntPtr ptr = DSH_Malloc.AllocMem( Marshal.SizeOf(IData), 9400 );
 			Marshal.StructureToPtr( IData, ptr, false );
 			ret = SendS7F3_go( ref smsg, ptr );
 			return ret;
@@ -101,7 +101,7 @@ namespace CYVADOR
 			else
 				IData.callback_class(end_status, ack7, save_ptr);
 			// save_ptr is invalid after this, including for the class callback that received it.
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 			return 0;
 		}
 
@@ -123,7 +123,7 @@ namespace CYVADOR
 
 		/*---	message send	---*/	
 		IntPtr save_ptr;
-		save_ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9401 );
+		save_ptr = DSH_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9401 );
 
 		// Waits for the reply into save_ptr; ack7 is set by DecodeS7F4 only if the send succeeded.
 		ret = MsgSendReq.send_req( ref smsg,
@@ -141,7 +141,7 @@ namespace CYVADOR
 		}
 		// Cleanup runs on both success and failure paths.
 		HSMS_LIB.free_DSHMSG( ref smsg );
-		PRILAVEL_Malloc.FreeMemory( save_ptr );
+		DSH_Malloc.FreeMemory( save_ptr );
 
 		return ret;
 	}

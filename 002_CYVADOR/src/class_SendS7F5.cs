@@ -45,7 +45,7 @@ namespace CYVADOR
 			IData.upara = upara;
 
 			// Freed by callback_S7F5 after the user callback has been invoked.
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf(IData), 9410 );
+			IntPtr ptr = DSH_Malloc.AllocMem( Marshal.SizeOf(IData), 9410 );
 			Marshal.StructureToPtr( IData, ptr, false );
 			ret = SendS7F5_go( ref smsg, ptr );
 			return ret;
@@ -95,7 +95,7 @@ namespace CYVADOR
 				IData.callback_class(end_status, info, save_ptr);
 			
 
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 			return 0;
 		}
 
@@ -123,7 +123,7 @@ namespace CYVADOR
 
 			/*---	message send	---*/	
 			IntPtr save_ptr;
-			save_ptr = PRILAVEL_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9411 );
+			save_ptr = DSH_Malloc.AllocMem( Marshal.SizeOf( smsg ), 9411 );
 
 			// Blocking send with the reply placed in save_ptr.
 			ret = MsgSendReq.send_req( ref smsg,
@@ -140,7 +140,7 @@ namespace CYVADOR
 				HSMS_LIB.free_DSHMSG( ref rmsg );
 			}
 			HSMS_LIB.free_DSHMSG( ref smsg );
-			PRILAVEL_Malloc.FreeMemory( save_ptr );
+			DSH_Malloc.FreeMemory( save_ptr );
 
 			return ret;
 		}

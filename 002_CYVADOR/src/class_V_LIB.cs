@@ -62,7 +62,7 @@ namespace CYVADOR
 
             // The buffer from PtrToFormatData is freed on every path, including the zero-pointer
             // case, after D_PutItem has used it.
-            PRILAVEL_Malloc.FreeMemory(data);
+            DSH_Malloc.FreeMemory(data);
             return ret;
         }
 

@@ -14,7 +14,7 @@ namespace CYVADOR
             {
                 // This free must happen before last_value is overwritten on the next line.
                 // Otherwise the old buffer could no longer be reached.
-                PRILAVEL_Malloc.FreeMemory(info.last_value);
+                DSH_Malloc.FreeMemory(info.last_value);
             }
 
             // Ownership of the current buffer moves to last_value. value is then set to zero so
@@ -44,11 +44,11 @@ namespace CYVADOR
             // last_value 삭제
             if (info.last_value != IntPtr.Zero)
             {
-                PRILAVEL_Malloc.FreeMemory(info.last_value);
+                DSH_Malloc.FreeMemory(info.last_value);
             }
             info.last_value = info.value;
             // The number 1339 is passed through to StrToTasmMem as it stands.
-            info.value = PRILAVEL_Malloc.StrToTasmMem(val, 1339);
+            info.value = DSH_Malloc.StrToTasmMem(val, 1339);
             class_V.rls_mutex();
             return 0;
         }
@@ -715,7 +715,7 @@ namespace CYVADOR
                 v_info.link_vname_list = new string[new_size];
                 if (v_info.value != IntPtr.Zero)
                 {
-                    PRILAVEL_Malloc.FreeMemory(v_info.value);
+                    DSH_Malloc.FreeMemory(v_info.value);
                 }
                 v_info.value = IntPtr.Zero;
                 return rt;

@@ -971,7 +971,7 @@ namespace CYVADOR
             // Zeroing the pointer after the free makes a second clear, or Dispose after clear,
             // skip the free.
             if (this.attrdata != (IntPtr)0)
-			    PRILAVEL_Malloc.FreeMemory(this.attrdata);
+			    DSH_Malloc.FreeMemory(this.attrdata);
             this.attrdata = (IntPtr)0;
         }
         public void set(string attrid, int fmt, int size, IntPtr attrdata)
@@ -988,11 +988,11 @@ namespace CYVADOR
         public void set(string attrid, string attrstr)
         {
             IntPtr p;
-            p =PRILAVEL_Malloc.StrToVeltedexMem(attrstr, 0x0559);
+            p =DSH_Malloc.StrToTasmMem(attrstr, 0x0559);
             this.set(attrid, (int)FormatCode.A, class_str.get_str_byte_length(attrstr), p);
             // p is freed right after set, so the attribute keeps only what PtrToFormatData
             // returned, never p itself.
-            PRILAVEL_Malloc.FreeMemory(p);
+            DSH_Malloc.FreeMemory(p);
         }
         public static int copy(ref TRCP_ATTR dst, TRCP_ATTR src)
         {

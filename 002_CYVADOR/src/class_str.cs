@@ -72,12 +72,12 @@ namespace CYVADOR
 				b_buf[0] = 0;
 				return len;
 			}
-			ptr = PRILAVEL_Malloc.StrToTasmMem ( str, 1045 );
+			ptr = DSH_Malloc.StrToTasmMem ( str, 1045 );
 		
 			// Copies len bytes; b_buf must hold them, and total_sizef is not checked.
 			Marshal.Copy( ptr, b_buf, 0, len );
 
-			PRILAVEL_Malloc.FreeMemory( ptr );
+			DSH_Malloc.FreeMemory( ptr );
 
 			return len;
 		}
@@ -101,10 +101,10 @@ namespace CYVADOR
 			// restores it.
 			buff[start_pos + size] = 0;
 
-			IntPtr ptr = PRILAVEL_Malloc.AllocMem( size + 1, 9420 );
+			IntPtr ptr = DSH_Malloc.AllocMem( size + 1, 9420 );
 			Marshal.Copy( buff, start_pos, ptr, size + 1 );
 			string str = Marshal.PtrToStringAnsi( ptr );
-			PRILAVEL_Malloc.FreeMemory( ptr );
+			DSH_Malloc.FreeMemory( ptr );
 
 			buff[start_pos + size] = save_ch;
 			// Advances by size even when the text ended early at a 0 byte, so fixed-width fields

@@ -176,7 +176,7 @@ namespace CYVADOR
         /// </summary>
         public static int Decoder_TRCP_SECNM(ref DSHMSG smsg, ref TRCP_SECNM m_info)
         {
-            IntPtr temp_buff = PRILAVEL_Malloc.AllocMem(buff_size, (int)SRC.INIT_DIPTR);
+            IntPtr temp_buff = DSH_Malloc.AllocMem(buff_size, (int)SRC.INIT_DIPTR);
 
             int ret = 0, error= 0;
             int format;
@@ -212,7 +212,7 @@ namespace CYVADOR
                     // The format of the next item is taken from the stream before reading, so the
                     // value is read in the format it was sent in.
                     format = attr.format = smsg.next;
-                    ret = HSMS.D_GetItem( ref smsg, format, temp_buff, (uint)buff_size);
+                    ret = HSMS.D_GetItem( ref smsg, format, temp_buff, buff_size);
                     if(ret < 0)
                     {
                         break;
@@ -239,12 +239,12 @@ namespace CYVADOR
                 // attr_list has been assigned.
                 for(x=0; x<success_count; x++)
                 {
-                    PRILAVEL_Malloc.FreeMemory(m_info.attr_list[x].attrdata);
+                    DSH_Malloc.FreeMemory(m_info.attr_list[x].attrdata);
                     m_info.attr_list[x].attrdata = System.IntPtr.Zero;
                 }
                 
             }
-            PRILAVEL_Malloc.FreeMemory(temp_buff);
+            DSH_Malloc.FreeMemory(temp_buff);
             return error;
         }
 	}

@@ -1,6 +1,5 @@
 using System;
 using System.IO;
-using EngAPI = CYVADOR.class_ENG_API;
 
 namespace CYVADOR
 {

@@ -12,6 +12,6 @@ namespace QuaviTro
         /// <summary>
         /// Set once here and never reassigned, so get_sn always returns this value.
         /// </summary>
-        private static string sn = "1645663498-1";
+        public static string sn = "1645663498-1";
     }
 }
