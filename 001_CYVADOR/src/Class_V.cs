@@ -50,10 +50,10 @@ namespace CYVADOR
             System.Threading.Monitor.Exit(syncObject);
         }
 
-        public static int get_id_count()
-        {
+        public static int id_count
+        { get {
             return (EngAPI.M_EC.get_id_count() + EngAPI.M_SV.get_id_count() + EngAPI.M_DV.get_id_count());
-        }
+        } }
 
         /// <summary>
         /// Returns the category's own instance, so callers must change it only while holding the
@@ -1836,7 +1836,7 @@ namespace CYVADOR
         /// </summary>
         public static int get_id_name_list(uint[] id_list, string[] name_list, int list_size)
         {
-            int capa = get_id_count();
+            int capa = id_count;
             if (list_size < capa) return -1;         //list size error
 
             // One pair of scratch arrays is reused for all three categories. Each category's

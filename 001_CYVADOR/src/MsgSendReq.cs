@@ -365,7 +365,7 @@ namespace CYVADOR
 
                                 if (msg_state != 1)
                                 {
-                                    hsms_state = class_EngStatus.get_HSMS_comm_state();
+                                    hsms_state = class_EngStatus.HSMS_comm_state;
                                     comm_state = class_EngStatus.get_comm_state();
 
                                     // Any other message is not sent here. Both branches complete
@@ -428,7 +428,7 @@ namespace CYVADOR
 
                     if (tab_index != -1)
                     {
-                        hsms_state = class_EngStatus.get_HSMS_comm_state();
+                        hsms_state = class_EngStatus.HSMS_comm_state;
                         comm_state = class_EngStatus.get_comm_state();
 
                         pinfo = EngAPI.M_TMGR_S.get_mgr_tab(tab_index);

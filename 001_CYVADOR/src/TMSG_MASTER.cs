@@ -72,7 +72,7 @@ namespace CYVADOR
 
         private int top_ptr;
         private int bottom_ptr;
-        private int free_count;
+        public int free_count;
 
         private Object syncObject = new Object();
 

@@ -44,10 +44,10 @@ namespace CYVADOR
 	    }
 
 	    private static int monitor_activated = 0;
-	    public static int	get_event_monitor_state()
-	    {
+	    public static int	event_monitor_state
+	    { get {
 		    return(monitor_activated);
-	    }
+	    } }
 	    private static int active_flag = 0;
 	    private static IntPtr	evt_handle = IntPtr.Zero;
 	    //----------------------------------------------

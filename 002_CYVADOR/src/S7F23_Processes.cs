@@ -38,7 +38,8 @@ namespace CYVADOR
     /// </summary>
     public class class_S7F23
     {
-        const int BUFF_SIZE = 4096;
+        static int BUFF_SIZE = 4096;
+        public static int S7F23_MSG_size { set { BUFF_SIZE = value; } }
         public static int DecodeS7F23(ref DSHMSG smsg, ref TFPP_INFO info)
         {
             int ret = 0;

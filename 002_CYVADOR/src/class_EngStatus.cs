@@ -74,9 +74,9 @@ namespace CYVADOR
             if (ret == 0) return (int)val;
             return -1;
         }
-        public static int get_HSMS_comm_state()
-        {
+        public static int HSMS_comm_state
+        { get {
             return HSMS.D_CheckReady(EngAPI.config.comm_device);
-        }
+        } }
     }
 }

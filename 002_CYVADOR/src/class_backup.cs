@@ -622,8 +622,9 @@ namespace CYVADOR
         }
 
         //---------------------------------
-        public static void set_restore_flag(T_RESTORE_OPTION src)
-        {
+        public static T_RESTORE_OPTION restore_flag
+        { set {
+            T_RESTORE_OPTION src = value;
             list.EC_flag = src.EC_flag;
             list.SV_flag = src.SV_flag;
             list.DV_flag = src.DV_flag;
@@ -637,7 +638,7 @@ namespace CYVADOR
             list.CJ_flag = src.CJ_flag;
             list.CAR_flag = src.CAR_flag;
             list.SUBST_flag = src.SUBST_flag;
-        }
+        } }
 
         //---------------------------------
         public static void get_restore_flag(ref T_RESTORE_OPTION dst)
