@@ -1,0 +1,63 @@
+using System;
+using System.IO;
+using CYVADOR;
+using Xunit;
+
+namespace EngineTests
+{
+    // The shipped definition file loaded the way the editor and the engine start load it.
+    [Collection("engine")]
+    public class VariableLoadTests
+    {
+        internal static string Cnf(string name)
+        {
+            for (var d = new DirectoryInfo(AppContext.BaseDirectory); d != null; d = d.Parent)
+                if (File.Exists(Path.Combine(d.FullName, "cnf", name))) return Path.Combine(d.FullName, "cnf", name);
+            throw new FileNotFoundException(name);
+        }
+
+        static int Load(string file, ref string err)
+        {
+            EngAPI.edit_mode = 1;
+            EngAPI.Create_Var();
+            return class_vconf.load_variable(file, ref err);
+        }
+
+        [Fact]
+        public void ShippedDefinitionsLoadAndReadBack()
+        {
+            string err = "";
+            Assert.Equal(0, Load(Cnf("eqinfo.fil"), ref err));
+            string mdln = "", softrev = "";
+            Assert.True(EngAPI.M_EC.get_value(1, ref mdln) >= 0);
+            Assert.True(EngAPI.M_EC.get_value(2, ref softrev) >= 0);
+            Assert.Equal("DEMO01", mdln.Trim());
+            Assert.Equal("REV001", softrev.Trim());
+            TV_INFO info = new TV_INFO();
+            Assert.True(EngAPI.M_SV.get(0x2001, ref info) >= 0);
+            Assert.Equal("CommStateID", info.name.Trim() + "ID");
+            Assert.True(EngAPI.M_CE.get_id_count() > 0);
+            Assert.True(EngAPI.M_RP.get_id_count() > 0);
+            Assert.True(EngAPI.M_AL.get_id_count() > 0);
+        }
+
+        [Fact]
+        public void ReportNamingUnknownVariableFails()
+        {
+            string f = Path.GetTempFileName();
+            File.WriteAllText(f, "SV: NAME00000003SV1ID  00002000FORM00000029SIZE00000001NOMI000000010\r\n"
+                + "RP: NAME00000003RP1ID  00000001VNAM00000007UNKNOWN\r\n");
+            string err = "";
+            Assert.Equal(-1, Load(f, ref err));     // the link check reports to the log only
+            File.Delete(f);
+        }
+
+        [Fact]
+        public void MissingFileIsRefused()
+        {
+            string err = "";
+            Assert.Equal(-1, Load("/nonexistent/eqinfo.fil", ref err));
+            Assert.Contains("/nonexistent/eqinfo.fil", err);
+        }
+    }
+}
