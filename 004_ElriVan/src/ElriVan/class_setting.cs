@@ -3,6 +3,7 @@ using System.Linq;
 using System.Text;
 using System.IO;
 using System.Runtime.InteropServices;
+using prilavel_job_list = ElriVan.dsh_job_list;
 
 namespace ElriVan
 {
@@ -93,9 +94,8 @@ namespace ElriVan
 		}
 
 		/// <summary>
-		/// Counts the blocks that start with $START and end with $END. The fname parameter is not
-		/// used; the path below is always read. A $START without a closing $END stops the count,
-		/// and that block is not counted.
+		/// Counts the blocks of fname that start with $START and end with $END. A $START without a
+		/// closing $END stops the count, and that block is not counted.
 		/// </summary>
 		public static int get_no_of_job(string fname,
 						 ref string errstr)
@@ -105,7 +105,7 @@ namespace ElriVan
 			string buf;
 			// The StreamReader constructor throws when the file is missing, so the null check
 			// below never catches that case.
-			StreamReader fp = new StreamReader(@"c:\CyvaDor5\cnf\JobSche.txt");
+			StreamReader fp = new StreamReader(fname);
 			if (fp == null)
 			{
 				errstr = "file not found";
@@ -1138,7 +1138,7 @@ namespace ElriVan
 					fs.WriteLine("**prj_info-4\n");
 					fs.Flush();
 
-					prj_info.car_list += prj_info.car_list[0];
+					prj_info.add_car_list(prj_info.car_list[0]);
 					fs.WriteLine("**prj_info-5\n");
 					fs.Flush();
 
