@@ -1,0 +1,148 @@
+// Two engines talk HSMS over loopback through the dshdr2-64 stand-in (stubs/dshdr2.c), each in its own process
+// (Node.cs) and run folder beside a copy of the shipped cnf/ (only the TCP port is moved to a free one). The
+// trial registry stand-in gets a trial registered first; the plain start test runs without it.
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Runtime.InteropServices;
+using System.Text.RegularExpressions;
+using Xunit;
+
+namespace HsmsTests
+{
+	public sealed class Peer : IDisposable
+	{
+		readonly Process p;
+
+		public Peer(string root, string role, string dir, bool trial)
+		{
+			var si = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "HsmsTests.exe") + "\" " + role)
+			{ WorkingDirectory = Path.Combine(root, dir), UseShellExecute = false, RedirectStandardInput = true, RedirectStandardOutput = true };
+			si.EnvironmentVariables["MONO_IOMAP"] = "all";
+			if (!trial) si.EnvironmentVariables.Remove("PRILAVEL_TRIAL_FILE");
+			p = Process.Start(si);
+		}
+
+		public int Id { get { return p.Id; } }
+
+		// the next line that answers key (the helper programs the engine starts write to the same output)
+		public string Read(string key, int seconds = 60)
+		{
+			for (;;)
+			{
+				var t = p.StandardOutput.ReadLineAsync();
+				if (!t.Wait(seconds * 1000) || t.Result == null) return null;
+				if (t.Result.StartsWith(key + " ")) return t.Result.TrimEnd();
+			}
+		}
+
+		public string Ask(string cmd)
+		{
+			p.StandardInput.WriteLine(cmd);
+			return Read(cmd.Split(' ')[0]);
+		}
+
+		public void Dispose()
+		{
+			try { p.StandardInput.WriteLine("quit"); } catch (IOException) { }
+			if (!p.WaitForExit(20000)) p.Kill();
+		}
+	}
+
+	public sealed class Engines : IDisposable
+	{
+		[DllImport("PrilavelRegDll-64.dll")] static extern int PRILAVEL_TestRegisterTrial(int index, int days_ago);
+		[DllImport("PrilavelRegDll-64.dll")] static extern void PRILAVEL_TestClearTrial();
+
+		public readonly string Root = Path.Combine(Path.GetTempPath(), "hsmstests-" + Process.GetCurrentProcess().Id);
+		public readonly Peer Eq, Host;
+		public readonly string EqComm, HostComm;
+
+		public Engines()
+		{
+			string bin = AppDomain.CurrentDomain.BaseDirectory, repo = bin;
+			while (!File.Exists(Path.Combine(repo, "cnf", "comm_EQ.def"))) repo = Path.GetDirectoryName(repo);
+			var l = new TcpListener(IPAddress.Loopback, 0);
+			l.Start();
+			int port = ((IPEndPoint)l.LocalEndpoint).Port;
+			l.Stop();
+			Directory.CreateDirectory(Path.Combine(Root, "cnf"));
+			foreach (var f in Directory.GetFiles(Path.Combine(repo, "cnf")))
+				File.WriteAllText(Path.Combine(Root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), @"(?m)^PORT\s*=.*$", "PORT = " + port));
+			foreach (var d in new[] { "eq", "host", "plain" })
+			{
+				Directory.CreateDirectory(Path.Combine(Root, d));
+				foreach (var f in Directory.GetFiles(bin, "Prilavel*.exe")) File.Copy(f, Path.Combine(Root, d, Path.GetFileName(f)), true);
+			}
+			Assert.Equal(0, PRILAVEL_TestRegisterTrial(12, 0));
+			Eq = new Peer(Root, "eq", "eq", true);
+			Assert.Equal("start 0", Eq.Read("start"));
+			Host = new Peer(Root, "host", "host", true);
+			Assert.Equal("start 0", Host.Read("start"));
+			EqComm = Eq.Read("comm");
+			HostComm = Host.Read("comm");
+		}
+
+		public void Dispose()
+		{
+			Host.Dispose();
+			Eq.Dispose();
+			PRILAVEL_TestClearTrial();
+			try { Directory.Delete(Root, true); } catch (Exception) { }
+		}
+	}
+
+	public class LoopbackTests : IClassFixture<Engines>
+	{
+		readonly Engines e;
+
+		public LoopbackTests(Engines e) { this.e = e; }
+
+		[Fact]
+		public void PlainStartRefusesAtTheTrialCheck()
+		{
+			using (var plain = new Peer(e.Root, "eq", "plain", false))
+				Assert.Equal("start -1  !!! This is Trial type progrm, period is expired", plain.Read("start"));
+		}
+
+		[Fact]
+		public void S1F13BringsBothSidesToCommunicating()
+		{
+			Assert.Equal("comm 5", e.EqComm);
+			Assert.Equal("comm 5", e.HostComm);
+		}
+
+		[Fact]
+		public void S1F3ReturnsTheDefinedSvValues()
+		{
+			Assert.Equal("s1f3 0 1 5", e.Host.Ask("s1f3 8200 8193"));
+		}
+
+		[Fact]
+		public void ChangedEcReachesTheHostThroughS2F13()
+		{
+			Assert.Equal("ec 0", e.Eq.Ask("ec 4 1234"));
+			Assert.Equal("s2f13 0 1234", e.Host.Ask("s2f13 4"));
+		}
+
+		[Fact]
+		public void S2F31MovesTheEquipmentClock()
+		{
+			Assert.Equal("s2f31 0 0", e.Host.Ask("s2f31 2030010203040500"));
+			var t = DateTime.ParseExact(e.Eq.Ask("clock").Substring(6), "yyyyMMddHHmmss", null);
+			Assert.InRange(t, new DateTime(2030, 1, 2, 3, 4, 5), new DateTime(2030, 1, 2, 3, 5, 5));
+		}
+
+		[Fact]
+		public void UnansweredRequestEndsThroughT3()
+		{
+			Process.Start("kill", "-STOP " + e.Eq.Id).WaitForExit();
+			var sw = Stopwatch.StartNew();
+			try { Assert.Equal("s1f3 -14", e.Host.Ask("s1f3 8200")); }
+			finally { Process.Start("kill", "-CONT " + e.Eq.Id).WaitForExit(); }
+			Assert.InRange(sw.Elapsed.TotalSeconds, 9, 30);
+		}
+	}
+}
