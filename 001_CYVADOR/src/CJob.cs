@@ -108,10 +108,14 @@ namespace CYVADOR
 			cjid = id;
 		}
 
-		public void set_data_collection_plan(string plan)
+		public string data_collection_plan
 		{
-			attr_index = 3;
-			data_collect_plan = plan;
+			get { return data_collect_plan; }
+			set
+			{
+				attr_index = 3;
+				data_collect_plan = value;
+			}
 		}
 
 		public void set_car_input_spec_list(TOBJ_TEXT_INFO list)
@@ -255,6 +259,10 @@ namespace CYVADOR
             Array.Resize(ref text_list, text_count + 1);
             text_list[text_count++] = text;
         }
+
+        // text = text + s appends s through add_text; text itself stands for this object.
+        public TOBJ_TEXT_INFO text { get { return this; } set { } }
+        public static TOBJ_TEXT_INFO operator +(TOBJ_TEXT_INFO info, string text) { info.add_text(text); return info; }
 
         public static int copy(ref TOBJ_TEXT_INFO dst_info, TOBJ_TEXT_INFO src_info)
         {
@@ -674,6 +682,10 @@ namespace CYVADOR
 			Array.Resize(ref ceid_list, ce_count + 1);
 			ceid_list[ce_count++] = ceid;
 		}
+
+		// ceid = ceid + id appends id through add_ceid; ceid itself stands for this object.
+		public TPAUSE_EVENT ceid { get { return this; } set { } }
+		public static TPAUSE_EVENT operator +(TPAUSE_EVENT info, uint ceid) { info.add_ceid(ceid); return info; }
 
 		public static int copy(ref TPAUSE_EVENT dst_info, TPAUSE_EVENT src_info)
 		{

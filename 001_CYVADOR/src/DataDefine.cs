@@ -392,6 +392,11 @@ namespace CYVADOR
             count++;
         }
         /// <summary>
+        /// slot += n appends n through add_slot; slot itself stands for this object.
+        /// </summary>
+        public TCACT_SLOT_INFO slot { get { return this; } set { } }
+        public static TCACT_SLOT_INFO operator +(TCACT_SLOT_INFO info, int slotid) { info.add_slot(slotid); return info; }
+        /// <summary>
         /// TCACT_SLOT_INFO 的 COPY
         /// </summary>
         public static int copy(ref TCACT_SLOT_INFO dst, TCACT_SLOT_INFO src)
@@ -759,6 +764,11 @@ namespace CYVADOR
                 Array.Resize(ref list, count + 1);
             list[count++] = port;
         }
+        /// <summary>
+        /// port += n appends n through add_port; port itself stands for this object.
+        /// </summary>
+        public TACCESS_INFO port { get { return this; } set { } }
+        public static TACCESS_INFO operator +(TACCESS_INFO info, int port) { info.add_port(port); return info; }
         public static int copy(ref TACCESS_INFO dst, TACCESS_INFO src)
         {
             if (src == null)

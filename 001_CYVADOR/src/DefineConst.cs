@@ -42,6 +42,31 @@ namespace CYVADOR
     public static class RETURN_VALUE { public const int OK = 0, NG = -1; }
     public static class MSG_HSMS_MODE { public const int TAN_NON_BLOCK_MODE = 0, TAN_BLOCK_MODE = 1; }
     public static class GEM_COMM_STATE { public const int COMMUNICATING = 5; }
+    // item format codes under the programs' two name sets (006 FMT_B..., 003 FMT_int...); FMT_int is L's count
+    public enum DshFmt
+    {
+        FMT_B = HSMS.ICODE_B, FMT_BOOLEAN = HSMS.ICODE_BOOLEAN, FMT_I1 = HSMS.ICODE_I1, FMT_I2 = HSMS.ICODE_I2, FMT_I4 = HSMS.ICODE_I4, FMT_I8 = HSMS.ICODE_I8,
+        FMT_U1 = HSMS.ICODE_U1, FMT_U2 = HSMS.ICODE_U2, FMT_U4 = HSMS.ICODE_U4, FMT_U8 = HSMS.ICODE_U8, FMT_F4 = HSMS.ICODE_F4, FMT_F8 = HSMS.ICODE_F8,
+        FMT_int = HSMS.ICODE_L, FMT_UInt8 = HSMS.ICODE_B, FMT_binary = HSMS.ICODE_BOOLEAN, FMT_cstr = HSMS.ICODE_A, FMT_DshStr = HSMS.ICODE_J,
+        FMT_int8 = HSMS.ICODE_I1, FMT_int16 = HSMS.ICODE_I2, FMT_int32 = HSMS.ICODE_I4, FMT_int64 = HSMS.ICODE_I8,
+        FMT_uint8 = HSMS.ICODE_U1, FMT_uint16 = HSMS.ICODE_U2, FMT_uint32 = HSMS.ICODE_U4, FMT_uint64 = HSMS.ICODE_U8, FMT_float32 = HSMS.ICODE_F4, FMT_float64 = HSMS.ICODE_F8
+    }
+    // 005's names: FV (variable formats; FMT_ARRAYSTR is J), H_T_DATA (item codes), OBJ_ATTR (control job attr_index = OBJECT_CONST.EN_*)
+    public static class FV
+    {
+        public const int FMT_LIST = HSMS.ICODE_L, FMT_STRING = HSMS.ICODE_A, FMT_ARRAYSTR = HSMS.ICODE_J, FMT_BIN = HSMS.ICODE_B, FMT_BOOL = HSMS.ICODE_BOOLEAN;
+        public const int FMT_INT1 = HSMS.ICODE_I1, FMT_INT2 = HSMS.ICODE_I2, FMT_INT4 = HSMS.ICODE_I4, FMT_INT8 = HSMS.ICODE_I8, FMT_FLOAT = HSMS.ICODE_F4, FMT_DOUBLE = HSMS.ICODE_F8;
+        public const int FMT_UINT1 = HSMS.ICODE_U1, FMT_UINT2 = HSMS.ICODE_U2, FMT_UINT4 = HSMS.ICODE_U4, FMT_UINT8 = HSMS.ICODE_U8;
+    }
+    public enum H_T_DATA { L = HSMS.ICODE_L, BIN = HSMS.ICODE_B, ASCII = HSMS.ICODE_A }
+    public static class TKIND { public const int I4 = HSMS.ICODE_I4, U4 = HSMS.ICODE_U4; }
+    public static class OBJ_ATTR
+    {
+        public const int CTRLJOB_ID = OBJECT_CONST.EN_ObjID, CTRLJOB_INPUT_STREAM_SPEC = OBJECT_CONST.EN_CarrierInputSpec, CTRLJOB_CURR_PROCESS_JOB_STREAM = OBJECT_CONST.EN_CurrentPRJob;
+        public const int CTRLJOB_DATA_COLLECTION_PLAN = OBJECT_CONST.EN_DataCollectionPlan, CTRLJOB_MTRL_OUT_LIST = OBJECT_CONST.EN_MtrlOutByStatus, CTRLJOB_MTRL_OUT_SPEC = OBJECT_CONST.EN_MtrlOutSpec;
+        public const int CTRLJOB_PAUSE_EVENT = OBJECT_CONST.EN_PauseEvent, CTRLJOB_PROCESSING_CONTROL_SPEC = OBJECT_CONST.EN_ProcessingCtrlSpec, CTRLJOB_PROCESSING_ORDER_MGMT = OBJECT_CONST.EN_ProcessingOrderMgmt;
+        public const int CTRLJOB_PROCESS_START_STATE_LIST = OBJECT_CONST.EN_PRJobStatusList, CTRLJOB_START_METHOD = OBJECT_CONST.EN_StartMethod;
+    }
     // memory tags (DSH_Malloc owner ids)
     public static class HW_EXCEPTION { public const int T_DSHDR_DEF = 9301, R_REPORT_GET1 = 9302, R_REPORT_GET2 = 9303, R_REPORT_RESOLVE1 = 9304; }
     public static class MEMTYPE { public const int MEM_CP_VAL_TAG = 9311, MEM_CP_PARA_TAG = 9312, MEM_SET_PARA_TAG = 9313, MEM_SET_VAL_TAG = 9314; }

@@ -789,7 +789,7 @@ using System.Windows.Forms;
                     }
                 }
 
-                this.ce_count = 0;
+                this.ce_count = src_info.ce_count;
                 this.ceid_list = null;
                 this.ce_name_list = null;
                 if (src_info.ce_count > 0)
@@ -879,7 +879,7 @@ using System.Windows.Forms;
 					}
 				}
 
-                dst_info.ce_count = 0;
+                dst_info.ce_count = src_info.ce_count;
                 dst_info.ceid_list = null;
                 dst_info.ce_name_list = null;
                 if (src_info.ce_count > 0)

@@ -31,10 +31,12 @@ namespace CYVADOR
         public const int TRUE_ = 1;
         public const int FALSE_ = 0;
         public const int L = ICODE_L;
+        public const int DEF_LIST = ICODE_L, DEF_BIN = ICODE_B, DEF_ASCII = ICODE_A, DEF_UI4 = ICODE_U4;
         public const int SECS_FMT_LIST = ICODE_L, SECS_FMT_BIN = ICODE_B, SECS_FMT_BOOLEAN = ICODE_BOOLEAN, SECS_FMT_ASCII = ICODE_A, SECS_FMT_JIS8 = ICODE_J;
         public const int SECS_FMT_i1 = ICODE_I1, SECS_FMT_i2 = ICODE_I2, SECS_FMT_i4 = ICODE_I4, SECS_FMT_i8 = ICODE_I8, SECS_FMT_f4 = ICODE_F4, SECS_FMT_f8 = ICODE_F8;
         public const int SECS_FMT_u1 = ICODE_U1, SECS_FMT_u2 = ICODE_U2, SECS_FMT_u4 = ICODE_U4, SECS_FMT_u8 = ICODE_U8;
         public enum HSMS_FORMAT { L = ICODE_L, A = ICODE_A }
+        public enum FC { L = ICODE_L, A = ICODE_A }
         public static class SECSI_FMT_CODE { public const int B = ICODE_B, BOOLEAN = ICODE_BOOLEAN, U1 = ICODE_U1, U4 = ICODE_U4; }
         public static class LdataFormatCode { public const int LIST = ICODE_L, ASCII = ICODE_A; }
 
@@ -593,6 +595,25 @@ namespace CYVADOR
             }
 
             return "???";
+        }
+
+        /// <summary>
+        /// The inverse of get_ic_name; "Boolean" (the editors' format list) also gives ICODE_BOOLEAN.
+        /// Unknown names give -1.
+        /// </summary>
+        public static int get_format_by_name(String name)
+        {
+            if (init_flag == 0)
+            {
+                init_icode_name();
+                init_flag = 1;
+            }
+            if (name == "Boolean") return ICODE_BOOLEAN;
+            for (int i = 0; i < ICODE_A - 1; i++)
+            {
+                if (ic_name_tab[i].iname == name) return ic_name_tab[i].icode;
+            }
+            return -1;
         }
 
         /// <summary>

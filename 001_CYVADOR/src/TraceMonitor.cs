@@ -1015,6 +1015,9 @@ namespace CYVADOR
             Array.Resize(ref list, count + 1);
             list[count++] = msg;
         }
+        // msg += s appends s through add_msg; msg itself stands for this object.
+        public TTERM_MULTI_INFO msg { get { return this; } set { } }
+        public static TTERM_MULTI_INFO operator +(TTERM_MULTI_INFO info, string msg) { info.add_msg(msg); return info; }
         /// <summary>
         /// When src holds no messages, dst.list is left unchanged.
         /// </summary>

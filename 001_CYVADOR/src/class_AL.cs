@@ -525,6 +525,18 @@ namespace CYVADOR
       alcd = 0 ;
       altx = "" ;
     }
+
+    // list += info appends a copy of info's fields (list += x in the programs).
+    public static TAL_S5F6_INFO[] operator +( TAL_S5F6_INFO[] list, TAL_S5F6_INFO info )
+    {
+      int n = ( list == null ) ? 0 : list.Length ;
+      Array.Resize( ref list, n + 1 ) ;
+      list[n] = new TAL_S5F6_INFO() ;
+      list[n].alcd = info.alcd ;
+      list[n].alid = info.alid ;
+      list[n].altx = info.altx ;
+      return list ;
+    }
   }
 
   public class TAL_S5F6_LIST
@@ -629,6 +641,10 @@ namespace CYVADOR
       count ++ ;
     }
 
+    // id += alid appends alid through add_id; id itself stands for this object.
+    public TAL_S5F3_INFO id { get { return this ; } set { } }
+    public static TAL_S5F3_INFO operator +( TAL_S5F3_INFO info, uint alid ) { info.add_id( alid ) ; return info ; }
+
     /// <summary>
     /// dst must not be null. When src.count is 0, dst.alid_list is left as it was.
     /// </summary>
@@ -688,5 +704,9 @@ namespace CYVADOR
       alid_list[count] = alid ;
       count ++ ;
     }
+
+    // id += alid appends alid through add_id; id itself stands for this object.
+    public TAL_S5F5_INFO id { get { return this ; } set { } }
+    public static TAL_S5F5_INFO operator +( TAL_S5F5_INFO info, uint alid ) { info.add_id( alid ) ; return info ; }
   }
 }

@@ -1027,6 +1027,15 @@ namespace CYVADOR
             return x;
 
         }
+        // list += car appends a copy of car (list += x in the programs).
+        public static TCAR_INFO[] operator +(TCAR_INFO[] list, TCAR_INFO car)
+        {
+            int n = (list == null) ? 0 : list.Length;
+            Array.Resize(ref list, n + 1);
+            list[n] = new TCAR_INFO();
+            copy(ref list[n], car);
+            return list;
+        }
 
 
     }

@@ -209,10 +209,15 @@ namespace CYVADOR
                         string str = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(sptr);
                         dptr = DSH_Malloc.StrToTasmMem(str, 1028);
                         break;
-                    default:
-                        // An unknown format returns -1. The fresh buffer is released, but dptr
-                        // still holds its address.
+                    case HSMS.ICODE_L:
+                        // An L value is one int (its count), as set_value_to_ptr(int) makes it.
                         DSH_Malloc.FreeMemory(dptr);
+                        dptr = set_value_to_ptr(Marshal.ReadInt32(sptr));
+                        break;
+                    default:
+                        // An unknown format returns -1 with the fresh buffer released and dptr zero.
+                        DSH_Malloc.FreeMemory(dptr);
+                        dptr = IntPtr.Zero;
                         return -1;
                 }
             }
@@ -289,10 +294,15 @@ namespace CYVADOR
                         string str = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(sptr);
                         dptr = DSH_Malloc.StrToTasmMem(str, 1029);
                         break;
-                    default:
-                        // An unknown format returns -1. The fresh buffer is released, but dptr
-                        // still holds its address.
+                    case HSMS.ICODE_L:
+                        // An L value is one int (its count), as set_value_to_ptr(int) makes it.
                         DSH_Malloc.FreeMemory(dptr);
+                        dptr = set_value_to_ptr(Marshal.ReadInt32(sptr));
+                        break;
+                    default:
+                        // An unknown format returns -1 with the fresh buffer released and dptr zero.
+                        DSH_Malloc.FreeMemory(dptr);
+                        dptr = IntPtr.Zero;
                         return -1;
                 }
             }
@@ -307,6 +317,9 @@ namespace CYVADOR
 
             return 0;
         }
+
+        // the programs' name of prilavel_check_min_max
+        public static int dsh_check_min_max(int fmt, IntPtr val, IntPtr min, IntPtr max, int asize) { return prilavel_check_min_max(fmt, val, min, max, asize); }
 
         /// <summary>
         /// Returns 0 when val is within [min, max], -2 when it is below min, and -3 when it is

@@ -128,6 +128,10 @@ namespace CYVADOR{
             return;
             }
 
+        // rpid += id appends id through add_rpid; rpid itself stands for this object.
+        public TCE_LINK rpid { get { return this; } set { } }
+        public static TCE_LINK operator +(TCE_LINK link, UInt32 rpid) { link.add_rpid(rpid); return link; }
+
         /// <summary>
         /// Returns 1 when src is null, else 0. Each rpid is copied into a new array, so dst and src
         /// never share rp_list.

@@ -177,8 +177,8 @@ namespace CYVADOR
                                 else status = 0;
                             }
 
-                            // resolve_mgr_by_trid always returns 0, so this branch is always taken
-                            // and the command switch below is never reached.
+                            // resolve_mgr_by_trid returns -1 only when no manager owns trid; only such
+                            // replies reach the command switch below.
                             mgr_no = resolve_mgr_by_trid(trid, 2, status, ref smsg);
                             if (mgr_no != (-1))
                             {
@@ -316,12 +316,13 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Passes the result to the manager that owns trid. Always returns 0, whatever recv_rsp
-        /// returns.
+        /// Passes the result to the manager that owns trid and returns 0; -1 when no manager owns
+        /// trid.
         /// </summary>
         public static int resolve_mgr_by_trid(int trid, int mgr_state, int end_status, ref DSHMSG smsg)
         {
             int mgr_no = EngAPI.M_TMGR_S.get_mgrx_by_trid(trid);
+            if (mgr_no == -1) return (-1);
             int ret = MsgSendReq.recv_rsp(ref smsg, mgr_no, trid, end_status, mgr_state);
             return (0);
         }

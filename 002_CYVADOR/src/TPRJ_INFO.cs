@@ -11,7 +11,9 @@ namespace CYVADOR
         public int mf;
         public int cj_index;
         public int car_count;
-        public TCAR_INFO[] car_list;
+        private TCAR_INFO[] car_tab;
+        // Setting car_list sets car_count to its length, so car_list += car (a copy appended) keeps both in step.
+        public TCAR_INFO[] car_list { get { return car_tab; } set { car_tab = value; car_count = (value == null) ? 0 : value.Length; } }
         public int mid_count;
         public string[] mid_list;
         public int prrecipemethod;
@@ -20,6 +22,10 @@ namespace CYVADOR
         public int ceid_count;
         public uint[] pause_ceid_list;
         private string rcpid;
+        public CTRLJOB_STATE c_state, pre_c_state;
+        public PRJOB_STATE pre_pj_state;
+        public PRJOB_STATE pj_state { get { return (PRJOB_STATE)state; } set { state = (int)value; } }
+        public string stime;
 
         private bool disposed = false;
 
@@ -107,7 +113,7 @@ namespace CYVADOR
             // Grows the array by exactly one slot per call, and car_count is the write index. With
             // two cars, the array becomes length 3 and the new car goes in [2]. Keep car_count
             // equal to the array length.
-            Array.Resize(ref car_list, car_count + 1);
+            Array.Resize(ref car_tab, car_count + 1);
 
             // Stores a new instance filled by TCAR_INFO.copy, not the caller's reference.
             car_list[car_count] = new TCAR_INFO();
@@ -159,6 +165,10 @@ namespace CYVADOR
             // Post-increment writes at the old count, then advances it.
             pause_ceid_list[ceid_count++] = ceid;
         }
+
+        // ceid_list += ceid appends ceid through add_ceid_list; ceid_list itself stands for this object.
+        public TPRJ_INFO ceid_list { get { return this; } set { } }
+        public static TPRJ_INFO operator +(TPRJ_INFO info, uint ceid) { info.add_ceid_list(ceid); return info; }
 
         public int copy(TPRJ_INFO src_info)
         {
@@ -232,4 +242,7 @@ namespace CYVADOR
             return ret;
         }
     }
+    // Job states as the demos number them (ST_CJ_Queued 0, ST_CJ_Selected 1; ST_PRJ_Pooled 0, ST_PRJ_WaitingForHost 2).
+    public enum CTRLJOB_STATE { Queued = 0, Selected = 1 }
+    public enum PRJOB_STATE { Queued = 0, WaitingForStart = 2 }
 }

@@ -174,6 +174,7 @@ namespace CYVADOR
                 dst_info.rpname_list = new string[dst_info.rp_count];
                 for (int i = 0; i < dst_info.rp_count; i++)
                 {
+                    if (src_info.rpid_list != null) dst_info.rpid_list[i] = src_info.rpid_list[i];
                     dst_info.rpname_list[i] = src_info.rpname_list[i];
                 }
             }

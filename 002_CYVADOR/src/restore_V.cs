@@ -435,7 +435,7 @@ namespace CYVADOR
 				}
 			}
 				//----------------
-			dest_info.ce_count = 0;
+			dest_info.ce_count = src_info.ce_count;
 
 			// Events are replaced as a whole; a zero count leaves both arrays null.
 			dest_info.ceid_list = null;
