@@ -286,6 +286,13 @@ namespace CYVADOR
         // the variable objects, also for the definition editor (edit_mode)
         public static void Create_Var()
         {
+            // A repeated call disposes the previous set first (as stop() does); its finalizers would
+            // otherwise later clear the static hash tables the new set shares.
+            if (M_EC != null)
+            {
+                M_SUBST.Dispose(); M_CAR.Dispose(); M_CJ.Dispose(); M_PRJ.Dispose(); M_RCP.Dispose(); M_FPP.Dispose(); M_PP.Dispose();
+                M_CE.Dispose(); M_RP.Dispose(); M_DV.Dispose(); M_SV.Dispose(); M_EC.Dispose(); M_TRACE.Dispose(); M_AL.Dispose();
+            }
             M_EC = new class_EC(max_ecid);
             M_SV = new class_SV(max_svid);
             M_DV = new class_DV(max_dvid);

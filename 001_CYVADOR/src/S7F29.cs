@@ -37,7 +37,7 @@ namespace CYVADOR
             int ret = 0;
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 29, 1, 32);    //Size means number of bytes of the buff
 
-            ret = HSMS.D_GetItem(ref smsg, 44, ref length, 1);    //	PPLENGTH 	not include the length of this message
+            ret = HSMS.D_PutItem(ref smsg, 44, ref length, 1);    //	PPLENGTH 	not include the length of this message
             if (ret < 0) return -1;
 
             return 0;

@@ -656,7 +656,17 @@ namespace CYVADOR
                     for (int i = 0; i < list.count; i++)
                     {
                         list.rp_list[i] = new TRP_LINK();
+                        n = HSMS.D_GetITEM_LX(ref smsg, 2);  // <L[2] RPID <L VID...>>
+                        if (n < 0)
+                        {
+                            break;
+                        }
                         n = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_RPID_format(), ref list.rp_list[i].rpid, 1);
+                        if (n < 0)
+                        {
+                            break;
+                        }
+                        n = HSMS.D_GetITEM_L(ref smsg);
                         if (n < 0)
                         {
                             break;
@@ -667,7 +677,7 @@ namespace CYVADOR
                             list.rp_list[i].vid_list = new uint[n];
                             for (int t = 0; t < list.rp_list[i].count; t++)
                             {
-                                n = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_RPID_format(), ref list.rp_list[i].vid_list[t], 1);	// <u4>
+                                n = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_VID_format(), ref list.rp_list[i].vid_list[t], 1);	// <u4>
                                 if (n < 0)
                                 {
                                     break;
@@ -731,6 +741,16 @@ namespace CYVADOR
 
                 for (int i = 0; i < list.count; i++)
                 {     // reportarray
+                    n = HSMS.D_PutITEM_L(ref smsg, 2);  // <L[2] RPID <L VID...>>
+                    if (n < 0)
+                    {
+                        break;
+                    }
+                    n = HSMS.D_PutItem(ref smsg, rp_format, ref list.rp_list[i].rpid, 1);
+                    if (n < 0)
+                    {
+                        break;
+                    }
                     n = HSMS.D_PutITEM_L(ref smsg, list.rp_list[i].count);
                     if (n < 0)
                     {
@@ -738,7 +758,7 @@ namespace CYVADOR
                     }
                     for (int j = 0; j < list.rp_list[i].count; j++)
                     { // can be empty array
-                        n = HSMS.D_PutItem(ref smsg, rp_format, ref list.rp_list[i].vid_list[j], 1);
+                        n = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_VID_format(), ref list.rp_list[i].vid_list[j], 1);
                         if (n < 0)
                         {
                             break;

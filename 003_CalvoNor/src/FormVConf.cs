@@ -8,6 +8,7 @@ using System.IO;     // FileExits()
 using System.Runtime.InteropServices;  // DllImportAttribute
 
 using System.Diagnostics;
+using CYVADOR;
 
 namespace CalvoNor
 {
@@ -154,6 +155,12 @@ namespace CalvoNor
         private void btnNew_Click(object sender, EventArgs e)
         {
             edtFile.Text = "";
+            // 指定された装置起動ﾌｧｲﾙがまだ無ければ、既定の内容(装置)で作成する
+            string conf = edtConf.Text.Trim();
+            if (conf != "" && !File.Exists(conf))
+            {
+                class_default_file.make_default_conf_file(1, conf);
+            }
         }
 
         private void btnOpen2_Click(object sender, EventArgs e)
@@ -283,6 +290,7 @@ namespace CalvoNor
                         timer_count = 0;
                         timer1.Interval = 1000;  // ms
                         timer1.Enabled = true;
+                        return;     // 変数読み込みはｺﾝﾊﾟｲﾙ終了後 (timer1_Tick)
                     }
                     else
                     {
@@ -298,14 +306,16 @@ namespace CalvoNor
             }
 
             string msg = "";
-            // !! ここで変数読み込み
+            // !! ここで変数読み込み (.fil を直接指定した場合)
             ei = CYVADOR.class_vconf.load_variable(oname,ref msg);
-            // A negative result stops the timer, so a running compile no longer leads to the menu
-            // screen.
             if (ei < 0)
             {
                 timer1.Enabled = false;
                 out_log(msg + "　　先に進みます"); //先に進ませたい
+            }
+            else
+            {
+                WinAPI.SendMessage(this.Handle, 5001, 0, 0);
             }
         }
 
@@ -345,6 +355,13 @@ namespace CalvoNor
                 // A non-zero compiler result leaves the form as it is and does not open the menu.
                 if (result != 0)
                 {
+                    return;
+                }
+                // ｺﾝﾊﾟｲﾙされた .fil の変数読み込み
+                string msg = "";
+                if (CYVADOR.class_vconf.load_variable(Path.ChangeExtension(edtFile.Text.Trim(), ".fil"), ref msg) < 0)
+                {
+                    out_log(msg);
                     return;
                 }
                 // 次の画面へ

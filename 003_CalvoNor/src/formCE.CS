@@ -373,6 +373,11 @@ namespace CalvoNor
             {
                 ce_info.rpid_list = new uint[report_count];
                 ce_info.rpname_list = new string[report_count];
+                for (int i = 0; i < report_count; i++)
+                {
+                    ce_info.rpid_list[i] = (uint)rpt_id_list[i];
+                    ce_info.rpname_list[i] = report_name_list[i];
+                }
             }
             EngAPI.M_CE.set(ce_info.ceid, ce_info);
             ce_info.Dispose();

@@ -168,6 +168,7 @@ namespace CalvoNor
             this.dgvRpt.Size = new System.Drawing.Size(284, 501);
             this.dgvRpt.TabIndex = 13;
             this.dgvRpt.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvRpt_CellClick);
+            this.dgvRpt.CellDoubleClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvRpt_CellDoubleClick);
             // 
             // dataGridViewTextBoxColumn3
             // 

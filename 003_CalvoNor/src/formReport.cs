@@ -228,10 +228,10 @@ namespace CalvoNor
 
             L_vid_count = info.v_count;
 
-            // The local lists are sized to exactly the stored variable count and filled from the
-            // engine record.
-            L_vid_list   = new uint[L_vid_count];
-            L_vname_list = new string[L_vid_count];
+            // The local lists keep room for MAX_SIZE entries (replace and insert add after the
+            // stored ones) and are filled from the engine record.
+            L_vid_list   = new uint[MAX_SIZE];
+            L_vname_list = new string[MAX_SIZE];
 
             if (L_vid_count > 0)
             {
@@ -451,9 +451,11 @@ namespace CalvoNor
                 // vid_list is replaced only when there is at least one variable. With no
                 // variables, only v_count is set to 0.
                 rp_info.vid_list = new uint[var_count];
+                rp_info.vname_list = new string[var_count];
                 for (jj = 0; jj < var_count; jj++)
                 {
                     rp_info.vid_list[jj] = var_id_list[jj];
+                    rp_info.vname_list[jj] = var_name_list[jj];
                 }
             }
 
@@ -480,6 +482,7 @@ namespace CalvoNor
 
         void reset_all()
         {
+            L_vid_count = 0;
             init_dgvVar();
             edtID.Text = "1";
             edtName.Text = "RP_";

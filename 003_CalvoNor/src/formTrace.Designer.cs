@@ -338,6 +338,7 @@ namespace CalvoNor
             this.dgvSelVid.Size = new System.Drawing.Size(284, 531);
             this.dgvSelVid.TabIndex = 33;
             this.dgvSelVid.CellClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvSelVid_CellClick);
+            this.dgvSelVid.CellContentDoubleClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.dgvSelVid_CellContentDoubleClick);
             // 
             // grpLV
             // 

@@ -179,6 +179,7 @@ namespace CalvoNor
             edtDsper.Text = "";
             edtTotSmp.Text = "";
             edtRepgsz.Text = "";
+            L_vid_count = 0;
 
             init_dgvVar();
         }

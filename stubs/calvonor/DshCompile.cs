@@ -254,7 +254,7 @@ class DshCompile
 	static void emit_v(Def d, StringBuilder r)
 	{
 		r.Append(H("ID  ", num(need(d, d.kind + "id"))));
-		int lo = 0, hi = 0, fmt = -1;
+		int lo = 0, hi = 0, fmt = -2;
 		string text, nominal = "";
 		List<string> vids = new List<string>();
 		foreach (Field f in d.fields) {
@@ -262,10 +262,8 @@ class DshCompile
 			else if (f.key == "nominal") nominal = unq(f.val);
 			else if (f.key == "vid") vids.Add(name_of(f));
 		}
-		if (fmt < 0) {
-			error(d.line, "def_" + d.kind + " " + d.name + ": format missing");
-			return;
-		}
+		if (fmt == -2) error(d.line, "def_" + d.kind + " " + d.name + ": format missing");
+		if (fmt < 0) return;
 		r.Append(H("FORM", fmt));
 		if (fmt == 16 || fmt == 17) {
 			// the text value's own length is the size, the upper bound stays

@@ -1,0 +1,352 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using CalvoNor;
+using CYVADOR;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace CalvoNorTests
+{
+    // Drives the editor's own windows: a timer hands each new window (also inside modal loops) to its handler.
+    sealed class Ui : IDisposable
+    {
+        readonly System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer();
+        readonly HashSet<Form> seen = new HashSet<Form>();
+        readonly HashSet<Form> initial = new HashSet<Form>();
+        readonly List<KeyValuePair<Func<Form, bool>, Action<Form>>> handlers = new List<KeyValuePair<Func<Form, bool>, Action<Form>>>();
+        Exception error;
+        bool disposed;
+        public int boxes;           // message boxes shown (and closed)
+
+        public Ui()
+        {
+            foreach (Form f in Application.OpenForms) { seen.Add(f); initial.Add(f); }
+            On(f => f.GetType().Name == "MessageBoxForm", f => { boxes++; f.Close(); });
+            Application.ThreadException += (s, e) => error = e.Exception;
+            timer.Interval = 50;
+            timer.Tick += (s, e) => {
+                if (disposed) return;
+                foreach (Form f in Application.OpenForms.Cast<Form>().ToList()) {
+                    var h = handlers.FirstOrDefault(x => x.Key(f));
+                    if (seen.Contains(f) || h.Value == null) continue;
+                    seen.Add(f);
+                    // run outside the tick, so the timer keeps ticking in the modal loops the handler opens
+                    f.BeginInvoke((Action)(() => { try { h.Value(f); } catch (Exception ex) { error = ex; Abort(); } }));
+                }
+            };
+            timer.Start();
+        }
+
+        // after a failure: the windows opened since the start go away, so their modal loops end
+        void Abort()
+        {
+            foreach (Form f in Application.OpenForms.Cast<Form>().Reverse().ToList())
+                if (!initial.Contains(f)) f.Dispose();
+        }
+
+        public void On(Func<Form, bool> match, Action<Form> act) { handlers.Add(new KeyValuePair<Func<Form, bool>, Action<Form>>(match, act)); }
+        public void On<T>(Action<T> act) where T : Form { On(f => f is T, f => act((T)f)); }
+
+        public void Run(Func<bool> done, int ms = 30000)
+        {
+            var sw = Stopwatch.StartNew();
+            while (!done() && error == null && sw.ElapsedMilliseconds < ms) {
+                Application.DoEvents();
+                Thread.Sleep(10);
+            }
+            if (error != null) throw new Exception("in the UI", error);
+            Assert.True(done(), "timed out");
+        }
+
+        public void Dispose()
+        {
+            disposed = true;
+            timer.Dispose();
+            foreach (Form f in Application.OpenForms.Cast<Form>().Reverse().ToList()) f.Close();
+            Application.DoEvents();
+        }
+    }
+
+    public class EditorTests : IDisposable
+    {
+        readonly string dir = Path.Combine(Path.GetTempPath(), "calvonor" + Guid.NewGuid().ToString("N"));
+        readonly string cwd = Directory.GetCurrentDirectory();
+        readonly Ui ui = new Ui();
+        formVConf vconf;
+
+        public EditorTests()
+        {
+            Directory.CreateDirectory(dir);
+            File.Copy(Cnf("equip.cnf"), Path.Combine(dir, "equip.cnf"));
+            File.Copy(Cnf("EQINFO.txt"), Path.Combine(dir, "eqinfo.txt"));
+            Directory.SetCurrentDirectory(dir);
+        }
+
+        public void Dispose()
+        {
+            ui.Dispose();
+            Directory.SetCurrentDirectory(cwd);
+            Directory.Delete(dir, true);
+        }
+
+        static string Cnf(string name)
+        {
+            for (var d = new DirectoryInfo(AppContext.BaseDirectory); d != null; d = d.Parent)
+                if (File.Exists(Path.Combine(d.FullName, "cnf", name))) return Path.Combine(d.FullName, "cnf", name);
+            throw new FileNotFoundException(name);
+        }
+
+        static T Ctl<T>(Control f, string name) where T : Control { return (T)f.Controls.Find(name, true)[0]; }
+        static void Click(Control f, string name) { Ctl<Button>(f, name).PerformClick(); }
+        static void Set(Control f, string name, string text) { Ctl<Control>(f, name).Text = text; }
+        static T Top<T>() where T : Form { return Application.OpenForms.OfType<T>().Last(); }
+
+        // formMain opens formVConf; the cnf and the source are given there and Go is clicked
+        void Start(string conf, string file, Action<formVConf> then = null)
+        {
+            ui.On<formVConf>(f => {
+                vconf = f;
+                Set(f, "edtConf", conf);
+                Set(f, "edtFile", file);
+                if (then != null) then(f); else Click(f, "btnGo");
+            });
+            new formMain().Show();
+        }
+
+        // C04: compile, load and open the menu; job runs in the menu, which then saves and closes
+        void Menu(Action<formVMenu> job)
+        {
+            bool done = false;
+            ui.On<formVMenu>(m => {
+                job(m);
+                Click(m, "btnSave");
+                m.Close();
+                done = true;
+            });
+            Start("equip.cnf", "eqinfo.txt");
+            ui.Run(() => done);
+        }
+
+        // the saved source, compiled by the program's compiler and loaded again
+        static void Reload()
+        {
+            Process.Start(new formMain().COMPILER, "eqinfo.txt c.log c.flg").WaitForExit();
+            Assert.True(File.ReadAllLines("c.flg")[0] == "0", File.ReadAllText("c.log"));
+            EngAPI.Create_Var();
+            string err = "";
+            Assert.Equal(0, class_vconf.load_variable("eqinfo.fil", ref err));
+        }
+
+        [Fact]
+        public void GoCompilesLoadsAndOpensTheMenu()
+        {
+            string conf = null;
+            Menu(m => conf = m.conf_file);
+            Assert.Equal("equip.cnf", conf);
+            Assert.Contains("result = 0", vconf.get_memo());
+            Assert.True(File.Exists("eqinfo.fil"));
+            string mdln = "";
+            Assert.True(EngAPI.M_EC.get_value(1, ref mdln) >= 0);
+            Assert.Equal("DEMO01", mdln.Trim());
+        }
+
+        [Fact]
+        public void EditedEcIsSavedAndLoadsBack()
+        {
+            Menu(m => {
+                Click(m, "btnEC");
+                var f = Top<formVSet>();
+                Click(f, "btnNew");
+                Set(f, "edtID", "300");
+                Set(f, "edtName", "EC_Speed");
+                Click(f, "btnFormat");          // the format list sends its choice back as message 3002
+                var fmt = Top<formFmt>();
+                Ctl<ListBox>(fmt, "lbFmt").SelectedItem = "U4";
+                Click(fmt, "btnOK");
+                var def = Ctl<DataGridView>(f, "dgvDef");
+                def[2, 1].Value = "1";
+                def[2, 5].Value = "7";
+                Click(f, "btnOK");
+                Assert.Equal(1, m.changed);
+            });
+            Reload();
+            TV_INFO v = new TV_INFO();
+            Assert.Equal(0, EngAPI.M_EC.get(300, ref v));
+            Assert.Equal("EC_Speed", v.name);
+            Assert.Equal("7", class_data_lib.ptr_to_string_by_format(v.nominal, v.format));
+        }
+
+        [Fact]
+        public void EditedCeWithItsReportIsSavedAndLoadsBack()
+        {
+            string rpid = null;
+            Menu(m => {
+                Click(m, "btnCE");
+                var f = Top<formCE>();
+                Click(f, "btnNew");
+                Set(f, "edtID", "16000");
+                Set(f, "edtName", "CE_Test");
+                rpid = Ctl<DataGridView>(f, "dgvSelRpid")[1, 0].Value.ToString();
+                Click(f, "btnRpIns");
+                Click(f, "btnOK");
+            });
+            Reload();
+            uint[] list = new uint[8];
+            Assert.Equal(1, EngAPI.M_CE.get_rp_list(16000, ref list));
+            Assert.Equal(rpid, list[0].ToString());
+        }
+
+        [Fact]
+        public void EditedReportIsSavedAndLoadsBack()
+        {
+            string vid = null;
+            int count = 0;
+            Menu(m => {
+                Click(m, "btnReport");
+                var f = Top<formReport>();
+                Click(f, "btnEdit");            // the first report of the list
+                var vars = Ctl<DataGridView>(f, "dgvVar");
+                while (vars[1, count].Value.ToString() != "") count++;
+                // the first free row is clicked, and the first variable of the pick list goes there
+                typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(vars, new object[] { new DataGridViewCellEventArgs(1, count) });
+                vid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
+                Click(f, "btnReplace");
+                Click(f, "btnOK");
+            });
+            Reload();
+            TRP_INFO rp = new TRP_INFO();
+            uint[] ids = new uint[8];
+            string[] names = new string[8];
+            EngAPI.M_RP.get_id_name_list(ids, names, 8);
+            Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
+            Assert.Equal(count + 1, rp.v_count);
+            Assert.Equal(vid, rp.vid_list[count].ToString());
+        }
+
+        [Fact]
+        public void EditedAlarmWithItsCeIsSavedAndLoadsBack()
+        {
+            ui.On<formSelCE>(s => {
+                var lb = Ctl<ListBox>(s, "lbCE");
+                lb.SelectedIndex = lb.Items.Cast<object>().ToList().FindIndex(x => x.ToString().EndsWith(" CE_LimitEvent"));
+                Click(s, "btnOK");
+            });
+            Menu(m => {
+                Click(m, "btnAlarm");
+                var f = Top<formAlarm>();
+                Click(f, "btnNew");
+                Set(f, "edtID", "2");
+                Set(f, "edtName", "AL_Test");
+                Set(f, "edtAlcd", "5");
+                Set(f, "edtAltx", "Test alarm");
+                // a click on the CE-on field opens the CE list (formSelCE), whose choice comes back as message 3005
+                typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(Ctl<TextBox>(f, "edtCeon"), new object[] { EventArgs.Empty });
+                Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
+                Click(f, "btnOK");
+            });
+            Reload();
+            TAL_INFO al = new TAL_INFO();
+            Assert.Equal(0, EngAPI.M_AL.get(2, ref al));
+            Assert.Equal("Test alarm", al.altx.Trim());
+            Assert.Equal("CE_LimitEvent", al.ceon_name);
+        }
+
+        [Fact]
+        public void EditedTraceIsSavedAndLoadsBack()
+        {
+            string svid = null;
+            Menu(m => {
+                Click(m, "btnTrace");
+                var f = Top<formTrace>();
+                Click(f, "btnNew");
+                Set(f, "edtID", "TR02");
+                Set(f, "edtDsper", "20");
+                Set(f, "edtTotSmp", "5");
+                Set(f, "edtRepgsz", "1");
+                svid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
+                Click(f, "btnReplace");
+                Click(f, "btnOK");
+            });
+            Reload();
+            TTRACE_INFO tr = new TTRACE_INFO();
+            Assert.Equal(0, EngAPI.M_TRACE.get("TR02", ref tr));
+            Assert.Equal(5, tr.totsmp);
+            Assert.Equal(1, tr.svid_count);
+            Assert.Equal(svid, tr.svid_list[0].ToString());
+        }
+
+        [Fact]
+        public void EditedFppIsSavedAndLoadsBack()
+        {
+            Menu(m => {
+                Click(m, "btnFPP");
+                var f = Top<formFPP>();
+                Click(f, "btnNew");
+                Set(f, "edtID", "FPP02");
+                var def = Ctl<DataGridView>(f, "dgvDef");
+                def[2, 0].Value = "DEMO01";
+                def[2, 1].Value = "REV001";
+                def[2, 2].Value = "RUN";
+                def[2, 3].Value = "5";
+                Click(f, "btnOK");
+            });
+            Reload();
+            TFPP_INFO fpp = new TFPP_INFO();
+            Assert.Equal(0, EngAPI.M_FPP.get("FPP02", ref fpp));
+            Assert.Equal("DEMO01", fpp.mdln);
+            Assert.Equal(1, fpp.ccode_count);
+            Assert.Equal(1, fpp.ccode_list[0].para_count);
+        }
+
+        [Fact]
+        public void SourceWithAnErrorGivesTheCompilerResultAndNoMenu()
+        {
+            File.AppendAllText("eqinfo.txt", "\ndef_ec  EC_Bad{\n        ecid:     301\n        format:   X9[1]\n        }\n");
+            Start("equip.cnf", "eqinfo.txt");
+            ui.Run(() => vconf != null && vconf.get_memo().Contains("result ="));
+            Assert.Contains("result = 1", vconf.get_memo());
+            Assert.Contains("unknown format X9", File.ReadAllText("DshCompile.log"));
+            Assert.Empty(Application.OpenForms.OfType<formVMenu>());
+        }
+
+        [Fact]
+        public void MissingCnfIsRefused()
+        {
+            bool done = false;
+            Start("none.cnf", "eqinfo.txt", f => { Click(f, "btnGo"); done = true; });
+            ui.Run(() => done);
+            Assert.Equal(1, ui.boxes);
+            Assert.Empty(Directory.GetFiles(".", "*.his").Concat(Directory.GetFiles(".", "DshCompile.*")));
+        }
+
+        [Fact]
+        public void NewFileMakesTheMissingCnf()
+        {
+            bool done = false;
+            Start("new.cnf", "eqinfo.txt", f => { Click(f, "btnNew"); done = true; });
+            ui.Run(() => done);
+            Assert.Equal("", Ctl<TextBox>(vconf, "edtFile").Text);
+            Assert.Contains("INFO_FILE", File.ReadAllText("new.cnf"));
+        }
+
+        [Fact]
+        public void ReopenPicksFromTheHistory()
+        {
+            bool done = false;
+            File.WriteAllLines(".\\eq_conf.his", new[] { "a.cnf", "b.cnf" });
+            ui.On<formList>(l => { Ctl<ListBox>(l, "lbList").SelectedIndex = 1; Click(l, "btnOK"); });
+            Start("", "eqinfo.txt", f => { Click(f, "btnReopen"); done = true; });
+            ui.Run(() => done);
+            Assert.Equal("b.cnf", Ctl<TextBox>(vconf, "edtConf").Text);
+        }
+    }
+}
