@@ -15,7 +15,8 @@
 
 typedef struct _Mono Mono;
 extern Mono *mono_domain_get(void);
-extern Mono *mono_thread_attach(Mono *domain);
+extern void *mono_threads_enter_gc_unsafe_region(void **stackdata);
+extern void mono_threads_exit_gc_unsafe_region(void *cookie, void **stackdata);
 extern Mono *mono_domain_assembly_open(Mono *domain, const char *name);
 extern Mono *mono_assembly_get_image(Mono *assembly);
 extern Mono *mono_class_from_name(Mono *image, const char *name_space, const char *name);
@@ -57,13 +58,18 @@ static Mono *helper(Mono *domain)
 
 EXPORT intptr_t SendMessage(intptr_t hwnd, int msg, intptr_t wp, intptr_t lp)
 {
-	Mono *domain, *m, *exc = NULL, *r;
-	void *args[4];
+	Mono *domain, *m, *exc = NULL, *r = NULL;
+	void *args[4], *stackdata, *cookie;
+	intptr_t ret = 0;
 	hwnd = as_word(hwnd); wp = as_word(wp); lp = as_word(lp);
 	if (hwnd == 0 || !(domain = mono_domain_get())) return 0;
-	mono_thread_attach(domain);
-	if (!(m = helper(domain))) return 0;
-	args[0] = &hwnd; args[1] = &msg; args[2] = &wp; args[3] = &lp;
-	r = mono_runtime_invoke(m, NULL, args, &exc);
-	return r && !exc ? *(intptr_t *)mono_object_unbox(r) : 0;
+	/* the caller is a managed thread inside a P/Invoke (GC-safe): the runtime is entered as managed code would be */
+	cookie = mono_threads_enter_gc_unsafe_region(&stackdata);
+	if ((m = helper(domain))) {
+		args[0] = &hwnd; args[1] = &msg; args[2] = &wp; args[3] = &lp;
+		r = mono_runtime_invoke(m, NULL, args, &exc);
+		if (r && !exc) ret = *(intptr_t *)mono_object_unbox(r);
+	}
+	mono_threads_exit_gc_unsafe_region(cookie, &stackdata);
+	return ret;
 }

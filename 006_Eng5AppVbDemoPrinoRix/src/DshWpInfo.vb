@@ -52,6 +52,20 @@ Public Class DshWpInfo
   Public Const ATTR_LOAD As Integer = 1
   Public Const ATTR_PROC As Integer = 2
   Public Const ATTR_UNLOAD As Integer = 3
+  ' The message handlers' names for the workers, the states in which a worker waits for a host
+  ' message and the code it waits for: the load worker waits for S3F17 (785) in states 4 and 8,
+  ' the process worker for S16F11 (4107) in state 9. The monitor window takes control and access
+  ' mode changes as wm_msg.WM_control and WM_access.
+  Public Const WPTYPE_LOAD As Integer = ATTR_LOAD
+  Public Const WPTYPE_PROC As Integer = ATTR_PROC
+  Public Const WPST_LOAD_LOADING As Integer = 4
+  Public Const WPST_LOAD_UNLOADING As Integer = 8
+  Public Const LOADWP_ACTION_REQ_END As Integer = 785
+  Public Const WPST_PROC_RDY As Integer = 9
+  Public Const WPST_PROC_STARTING As Integer = 9
+  Public Const PROCWP_START As Integer = 4107
+  Public Const WM_SET_CTLMODE As Integer = wm_msg.WM_control
+  Public Const WM_SET_ACCESSMODE As Integer = wm_msg.WM_access
 
   '------------------------------------------------------------------------------------------------------------
   Public Shared wp_load As WpLoad

@@ -56,7 +56,7 @@ Public Class SECS2_MsgReg
 a_valid:
         Return 0
 a_err:
-        Return ei
+        Return 1
     End Function
 
 End Class

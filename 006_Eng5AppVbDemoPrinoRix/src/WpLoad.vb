@@ -199,7 +199,7 @@ Public Class WpLoad
                         DshWpInfo.set_port(port)
                         ' SV 8200 carries the port and is set before each report so the report
                         ' includes it.
-                        CYVADOR.EngAPI.M_SV.set_value(8200, port)
+                        CYVADOR.EngAPI.M_SV.set_value(8200UI, port)
                         ' ......... S6F11 CEID = 15600 CE_ReadyToLoad }@Port[port] send .........
                         DshWpInfo.v_portid = port
                         ' Zero only when both the send and the host reply succeed.
@@ -218,7 +218,7 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 1
                     ' ----- S6F11 CEID = CE_LoadTransferBlocked {@Port[1]} send ------
-                    CYVADOR.EngAPI.M_SV.set_value(8200, port)
+                    CYVADOR.EngAPI.M_SV.set_value(8200UI, port)
                     wait_status = send_s6f11_wait(15792)
                     If (wait_status <> 0) Then
                         error_abort("S6F11 send error CEID = CE_LoadTransferBlocked")
@@ -734,11 +734,11 @@ Public Class WpLoad
             Me.OutLog("      set_acc_status() ei=" + CYVADOR.EngAPI.M_CAR.set_acc_status(carid, load_car_access_status).ToString)
         End If
         CYVADOR.EngAPI.M_SV.set_value(8201, carid)
-        CYVADOR.EngAPI.M_SV.set_value(8199, load_transfer_status)
-        CYVADOR.EngAPI.M_SV.set_value(8202, load_carid_status)
-        CYVADOR.EngAPI.M_SV.set_value(8203, load_slotmap_status)
-        CYVADOR.EngAPI.M_SV.set_value(8204, load_port_association_status)
-        CYVADOR.EngAPI.M_SV.set_value(8205, load_car_access_status)
+        CYVADOR.EngAPI.M_SV.set_value(8199UI, load_transfer_status)
+        CYVADOR.EngAPI.M_SV.set_value(8202UI, load_carid_status)
+        CYVADOR.EngAPI.M_SV.set_value(8203UI, load_slotmap_status)
+        CYVADOR.EngAPI.M_SV.set_value(8204UI, load_port_association_status)
+        CYVADOR.EngAPI.M_SV.set_value(8205UI, load_car_access_status)
 
         ' car_class is disposed here, so callers must read its fields before calling this.
         car_class.Dispose()

@@ -179,7 +179,7 @@ Friend Class s3f25_proc
 
         End If
 
-        ret = CYVADOR.class_S3F23.EncodeS3F24(ackmsg, err_info)
+        ret = CYVADOR.class_S3F25.EncodeS3F26(ackmsg, err_info)
         ret = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
         port_info.Dispose()
         err_info.Dispose()
@@ -245,7 +245,22 @@ Friend Class s3f27_proc
     End Sub
 End Class
 
+''' <summary>
+''' Handles S3F35. Answered with S3F36 in the shape of its neighbours' replies: the ack from the
+''' form value and, when it is not 0, one error entry.
+''' </summary>
 Friend Class s3f35_proc
+    Public Shared Sub s3f35(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
+        DshLog.log(" S3F35 : Received" + ControlChars.Lf)
+        Dim err_info As New CYVADOR.TCACT_ERR_INFO
+        Dim ackmsg As New CYVADOR.DSHMSG
+        err_info.caack = formAckSet.get_ack_data(formAckSet.ACK_S3F35)
+        If err_info.caack <> 0 Then err_info.add_err(3, "Intentional error")
+        CYVADOR.class_S3F23.EncodeS3F24(ackmsg, err_info)
+        ackmsg.function = 36
+        CYVADOR.EngAPI.SendResponse(ackmsg, trid)
+        err_info.Dispose()
+    End Sub
 End Class
 ''' <summary>
 ''' Handles S5F1 (alarm report). The alarm is shown, and its text is passed to the monitor window if

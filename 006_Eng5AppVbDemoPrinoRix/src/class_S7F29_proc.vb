@@ -14,7 +14,7 @@ Public Class class_S7F29_proc
     ''' Answers S7F29 with S7F30. The ack depends only on whether the decode succeeded; no stored PP
     ''' is checked.
     ''' </summary>
-    Public Shared Sub s7f25(trid As UInteger, ByRef smsg As DSHMSG)
+    Public Shared Sub s7f29(trid As UInteger, ByRef smsg As DSHMSG)
         OutLog(" S7F29 : Process Program Verification Send - Rcvd ")
 
         Dim index As Integer

@@ -231,7 +231,7 @@ Public Partial Class formDV
     '------------------------------------------------------------------------------
     '   ユーザー i/f データ取得
     '------------------------------------------------------------------------------
-    Private Sub btnGetNominal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnGetNominal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetNominal.Click
         get_idx()
         OutLog("    nominal = " + class_dsh_lib.ptr_to_string_by_format(dv_class.nominal, dv_class.format, dv_class.asize))
     End Sub
@@ -305,7 +305,7 @@ Public Partial Class formDV
     '------------------------------------------------------------------------------
     '   ユーザー ID コード変更通知
     '------------------------------------------------------------------------------
-    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbId.SelectedIndexChanged
         refresh_val()
     End Sub
     Private Sub refresh_val()

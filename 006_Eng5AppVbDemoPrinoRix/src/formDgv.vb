@@ -77,11 +77,11 @@ Partial Public Class formDgv
 
     End Sub
 
-    Private Sub formDgv_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub formDgv_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         ' With close_flag 0 the caller is notified, so f_caller must not be Nothing. Timer
         ' settings are saved on every close.
         If Me.close_flag = 0 Then
-            WinAPI.SendMessage(f_caller.Handle, 3019, 0, 0)
+            WinAPI.SendMessage(f_caller.Handle, 3009, 0, 0)
         End If
         save_refresh_timer()
     End Sub
@@ -235,7 +235,7 @@ Partial Public Class formDgv
 
     End Sub
 
-    Private Sub menuHtml_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub menuHtml_Click(sender As System.Object, e As System.EventArgs) Handles menuHtml.Click
         Dim dt As DateTime = DateTime.Now
         Dim datestr As String = dt.ToString("yyyy/MM/dd-HH:mm:ss")
         Dim fname As String = html_name(x_dgv) & "_info.html"

@@ -70,7 +70,7 @@ Partial Public Class formEC
         refresh_val()
     End Sub
 
-    Private Sub formEC_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+    Private Sub formEC_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         ec_class.Dispose()
         post_closing()
         class_formid.fEC = Nothing

@@ -43,7 +43,7 @@ Public Class formLog    ' Log Form
         tagx = 1
     End Sub
 
-    Private Sub formLog_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub formLog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Closing is refused unless tagx is 2.
         If (tagx <> 2) Then
             e.Cancel = True

@@ -152,7 +152,7 @@ Public Partial Class formMain
         End If
         If sys_err = 0 Then
             close_app_mutex()
-            class_formid.fLog.Tag = 2
+            class_formid.fLog.tagx = 2
             class_formid.fLog.Close()
         End If
         ' The side and backup choices are saved on every close, including after a failed startup,
@@ -227,8 +227,6 @@ Public Partial Class formMain
         End If
 
         If ret_val = 0 Then
-
-            ret_val = setup_rsvd_var_and_rcv_messageID()
 
             ' ホスト、装置の両用
             control_enable_by_H_E()
@@ -1164,7 +1162,7 @@ close_file:
     Private Sub timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
     End Sub
 
-    Private Sub cbCeDisp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbCeDisp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCeDisp.SelectedIndexChanged
         Me.ce_disp_mode = Me.cbCeDisp.SelectedIndex
     End Sub
     ''' <summary>
@@ -1175,7 +1173,7 @@ close_file:
         Return Me.ce_disp_mode
     End Function
 
-    Private Sub btnFocusLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFocusLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFocusLog.Click
         class_formid.fLog.Focus()
         Me.Focus()
     End Sub

@@ -440,7 +440,7 @@ Partial Public Class formPRJ
 
     End Sub
 
-    Private Sub cbMF_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbMF.Click
+    Private Sub cbMF_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbMF.SelectedIndexChanged
         Dim ix As Integer
         ix = cbMF.SelectedIndex
         ' Index 0 (carrier) enables the carrier inputs; every other choice enables the material

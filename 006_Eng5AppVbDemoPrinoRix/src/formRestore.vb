@@ -20,7 +20,7 @@ Public Class formRestore
 
     End Sub
 
-    Private Sub formRestore_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub formRestore_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         class_formid.fRestore = Nothing
 
         fm.btnRestore.Enabled = True

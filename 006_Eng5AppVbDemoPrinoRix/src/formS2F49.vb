@@ -513,7 +513,7 @@ Public Partial Class formS2F49
     ''' This handler is wired to Click, not SelectedIndexChanged, so setting SelectedIndex in code
     ''' does not run it. That is why the Load handler sets cmd_index itself.
     ''' </summary>
-    Private Sub cbCmd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCmd.Click
+    Private Sub cbCmd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCmd.SelectedIndexChanged
         btnCmdSet_Click(sender, e)
     End Sub
 

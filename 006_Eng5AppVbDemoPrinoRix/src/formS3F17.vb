@@ -78,7 +78,7 @@ Public Partial Class formS3F17
     '---------------------------------------------------------------
     '  Form Closing 処理
     '---------------------------------------------------------------
-    Private Sub formS3F17_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub formS3F17_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         '
         obj_info.Dispose()
         '  formid clear

@@ -43,7 +43,7 @@ Partial Public Class formSPOOL
         class_form_info.reset_form_info(class_form_info.FORM_INFO_TOP.IF_FORM_SPOOL)
     End Sub
 
-    Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click
         Me.Close()
     End Sub
 
@@ -66,7 +66,7 @@ Partial Public Class formSPOOL
 
     End Sub
 
-    Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh.Click
         lstFunction.Items.Clear()
         Dim s_strm As Integer
         s_strm = System.Convert.ToInt32(cbStream.Text, 10)

@@ -510,11 +510,11 @@ Partial Public Class formSUBST
     Private Sub btnUpdateOut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUpdateOut.Click
         Me.txtTimeOut.Text = get_and_set_time()
     End Sub
-    Private Sub txtTimeIn_DoubleClick_1(sender As Object, e As EventArgs)
+    Private Sub txtTimeIn_DoubleClick_1(sender As Object, e As EventArgs) Handles txtTimeIn.DoubleClick
         Me.txtTimeIn.Text = get_and_set_time()
     End Sub
 
-    Private Sub txtTimeOut_DoubleClick_1(sender As Object, e As EventArgs)
+    Private Sub txtTimeOut_DoubleClick_1(sender As Object, e As EventArgs) Handles txtTimeOut.DoubleClick
         Me.txtTimeOut.Text = get_and_set_time()
     End Sub
 End Class

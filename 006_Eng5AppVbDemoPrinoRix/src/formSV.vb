@@ -380,7 +380,7 @@ Public Class formSV
     ''' Keeps at most one request in flight: ready_flag is cleared before sending and is set again
     ''' only when a successful response is counted, so a tick that finds it 0 does nothing.
     ''' </summary>
-    Private Sub timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timer1.Tick
         If (cont_flag = 1) Then
             If (ready_flag = 1) Then
                 ready_flag = 0
@@ -434,7 +434,7 @@ Public Class formSV
         MyBase.WndProc(m)
     End Sub
 
-    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbId.SelectedIndexChanged
         refresh_val()
     End Sub
 

@@ -166,7 +166,7 @@ Public Class formTRACE
     '======================================
     Private Sub OutLog(ByVal str As String)
         ' Every log call ends with a line feed.
-        PrilavelLog.log(str & vbLf)
+        DshLog.log(str & vbLf)
     End Sub
     '======================================
     '        disp the information of the TTRACE_INFO class
@@ -428,11 +428,11 @@ Public Class formTRACE
     ''' </summary>
     Private Shared cback_s2f23 As class_CALLBACK.callback_S2F24 = AddressOf callback_S2F23
     Private Shared Function callback_S2F23(ByVal end_status As Integer, ByVal tiaack As Integer, ByVal upara As UInteger) As Integer
-        PrilavelLog.log("  ! send_class send_S2F23 Callback() end_status = " & end_status.ToString & vbLf)
-        PrilavelLog.log("    upara  = " & upara.ToString & vbLf)
+        DshLog.log("  ! send_class send_S2F23 Callback() end_status = " & end_status.ToString & vbLf)
+        DshLog.log("    upara  = " & upara.ToString & vbLf)
 
         If end_status = 0 Then
-            PrilavelLog.log("    tiaack = " & tiaack.ToString & vbLf)
+            DshLog.log("    tiaack = " & tiaack.ToString & vbLf)
         End If
         Return 0
 
@@ -480,7 +480,7 @@ Public Class formTRACE
         txtSvCount.Text = j.ToString
     End Sub
 
-    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbId_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbId.SelectedIndexChanged
         refresh_val()
     End Sub
 

@@ -161,7 +161,9 @@ Public Class poll
                 Select Case f
                     Case 17
                         Call s3f17_proc.s3f17(trid, mmsg)
-                    Case 18, 19, 20, 21, 22, 24, 26, 28, 29, 30, 31, 32, 33, 34, 35
+                    Case 18, 19, 20, 21, 22, 24, 26, 28, 29, 30, 31, 32, 33, 34
+                    Case 35
+                        Call s3f35_proc.s3f35(trid, mmsg)
                     Case 23
                         Call s3f23_proc.s3f23(trid, mmsg)
                     Case 25
@@ -182,6 +184,8 @@ Public Class poll
                         Call s6f1_proc.s6f1(trid, mmsg)
                     Case 11
                         Call s6f11_proc.s6f11(trid, mmsg)
+                    Case 13
+                        Call s6f13_proc.s6f13(trid, mmsg)
                 End Select
 
             Case 7
@@ -198,6 +202,8 @@ Public Class poll
                         Call s7f23_proc.s7f23(trid, mmsg)
                     Case 25
                         Call s7f25_proc.s7f25(trid, mmsg)
+                    Case 29
+                        Call class_S7F29_proc.s7f29(trid, mmsg)
                     Case 2, 4, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 21, 22, 24, 26
                 End Select
 
@@ -216,9 +222,13 @@ Public Class poll
                 Select Case f
                     Case 9
                         Call s14f9_proc.s14f9(trid, mmsg)
-                    Case 10, 12, 13, 14, 15, 16, 17, 18, 19
+                    Case 10, 12, 13, 14, 15, 16, 17, 18
                     Case 11
                         Call s14f11_proc.s14f11(trid, mmsg)
+                    Case 19
+                        Call s14f19_proc.s14f19(trid, mmsg)
+                    Case 21
+                        Call s14f21_proc.s14f21(trid, mmsg)
                 End Select
 
             Case 15
