@@ -87,7 +87,7 @@ EXPORT int D_PutItem(DSHMSG *m, int icode, const void *data, int n)
 	if (es) for (i = 0; i < n; i++)            /* native (little-endian) to big-endian */
 		for (k = 0; k < es; k++) *p++ = ((const unsigned char *)data)[i * es + es - 1 - k];
 	m->length = (int)(p - m->buffer);
-	return 0;
+	return n;                                   /* callers read the element count (L: children) */
 }
 
 /* header of the item at q: sets format code, data length and header size; <0 if it leaves the buffer */
