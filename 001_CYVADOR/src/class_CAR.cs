@@ -1027,9 +1027,10 @@ namespace CYVADOR
             return x;
 
         }
-        // list += car appends a copy of car (list += x in the programs).
+        // list += car appends a copy of car (list += x in the programs); a car already in the list stays once.
         public static TCAR_INFO[] operator +(TCAR_INFO[] list, TCAR_INFO car)
         {
+            if (list != null && Array.IndexOf(list, car) >= 0) return list;
             int n = (list == null) ? 0 : list.Length;
             Array.Resize(ref list, n + 1);
             list[n] = new TCAR_INFO();

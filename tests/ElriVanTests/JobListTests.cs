@@ -61,6 +61,7 @@ namespace ElriVanTests
             TPRJ_INFO prj = new TPRJ_INFO();
             Assert.True(EngAPI.M_PRJ.get("PJ_02", ref prj) >= 0);
             Assert.Equal("RCP_02", prj.rcp_info.rcpid);
+            Assert.Equal(1, prj.car_count);
             Assert.Equal("CARID_02", prj.car_list[0].carid);
             TCJ_INFO cj = new TCJ_INFO();
             Assert.True(EngAPI.M_CJ.get("CJ_02", ref cj) >= 0);

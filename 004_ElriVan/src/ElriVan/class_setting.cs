@@ -1138,7 +1138,7 @@ namespace ElriVan
 					fs.WriteLine("**prj_info-4\n");
 					fs.Flush();
 
-					prj_info.add_car_list(prj_info.car_list[0]);
+					prj_info.car_list += prj_info.car_list[0];
 					fs.WriteLine("**prj_info-5\n");
 					fs.Flush();
 
