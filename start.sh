@@ -29,4 +29,4 @@ for f in "$BIN"/*; do ln -sfn "$f" "$DIR/"; done
 [ -n "$SIDE" ] && printf %s "$SIDE" > "$DIR/side.txt"
 [ -e /CyvaDor5 ] || ln -s "$RUN" /CyvaDor5 2>/dev/null || echo "note: /CyvaDor5 -> $RUN not made (JobSche.txt, backup check)" >&2
 cd "$DIR"
-MONO_IOMAP=all exec mono "$EXE"
+MONO_IOMAP=all MONO_THREADS_SUSPEND=preemptive exec mono "$EXE"
