@@ -104,7 +104,7 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    if (vinfo.limit.limitid_count == 0)// Limit id count = 0 ??
+                    if (vinfo.limit == null || vinfo.limit.limitid_count == 0)// no limit defined
                     {
                         ret = HSMS.D_PutITEM_L(ref smsg, 0);      // <L 0>
                         continue;

@@ -624,6 +624,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 
 			// Freed here because the list entry holds its own buffer from PtrToFormatData.
 			DSH_Malloc.FreeMemory(para_tmp.para);
+			para_tmp.para = IntPtr.Zero;
 			return ret_val;
 		}
 

@@ -50,7 +50,7 @@ namespace CYVADOR
 
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.prj_count);
                 if (rc < 0) break;
-                if (rc > 0)
+                if (rc >= 0)      // the status L[2] follows an empty PRJOBID list too
                 {
                     for (int loop = 0; loop < rsp_info.prj_count; loop++)
                     {

@@ -24,8 +24,9 @@ namespace CYVADOR
                 rc = HSMS.D_GetItem(ref smsg, 41, ref info.cmd, 1);
                 if (rc < 0) break;
 
-                rc = HSMS.D_GetITEM_LX(ref smsg, 2);
-                if (rc < 0) break;
+                rc = HSMS.D_GetITEM_L(ref smsg);      // L[0]: no parameter (as EncodeS16F27 puts it)
+                if (rc == 0) break;
+                if (rc != 2) { rc = -1; break; }
                 info.cp_info = new TCMD_PARA();
                 rc = HSMS.D_GetITEM_A(ref smsg, ref info.cp_info.cpname);
                 if (rc < 0) break;             

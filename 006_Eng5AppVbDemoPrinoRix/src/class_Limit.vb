@@ -180,6 +180,7 @@ Friend Class s16f27_proc
         ' control job id as far as it was decoded.
         If ret < 0 Then
             err.acka = 0
+            err.rsp_info = New CYVADOR.TERR_INFO
             err.rsp_info.errcode = 1
             err.rsp_info.errtext = cmd_info.ctljobid
         Else

@@ -79,7 +79,7 @@ Partial Public Class formLIMIT
             End While
             cbId.SelectedIndex = 0
         End If
-        cbId.SelectedIndex = 210
+        If id_count > 210 Then cbId.SelectedIndex = 210
 
         ' The monitor state is shared and outlives this form, so the buttons are set from it
         ' rather than from defaults.

@@ -1,5 +1,6 @@
 Imports System.ComponentModel
 
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class formS2F41
     Inherits System.Windows.Forms.Form
     ''' <summary>

@@ -31,10 +31,24 @@ Public Class EquipmentTests
     <Fact>
     Public Sub PpVerificationIsAnsweredByTheHost()
         ui.Click("formMain", "btnPp")
+        ui.Click("formPP", "btnAlloc")
+        ui.Answer("PP_E1")
+        ui.Click("formPP", "btnSendS7F27")
+        Assert.True(d.Remote.WaitLog("S7F27 : Process Program Send"))
+        Assert.True(ui.WaitLog("S7F27 send_wait\(\) ei = 0"))
         ui.Click("formPP", "btnSendS7F29")
         Assert.True(d.Remote.WaitLog("S7F29 : Process Program Verification Send"))
         Assert.True(ui.WaitLog("S7F29 send_wait\(\) ei = 0"))
         ui.Click("formPP", "btnQuit")
+    End Sub
+
+    <Fact>
+    Public Sub TerminalRequestReachesTheHost()
+        ui.Click("formMain", "btnTermMsg")
+        ui.Click("formS10F1", "btnSendS10F1")
+        Assert.True(ui.WaitLog("S10F1 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 0"))
+        Assert.True(d.Remote.WaitLog("-----> S10F1 trid"))
+        ui.Click("formS10F1", "btnCancel")
     End Sub
 
     <Fact>
@@ -68,12 +82,17 @@ Public Class EquipmentTests
     End Sub
 
     <Fact>
-    Public Sub WorkProcessLoadsACarrier()
+    Public Sub WorkProcessRunsACarrierToUnload()
         d.Remote.Do("click formMain btnWpStart")
         ui.Click("formMain", "btnWpStart")
         ' CE_SlotMapVerifyOK goes out after the host's second S3F17 (ProceedWithCarrier)
         Assert.True(ui.WaitLog("s6f11 ceid=15798", 90))
-        ui.Click("formMain", "btnWpStop")
+        ' the end of loading is reserved: the process phase runs the host's job, the unload phase
+        ' ends with CE_LoadNotAssociated, and then the simulation stops by itself
+        ui.Click("formMain", "btnLoadStop")
+        Assert.True(ui.WaitLog("s6f11 ceid=15827  CE_CJobDeleted", 30))
+        Assert.True(ui.WaitLog("s6f11 ceid=15861", 30))
+        Assert.True(Ui.Wait(Function() Not ui.Enabled("formMain", "btnWpStop"), 10))
         d.Remote.Do("click formMain btnWpStop")
     End Sub
 End Class

@@ -57,4 +57,166 @@ Public Class HostTests
             Assert.True(ui.Enabled("formMain", c(0)), c(0))
         Next
     End Sub
+
+    ' Opens a window from formMain, clicks its buttons in turn and closes it; returns where the log stood.
+    Private Function Use(ByVal main_btn As String, ByVal form As String, ByVal ParamArray btns() As String) As Integer
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formMain", main_btn)
+        For Each b As String In btns
+            ui.Click(form, b)
+        Next
+        Return mark
+    End Function
+
+    Private Sub Alloc(ByVal main_btn As String, ByVal form As String, ByVal id As String)
+        ui.Click("formMain", main_btn)
+        ui.Click(form, "btnAlloc")
+        ui.Answer(id)
+        ui.Click(form, "btnSetInfo")
+        ui.Click(form, "btnQuit")
+    End Sub
+
+    Private Sub Logged(ByVal mark As Integer, ByVal ParamArray patterns() As String)
+        For Each p As String In patterns
+            Assert.True(ui.WaitLog(p, 10, mark), p)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EquipmentConstantsAreRequestedAndSet()
+        Dim mark As Integer = Use("btnEc", "formEC", "btnReset", "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29", "btnQuit")
+        Logged(mark, "S2F13 send_wait\(\) ei = 0", "S2F15 send_wait\(\) ei = 0", "S2F29 send_wait\(\) ei = 0")
+    End Sub
+
+    <Fact>
+    Public Sub StatusVariablesAreRequested()
+        Dim mark As Integer = Use("btnSv", "formSV", "btnReset", "btnAdd", "btnS1f3", "btnS1F11", "btnQuit")
+        Logged(mark, "S1F3 send_wait\(\) ei = 0", "S1F11 send_wait\(\) ei = 0")
+    End Sub
+
+    <Fact>
+    Public Sub TraceIsSetUpOnTheEquipment()
+        ui.Click("formMain", "btnTrace")
+        ui.Click("formTRACE", "btnAlloc")
+        ui.Answer("5")
+        ' two samples 0.2 s apart a report, four in all
+        ui.Type("formTRACE", "txtDsper", "00000020")
+        ui.Type("formTRACE", "txtTotSmp", "4")
+        ui.Type("formTRACE", "txtRepgsz", "2")
+        Dim mark As Integer = ui.Log().Length
+        For Each b As String In {"btnAddSvid", "btnSet", "btnS2F23", "btnQuit"}
+            ui.Click("formTRACE", b)
+        Next
+        Logged(mark, "tiaack = 0", "S6F1 : Trace Data[\s\S]+smpln     = 4")
+    End Sub
+
+    <Fact>
+    Public Sub ReportsAndEventLinksAreDefinedAndTheEventReportArrives()
+        ' S2F33 goes out with a callback: its answer is awaited before the next request, as a user sees it
+        Dim mark As Integer = Use("btnRp", "formRP", "btnS2F33AllSend")
+        Logged(mark, "send_S2F33 Callback\(\) end_status = 0\s+\S+ \S+\s+upara = 233\s+\S+ \S+\s+drack   = 0")
+        ui.Click("formRP", "btnS6F19")
+        ui.Click("formRP", "btnQuit")
+        Logged(mark, "S6F19 send_wait\(\) ei = 0")
+        mark = Use("btnCe", "formCE", "btnS2F35AllSend", "btnS2F37", "btnS6F15", "btnQuit")
+        Logged(mark, "lrack = 0", "erack = 0", "S6F15 send_wait\(\) ei = 0")
+        d.Remote.Do("click formMain btnCe")
+        d.Remote.Do("click formCE btnNEvent")
+        d.Remote.Do("click formCE btnQuit")
+        Logged(mark, "-----> S6F11 trid")
+    End Sub
+
+    <Fact>
+    Public Sub ProcessProgramsAreSentAndManaged()
+        ui.Click("formMain", "btnPp")
+        ui.Click("formPP", "btnAlloc")
+        ui.Answer("PP_H1")
+        ui.Click("formPP", "btnQuit")
+        Dim mark As Integer = Use("btnPp", "formPP", "btnSetInfo", "btnSendS7F1", "btnSendS7F3", "btnSendS7F5", "btnReset", "btnAdd", "btnSendS7F17", "btnSendS7F19", "btnQuit")
+        Logged(mark, "S7F1 send_wait\(\) ei = 0", "S7F3 send_wait\(\) ei = 0", "S7F5 send_wait\(\) ei = 0\s+\S+ \S+ ----- PP Information", "S7F17 send_wait\(\) ei = 0", "S7F19 send_wait\(\) ei = 0")
+    End Sub
+
+    <Fact>
+    Public Sub FormattedProcessProgramIsSentAndRequested()
+        ui.Click("formMain", "btnFpp")
+        ui.Click("formFPP", "btnAlloc")
+        ui.Answer("FPP_H1")
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formFPP", "btnSetInfo")
+        ui.Click("formFPP", "btnS7F23")
+        ui.Click("formFPP", "btnS7F25")
+        ui.Click("formFPP", "btnQuit")
+        Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0")
+    End Sub
+
+    <Fact>
+    Public Sub ProcessJobMessages()
+        Alloc("btnCar", "formCAR", "CAR_H1")
+        ui.Click("formMain", "btnRcp")
+        ui.Click("formRCP", "btnAlloc")
+        ui.Answer("RCP_H1")
+        ui.Type("formRCP", "txtRcpbody", "BODY_H1")
+        ui.Click("formRCP", "btnSetInfo")
+        ui.Click("formRCP", "btnQuit")
+        Alloc("btnPrj", "formPRJ", "PRJ_H1")
+        Dim mark As Integer = Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F17", "btnS16F19", "btnS16F21", "btnS16F5", "btnQuit")
+        Logged(mark, "S16F11 send_wait\(\) ei = 0\s+\S+ \S+ ----- TPRJ_ERR_INFO Class - S16F12 -----\s+\S+ \S+\s+acka      = true",
+               "S16F15 send_wait\(\) ei = 0", "S16F17 send_wait\(\) ei = 0", "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
+    End Sub
+
+    <Fact>
+    Public Sub ControlJobMessages()
+        Alloc("btnCar", "formCAR", "CAR_H2")
+        Alloc("btnCj", "formCJ", "CJ_H1")
+        Dim mark As Integer = Use("btnCj", "formCJ", "btnS14F9", "btnS16F27")
+        Logged(mark, "S14F9 send_wait\(\) ei = 0", "send_S16F27 Callback\(\) end_status = 0\s+\S+ \S+ ----- Class TCJ_CMD_ERR_INFO ------\s+\S+ \S+\s+acka      = true")
+        ui.Click("formCJ", "btnS14F11")
+        ui.Click("formCJ", "btnQuit")
+        Logged(mark, "S14F11 send_wait\(\) ei = 0")
+    End Sub
+
+    <Fact>
+    Public Sub TerminalMessagesReachTheEquipment()
+        Dim mark As Integer = Use("btnTermMsg", "formS10F1", "btnSendS10F3", "btnAdd", "btnSendS10F5", "btnCancel")
+        Logged(mark, "S10F3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 0", "S10F5 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 0")
+        Assert.True(d.Remote.WaitLog("-----> S10F5 trid"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoteCommandIsAccepted()
+        Alloc("btnCar", "formCAR", "CAR_H3")
+        Dim mark As Integer = Use("btnS2F41", "formS2F41", "btnSend", "btnQuit")
+        Logged(mark, "S2F41 send_wait\(\) ei = 0", "hcack  = 0")
+        Assert.True(ui.Enabled("formMain", "btnS2F41"))
+    End Sub
+
+    <Fact>
+    Public Sub EnhancedRemoteCommandIsAccepted()
+        Dim mark As Integer = Use("btnS2F49", "formS2F49", "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnSend", "btnQuit")
+        Logged(mark, "S2F49 send_wait\(\) ei = 0", "hcack  = 0")
+    End Sub
+
+    <Fact>
+    Public Sub PortGroupAndAccessModeActionsAreAccepted()
+        Dim mark As Integer = Use("btnPort", "formPort", "btnGSetAll", "btnGSend", "btnAddAllPort", "btnSendA", "btnQuit")
+        Logged(mark, "S3F23 send_wait\(\) ei = 0[\s\S]+caack    = 0[\s\S]+S3F27 send_wait\(\) ei = 0[\s\S]+caack    = 0")
+    End Sub
+
+    <Fact>
+    Public Sub LimitsAreRequested()
+        Dim mark As Integer = Use("btnLimit", "formLIMIT", "btnReset", "btnAdd", "btnS2F47", "btnQuit")
+        Logged(mark, "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 1")
+    End Sub
+
+    <Fact>
+    Public Sub CarrierActionIsAccepted()
+        Dim mark As Integer = Use("btnS3F17", "formS3F17", "btnSetAll", "btnSend", "btnQuit")
+        Logged(mark, "S3F17 send_wait\(\) ei = 0", "caack    = 0")
+    End Sub
+
+    <Fact>
+    Public Sub TimeIsSetOnTheEquipment()
+        Dim mark As Integer = Use("btnMsgSend", "formSendReq", "btnS2F31", "btnQuit")
+        Logged(mark, "S2F32 ack = 0")
+    End Sub
 End Class

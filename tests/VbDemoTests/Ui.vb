@@ -118,7 +118,7 @@ Public Class Ui
         Dim t As DateTime = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < t
             If cond() Then Return True
-            Thread.Sleep(100)
+            Thread.Sleep(50)
         End While
         Return cond()
     End Function
