@@ -70,7 +70,7 @@ namespace CYVADOR {
 			if (rsp >= 0)
 			{
 				rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.rsack, 1);
-				if (rsp >= 0 && rsp_info.rsack != 0)
+				if (rsp >= 0)
                 {
 					rsp = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
 					for (int i = 0; i < rsp_info.err_count; i++)
