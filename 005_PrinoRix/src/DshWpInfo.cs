@@ -1,11 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using CyvaDor5;
 using ElriVan;
-using CyvaDor5Lib;
-using DshDgv;
-using IDshDgv;
 
 namespace PrinoRix
 {
@@ -90,6 +86,14 @@ namespace PrinoRix
         public const int REQ_UNLOAD                   = 0x8002;
         public const int REQ_STOP                     = 0xFFFE;
         public const int REQ_ERR_STOP                 = 0xFFFF;
+
+        // WpProc / WpUnload が次の段へ送る宛先とｺｰﾄﾞ (load -> unload -> load)
+        public const int DSHWP_LOADING                = ATTR_UNLOAD;
+        public const int DSHWP_LOAD_CARIN             = REQ_UNLOAD;
+        public const int DSHWP_MSG_CARRIERA_CREATED   = REQ_UNLOAD;
+        public const int DSHWP_UNLOAD_READY           = REQ_LOAD;
+        public const int DSHWP_ABORT                  = REQ_STOP;
+        public enum WP_COMMAND { DSHWP_UNLOADING = ATTR_LOAD }
 
         /// <summary>
         /// Copied into unmanaged memory by send_wp_msg and read back by wp_func.wait_msg. The field

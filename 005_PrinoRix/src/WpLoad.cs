@@ -5,9 +5,7 @@ using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
 using CYVADOR;
-using PRINORIX;
 using ElriVan;
-using DshDgvLib64;
 
 namespace PrinoRix
 {

@@ -221,7 +221,7 @@ namespace PrinoRix
                         // display.
                         if (DshWpInfo.get_end_reservation() == 0)
                         {
-                            DshWpInfo.send_wp_msg((uint)(DshWpInfo.WP_COMMAND.DSHWP_UNLOADING), DshWpInfo.DSHWP_UNLOAD_READY, 0, 0, IntPtr.Zero, IntPtr.Zero);// DshWPの状態を更新
+                            DshWpInfo.send_wp_msg((int)(DshWpInfo.WP_COMMAND.DSHWP_UNLOADING), DshWpInfo.DSHWP_UNLOAD_READY, 0, 0, IntPtr.Zero, IntPtr.Zero);// DshWPの状態を更新
                         }
                         else
                         {
@@ -307,7 +307,7 @@ namespace PrinoRix
                             disp_cycle_time();
                             disp_state(" 搬出完了, Ready to load");
                             set_state(WP_SUB.EQ_UNLOAD_READY);// 次のキャリアが投入されれば、unloadに移り終点へ行くｓないときは、次のロードまで待つ
-                            DshWpInfo.send_wp_msg((uint)(DshWpInfo.WP_COMMAND.DSHWP_UNLOADING), DshWpInfo.DSHWP_UNLOAD_READY, 0, 0, IntPtr.Zero, IntPtr.Zero);// DshWPの状態を更新
+                            DshWpInfo.send_wp_msg((int)(DshWpInfo.WP_COMMAND.DSHWP_UNLOADING), DshWpInfo.DSHWP_UNLOAD_READY, 0, 0, IntPtr.Zero, IntPtr.Zero);// DshWPの状態を更新
                             WinAPI.SendMessage(h_main, formMain.WM_SET_UNLOAD_NG, (IntPtr)(0), 0);// DEMO画面画面にUnload Process NG 解除
                         }
                         break;

@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
-using Dsh;
 using PrinoRix;
+using CYVADOR;
 
 namespace PrinoRix
 {
@@ -45,7 +45,7 @@ namespace PrinoRix
             switch (format)
             {
                 // Binary bytes are printed as unsigned decimals, for example 0x1F shows as 31.
-                case CYVADOR.SECS_FORMAT_B:
+                case HSMS.SECS_FMT_BIN:
                     str_fmt = "B";
                     Marshal.Copy(dptr, cha_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -60,7 +60,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_U1:
+                case HSMS.SECS_FMT_u1:
                     str_fmt = "U1";
                     Marshal.Copy(dptr, cha_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -74,7 +74,7 @@ namespace PrinoRix
                     }
                     break;
                 // Read into a byte buffer, so a signed value prints unsigned: -1 shows as 255.
-                case CYVADOR.SECS_FORMAT_I1:
+                case HSMS.SECS_FMT_i1:
                     str_fmt = "I1";
                     Marshal.Copy(dptr, cha_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -89,7 +89,7 @@ namespace PrinoRix
                     break;
                 // Read into a short buffer, so a U2 value above 32767 prints negative: 65535 shows
                 // as -1.
-                case CYVADOR.SECS_FORMAT_U2:
+                case HSMS.SECS_FMT_u2:
                     str_fmt = "U2";
                     Marshal.Copy(dptr, si_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -102,7 +102,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_I2:
+                case HSMS.SECS_FMT_i2:
                     str_fmt = "I2";
                     Marshal.Copy(dptr, si_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -116,7 +116,7 @@ namespace PrinoRix
                     }
                     break;
                 // Read into an int buffer, so a U4 value above 2147483647 prints negative.
-                case CYVADOR.SECS_FORMAT_U4:
+                case HSMS.SECS_FMT_u4:
                     str_fmt = "U4";
                     Marshal.Copy(dptr, i_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -129,7 +129,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_I4:
+                case HSMS.SECS_FMT_i4:
                     str_fmt = "I4";
                     Marshal.Copy(dptr, i_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -143,7 +143,7 @@ namespace PrinoRix
                     }
                     break;
                 // Read into a long buffer, so a U8 value above long.MaxValue prints negative.
-                case CYVADOR.SECS_FORMAT_U8:
+                case HSMS.SECS_FMT_u8:
                     str_fmt = "U8";
                     Marshal.Copy(dptr, l_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -156,7 +156,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_I8:
+                case HSMS.SECS_FMT_i8:
                     str_fmt = "I8";
                     Marshal.Copy(dptr, l_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -169,7 +169,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_F4:
+                case HSMS.SECS_FMT_f4:
                     str_fmt = "F4";
                     Marshal.Copy(dptr, f_data, 0, size);
                     for (i = 0; i < size; i++)
@@ -182,7 +182,7 @@ namespace PrinoRix
                         }
                     }
                     break;
-                case CYVADOR.SECS_FORMAT_F8:
+                case HSMS.SECS_FMT_f8:
                     str_fmt = "F8";
                     Marshal.Copy(dptr, d_data, 0, size);
                     // Clearing the lead-in here means the first row of F8 values has no indent,
@@ -200,7 +200,7 @@ namespace PrinoRix
                     break;
                 // Each boolean is one byte and prints as its number, for example 1 rather than
                 // True.
-                case CYVADOR.SECS_FORMAT_BOOLEAN:
+                case HSMS.SECS_FMT_BOOLEAN:
                     str_fmt = "BOOLEAN";
                     Marshal.Copy(dptr, cha_data, 0, size);
                     for (i = 0; i < size; i++)

@@ -1,5 +1,4 @@
 using PrinoRix;
-using Dsh;
 
 namespace PrinoRix
 {

@@ -1,10 +1,9 @@
-using Dsh;
 using PrinoRix;
-using class_limit_list   = Dsh.CYVADOR.TLIMIT_LIST;
-using class_limit_info   = Dsh.CYVADOR.TLIMIT_INFO;
-using class_limit_err      = Dsh.CYVADOR.TLIMIT_ERR_LIST;
-using class_limit_data   = Dsh.CYVADOR.TLIMIT_RSP_LIST;
-using class_limit_rsp_list = Dsh.CYVADOR.TLIMIT_RSP_LIST;
+using class_limit_list   = CYVADOR.TLIMIT_LIST;
+using class_limit_info   = CYVADOR.TLIMIT_INFO;
+using class_limit_err      = CYVADOR.TLIMIT_ERR_LIST;
+using class_limit_data   = CYVADOR.TLIMIT_RSP_LIST;
+using class_limit_rsp_list = CYVADOR.TLIMIT_RSP_LIST;
 
 namespace PrinoRix
 {

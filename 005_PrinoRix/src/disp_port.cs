@@ -1,5 +1,4 @@
 using PrinoRix;
-using Dsh;
 
 namespace PrinoRix
 {
@@ -17,7 +16,7 @@ namespace PrinoRix
         /// Each parameter's value is converted with its own format and size, so entries in one list
         /// may differ in type.
         /// </summary>
-        public static void disp_TPORT_INFO( Dsh.CYVADOR.TPORT_INFO info)
+        public static void disp_TPORT_INFO( CYVADOR.TPORT_INFO info)
         {
             OutLog( "----- TPORT_INFO Class -----");
             OutLog( "    action     = " + info.action);
@@ -37,7 +36,7 @@ namespace PrinoRix
 
         }
 
-        public static void disp_TPORTG_INFO( Dsh.CYVADOR.TPORTG_INFO info)
+        public static void disp_TPORTG_INFO( CYVADOR.TPORTG_INFO info)
         {
             OutLog( "----- TPORTG_INFO Class -----");
             OutLog( "    action     = " + info.action);

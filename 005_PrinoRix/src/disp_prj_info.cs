@@ -1,11 +1,10 @@
 using PrinoRix;
-using Dsh;
-using class_prj_info   = Dsh.CYVADOR.TPRJ_INFO;
-using class_prj_deq    = Dsh.CYVADOR.TPRJ_DEQ_INFO;
-using class_prj_err    = Dsh.CYVADOR.TPRJ_ERR_INFO;
-using class_mprj_err   = Dsh.CYVADOR.TMPRJ_ERR_INFO;
-using class_prj_state_list = Dsh.CYVADOR.TPRJ_STATE_LIST;
-using class_prj_cmd = Dsh.CYVADOR.TPRJ_CMD_INFO;
+using class_prj_info   = CYVADOR.TPRJ_INFO;
+using class_prj_deq    = CYVADOR.TPRJ_DEQ_INFO;
+using class_prj_err    = CYVADOR.TPRJ_ERR_INFO;
+using class_mprj_err   = CYVADOR.TMPRJ_ERR_INFO;
+using class_prj_state_list = CYVADOR.TPRJ_STATE_LIST;
+using class_prj_cmd = CYVADOR.TPRJ_CMD_INFO;
 
 
 

@@ -6,7 +6,6 @@ using System.Threading;
 using System.Windows.Forms;
 
 using CYVADOR;
-using DshDgvLib64;
 using ElriVan;
 
 namespace PrinoRix

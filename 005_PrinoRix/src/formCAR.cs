@@ -588,6 +588,7 @@ namespace PrinoRix
             this.cbId.Size = new Size(152, 20);
             this.cbId.TabIndex = 304;
             this.cbId.Text = "comboBox1";
+            this.cbId.SelectedIndexChanged += new EventHandler(this.cbId_SelectedIndexChanged);
             this.label1.Location = new Point(7, 6);
             this.label1.Name = "label1";
             this.label1.Size = new Size(64, 16);

@@ -578,7 +578,7 @@ namespace PrinoRix
             {
                 s6f11_count++;
                 // SendMessage hands the count update to the UI thread through WndProc.
-                WinAPI.SendMessage(h_ce, (uint)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
+                WinAPI.SendMessage(h_ce, (int)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
                 // ｲﾍﾞﾝﾄ内容表示
                 if (formMain.fm.get_ce_disp_mode() == 1)
                 {
@@ -605,7 +605,7 @@ namespace PrinoRix
                 // Only successful sends are counted; the limit check in timer1_Tick compares
                 // against this count.
                 s6f11_count++;
-                WinAPI.SendMessage(h_ce, (uint)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
+                WinAPI.SendMessage(h_ce, (int)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
                 // ｲﾍﾞﾝﾄ内容表示
                 if (formMain.fm.get_ce_disp_mode() == 1)
                 {

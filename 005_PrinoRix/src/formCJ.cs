@@ -508,7 +508,7 @@ namespace PrinoRix
 				attr.mtrl_out_state_list.mtr_list[0].slotid_list = new int[25];
 				for ( i = 0; i < 25; i++ )
 				{
-					attr.mtrl_out_state_list.mtr_list[0].slotid_list += i + 1;
+					attr.mtrl_out_state_list.mtr_list[0].add_slotid_list(i + 1);
 				}
 			}
 			
@@ -533,13 +533,13 @@ namespace PrinoRix
 				one_spec.src_slotid_list = new int[0];
 				for ( i = 0; i < 25; i++ )
 				{
-					one_spec.src_slotid_list += i + 3;
+					one_spec.add_src_slotid_list(i + 3);
 				}
 				
 				one_spec.dst_slotid_list = new int[0];
 				for ( i = 0; i < 25; i++ )
 				{
-					one_spec.dst_slotid_list += i + 5;
+					one_spec.add_dst_slotid_list(i + 5);
 				}
 
 				attr.mtrl_out_spec_list.add(one_spec);

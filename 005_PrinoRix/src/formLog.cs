@@ -131,7 +131,7 @@ namespace PrinoRix
 
                 // ログを表示します
                 if(m.Msg==3001){
-                    if(PrilavelLog.dbg==1)
+                    if(DshLog.dbg==1)
                         display_log(str);
                 }
 

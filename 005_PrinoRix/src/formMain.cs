@@ -40,6 +40,10 @@ namespace PrinoRix
 		private const int WM_comm_state = 3501;   // 通信ｽﾃｰﾄの表示
 		private const int WM_s6f11_count = 3502;
 		private const int WM_s5f1_count = 3503;
+		// WP ｽﾚｯﾄﾞから main (lamps, wm_msg test-app set) と monitor (sim-app set) へのﾒｯｾｰｼﾞ
+		public const int WM_SET_PROC_NG = wm_msg.WM_proc_lamp, WM_SET_UNLOAD_NG = wm_msg.WM_unload_lamp, WM_DISP_STB_FLAG_STATE = wm_msg.WM_wp_end;
+		public const int WM_DISP_CAR_IN = wm_msg.WM_dir, WM_DGV_STATE = wm_msg.WM_state, WM_DISP_PROC_COUNT = wm_msg.WM_wp_count, WM_DISP_CYCLE_TIME = wm_msg.WM_cycle_time;
+		public const int WM_SET_PT_TXT = wm_msg.WM_txtPt, WM_SET_DOCK_TXT = wm_msg.WM_txtDock, WM_SET_WORK_TXT = wm_msg.WM_txtWork;
 		//   実行ﾎﾞﾀﾝ
 		private const int BTN_ENABLE = 0;
 		/// <summary>
@@ -64,7 +68,6 @@ namespace PrinoRix
 		/// </summary>
 		public static IntPtr h_main;
 		public static int disp_ce_mode;
-		private formSendReq f_SendReq = null;
 
 		public int SIDE = SIDE_EQ;                 // 装置 or ﾎｽﾄ
         public int restore_SW = 0;
@@ -703,12 +706,12 @@ namespace PrinoRix
 		/// </summary>
 		private void btnMsgSend_Click(object sender, EventArgs e)
 		{
-			f_SendReq = new formSendReq();
+			class_formid.fSendReq = new formSendReq();
 			btnMsgSend.Enabled = false;
 
-			set_form_prop(f_SendReq);
-			f_SendReq.Show();
-            class_form_info.set_form_info(18, f_SendReq);
+			set_form_prop(class_formid.fSendReq);
+			class_formid.fSendReq.Show();
+            class_form_info.set_form_info(18, class_formid.fSendReq);
 		}
 
 		#endregion
@@ -1628,8 +1631,6 @@ namespace PrinoRix
 			class_formid.fRestore = new formRestore();
             class_formid.fRestore.fm = this;
 			class_formid.fRestore.Show();
-			// Disables btnV rather than a restore button; btnRestore is disabled separately below.
-			btnV.Enabled = false;
             class_form_info.set_form_info(27, class_formid.fRestore);
 			btnRestore.Enabled = false;
 		}

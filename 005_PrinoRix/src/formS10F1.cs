@@ -4,7 +4,6 @@ using System.Threading;
 using System.Drawing;
 using System.Windows.Forms;
 using CYVADOR;
-using DshLib;
 
 namespace PrinoRix
 {

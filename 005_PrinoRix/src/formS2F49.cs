@@ -131,7 +131,7 @@ namespace PrinoRix
         {
             // cmd_info is released here, after btnSend_Click has already cleared it.
             cmd_info.Dispose();
-            class_formid.fS2F41 = null;
+            class_formid.fS2F49 = null;
             formMain.fm.btnS2F49.Enabled = true;
             class_form_info.reset_form_info(24);
         }

@@ -1363,6 +1363,7 @@ namespace PrinoRix
 			this.cbHLocId.Size = new System.Drawing.Size(120, 20);
 			this.cbHLocId.TabIndex = 120;
 			this.cbHLocId.Text = "comboBox1";
+			this.cbHLocId.DoubleClick += new System.EventHandler(this.txtHLocId_DoubleClick);
 			// 
 			// txtTimeOut
 			// 

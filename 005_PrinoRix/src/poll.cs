@@ -335,6 +335,7 @@ namespace PrinoRix
 							break;	
 
 						case (int) COMM_FUNC.S3F35 :
+							s3f35_proc.s3f35(trid, ref mmsg);
 							break;	
 
 						case (int) COMM_FUNC.S3F24 :
@@ -370,6 +371,9 @@ namespace PrinoRix
 							break;
 
 						// S6F12Àì» - úÁõÉÀæðÄ
+						case (int)COMM_FUNC.S6F13:
+							s6f11_proc.s6f13(trid, ref mmsg);
+							break;
 					}
 					break;
 
@@ -412,6 +416,10 @@ namespace PrinoRix
 						case (int)COMM_FUNC.S7F27:
 							s7f27_proc.s7f27(trid, ref mmsg);
 							break;
+
+						case (int)COMM_FUNC.S7F29:
+							s7f29_proc.s7f29(trid, ref mmsg);
+							break;
 					}
 					break;
 
@@ -449,6 +457,11 @@ namespace PrinoRix
 							break;
 
 						case (int) COMM_FUNC.S14F19:
+							s14f19_proc.s14f19(trid, ref mmsg);
+							break;
+
+						case (int) COMM_FUNC.S14F21:
+							s14f19_proc.s14f21(trid, ref mmsg);
 							break;
 
 					}

@@ -50,7 +50,7 @@ namespace PrinoRix
 			if(err_info.objack == 0) {
 				if(DshWpInfo.wp_proc != null) {
 					int	proc_state = DshWpInfo.get_proc_state();
-					if(proc_state == (int) PROC_STATE.STATE_CJRECEIVED) {
+					if(proc_state == WP_SUB.EQ_CJ_DELETE) {
 						DshWpInfo.send_wp_msg((int) WP_COM_ID.PROC,
 							PrinoRix.resource.MSG_PROC_DELCJDONE, 0, 0, IntPtr.Zero, IntPtr.Zero);
 					}

@@ -50,8 +50,7 @@ namespace PrinoRix
                     cact_err_info.add_err(i + 3, error_obj);
                 }
             }
-            // The port action reply goes through the same encoder as the port group action reply.
-            class_S3F23.EncodeS3F24(ref rmsg, cact_err_info);       //*** ENCODES S3F24 ***
+            class_S3F25.EncodeS3F26(ref rmsg, cact_err_info);       //*** ENCODES S3F26 ***
             sts = EngAPI.SendResponse(ref rmsg, trid);
 
             port_info.Dispose();

@@ -81,6 +81,20 @@ namespace PrinoRix
             ceinfo.Dispose();
         }
 
+        //------------------------------------------------------------------
+        //-----　S6F13:Annotated Event Report Send   Received
+        //------------------------------------------------------------------
+        public static void s6f13(uint trid, ref DSHMSG smsg)
+        {
+            OutLog("  S6F13 : Annotated Event Report  Received");
+            if (smsg.wbit == 0) return;
+            DSHMSG rmsg = new DSHMSG();
+            byte ack = 0;
+            HSMS_LIB.setup_DSHMSG(ref rmsg, 6, 14, 0, 16);
+            HSMS.D_PutItem(ref rmsg, HSMS.ICODE_B, ref ack, 1);       // S6F14 <ACKC6>
+            EngAPI.SendResponse(ref rmsg, trid);
+        }
+
         private static void send_s2f31()
         {
             DateTime dt = System.DateTime.Now;

@@ -15,7 +15,7 @@ namespace PrinoRix
 	    /// Always answers with S7F30. The code is 0 when decoding returns zero or more and 1 when
 	    /// it returns a negative value.
 	    /// </summary>
-	    public static void s7f25(uint trid, ref DSHMSG smsg)
+	    public static void s7f29(uint trid, ref DSHMSG smsg)
 	    {
 		    OutLog(" S7F29 : Process Program Verification Send - Rcvd ");
             int ecode = 0;

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Runtime.InteropServices;
 using System.Collections.Concurrent;
 using System.Threading;
-using IDshDgv;
 
 
 

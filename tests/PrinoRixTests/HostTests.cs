@@ -1,0 +1,121 @@
+// This process's demo is the host, the peer demo the equipment. Sends wait for the reply (cbBlock 1),
+// so "SxFy send_wait() ei = 0" in the host's log means the equipment answered.
+using Xunit;
+
+namespace PrinoRixTests
+{
+	public class HostTests : IClassFixture<HostDemos>
+	{
+		readonly HostDemos d;
+		readonly Ui ui;
+
+		public HostTests(HostDemos d) { this.d = d; ui = d.Local; ui.Pick("formMain", "cbBlock", 1); }
+
+		// Opens form with button, clicks each of clicks, expects every message of sent answered.
+		void Send(string button, string form, string[] clicks, params string[] sent)
+		{
+			int m = ui.Mark();
+			ui.Click("formMain", button);
+			foreach (var c in clicks) ui.Click(form, c);
+			foreach (var s in sent) Assert.True(ui.WaitLog(s + @" send_wait\(\) ei ?= ?0", m), form + " " + s);
+			ui.Click(form, form == "formS10F1" ? "btnCancel" : "btnQuit");
+			Assert.True(ui.Enabled("formMain", button));
+		}
+
+		[Fact]
+		public void EngineAnswersVariableAndEventRequests()    // J16 J17 J20 J22 J24 J30 J33 J45, eq J62 J77 J78 J79 J80
+		{
+			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F29" }, "S2F13", "S2F29");
+			Send("btnSv", "formSV", new[] { "btnAdd", "btnS1f3", "btnS1F11" }, "S1F3", "S1F11");
+			Send("btnCe", "formCE", new[] { "btnS2F37", "btnS6F15" }, "S2F37", "S6F15");
+			Send("btnAl", "formAL", new[] { "btnS5F5" }, "S5F5");
+			Send("btnPp", "formPP", new[] { "btnSendS7F19" }, "S7F19");
+			Send("btnLimit", "formLIMIT", new[] { "btnAdd", "btnS2F47" }, "S2F47");
+		}
+
+		[Fact]
+		public void DemoAnswersHostCommands()                  // J46 J47 J48 J49 J50, eq J64 J66 J67
+		{
+			int r = d.Remote.Mark();
+			ui.Click("formMain", "btnCar");              // S2F41 names a carrier the host knows
+			ui.Click("formCAR", "btnAlloc");
+			ui.Answer("CAR_H1");
+			ui.Click("formCAR", "btnSetInfo");
+			ui.Click("formCAR", "btnQuit");
+			Send("btnS2F41", "formS2F41", new[] { "btnSend" }, "S2F41");
+			Send("btnS3F17", "formS3F17", new[] { "btnSetAll", "btnSend" }, "S3F17");
+			Send("btnPort", "formPort", new[] { "btnSetAll", "btnSend", "btnAddAllPort", "btnSendA", "btnGSetAll", "btnGSend" }, "S3F25", "S3F27", "S3F23");
+			Send("btnTermMsg", "formS10F1", new[] { "btnSendS10F3" }, "S10F3");
+			Assert.True(d.Remote.WaitLog("S2F41(.|\n)*S3F17(.|\n)*S3F25(.|\n)*S3F27(.|\n)*S3F23", r));
+		}
+	
+		[Fact]
+		public void WorkProcessRunsACarrier()      // J52-J60, eq J53 J54 J55 J66 J68 J69 J70, J74
+		{
+			Assert.Contains("JobList setup end", ui.Log());
+			int m = ui.Mark(), r = d.Remote.Mark();
+			d.Remote.Do("click formMain btnWpStart");
+			ui.Click("formMain", "btnWpStart");
+			Assert.True(ui.IsOpen("formMonitor"));
+			Assert.True(d.Remote.WaitLog("s6f11 ceid=15861", r, 180));
+			ui.Click("formMonitor", "btnOffline");
+			ui.Click("formMonitor", "btnOnline");
+			Assert.True(d.Remote.WaitLog("S1F15 : Offline Request(.|\n)*S1F17", r));
+			ui.Click("formMain", "btnState");
+			Assert.True(ui.WaitLog(@"send_s1f15 callback\(\) end_status = 0(.|\n)*s1f17_send callback  end_status = 0(.|\n)*load    state", m));
+			d.Remote.Do("click formMain btnLoadStop");
+			d.Remote.Do("click formMain btnWpStop");
+			ui.Click("formMain", "btnWpStop");
+			Assert.True(ui.Enabled("formMain", "btnWpStart"));
+		}
+	
+		[Fact]
+		public void HostFormsSendTheirRequests()   // J32 J45 J47 J50 J51, eq J61 J64 J65 J67 J71 J78
+		{
+			int m = ui.Mark(), r = d.Remote.Mark();
+			ui.Click("formMain", "btnMsgSend");
+			ui.Click("formSendReq", "btnS1F1");
+			ui.Click("formSendReq", "btnS2F17");
+			Assert.True(ui.WaitLog("Mdln    = DEMO01(.|\n)*DateTime = ", m));
+			ui.Click("formSendReq", "btnQuit");
+			Assert.True(ui.Enabled("formMain", "btnMsgSend"));
+			ui.Click("formMain", "btnPp");
+			ui.Click("formPP", "btnAlloc");
+			ui.Answer("PP_H1");
+			ui.Type("formPP", "txtPpbody", "BODY_H1");
+			ui.Click("formPP", "btnSetInfo");
+			ui.Click("formPP", "btnQuit");
+			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
+			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
+			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
+			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*S10F5", r));
+			ui.Click("formMain", "btnSpool");
+			ui.Click("formSPOOL", "btnS2F43");
+			Assert.True(ui.WaitLog(@"send_S2F43 Callback\(\) end_status = 0", m));
+			ui.Click("formSPOOL", "btnQuit");
+		}
+	
+		[Fact]
+		public void TraceAndReportSetup()          // J22 J27, eq J62 J78 J81, host J73
+		{
+			int m = ui.Mark(), r = d.Remote.Mark();
+			ui.Click("formMain", "btnTrace");
+			ui.Click("formTRACE", "btn3IDSet");
+			ui.Click("formTRACE", "btnGet");
+			ui.Click("formTRACE", "btnS2F23");
+			Assert.True(ui.WaitLog(@"send_S2F23 Callback\(\) end_status = 0(.|\n)*S6F1 : Trace Data", m, 60));
+			Assert.True(d.Remote.WaitLog("S2F23 : Trace Condition Received", r));
+			ui.Click("formTRACE", "btnQuit");
+			ui.Click("formMain", "btnRp");
+			ui.Type("formRP", "txtNewRpid", "5000");
+			ui.Type("formRP", "txtCount", "1");
+			ui.Click("formRP", "btnNewRpid");
+			ui.Type("formRP", "txtVidCount", "1");
+			ui.Click("formRP", "btnInitLink");
+			ui.Click("formRP", "btnAddVid");
+			ui.Click("formRP", "btnS2F33");
+			Assert.True(ui.WaitLog(@"S2F33 send_wait\(\) ei = 0(.|\n)*drack = 0", m));
+			ui.Click("formRP", "btnQuit");
+		}
+	}
+}
