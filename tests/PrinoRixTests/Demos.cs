@@ -75,7 +75,6 @@ namespace PrinoRixTests
 			Local.Close();
 			PRILAVEL_TestClearTrial();
 			if (linked) File.Delete("/CyvaDor5");
-			if (Environment.GetEnvironmentVariable("H3KEEP") != null) return; // H3TMP
 			try { Directory.Delete(Root, true); } catch (Exception) { }
 		}
 	}

@@ -1,5 +1,8 @@
 // This process's demo is the equipment, the peer demo the host.
+using System;
 using System.Drawing;
+using System.IO;
+using System.Windows.Forms;
 using System.Text.RegularExpressions;
 using Xunit;
 
@@ -61,13 +64,19 @@ namespace PrinoRixTests
 			}
 			Open("btnSv", "formSV");
 			ui.Click("formSV", "btnShowDgv");
-			Assert.True(ui.IsOpen("formDgv"));
 			Assert.False(ui.Enabled("formSV", "btnShowDgv"));
-			ui.On(() => { ((System.Windows.Forms.Form)ui.Find("formDgv", "")).Close(); return 0; });
+			var dgv = (Form)ui.Find("formDgv", "");
+			var menu = ((MenuStrip)dgv.Controls.Find("menuMain", true)[0]).Items.Find("menuTimerInterval", true)[0];
+			dgv.BeginInvoke((Action)menu.PerformClick);
+			Assert.True(Ui.Wait(() => ui.IsOpen("formTimerValue"), 10));
+			ui.Pick("formTimerValue", "cbInterval", 4);
+			ui.Click("formTimerValue", "btnOK");
+			ui.On(() => { dgv.Close(); return 0; });
 			Assert.True(ui.Enabled("formSV", "btnShowDgv"));
+			Assert.Equal("5", File.ReadAllLines(Path.Combine(ui.Dir, "timer_sv.txt"))[1]);
 			Quit("btnSv", "formSV");
 			foreach (var f in new[] { "Limit:formLIMIT:btnGetVLimt:ojb_info.get", "Ce:formCE:btnGetContent:TCE_CONTENT Class",
-				"Rp:formRP:btnGetContent:TRP_CONTENT Class", "Al:formAL:btnName:name = ", "Spool:formSPOOL:btnSet:req_class.set" })
+				"Rp:formRP:btnName:name = ", "Al:formAL:btnName:name = ", "Spool:formSPOOL:btnSet:req_class.set" })
 			{
 				var p = f.Split(':');
 				m = ui.Mark();
@@ -163,7 +172,7 @@ namespace PrinoRixTests
 			Open("btnAck", "formAckSet");
 			ui.Click("formAckSet", "btnSet");
 			Quit("btnAck", "formAckSet");
-			Assert.True(System.IO.File.Exists(System.IO.Path.Combine(ui.Dir, "ack_list.txt")));
+			Assert.True(File.Exists(Path.Combine(ui.Dir, "ack_list.txt")));
 			Open("btnRestore", "formRestore");
 			ui.Click("formRestore", "btnOK");
 			Quit("btnRestore", "formRestore", "btnReturn");
@@ -171,7 +180,7 @@ namespace PrinoRixTests
 			Open("btnS9FxBtn", "form_S9Fx");
 			ui.Click("form_S9Fx", "btnGetStatus");
 			Assert.True(ui.WaitLog("S9Fx_polling status", m));
-			ui.On(() => { ((System.Windows.Forms.Form)ui.Find("form_S9Fx", "")).Close(); return 0; });
+			ui.On(() => { ((Form)ui.Find("form_S9Fx", "")).Close(); return 0; });
 			Assert.True(ui.Enabled("formMain", "btnS9FxBtn"));
 			ui.Click("formLog", "btnResetFile");
 			ui.Confirm("btnOk");

@@ -70,7 +70,7 @@ namespace PrinoRixTests
 		}
 	
 		[Fact]
-		public void HostFormsSendTheirRequests()   // J32 J45 J47 J50 J51, eq J61 J64 J65 J67 J71 J78
+		public void HostFormsSendTheirRequests()   // J32 J47 J50 J51, eq J61 J64 J67 J71
 		{
 			int m = ui.Mark(), r = d.Remote.Mark();
 			ui.Click("formMain", "btnMsgSend");
@@ -89,10 +89,6 @@ namespace PrinoRixTests
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*S10F5", r));
-			ui.Click("formMain", "btnSpool");
-			ui.Click("formSPOOL", "btnS2F43");
-			Assert.True(ui.WaitLog(@"send_S2F43 Callback\(\) end_status = 0", m));
-			ui.Click("formSPOOL", "btnQuit");
 		}
 	
 		[Fact]
@@ -116,6 +112,27 @@ namespace PrinoRixTests
 			ui.Click("formRP", "btnS2F33");
 			Assert.True(ui.WaitLog(@"S2F33 send_wait\(\) ei = 0(.|\n)*drack = 0", m));
 			ui.Click("formRP", "btnQuit");
+		}
+	}
+
+	public class SpoolDemos : Demos { public SpoolDemos() : base(0) { } }
+
+	// The spool reset on a host and equipment of its own (the equipment's handler rebuilds its table).
+	public class SpoolTests : IClassFixture<SpoolDemos>
+	{
+		readonly SpoolDemos d;
+		public SpoolTests(SpoolDemos d) { this.d = d; }
+
+		[Fact]
+		public void SpoolResetIsAnswered()         // J44 J45, eq J65
+		{
+			var ui = d.Local;
+			int m = ui.Mark(), r = d.Remote.Mark();
+			ui.Click("formMain", "btnSpool");
+			ui.Click("formSPOOL", "btnS2F43");
+			Assert.True(ui.WaitLog(@"send_S2F43 Callback\(\) end_status = 0", m));
+			Assert.True(d.Remote.WaitLog("S2F43 Reset Stream", r));
+			ui.Click("formSPOOL", "btnQuit");
 		}
 	}
 }
