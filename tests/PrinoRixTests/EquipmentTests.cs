@@ -66,7 +66,8 @@ namespace PrinoRixTests
 			ui.Click("formSV", "btnShowDgv");
 			Assert.False(ui.Enabled("formSV", "btnShowDgv"));
 			var dgv = (Form)ui.Find("formDgv", "");
-			var menu = ((MenuStrip)dgv.Controls.Find("menuMain", true)[0]).Items.Find("menuTimerInterval", true)[0];
+			var view = (ToolStripMenuItem)ui.On(() => ((MenuStrip)dgv.Controls["menuMain"]).Items["menuView"]);
+			var menu = ui.On(() => view.DropDownItems["menuTimerInterval"]);
 			dgv.BeginInvoke((Action)menu.PerformClick);
 			Assert.True(Ui.Wait(() => ui.IsOpen("formTimerValue"), 10));
 			ui.Pick("formTimerValue", "cbInterval", 4);
@@ -76,7 +77,7 @@ namespace PrinoRixTests
 			Assert.Equal("5", File.ReadAllLines(Path.Combine(ui.Dir, "timer_sv.txt"))[1]);
 			Quit("btnSv", "formSV");
 			foreach (var f in new[] { "Limit:formLIMIT:btnGetVLimt:ojb_info.get", "Ce:formCE:btnGetContent:TCE_CONTENT Class",
-				"Rp:formRP:btnName:name = ", "Al:formAL:btnName:name = ", "Spool:formSPOOL:btnSet:req_class.set" })
+				"Rp:formRP:btnGetContent:TRP_CONTENT Class", "Al:formAL:btnName:name = ", "Spool:formSPOOL:btnSet:req_class.set" })
 			{
 				var p = f.Split(':');
 				m = ui.Mark();

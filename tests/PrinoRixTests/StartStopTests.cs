@@ -62,6 +62,7 @@ namespace PrinoRixTests
 		{
 			var ui = d.Local;
 			int m = ui.Mark();
+			Ui.Wait(() => CYVADOR.class_EnableComm.get_enable_busy_flag() == 0, 10);   // the enable run is over
 			ui.Click("formMain", "btnDisable");
 			Assert.True(ui.WaitLog(@"disable callback\(\) end_status = 0", m));
 			Assert.Equal(Color.Black, ui.Color("formMain", "lampGEMconnection"));

@@ -15,20 +15,37 @@ namespace PrinoRixTests
 	{
 		public readonly string Dir;
 		Form main;
+		Thread ui_thread;
 
 		public Ui(string dir)
 		{
 			Dir = dir;
 			Environment.CurrentDirectory = dir;
 			var ready = new ManualResetEvent(false);
-			var t = new Thread(() => { main = new formMain(); main.Shown += (s, e) => ready.Set(); Application.Run(main); });
+			var t = ui_thread = new Thread(() =>
+			{
+				// a handler that throws fails the test instead of opening an error dialog
+				Application.ThreadException += (s, e) => { errors += e.Exception + "\n"; ready.Set(); };
+				main = new formMain(); main.Shown += (s, e) => ready.Set(); Application.Run(main);
+			});
 			t.SetApartmentState(ApartmentState.STA);
 			t.IsBackground = true;
 			t.Start();
 			if (!ready.WaitOne(60000)) throw new TimeoutException("formMain not shown");
+			Check();
 		}
 
-		public T On<T>(Func<T> f) { return (T)main.Invoke(f); }
+		string errors = "";
+		void Check() { if (errors != "") throw new InvalidOperationException(errors); }
+
+		// Runs f on the UI thread; a UI thread that does not answer fails the test instead of hanging it.
+		public T On<T>(Func<T> f)
+		{
+			if (!main.InvokeRequired) return f();
+			var r = main.BeginInvoke(f);
+			if (!r.AsyncWaitHandle.WaitOne(60000)) throw new TimeoutException("UI thread busy");
+			return (T)main.EndInvoke(r);
+		}
 
 		public Control Find(string form, string ctrl)
 		{
@@ -51,8 +68,8 @@ namespace PrinoRixTests
 			if (c == null) throw new ArgumentException(form + "." + ctrl + " not found");
 			if (!Enabled(form, ctrl)) throw new InvalidOperationException(form + "." + ctrl + " is disabled");
 			var r = pending = main.BeginInvoke((Action)(() => c.PerformClick()));
-			main.Invoke((Action)Application.DoEvents);
-			Wait(() => r.IsCompleted || Application.OpenForms.Cast<Form>().ToArray().Any(f => f.Modal), 60);
+			Wait(() => r.IsCompleted || On(() => Application.OpenForms.Cast<Form>().Any(f => f.Modal)), 60);
+			Check();
 		}
 
 		public void Pick(string form, string ctrl, int index) { var c = (ComboBox)Find(form, ctrl); On(() => c.SelectedIndex = index); }
@@ -110,10 +127,14 @@ namespace PrinoRixTests
 			Click("formMain", "btnStart");
 		}
 
+		// Stops the engine, closes formMain once it allows it, and waits for the UI thread to end
+		// (it holds the demo's start mutex until then).
 		public void Close()
 		{
 			if (Enabled("formMain", "btnStop")) Click("formMain", "btnStop");
+			Wait(() => Enabled("formMain", "btnStart"), 60);
 			On(() => { main.Close(); return 0; });
+			if (!ui_thread.Join(30000)) throw new TimeoutException("formMain not closed");
 		}
 	}
 
