@@ -322,7 +322,6 @@ namespace CYVADOR {
 					int size;
 					rc_info.v_list[ix].size = size = v_info.asize;
 					rc_info.v_list[ix].value = class_data_lib.PtrToFormatData(v_info.value, form, size, (int)HW_EXCEPTION.R_REPORT_GET1);
-					DSH_Malloc.AllocMemory(rc_info.v_list[ix].value, size, (int)HW_EXCEPTION.R_REPORT_GET2);
 					// Only VAR_VARIABLE values carry linked variables, so the others stop here.
 					if(form != (int)VAR_FMT_DEF.VAR_VARIABLE) {
 						v_info.Dispose();
