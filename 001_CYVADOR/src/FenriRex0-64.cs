@@ -822,6 +822,7 @@ using System.Windows.Forms;
                     if (chkVar == 0)
                         return -1;
                 }
+				if (dst_info == src_info) return 0;	// a table entry set with itself (S2F15) keeps its value
 
 				// Unlike the instance copy, asize is taken as is for ASCII, and the _B copy
 				// routine is used for value, nominal, min and max.

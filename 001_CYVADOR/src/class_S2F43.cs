@@ -73,11 +73,12 @@ namespace CYVADOR {
 				if (rsp >= 0)
                 {
 					rsp = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
-					for (int i = 0; i < rsp_info.err_count; i++)
+					for (int i = 0; rsp_info.stre_list != null && i < rsp_info.stre_list.Length; i++)	// stre_list is indexed by stream (add_err)
 					{                    
-                        if (rsp_info.stre_list[i].flag != 0)
+                        if (rsp_info.stre_list[i] != null && rsp_info.stre_list[i].flag != 0)
                         {                            
-					        rsp = HSMS.D_PutItem(ref smsg, 41, ref i, 1);
+					        rsp = HSMS.D_PutITEM_L(ref smsg, 3);
+					        if (rsp >= 0) rsp = HSMS.D_PutItem(ref smsg, 41, ref i, 1);
 							if (rsp < 0)	break;
 					        rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
 							if (rsp < 0)	break;
@@ -163,7 +164,7 @@ namespace CYVADOR {
 				rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.rsack,1);
 				if (rsp >= 0)
 				{
-					rsp = HSMS.D_GetITEM_LX(ref smsg, rsp_info.err_count);
+					rsp = rsp_info.err_count = HSMS.D_GetITEM_L(ref smsg);
 					if (rsp >= 0)
 					{
 						rsp_info.stre_list = new TSTRE_ERR_INFO[rsp];

@@ -170,12 +170,13 @@ namespace CYVADOR
             // With rp_count 0, the existing report lists are kept.
             if (dst_info.rp_count > 0)
             {
+                UInt32[] ids = src_info.rpid_list; string[] names = src_info.rpname_list;   // src may be dst itself (S2F35)
                 dst_info.rpid_list = new UInt32[dst_info.rp_count];
                 dst_info.rpname_list = new string[dst_info.rp_count];
                 for (int i = 0; i < dst_info.rp_count; i++)
                 {
-                    if (src_info.rpid_list != null) dst_info.rpid_list[i] = src_info.rpid_list[i];
-                    dst_info.rpname_list[i] = src_info.rpname_list[i];
+                    if (ids != null) dst_info.rpid_list[i] = ids[i];
+                    if (names != null && i < names.Length) dst_info.rpname_list[i] = names[i];
                 }
             }
             rls_mutex();

@@ -24,6 +24,7 @@ namespace CYVADOR
         public static int DecodeS15F9(ref DSHMSG smsg, ref string objspec)
         {
             if (objspec == null) objspec = "";
+            HSMS.D_InitItemGet(ref smsg);
             int rc = HSMS.D_GetITEM_A(ref smsg, ref objspec);
             if (rc < 0) return -1;
             return 0;

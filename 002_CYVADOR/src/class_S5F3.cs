@@ -98,7 +98,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            return num;
+            return 0;
         }
     }
 }

@@ -45,8 +45,6 @@ namespace CYVADOR
         {
             if (spool_tab == null) return;
             spool_tab.clear();
-            // Once the table is null, every instance method returns early, mostly with -1.
-            spool_tab = null;
         }
 
         /// <summary>

@@ -106,8 +106,8 @@ namespace CYVADOR
 					wk_info.value = 
 						DSH_Malloc.AllocMem(size, 7010);
 
-					class_data_lib.copy_memory( tmp, 
-						wk_info.value, size);
+					class_data_lib.copy_memory( wk_info.value, 
+						tmp, size);
 
 				}
 				else if ( fmt == (int)DATA_FMT.A2 || 
@@ -124,8 +124,8 @@ namespace CYVADOR
 					if (rc > 0){
 						wk_info.value = DSH_Malloc.AllocMem(rc, 7011);
 					
-						class_data_lib.copy_memory( tmp, 
-							wk_info.value, rc);
+						class_data_lib.copy_memory( wk_info.value, 
+							tmp, rc);
 					}
 				}
 			//----------

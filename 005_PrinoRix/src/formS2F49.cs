@@ -374,8 +374,8 @@ namespace PrinoRix
         private void btnCpName_Click(object sender, EventArgs e)
         {
             // Objspec and rcmd are written again on every click, so a change to ObjSpec or to the
-            // command text takes effect without rebuilding cmd_info.
-            cmd_info.clear();
+            // command text takes effect; the list is emptied only before its first parameter.
+            if (next == 0) cmd_info.clear();
             objspec = txtObjSpec.Text.Trim();
             cmd_info.objspec = objspec;
             cmd_string = cbCmd.Text.Trim();

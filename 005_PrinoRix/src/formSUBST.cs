@@ -142,7 +142,7 @@ namespace PrinoRix
 			setup_list();
 			setup_state_list();
 			// Calls the double-click handlers directly to seed the history fields. It uses the
-			// unsuffixed handlers, which are not wired to any control. The first LOCID is
+			// unsuffixed handlers (the TimeIn/TimeOut boxes are wired to the _1 copies). The first LOCID is
 			// therefore LOCID-1, because loc_no is incremented before it is used.
 			txtHLocId_DoubleClick(sender,e);
 			txtTimeIn_DoubleClick(sender,e);

@@ -345,7 +345,8 @@ Public Partial Class formS2F49
     End Sub
 
     Private Sub btnCpName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCpName.Click
-        cmd_info.clear()
+        ' The list is emptied only before its first name, so the names added earlier stay.
+        If nextx = 0 Then cmd_info.clear()
         objspec = txtObjSpec.Text.Trim()
         cmd_info.objspec = objspec
         ' The object spec and command name are read again from the controls on every click.
@@ -510,8 +511,7 @@ Public Partial Class formS2F49
     End Function
 
     ''' <summary>
-    ''' This handler is wired to Click, not SelectedIndexChanged, so setting SelectedIndex in code
-    ''' does not run it. That is why the Load handler sets cmd_index itself.
+    ''' Picking a command (also SelectedIndex set in code, as Load does) sets it up as btnCmdSet does.
     ''' </summary>
     Private Sub cbCmd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCmd.SelectedIndexChanged
         btnCmdSet_Click(sender, e)

@@ -19,5 +19,18 @@ namespace EngineTests
             Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
             Assert.Equal(0, got.rsack);
         }
+
+        [Fact]
+        public void RejectedSpoolReplyNamesTheStreamAndFunction()
+        {
+            DSHMSG m = new DSHMSG();
+            TSPOOL_ERR_INFO sent = new TSPOOL_ERR_INFO(1);
+            sent.add_err(7, 3);
+            sent.set_strack(7, 2);
+            class_S2F43.EncodeS2F44(ref m, sent);
+            TSPOOL_ERR_INFO got = new TSPOOL_ERR_INFO();
+            Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
+            Assert.Equal("1 1 7 2 3", got.rsack + " " + got.err_count + " " + got.stre_list[0].stream + " " + got.stre_list[0].strack + " " + got.stre_list[0].func_list[0]);
+        }
     }
 }

@@ -62,20 +62,9 @@ namespace HsmsTests
 
 		public Engines()
 		{
-			string bin = AppDomain.CurrentDomain.BaseDirectory, repo = bin;
+			string repo = AppDomain.CurrentDomain.BaseDirectory;
 			while (!File.Exists(Path.Combine(repo, "cnf", "comm_EQ.def"))) repo = Path.GetDirectoryName(repo);
-			var l = new TcpListener(IPAddress.Loopback, 0);
-			l.Start();
-			int port = ((IPEndPoint)l.LocalEndpoint).Port;
-			l.Stop();
-			Directory.CreateDirectory(Path.Combine(Root, "cnf"));
-			foreach (var f in Directory.GetFiles(Path.Combine(repo, "cnf")))
-				File.WriteAllText(Path.Combine(Root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), @"(?m)^PORT\s*=.*$", "PORT = " + port));
-			foreach (var d in new[] { "eq", "host", "plain" })
-			{
-				Directory.CreateDirectory(Path.Combine(Root, d));
-				foreach (var f in Directory.GetFiles(bin, "Prilavel*.exe")) File.Copy(f, Path.Combine(Root, d, Path.GetFileName(f)), true);
-			}
+			Layout(Path.Combine(repo, "cnf"), Root, "eq", "host", "plain");
 			Assert.Equal(0, PRILAVEL_TestRegisterTrial(12, 0));
 			Eq = new Peer(Root, "eq", "eq", true);
 			Assert.Equal("start 0", Eq.Read("start"));
@@ -83,6 +72,23 @@ namespace HsmsTests
 			Assert.Equal("start 0", Host.Read("start"));
 			EqComm = Eq.Read("comm");
 			HostComm = Host.Read("comm");
+		}
+
+		// a run tree: cnf/ copied from cnf with the TCP port moved to a free one, and folders with the helper programs
+		public static void Layout(string cnf, string root, params string[] dirs)
+		{
+			var l = new TcpListener(IPAddress.Loopback, 0);
+			l.Start();
+			int port = ((IPEndPoint)l.LocalEndpoint).Port;
+			l.Stop();
+			Directory.CreateDirectory(Path.Combine(root, "cnf"));
+			foreach (var f in Directory.GetFiles(cnf))
+				File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), @"(?m)^PORT\s*=.*$", "PORT = " + port));
+			foreach (var d in dirs)
+			{
+				Directory.CreateDirectory(Path.Combine(root, d));
+				foreach (var f in Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "Prilavel*.exe")) File.Copy(f, Path.Combine(root, d, Path.GetFileName(f)), true);
+			}
 		}
 
 		public void Dispose()
@@ -143,6 +149,52 @@ namespace HsmsTests
 			try { Assert.Equal("s1f3 -14", e.Host.Ask("s1f3 8200")); }
 			finally { Process.Start("kill", "-CONT " + e.Eq.Id).WaitForExit(); }
 			Assert.InRange(sw.Elapsed.TotalSeconds, 9, 30);
+		}
+
+		// J77-J80: each request the equipment engine answers, decoded by the host-role classes
+		[Fact]
+		public void StatusAndVariableQueriesAreAnswered()
+		{
+			Assert.Equal("j77 s1f2=DEMO01,REV001 s1f12=CommState s2f16=0 s2f14=77 s2f30=LCNOM s2f40=0 s2f48=0,8250", e.Host.Ask("j77"));
+		}
+
+		[Fact]
+		public void EventReportSetupAndRequestsAreAnswered()
+		{
+			Assert.Equal("j78 s2f34=0 s2f36=0 s2f38=0 s6f16=15600,1:0 s6f20=7,0 s6f24=0", e.Host.Ask("j78"));
+		}
+
+		[Fact]
+		public void AlarmManagementIsAnswered()
+		{
+			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm", e.Host.Ask("j79"));
+		}
+
+		[Fact]
+		public void ProcessProgramRecipeAndJobQueriesAreAnswered()
+		{
+			Assert.Equal("data 0", e.Eq.Ask("data"));
+			Assert.Equal("data 0", e.Host.Ask("data"));	// the host's senders of S7F25/S15F7/S15F9 look the id up in its own tables first
+			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255", e.Host.Ask("j80"));
+		}
+
+		// J82: the equipment's tables are written under the configured backup path and read back at the next start
+		[Fact]
+		public void BackupIsWrittenAndRestoredAtTheNextStart()
+		{
+			string bk = Path.Combine(e.Root, "bk");
+			Engines.Layout(Path.Combine(e.Root, "cnf"), bk, "run");
+			using (var eq = new Peer(bk, "eq restore", "run", true))
+			{
+				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("bk 0", eq.Ask("bk 4321"));
+			}
+			Assert.NotEmpty(Directory.GetFiles(Path.Combine(bk, "backup")));
+			using (var eq = new Peer(bk, "eq restore", "run", true))
+			{
+				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("get 4321", eq.Ask("get"));
+			}
 		}
 	}
 }

@@ -1,6 +1,8 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | quit.
+// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | quit, or a group of
+// host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
+// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk" and "get" set and read tables.
 using System;
 using System.Linq;
 using System.Threading;
@@ -16,14 +18,15 @@ namespace HsmsTests
 			string err = "";
 			var eng = new EngAPI();
 			EngAPI.control_side = host ? 0 : 1;
-			int r = eng.start(host ? @"..\cnf\host.cnf" : @"..\cnf\equip.cnf", host ? @"..\cnf\comm_h.def" : @"..\cnf\comm_EQ.def", 0, ref err);
+			if (a.Length > 1) class_backup.init_restore_flag(1);	// as the demos set them from restore.txt
+			int r = eng.start(host ? @"..\cnf\host.cnf" : @"..\cnf\equip.cnf", host ? @"..\cnf\comm_h.def" : @"..\cnf\comm_EQ.def", a.Length > 1 ? 1 : 0, ref err);
 			Console.WriteLine("start " + r + " " + err);
 			if (r != 0) return 1;
 			class_Reserved_V.set_reserved_ECID(0, 1);      // MDLN
 			class_Reserved_V.set_reserved_ECID(1, 2);      // SOFTREV
 			class_Reserved_V.set_reserved_SVID(1, 8193);   // communication state
 			class_EnableComm.Enable((s, u) => 0, 0);
-			for (int i = 0; i < 300 && EngAPI.GEM_comm_state != 5; i++) Thread.Sleep(100);
+			for (int i = 0; i < 300 && a.Length == 1 && EngAPI.GEM_comm_state != 5; i++) Thread.Sleep(100);
 			Console.WriteLine("comm " + EngAPI.GEM_comm_state);
 			for (string line; (line = Console.ReadLine()) != null && line != "quit"; )
 				Console.WriteLine(Do(line.Split(' ')));
@@ -44,6 +47,22 @@ namespace HsmsTests
 				DALRODEX_INFO.GetLocalTime(ref t);
 				return "clock " + new DateTime(t.year, t.month, t.day, t.hour, t.minute, t.second).ToString("yyyyMMddHHmmss");
 			}
+			if (c[0] == "data")
+			{
+				EngAPI.M_PP.allocate_id("PP1");
+				EngAPI.M_PRJ.allocate_id("PRJ1");
+				EngAPI.M_FPP.allocate_id("FPP1");
+				EngAPI.M_FPP.set_mdln("FPP1", "M1");
+				return "data " + EngAPI.M_RCP.set("RCP1", new TRCP_INFO { rcpbody = "B1" });
+			}
+			if (c[0] == "bk")
+				return "bk " + EngAPI.M_EC.set_value(512, class_data_lib.set_value_to_ptr(int.Parse(c[1])));	// the form that marks the EC table changed
+			if (c[0] == "get")
+			{
+				var ti = EngAPI.M_EC.get_TV_INFO(512);
+				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize);
+			}
+			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
 			ids.count = ids.id_list.Length;
 			if (c[0] == "ec")
@@ -53,6 +72,106 @@ namespace HsmsTests
 			for (int i = 0; rc >= 0 && i < v.count; i++)
 				s += " " + class_data_lib.ptr_to_string_by_format(v.list[i].value, v.list[i].format, v.list[i].size);
 			return s;
+		}
+
+		static TVID_LIST Ids(params uint[] l) { return new TVID_LIST { id_list = l, count = l.Length }; }
+
+		// one request of a stream/function without a host-role sender; the reply is left for the caller to decode
+		static DSHMSG Raw(int s, int f, params int[] u4)
+		{
+			DSHMSG m = new DSHMSG(), r = new DSHMSG();
+			HSMS_LIB.setup_DSHMSG(ref m, s, f, 1, u4.Length > 0 ? 64 : 0);
+			if (u4.Length > 0) HSMS.D_PutITEM_L(ref m, u4.Length);
+			for (int i = 0; i < u4.Length; i++) HSMS.D_PutItem(ref m, HSMS.ICODE_U4, ref u4[i], 1);
+			int rc = SendReqSxFy.SendRequest_wait(ref m, ref r);
+			HSMS.D_InitItemGet(ref r);
+			return rc < 0 ? new DSHMSG() : r;
+		}
+
+		static string Group(string g)
+		{
+			int ack = 0x55, ack2 = 0x55, ack3 = 0x55;
+			string s1 = "", s2 = "";
+			if (g == "j77")
+			{
+				DSHMSG r = Raw(1, 1);
+				class_S1F13.DecodeS1F13(ref r, ref s1, ref s2);
+				var sv = new TSV_NAME_LIST();
+				new class_SendS1F11().SendS1F11_wait(Ids(8193), ref sv);
+				var ec = new TVID_VAL_LIST();
+				ec.add(new TVID_VAL { id = 512, format = HSMS.ICODE_U4, size = 1, value = class_data_lib.set_value_to_ptr(77) });
+				new class_SendS2F15().SendS2F15_wait(ec, ref ack);
+				var v = new TV_VALUE_LIST();
+				new class_SendS2F13().SendS2F13_wait(Ids(512), ref v);
+				var en = new TEC_NAME_LIST();
+				new class_SendS2F29().SendS2F29_wait(Ids(512), ref en);
+				r = Raw(2, 39, 1, 100);
+				HSMS.D_GetItem(ref r, HSMS.ICODE_B, ref ack2, 1);
+				var lim = new TLIMIT_RSP_LIST();
+				int rc = new class_SendS2F47().SendS2F47_wait(Ids(0x203A), ref lim);
+				return string.Format(" s1f2={0},{1} s1f12={2} s2f16={3} s2f14={4} s2f30={5} s2f40={6} s2f48={7},{8}", s1, s2,
+					sv.count > 0 ? sv.name_list[0].name : "", ack, v.count > 0 ? class_data_lib.ptr_to_string_by_format(v.list[0].value, v.list[0].format, v.list[0].size) : "",
+					en.count > 0 ? en.name_list[0].name : "", ack2, rc, lim.vid_count > 0 ? lim.limit_list[0].vid : 0);
+			}
+			if (g == "j78")
+			{
+				new class_SendS2F33().SendS2F33_wait(new TRP_LIST { count = 1, rp_list = new[] { new TRP_LINK { rpid = 100, count = 1, vid_list = new uint[] { 8193 } } } }, ref ack);
+				new class_SendS2F35().SendS2F35_wait(new TCE_LIST { count = 1, ce_list = new[] { new TCE_LINK { ceid = 15600, rp_count = 1, rp_list = new uint[] { 1 } } } }, ref ack2);
+				var ed = new TEDER_INFO { ceed = true };
+				ed.add(15600);
+				new class_SendS2F37().SendS2F37_wait(ed, ref ack3);
+				var ce = new TCE_CONTENT();
+				new class_SendS6F15().SendS6F15_wait(15600, ref ce);	// a link both sides know: the host decodes by its own
+				var rp = new TRP_CONTENT();
+				new class_SendS6F19().SendS6F19_wait(1, ref rp);	// the host decodes a report it has defined too
+				int rsda = 0x55;
+				new class_SendS6F23().SendS6F23_wait(0, ref rsda);
+				return string.Format(" s2f34={0} s2f36={1} s2f38={2} s6f16={3},{4} s6f20={5},{6} s6f24={7}", ack, ack2, ack3, ce.ceid,
+					ce.rp_count > 0 ? ce.rp_list[0].rpid + ":" + Val(ce.rp_list[0]) : "", rp.v_count, Val(rp), rsda);
+			}
+			if (g == "j79")
+			{
+				new class_SendS5F3().SendS5F3_wait(new TAL_S5F3_INFO { enabled = 128, count = 1, alid_list = new uint[] { 1 } }, ref ack);
+				var al = new TAL_S5F6_LIST();
+				new class_SendS5F5().SendS5F5_wait(new TAL_S5F5_INFO { count = 1, alid_list = new uint[] { 1 } }, ref al);
+				DSHMSG r = Raw(5, 7);
+				var en = new TAL_S5F6_LIST();
+				class_S5F7.DecodeS5F7(ref r, ref en);
+				return string.Format(" s5f4={0} s5f6={1} s5f8={2}", ack, Al(al), Al(en));
+			}
+			var pp = new TPPID_LIST();
+			new class_SendS7F19().SendS7F19_wait(ref pp);
+			s1 = string.Join(",", (pp.ppid_list ?? new string[0]).Take(pp.count));
+			new class_SendS7F17().SendS7F17_wait(new TPPID_LIST { count = 1, ppid_list = new[] { "PP1" } }, ref ack);
+			new class_SendS7F19().SendS7F19_wait(ref pp);
+			var fpp = new TFPP_INFO();
+			new class_SendS7F25().SendS7F25_wait("FPP1", ref fpp);
+			new class_SendS7F29().SendS7F29_wait(100, ref ack2);
+			DSHMSG m = Raw(15, 1);
+			class_S15F1.DecodeS15F2(ref m, ref ack3);
+			var f8 = new TRCP_S15F8_INFO();
+			new class_SendS15F7().SendS15F7_wait("RCP1", ref f8);
+			var f10 = new TRCP_S15F10_INFO();
+			new class_SendS15F9().SendS15F9_wait("RCP1", ref f10);
+			var f18 = new TRCP_S15F18_INFO();
+			new class_SendS15F17().SendS15F17_wait("RCP1", 2, ref f18);
+			var prj = new TPRJ_STATE_LIST();
+			new class_SendS16F19().SendS16F19_wait(ref prj);
+			int space = 0x55;
+			new class_SendS16F21().SendS16F21_wait(ref space);
+			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
+				s1, ack, pp.count, fpp.fppid + "," + fpp.mdln, ack2, ack3, f8.rmspace, f10.rcp_rsp?.rmack, f10.rcp_rsp?.err_count > 0 ? f10.rcp_rsp.err_list[0].errcode : -1,
+				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space);
+		}
+
+		static string Val(TRP_CONTENT r)
+		{
+			return r.v_count > 0 ? class_data_lib.ptr_to_string_by_format(r.v_list[0].value, r.v_list[0].format, r.v_list[0].size) : "";
+		}
+
+		static string Al(TAL_S5F6_LIST l)
+		{
+			return l.count > 0 ? l.count + ":" + l.list[0].alid + ":" + l.list[0].alcd + ":" + l.list[0].altx.Trim() : "0";
 		}
 	}
 }

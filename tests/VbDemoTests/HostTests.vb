@@ -117,7 +117,7 @@ Public Class HostTests
         Logged(mark, "send_S2F33 Callback\(\) end_status = 0\s+\S+ \S+\s+upara = 233\s+\S+ \S+\s+drack   = 0")
         ui.Click("formRP", "btnS6F19")
         ui.Click("formRP", "btnQuit")
-        Logged(mark, "S6F19 send_wait\(\) ei = 0")
+        Logged(mark, "S6F19 send_wait\(\) ei = 0\s+\S+ \S+ ----- TRP_CONTENT Class Information-----\s+\S+ \S+\s+rpid      = 1 .*\s+\S+ \S+\s+v count   = 7")
         mark = Use("btnCe", "formCE", "btnS2F35AllSend", "btnS2F37", "btnS6F15", "btnQuit")
         Logged(mark, "lrack = 0", "erack = 0", "S6F15 send_wait\(\) ei = 0")
         d.Remote.Do("click formMain btnCe")
@@ -194,6 +194,7 @@ Public Class HostTests
     Public Sub EnhancedRemoteCommandIsAccepted()
         Dim mark As Integer = Use("btnS2F49", "formS2F49", "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnSend", "btnQuit")
         Logged(mark, "S2F49 send_wait\(\) ei = 0", "hcack  = 0")
+        Assert.True(d.Remote.WaitLog("TRANSFER\s+\S+ \S+\s+para count = 3"))
     End Sub
 
     <Fact>
@@ -206,6 +207,23 @@ Public Class HostTests
     Public Sub LimitsAreRequested()
         Dim mark As Integer = Use("btnLimit", "formLIMIT", "btnReset", "btnAdd", "btnS2F47", "btnQuit")
         Logged(mark, "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 1")
+    End Sub
+
+    <Fact>
+    Public Sub LimitsAreDefinedOnTheEquipment()
+        ' the limit rows are made at run time (txtId1, txtLow1, txtUpp1 in grpSet); one row on ANIM (U4)
+        ui.Click("formMain", "btnLimit")
+        ui.Pick("formLIMIT", "cbId", 2)
+        ui.Pick("formLIMIT", "cbCount", 1)
+        For Each t As String In {"txtId1 1", "txtLow1 10", "txtUpp1 20"}
+            ui.Type("formLIMIT", t.Split(" "c)(0), t.Split(" "c)(1))
+        Next
+        Dim mark As Integer = ui.Log().Length
+        For Each b As String In {"btnSetVLimit", "btnReset", "btnAdd", "btnS2F45", "btnQuit"}
+            ui.Click("formLIMIT", b)
+        Next
+        Logged(mark, "obj_info.set\(\) ei = 0", "S2F45 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_ERR_LIST Class Information -----\s+\S+ \S+\s+vlaack   = 0")
+        Assert.True(d.Remote.WaitLog("s2f45 : Define Variable Limit Attribute[\s\S]+vlaack   = 0"))
     End Sub
 
     <Fact>
