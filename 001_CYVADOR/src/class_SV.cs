@@ -108,8 +108,8 @@ namespace CYVADOR
                 }
                 //  delete caps record
                 delete_all_id();
-                //  terminate hash table
-                hash_tab.terminate_hash_tab();
+                //  terminate hash table (shared by every instance: one made without a table leaves it)
+                if (vid_list != null) hash_tab.terminate_hash_tab();
 
                 GC.SuppressFinalize(this);
                 disposed = true;

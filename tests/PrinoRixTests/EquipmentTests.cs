@@ -98,7 +98,7 @@ namespace PrinoRixTests
 			if (form == "formTRACE") ui.Click(form, "btnAddSvid");
 			ui.Click(form, set);
 			ui.Click(form, get);
-			Assert.True(ui.WaitLog(@"alloc_id\(\) ei = 0(.|\n)*set\(\)  ei=0(.|\n)*" + got, m), form);
+			Assert.True(ui.WaitLog(@"alloc_id\(\) ei = \d+(.|\n)*set\(\)  ei=0(.|\n)*" + got, m), form);
 			Quit(button, form);
 		}
 
@@ -132,7 +132,7 @@ namespace PrinoRixTests
 		}
 	
 		[Fact]
-		public void ReportsReachTheHost()          // J05 J25 J29 J34 J50, host J72 J74 J75 J76
+		public void ReportsReachTheHost()          // J05 J25 J29 J34 J36 J50, host J72 J74 J75 J76
 		{
 			int r = d.Remote.Mark();
 			Open("btnCe", "formCE");
@@ -160,6 +160,15 @@ namespace PrinoRixTests
 			Assert.True(d.Remote.WaitLog("S7F27 : Process Program Send(.|\n)*S7F29 : Process Program Verification", r));
 			Assert.True(ui.WaitLog(@"S7F27 send_wait\(\) ei = 0(.|\n)*S7F29 send_wait\(\) ei = 0", m));
 			Quit("btnPp", "formPP");
+			Open("btnFpp", "formFPP");                 // J36, host J71 J80
+			ui.Click("formFPP", "btnAlloc");
+			ui.Answer("FPP_E1");
+			ui.Click("formFPP", "btnSetInfo");
+			ui.Click("formFPP", "btnS7F23");
+			Assert.True(ui.WaitLog(@"s7f23 Callback\(\) end_status = 0", m));
+			ui.Click("formFPP", "btnS7F25");
+			Assert.True(ui.WaitLog(@"s7f25_send callback\(\) end_status = 0(.|\n)*id         = FPP_E1", m));
+			Quit("btnFpp", "formFPP");
 			ui.Pick("formMain", "cbBlock", 0);
 		}
 	

@@ -11,13 +11,14 @@ namespace PrinoRixTests
 
 		public HostTests(HostDemos d) { this.d = d; ui = d.Local; ui.Pick("formMain", "cbBlock", 1); }
 
-		// Opens form with button, clicks each of clicks, expects every message of sent answered.
+		// Opens form with button, clicks each of clicks ("ctrl=text" types text), expects every message of sent
+		// answered (an entry with a space is the log pattern itself).
 		void Send(string button, string form, string[] clicks, params string[] sent)
 		{
 			int m = ui.Mark();
 			ui.Click("formMain", button);
-			foreach (var c in clicks) ui.Click(form, c);
-			foreach (var s in sent) Assert.True(ui.WaitLog(s + @" send_wait\(\) ei ?= ?0", m), form + " " + s);
+			foreach (var c in clicks) if (c.Contains("=")) ui.Type(form, c.Split('=')[0], c.Split('=')[1]); else ui.Click(form, c);
+			foreach (var s in sent) Assert.True(ui.WaitLog(s.Contains(" ") ? s : s + @" send_wait\(\) ei ?= ?0", m), form + " " + s);
 			ui.Click(form, form == "formS10F1" ? "btnCancel" : "btnQuit");
 			Assert.True(ui.Enabled("formMain", button));
 		}
@@ -88,7 +89,7 @@ namespace PrinoRixTests
 			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
-			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*S10F5", r));
+			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
 		}
 	
 		[Fact]
@@ -112,6 +113,38 @@ namespace PrinoRixTests
 			ui.Click("formRP", "btnS2F33");
 			Assert.True(ui.WaitLog(@"S2F33 send_wait\(\) ei = 0(.|\n)*drack = 0", m));
 			ui.Click("formRP", "btnQuit");
+		}
+
+		// Allocates id in form (the ID dialog) and stores the form's values under it.
+		void Alloc(string button, string form, string id)
+		{
+			ui.Click("formMain", button);
+			ui.Click(form, "btnAlloc");
+			ui.Answer(id);
+			ui.Click(form, "btnSetInfo");
+			ui.Click(form, "btnQuit");
+		}
+
+		[Fact]
+		public void HostSendsJobsAndQueries()      // J24 J27 J30 J33 J36 J41 J43 J45, eq J68 J69 J71 J78 J79 J80
+		{
+			Alloc("btnCar", "formCAR", "CAR_H2");      // a process job names a carrier and a recipe
+			Alloc("btnRcp", "formRCP", "RCP_H2");
+			Alloc("btnPrj", "formPRJ", "PRJ_H2");
+			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
+				"S16F11", "S16F15", "S16F5", "S16F17", "S16F19", "S16F21");
+			Alloc("btnCj", "formCJ", "CJ_H2");
+			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
+			Alloc("btnFpp", "formFPP", "FPP_H2");
+			ui.Pick("formLog", "cbLogOnOff", 0);       // the log window (Mono TextBox) needs over a minute for the big program's 16000-character line
+			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnSendS7F23_big", "btnS7F25" },
+				@"s7f23 Callback\(\) end_status = 0(.|\n)*s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
+			ui.Pick("formLog", "cbLogOnOff", 1);
+			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
+			Send("btnRp", "formRP", new[] { "btnS6F19" }, "S6F19");
+			Send("btnSpool", "formSPOOL", new[] { "cbRsdc=転送要求", "btnS6F23" }, @"send_S6F23 Callback\(\) end_status = 0");
+			Send("btnAl", "formAL", new[] { "btnS5F3" }, @"s5f3 send_wait\(\) ei = 0");
+			Send("btnPp", "formPP", new[] { "btnSendS7F17" }, "S7F17");
 		}
 	}
 
