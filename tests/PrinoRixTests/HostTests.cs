@@ -35,6 +35,19 @@ namespace PrinoRixTests
 		}
 
 		[Fact]
+		public void LimitsAreDefinedOnTheEquipment()   // J20 S2F45, eq J63
+		{
+			int m = ui.Mark(), r = d.Remote.Mark();
+			ui.Click("formMain", "btnLimit");
+			ui.Pick("formLIMIT", "cbId", 2);             // ANIM (U4), one limit row made at run time
+			ui.Pick("formLIMIT", "cbCount", 1);
+			foreach (var t in new[] { "txtId1=1", "txtLow1=10", "txtUpp1=20" }) ui.Type("formLIMIT", t.Split('=')[0], t.Split('=')[1]);
+			foreach (var b in new[] { "btnSetVLimit", "btnReset", "btnAdd", "btnS2F45", "btnQuit" }) ui.Click("formLIMIT", b);
+			Assert.True(ui.WaitLog(@"obj_info.set\(\) ei = 0(.|\n)*S2F45 send_wait\(\) ei = 0(.|\n)*vlaack   = 0", m));
+			Assert.True(d.Remote.WaitLog(@"s2f45 : Define Variable Limit Attribute(.|\n)*vlaack   = 0", r));
+		}
+
+		[Fact]
 		public void DemoAnswersHostCommands()                  // J46 J47 J48 J49 J50, eq J64 J66 J67
 		{
 			int r = d.Remote.Mark();
