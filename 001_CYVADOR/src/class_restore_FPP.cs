@@ -47,7 +47,11 @@ namespace CYVADOR
             {
                 TFPP_INFO info=new TFPP_INFO();
 
-                r = class_FPP_lib.DecodeTFPP_INFO(ref smsg, ref info);
+                r = HSMS.D_GetITEM_LX(ref smsg, 4);    // index, state, fppid, then the encoded entry (class_backup_FPP)
+                if(r >= 0) r = HSMS.D_GetItem(ref smsg, FORMAT_TYPE.U4, ref info.index, 1);
+                if(r >= 0) r = HSMS.D_GetItem(ref smsg, FORMAT_TYPE.U4, ref info.state, 1);
+                if(r >= 0) r = HSMS.D_GetITEM_A(ref smsg, ref info.fppid);
+                if(r >= 0) r = class_FPP_lib.DecodeTFPP_INFO(ref smsg, ref info);
 
                 if(r < 0)
                     break;

@@ -243,6 +243,7 @@ namespace CYVADOR
 				// valid is set only when copy returns 0; on any other result it keeps its previous
 				// value.
 				if (id_count == 0) v_info.valid = true;
+				if (id_count == 0) v_change = 1;	// a host's S2F15 lands here: written at the next backup
 			}
 			class_V.rls_mutex();
 

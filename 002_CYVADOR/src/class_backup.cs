@@ -780,8 +780,8 @@ namespace CYVADOR
                 String id = EngAPI.M_FPP.fppid_list[i];
                 TFPP_INFO info = EngAPI.M_FPP.get_TFPP_INFO(id);
                 HSMS.D_PutITEM_L(ref smsg, 4);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.index, 1);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.state, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.index, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.state, 1);
                 HSMS.D_PutITEM_A(ref smsg, info.fppid);
                 ret = class_FPP_lib.EncodeTFPP_INFO(ref smsg, info);
                 if (ret < 0) break;
@@ -980,8 +980,8 @@ namespace CYVADOR
                 String id = EngAPI.M_RCP.rcpid_list[i];
                 TRCP_INFO info = EngAPI.M_RCP.get_TRCP_INFO(id);
                 HSMS.D_PutITEM_L(ref smsg, 6);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.index, 1);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.state, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.index, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.state, 1);
                 HSMS.D_PutITEM_A(ref smsg, info.rcpid);
                 ret = class_RCP_lib.EncodeTRCP_INFO(ref smsg, info);
                 if (ret < 0) break;

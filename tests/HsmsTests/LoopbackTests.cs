@@ -178,7 +178,7 @@ namespace HsmsTests
 			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255", e.Host.Ask("j80"));
 		}
 
-		// J82: the equipment's tables are written under the configured backup path and read back at the next start
+		// J82: the equipment's tables (an EC value, an FPP, a recipe) are written under the configured backup path and read back at the next start
 		[Fact]
 		public void BackupIsWrittenAndRestoredAtTheNextStart()
 		{
@@ -187,13 +187,14 @@ namespace HsmsTests
 			using (var eq = new Peer(bk, "eq restore", "run", true))
 			{
 				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("data 0", eq.Ask("data"));
 				Assert.Equal("bk 0", eq.Ask("bk 4321"));
 			}
 			Assert.NotEmpty(Directory.GetFiles(Path.Combine(bk, "backup")));
 			using (var eq = new Peer(bk, "eq restore", "run", true))
 			{
 				Assert.Equal("start 0", eq.Read("start"));
-				Assert.Equal("get 4321", eq.Ask("get"));
+				Assert.Equal("get 4321 M1 B1", eq.Ask("get"));
 			}
 		}
 	}

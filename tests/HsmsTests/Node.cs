@@ -56,11 +56,17 @@ namespace HsmsTests
 				return "data " + EngAPI.M_RCP.set("RCP1", new TRCP_INFO { rcpbody = "B1" });
 			}
 			if (c[0] == "bk")
-				return "bk " + EngAPI.M_EC.set_value(512, class_data_lib.set_value_to_ptr(int.Parse(c[1])));	// the form that marks the EC table changed
+			{
+				var bi = EngAPI.M_EC.get_TV_INFO(512);	// stored as S2F15_Proc stores a host's value
+				bi.value = class_data_lib.set_value_to_ptr(int.Parse(c[1]));
+				return "bk " + EngAPI.M_EC.set(512, bi);
+			}
 			if (c[0] == "get")
 			{
 				var ti = EngAPI.M_EC.get_TV_INFO(512);
-				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize);
+				var fi = EngAPI.M_FPP.get_TFPP_INFO("FPP1");
+				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
+				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize) + " " + fi?.mdln + " " + ri?.rcpbody;
 			}
 			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
