@@ -1242,6 +1242,11 @@ namespace CYVADOR
                 }
                 for (int i = 0; i < rsp_info.err_count; i++)
                 {
+                    n = HSMS.D_PutITEM_L(ref smsg, 2);	// <L>  // [] - 2 items,name, ack (as DecodeS2F42 reads)
+                    if (n < 0)
+                    {
+                        break;
+                    }
                     n = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].cp_name);   	// <A>
                     if (n < 0)
                     {
@@ -1389,7 +1394,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                n = HSMS.D_GetITEM_LX(ref smsg, rsp_info.err_count);  		// <L>
+                n = rsp_info.err_count = HSMS.D_GetITEM_L(ref smsg);  		// <L>
                 if (n < 0)
                 {
                     break;

@@ -1224,7 +1224,6 @@ close_file:
 
         class_formid.fRestore.fm = Me
         class_formid.fRestore.Show()
-        Me.btnV.Enabled = False
         class_form_info.set_form_info(27, class_formid.fRestore)
         Me.btnRestore.Enabled = False
     End Sub

@@ -48,6 +48,8 @@ Public MustInherit Class Demos
         For Each f As String In Directory.GetFiles(Path.Combine(repo, "cnf"))
             File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), "(?m)^PORT\s*=.*$", "PORT = " & port))
         Next
+        Directory.CreateDirectory(Path.Combine(root, "logmon2"))
+        File.Copy(Path.Combine(Bin, "logmon2", "logmon2.exe"), Path.Combine(root, "logmon2", "logmon2.exe"))
         For Each d As String In {"eq", "host"}
             Directory.CreateDirectory(Path.Combine(root, d, "CyvaDor5", "cnf"))
             File.Copy(Path.Combine(root, "cnf", "JobSche.txt"), Path.Combine(root, d, "CyvaDor5", "cnf", "JobSche.txt"))

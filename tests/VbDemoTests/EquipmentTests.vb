@@ -93,6 +93,59 @@ Public Class EquipmentTests
         Assert.True(ui.WaitLog("s6f11 ceid=15827  CE_CJobDeleted", 30))
         Assert.True(ui.WaitLog("s6f11 ceid=15861", 30))
         Assert.True(Ui.Wait(Function() Not ui.Enabled("formMain", "btnWpStop"), 10))
+        ' J58 J59 J61: the host goes offline and online again from its monitor window
+        ui.Click("formMain", "btnState")
+        d.Remote.Do("click formMonitor btnOffline")
+        d.Remote.Do("click formMonitor btnOnline")
+        Assert.True(ui.WaitLog("load    state    : "))
+        Assert.True(ui.WaitLog(" S1F15 : Offline Request"))
+        Assert.True(d.Remote.WaitLog("send_s1f15 callback\(\) end_status = 0\s+\S+ \S+\s+oflack = 0[\s\S]+s1f17_send callback  end_status = 0"))
         d.Remote.Do("click formMain btnWpStop")
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowTools()              ' J06 J07 J08 J09 J12
+        Dim mark As Integer = ui.Log().Length
+        For Each b As String In {"btnSN", "btnFreeTrid", "btnGetMemBusyCount", "btnHSMSMon", "btnCkBackup"}
+            ui.Click("formMain", b)
+        Next
+        Assert.True(ui.WaitLog("S/N : [\s\S]+free trid = [\s\S]+malloc mem busy count[\s\S]+logmon2.exeを起動しました[\s\S]+Backup File Check Result = 0", 10, mark))
+        ui.Click("formLog", "btnResetFile")
+        ui.Click("formDlgOkCancel", "btnOk")
+        Assert.True(Ui.Wait(Function() ui.Log().Length < mark, 10))
+    End Sub
+
+    ' Opens form from formMain, clicks btn and closes it again; pattern shows in the log.
+    Private Sub Shows(ByVal main_btn As String, ByVal form As String, ByVal btn As String, ByVal pattern As String)
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formMain", main_btn)
+        ui.Click(form, btn)
+        Assert.True(ui.WaitLog(pattern, 10, mark), form)
+        ui.Click(form, "btnQuit")
+        Assert.True(ui.Enabled("formMain", main_btn), main_btn)
+    End Sub
+
+    <Fact>
+    Public Sub LocalTablesAndObjects()        ' J17 J18 J19 J23 J26 J28 J39 J44
+        Shows("btnSv", "formSV", "btnGetFormat", "fmt   = ")
+        Shows("btnDv", "formDV", "btnGetFormat", "fmt   = ")
+        Shows("btnCe", "formCE", "btnGetContent", "TCE_CONTENT Class Information")
+        Shows("btnRp", "formRP", "btnGetContent", "TRP_CONTENT Class Information")
+        Shows("btnAl", "formAL", "btnName", "name = ")
+        Shows("btnSpool", "formSPOOL", "btnSet", "req_class.set\(\) OK")
+        ui.Click("formMain", "btnSubst")
+        ui.Click("formSUBST", "btnAlloc")
+        ui.Answer("SUBST_T1")
+        ui.Click("formSUBST", "btnSetInfo")
+        ui.Click("formSUBST", "btnQuit")
+        Shows("btnSubst", "formSUBST", "btnGetInfo", "TSUBST_INFO Class Information")
+        ' the table view: its timer switched on is kept in timer_sv.txt when the view is closed
+        ui.Click("formMain", "btnSv")
+        ui.Click("formSV", "btnShowDgv")
+        ui.Menu("formDgv", "menuTimerOn")
+        ui.Menu("formDgv", "menuExit")
+        Assert.True(ui.Enabled("formSV", "btnShowDgv"))
+        Assert.Equal("ON", File.ReadAllLines(Path.Combine(ui.Dir, "timer_sv.txt"))(0))
+        ui.Click("formSV", "btnQuit")
     End Sub
 End Class

@@ -56,6 +56,7 @@ Public Class HostTests
             Assert.False(ui.IsOpen(c(1)))
             Assert.True(ui.Enabled("formMain", c(0)), c(0))
         Next
+        Assert.True(ui.Enabled("formMain", "btnV"))
     End Sub
 
     ' Opens a window from formMain, clicks its buttons in turn and closes it; returns where the log stood.
@@ -120,10 +121,12 @@ Public Class HostTests
         Logged(mark, "S6F19 send_wait\(\) ei = 0\s+\S+ \S+ ----- TRP_CONTENT Class Information-----\s+\S+ \S+\s+rpid      = 1 .*\s+\S+ \S+\s+v count   = 7")
         mark = Use("btnCe", "formCE", "btnS2F35AllSend", "btnS2F37", "btnS6F15", "btnQuit")
         Logged(mark, "lrack = 0", "erack = 0", "S6F15 send_wait\(\) ei = 0")
+        ui.Pick("formMain", "cbCeDisp", 0)       ' J05: the simple S6F11 line
         d.Remote.Do("click formMain btnCe")
         d.Remote.Do("click formCE btnNEvent")
         d.Remote.Do("click formCE btnQuit")
-        Logged(mark, "-----> S6F11 trid")
+        Logged(mark, "-----> S6F11 trid", "S6F11 received ceid=\d+ name = ")
+        ui.Pick("formMain", "cbCeDisp", 1)
     End Sub
 
     <Fact>
@@ -145,8 +148,16 @@ Public Class HostTests
         ui.Click("formFPP", "btnSetInfo")
         ui.Click("formFPP", "btnS7F23")
         ui.Click("formFPP", "btnS7F25")
-        ui.Click("formFPP", "btnQuit")
         Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0")
+        ' J10: the ack set on the equipment's formAckSet answers the same program
+        For Each c As String In {"click formMain btnAck", "pick formAckSet cbS7F23 2", "click formAckSet btnSet"}
+            d.Remote.Do(c)
+        Next
+        ui.Click("formFPP", "btnS7F23")
+        Logged(mark, "ackc7 = 2")
+        d.Remote.Do("click formAckSet btnDefault")
+        d.Remote.Do("click formAckSet btnQuit")
+        ui.Click("formFPP", "btnQuit")
     End Sub
 
     <Fact>
@@ -234,7 +245,26 @@ Public Class HostTests
 
     <Fact>
     Public Sub TimeIsSetOnTheEquipment()
-        Dim mark As Integer = Use("btnMsgSend", "formSendReq", "btnS2F31", "btnQuit")
-        Logged(mark, "S2F32 ack = 0")
+        Dim mark As Integer = Use("btnMsgSend", "formSendReq", "btnS2F31", "btnS2F17")
+        Logged(mark, "S2F32 ack = 0", "S2F17 SendRequest_wait\(\) ei=0[\s\S]+DateTime = ")
+        ' J05: with the callback send mode the answer comes through the callback
+        ui.Pick("formMain", "cbBlock", 0)
+        ui.Click("formSendReq", "btnS1F1")
+        ui.Pick("formMain", "cbBlock", 1)
+        ui.Click("formSendReq", "btnQuit")
+        Logged(mark, "send_request callback\(\) end_status = 0[\s\S]+Mdln    = DEMO01")
+    End Sub
+
+    <Fact>
+    Public Sub SpoolAndAlarmEnableAreAnswered()   ' J30 J45, eq J65 J79
+        ui.Click("formMain", "btnSpool")
+        ui.Pick("formSPOOL", "cbRsdc", 0)
+        Dim mark As Integer = ui.Log().Length
+        For Each b As String In {"btnS2F43", "btnS6F23", "btnQuit"}
+            ui.Click("formSPOOL", b)
+        Next
+        Use("btnAl", "formAL", "btnS5F3", "btnQuit")
+        Logged(mark, "send_S2F43 Callback\(\) end_status = 0", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
+        Assert.True(d.Remote.WaitLog("S2F43 Reset Stream"))
     End Sub
 End Class

@@ -71,13 +71,20 @@ Public Class Ui
         Interlocked.Increment(busy)
         main.BeginInvoke(Sub()
                              Try
-                                 DirectCast(c, Button).PerformClick()
+                                 If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = Not CType(c, CheckBox).Checked Else DirectCast(c, Button).PerformClick()
                              Finally
                                  Interlocked.Decrement(busy)
                              End Try
                          End Sub)
-        Wait(Function() busy = 0 OrElse IsOpen("formDLG"), 60)
+        Wait(Function() busy = 0 OrElse IsOpen("formDLG") OrElse IsOpen("formDlgOkCancel"), 60)
         If errors <> "" Then Throw New InvalidOperationException(errors)
+    End Sub
+
+    ' Clicks an item of a window's menu bar.
+    Public Sub Menu(ByVal form As String, ByVal item As String)
+        Dim f As Control = Find(form, "")
+        Dim bar As List(Of ToolStripMenuItem) = main.Invoke(Function() f.Controls.OfType(Of MenuStrip)().First().Items.OfType(Of ToolStripMenuItem)().ToList())
+        main.Invoke(Sub() bar.Concat(bar.SelectMany(Function(x) x.DropDownItems.OfType(Of ToolStripMenuItem)())).First(Function(x) x.Name = item).PerformClick())
     End Sub
 
     Public Sub Pick(ByVal form As String, ByVal ctrl As String, ByVal index As Integer)
