@@ -82,6 +82,7 @@ namespace CYVADOR
 
         public static void start_trmon_thread()
         {
+            stop_thread_flag = 0;   // set by the previous engine's stop
 
             tr_mon_thread = new Thread(TraceThread);
 

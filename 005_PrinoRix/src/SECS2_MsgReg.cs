@@ -55,6 +55,7 @@ namespace PrinoRix
                 else
                 {
 
+                    if (0 != (ret_code = class_TPRI_PASS.set_stream_func(1, 65))) break;
                     if (0 != (ret_code = class_TPRI_PASS.set_stream_func(5, 1))) break;
                     if (0 != (ret_code = class_TPRI_PASS.set_stream_func(6, 1))) break;
                     if (0 != (ret_code = class_TPRI_PASS.set_stream_func(6, 11))) break;

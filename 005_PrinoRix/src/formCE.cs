@@ -636,6 +636,9 @@ namespace PrinoRix
                 case (int)WM_EQ4.FM_SET_CE_COUNNT:
                     txtS6F11Count.Text = s6f11_count.ToString();
                     break;
+                case 3009:      // the table form closed (formDgv)
+                    btnShowDgv.Enabled = true; f_dgv = null;
+                    break;
             }
 
             base.WndProc(ref m);

@@ -113,7 +113,7 @@ namespace PrinoRix {
                 // SendMessage waits until f_caller has handled the message, so the caller reacts
                 // before this form goes away.
                 WinAPI.SendMessage(f_caller.Handle,
-                    3019, 0, 0);
+                    3009, 0, 0);
             }
             save_refresh_timer();
         }

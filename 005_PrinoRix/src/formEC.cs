@@ -973,6 +973,7 @@ namespace PrinoRix
 					disp_v_info.disp_TV_VALUE_LIST("----- EC value list -----", ref rsp_info213);
 					rsp_info213.Dispose();
 				}
+				go_flag = 0;
 			}
 		}
 

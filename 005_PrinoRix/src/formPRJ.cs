@@ -1250,6 +1250,7 @@ namespace PrinoRix
 				{
 					ret = cSendS16F11.SendS16F11_wait(prj_info, ref erinfo11);
 					OutLog("  S16F11 send_wait() ei = " + ret.ToString());
+					go_flag = 0;	// the reply is in: the repeat goes on
 					if (ret == 0)
 					{
 						disp_prj_info.disp_TPRJ_ERR_INFO(12, erinfo11);
@@ -1265,8 +1266,8 @@ namespace PrinoRix
 				disp_prj_info.disp_TPRJ_ERR_INFO(12, errinfo);
 			}
 			errinfo.Dispose();
-			// This is the only place go_flag goes back to 0. Repeated sending therefore moves on
-			// by one S16F11 per callback, not per tick.
+			// go_flag goes back to 0 here (or after the waiting send). Repeated sending therefore moves on
+			// by one S16F11 per reply, not per tick.
 			go_flag = 0;
 			return 0;
 		}

@@ -394,8 +394,8 @@ namespace PrinoRix
         [PermissionSet(SecurityAction.Demand, Name = "FullTrust")]
         protected override void WndProc(ref Message m)
         {
-            // 3019: the table form closed (formDgv), so its button is enabled again.
-            if (m.Msg == wm_msg.WM_dgv_tab)
+            // 3009: the table form closed (formDgv), so its button is enabled again.
+            if (m.Msg == 3009)
             {
                 btnShowDgv.Enabled = true;
                 f_dgv = null;

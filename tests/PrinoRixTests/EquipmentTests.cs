@@ -1,6 +1,8 @@
 // This process's demo is the equipment, the peer demo the host.
 using System;
+using System.Collections.Generic;
 using System.Drawing;
+using System.Linq;
 using System.IO;
 using System.Windows.Forms;
 using System.Text.RegularExpressions;
@@ -84,10 +86,41 @@ namespace PrinoRixTests
 				Open("btn" + p[0], p[1]);
 				ui.Click(p[1], p[2]);
 				Assert.True(ui.WaitLog(Regex.Escape(p[3]), m), p[1]);
+				if (ui.Find(p[1], "btnShowDgv") != null) Table(p[1], p[0].ToLower());
 				Quit("btn" + p[0], p[1]);
 			}
 		}
 	
+		// The table view of form: refreshed, its timer on (saved at close), the CE table exported as HTML (J19).
+		void Table(string form, string kind)
+		{
+			ui.Click(form, "btnShowDgv");
+			var dgv = (Form)ui.Find("formDgv", "");
+			var menu = (MenuStrip)ui.On(() => dgv.Controls["menuMain"]);
+			var view = (ToolStripMenuItem)ui.On(() => menu.Items["menuView"]);
+			ui.On(() => { view.DropDownItems["mrenuRefresh"].PerformClick(); view.DropDownItems["menuTimerOn"].PerformClick(); return 0; });
+			Assert.True(ui.On(() => ((DataGridView)dgv.Controls["dgv"]).Rows.Count) > 0, form);
+			string html = Path.Combine(ui.Dir, "CE_info.html");
+			if (kind == "ce")
+			{
+				dgv.BeginInvoke((Action)ui.On(() => menu.Items["menuHtml"]).PerformClick);
+				Assert.True(Ui.Wait(() => ui.On(() => Application.OpenForms.Cast<Form>().Any(f => f.Modal)), 10));
+				ui.On(() =>
+				{
+					var f = Application.OpenForms.Cast<Form>().First(x => x.Modal);
+					var all = new List<Control> { f };
+					for (int i = 0; i < all.Count; i++) all.AddRange(all[i].Controls.Cast<Control>());
+					all.OfType<ComboBox>().First(c => c.Text.EndsWith("_info.html")).Text = html;
+					((Button)f.AcceptButton).PerformClick();
+					return 0;
+				});
+				Assert.True(Ui.Wait(() => File.Exists(html) && File.ReadAllText(html).Contains("<td>"), 10));
+			}
+			ui.On(() => { dgv.Close(); return 0; });
+			Assert.Equal("ON", File.ReadAllLines(Path.Combine(ui.Dir, "timer_" + kind + ".txt"))[0]);
+			Assert.True(ui.Enabled(form, "btnShowDgv"), form);
+		}
+
 		// Allocates id in form (the ID dialog), stores the screen values, reads them back.
 		void AllocSetGet(string button, string form, string id, string got, string set = "btnSetInfo", string get = "btnGetInfo")
 		{
@@ -99,6 +132,9 @@ namespace PrinoRixTests
 			ui.Click(form, set);
 			ui.Click(form, get);
 			Assert.True(ui.WaitLog(@"alloc_id\(\) ei = \d+(.|\n)*set\(\)  ei=0(.|\n)*" + got, m), form);
+			int r = d.Remote.Mark();
+			if (form == "formTRACE") ui.Click(form, "btnEnable");     // J21: the engine sends the samples, host J73
+			Assert.True(form != "formTRACE" || ui.WaitLog("trace enable\\(\\) ei = 0", m) && d.Remote.WaitLog("S6F1 : Trace Data", r, 60));
 			Quit(button, form);
 		}
 
@@ -132,18 +168,37 @@ namespace PrinoRixTests
 		}
 	
 		[Fact]
-		public void ReportsReachTheHost()          // J05 J25 J29 J34 J36 J50, host J72 J74 J75 J76
+		public void ReportsReachTheHost()          // J05 J25 J29 J34 J36 J50 J51, host J72 J74 J75 J76
 		{
 			int r = d.Remote.Mark();
 			Open("btnCe", "formCE");
 			ui.Click("formCE", "btnNEvent");
 			Assert.True(d.Remote.WaitLog("TCE_CONTENT", r));
+			ui.Type("formCE", "txtLimit", "2");          // J25 continuous send, stops itself at the limit
+			ui.Click("formCE", "btnContS6F11");
+			Assert.True(Ui.Wait(() => ui.Text("formCE", "btnContS6F11") == "連続送信開始", 30), "S6F11 limit");
+			Assert.Equal("2", ui.Text("formCE", "txtS6F11Count"));
 			Quit("btnCe", "formCE");
 			Open("btnAl", "formAL");
 			ui.Pick("formAL", "cbAlFlag", 1);
 			ui.Click("formAL", "btnNAlarm");
 			Assert.True(d.Remote.WaitLog("S5F1 : Alarm Report", r));
+			ui.Click("formAL", "btnContS5F1");           // J29 continuous send until stopped
+			Assert.True(Ui.Wait(() => int.TryParse(ui.Text("formAL", "txtS5F1Count"), out int n) && n >= 2, 30), "S5F1 count");
+			ui.Click("formAL", "btnContS5F1");
+			Assert.Equal("連続送信開始", ui.Text("formAL", "btnContS5F1"));
 			Quit("btnAl", "formAL");
+			int s = ui.Mark();
+			Open("btnMsgSend", "formSendReq");           // J51: S6F11 repeat, S5F1, S1F65 (callback mode)
+			ui.Click("formSendReq", "button1");
+			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(s), "ackc6 = ").Count >= 3, 30), "S6F11 repeat");   // the host's tables lack its RPTID 15792: ACKC6 1
+			ui.Click("formSendReq", "button2");
+			Assert.True(ui.Enabled("formSendReq", "button1"));
+			ui.Click("formSendReq", "btnMsgSend");
+			Assert.True(ui.WaitLog("ackc5 = 0", s), "S5F1");
+			ui.Click("formSendReq", "btnS1F65");
+			Assert.True(ui.WaitLog("s1f66 Item-1 = 0D", s), "S1F65");
+			Quit("btnMsgSend", "formSendReq");
 			ui.Pick("formMain", "cbBlock", 1);         // wait for the reply
 			int m = ui.Mark();
 			Open("btnTermMsg", "formS10F1");
@@ -176,7 +231,7 @@ namespace PrinoRixTests
 		public void MainWindowTools()              // J06 J08 J09 J10 J11 J12 J13
 		{
 			int m = ui.Mark();
-			foreach (var b in new[] { "btnFreeTrid", "btnGetMemBusyCount", "btnEng5Info", "btnHSMSMon", "btnCkBackup" })
+			foreach (var b in new[] { "btnFreeTrid", "btnGetMemBusyCount", "btnEng5Info", "btnHSMSMon", "btnCkBackup", "btnGC", "btnToPtr64" })
 				ui.Click("formMain", b);
 			Assert.True(ui.WaitLog("free MGR_TAB(.|\n)*malloc mem busy count(.|\n)*pass_app_list(.|\n)*logmon2.exeを起動しました(.|\n)*Backup File Check Result", m));
 			Open("btnAck", "formAckSet");
@@ -188,8 +243,9 @@ namespace PrinoRixTests
 			Quit("btnRestore", "formRestore", "btnReturn");
 			Assert.True(ui.Enabled("formMain", "btnV"));
 			Open("btnS9FxBtn", "form_S9Fx");
-			ui.Click("form_S9Fx", "btnGetStatus");
-			Assert.True(ui.WaitLog("S9Fx_polling status", m));
+			foreach (var b in new[] { "btnEnable", "btnGetStatus", "btnMonStart", "btnMonStop", "btnDiisable" }) ui.Click("form_S9Fx", b);
+			Assert.True(ui.WaitLog("polling enabled(.|\n)*poll on/off : = on(.|\n)*polling disabled", m));
+			Assert.True(ui.Enabled("form_S9Fx", "btnMonStart"));
 			ui.On(() => { ((Form)ui.Find("form_S9Fx", "")).Close(); return 0; });
 			Assert.True(ui.Enabled("formMain", "btnS9FxBtn"));
 			ui.Click("formLog", "btnResetFile");

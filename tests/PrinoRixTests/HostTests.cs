@@ -1,5 +1,6 @@
 // This process's demo is the host, the peer demo the equipment. Sends wait for the reply (cbBlock 1),
 // so "SxFy send_wait() ei = 0" in the host's log means the equipment answered.
+using System.Text.RegularExpressions;
 using Xunit;
 
 namespace PrinoRixTests
@@ -23,10 +24,24 @@ namespace PrinoRixTests
 			Assert.True(ui.Enabled("formMain", button));
 		}
 
+		// Starts form's repeat (btnEnable: its timer sends msg), waits for two answers, stops it.
+		void Repeat(string button, string form, string pre, string msg)
+		{
+			int m = ui.Mark();
+			ui.Click("formMain", button);
+			if (pre != null) ui.Click(form, pre);
+			ui.Click(form, "btnEnable");
+			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(m), msg + @" send_wait\(\) ei = 0").Count >= 2, 30), form);
+			ui.Click(form, "btnDisable");
+			Assert.True(ui.Enabled(form, "btnEnable"));
+			ui.Click(form, "btnQuit");
+		}
+
 		[Fact]
 		public void EngineAnswersVariableAndEventRequests()    // J16 J17 J20 J22 J24 J30 J33 J45, eq J62 J77 J78 J79 J80
 		{
-			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F29" }, "S2F13", "S2F29");
+			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29" }, "S2F13", "S2F15", "S2F29");
+			Repeat("btnEc", "formEC", "btnAdd", "S2F13");
 			Send("btnSv", "formSV", new[] { "btnAdd", "btnS1f3", "btnS1F11" }, "S1F3", "S1F11");
 			Send("btnCe", "formCE", new[] { "btnS2F37", "btnS6F15" }, "S2F37", "S6F15");
 			Send("btnAl", "formAL", new[] { "btnS5F5" }, "S5F5");
@@ -77,6 +92,10 @@ namespace PrinoRixTests
 			Assert.True(d.Remote.WaitLog("S1F15 : Offline Request(.|\n)*S1F17", r));
 			ui.Click("formMain", "btnState");
 			Assert.True(ui.WaitLog(@"send_s1f15 callback\(\) end_status = 0(.|\n)*s1f17_send callback  end_status = 0(.|\n)*load    state", m));
+			foreach (var b in new[] { "btnManual", "btnAuto", "btnReset" }) ui.Click("formMonitor", b);     // J59, eq J66
+			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(m), "send_s3f27 callback end_status = 0").Count == 2, 30));
+			Assert.Equal("AUTO", ui.Text("formMonitor", "txtAcc"));
+			Assert.Equal("", ui.Text("formMonitor", "txtAlarm"));
 			d.Remote.Do("click formMain btnLoadStop");
 			d.Remote.Do("click formMain btnWpStop");
 			ui.Click("formMain", "btnWpStop");
@@ -90,7 +109,9 @@ namespace PrinoRixTests
 			ui.Click("formMain", "btnMsgSend");
 			ui.Click("formSendReq", "btnS1F1");
 			ui.Click("formSendReq", "btnS2F17");
-			Assert.True(ui.WaitLog("Mdln    = DEMO01(.|\n)*DateTime = ", m));
+			ui.Click("formSendReq", "btnS1F13");
+			ui.Click("formSendReq", "btnS2F31");
+			Assert.True(ui.WaitLog("Mdln    = DEMO01(.|\n)*DateTime = (.|\n)*S1F13 send OK(.|\n)*S2F32 ack = 0", m));
 			ui.Click("formSendReq", "btnQuit");
 			Assert.True(ui.Enabled("formMain", "btnMsgSend"));
 			ui.Click("formMain", "btnPp");
@@ -100,6 +121,7 @@ namespace PrinoRixTests
 			ui.Click("formPP", "btnSetInfo");
 			ui.Click("formPP", "btnQuit");
 			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
+			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd(.|\n)*ppbody   = 1111");    // the demo's S7F5 handler answers a test body
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
@@ -146,6 +168,7 @@ namespace PrinoRixTests
 			Alloc("btnPrj", "formPRJ", "PRJ_H2");
 			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
 				"S16F11", "S16F15", "S16F5", "S16F17", "S16F19", "S16F21");
+			Repeat("btnPrj", "formPRJ", null, "S16F11");
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
 			Alloc("btnFpp", "formFPP", "FPP_H2");
