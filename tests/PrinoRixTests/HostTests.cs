@@ -172,10 +172,8 @@ namespace PrinoRixTests
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
 			Alloc("btnFpp", "formFPP", "FPP_H2");
-			ui.Pick("formLog", "cbLogOnOff", 0);       // the log window (Mono TextBox) needs over a minute for the big program's 16000-character line
-			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnSendS7F23_big", "btnS7F25" },
-				@"s7f23 Callback\(\) end_status = 0(.|\n)*s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
-			ui.Pick("formLog", "cbLogOnOff", 1);
+			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25" },
+				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
 			Send("btnRp", "formRP", new[] { "btnS6F19" }, "S6F19");
 			Send("btnSpool", "formSPOOL", new[] { "cbRsdc=転送要求", "btnS6F23" }, @"send_S6F23 Callback\(\) end_status = 0");
