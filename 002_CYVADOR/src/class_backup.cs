@@ -1078,7 +1078,6 @@ namespace CYVADOR
             {
                 UInt32 id = EngAPI.M_EC.vid_list[i];
                 TV_INFO info = EngAPI.M_EC.get_TV_INFO(id);
-                if (info == null) continue;   // a deleted id leaves its slot in vid_list
                 ret = backup_V.do_backup_v(ref smsg, info);
                 if (ret < 0) break;
             }
@@ -1119,7 +1118,6 @@ namespace CYVADOR
             {
                 UInt32 id = EngAPI.M_SV.vid_list[i];
                 TV_INFO info = EngAPI.M_SV.get_TV_INFO(id);
-                if (info == null) continue;   // a deleted id leaves its slot in vid_list
                 ret = backup_V.do_backup_v(ref smsg, info);
                 if (ret < 0) break;
             }
@@ -1159,7 +1157,6 @@ namespace CYVADOR
             {
                 UInt32 id = EngAPI.M_DV.vid_list[i];
                 TV_INFO info = EngAPI.M_DV.get_TV_INFO(id);
-                if (info == null) continue;   // a deleted id leaves its slot in vid_list
                 ret = backup_V.do_backup_v(ref smsg, info);
                 if (ret < 0) break;
             }
