@@ -1719,6 +1719,7 @@ namespace CYVADOR
         /// </summary>
         public static int add_V_Linklist(uint vid, uint link_id)
         {
+            int ret = -1;
             int categ = get_v_categ(vid);
             if (categ < 0) return -1;
 
@@ -1727,18 +1728,18 @@ namespace CYVADOR
             switch (categ)
             {
                 case 0:
-                    EngAPI.M_EC.add_V_Linklist(vid, link_id);
+                    ret = EngAPI.M_EC.add_V_Linklist(vid, link_id);
                     break;
                 case 1:
-                    EngAPI.M_SV.add_V_Linklist(vid, link_id);
+                    ret = EngAPI.M_SV.add_V_Linklist(vid, link_id);
                     break;
                 case 2:
-                    EngAPI.M_DV.add_V_Linklist(vid, link_id);
+                    ret = EngAPI.M_DV.add_V_Linklist(vid, link_id);
                     break;
             }
 
             rls_mutex();
-            return -1;
+            return ret;
         }
 
         /// <summary>
@@ -1746,6 +1747,7 @@ namespace CYVADOR
         /// </summary>
         public static int set_V_Linklist(uint vid, uint link_id, int pos)
         {
+            int ret = -1;
             int categ = get_v_categ(vid);
             if (categ < 0) return -1;
 
@@ -1754,18 +1756,18 @@ namespace CYVADOR
             switch (categ)
             {
                 case 0:
-                    EngAPI.M_EC.set_V_Linklist(vid, link_id, pos);
+                    ret = EngAPI.M_EC.set_V_Linklist(vid, link_id, pos);
                     break;
                 case 1:
-                    EngAPI.M_SV.set_V_Linklist(vid, link_id, pos);
+                    ret = EngAPI.M_SV.set_V_Linklist(vid, link_id, pos);
                     break;
                 case 2:
-                    EngAPI.M_DV.set_V_Linklist(vid, link_id, pos);
+                    ret = EngAPI.M_DV.set_V_Linklist(vid, link_id, pos);
                     break;
             }
 
             rls_mutex();
-            return -1;
+            return ret;
         }
 
 
@@ -1774,6 +1776,7 @@ namespace CYVADOR
         /// </summary>
         public static int set_V_Linklist_all(uint vid, uint[] link_id_list, int size)
         {
+            int ret = -1;
             int categ = get_v_categ(vid);
             if (categ < 0) return -1;
 
@@ -1782,18 +1785,18 @@ namespace CYVADOR
             switch (categ)
             {
                 case 0:
-                    EngAPI.M_EC.set_V_Linklist_all(vid, link_id_list, size);
+                    ret = EngAPI.M_EC.set_V_Linklist_all(vid, link_id_list, size);
                     break;
                 case 1:
-                    EngAPI.M_SV.set_V_Linklist_all(vid, link_id_list, size);
+                    ret = EngAPI.M_SV.set_V_Linklist_all(vid, link_id_list, size);
                     break;
                 case 2:
-                    EngAPI.M_DV.set_V_Linklist_all(vid, link_id_list, size);
+                    ret = EngAPI.M_DV.set_V_Linklist_all(vid, link_id_list, size);
                     break;
             }
 
             rls_mutex();
-            return -1;
+            return ret;
         }
 
         /// <summary>

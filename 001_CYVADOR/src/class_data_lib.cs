@@ -625,20 +625,21 @@ namespace CYVADOR
             {
                 return 0;
             }
-            int fsize = HSMS_LIB.get_data_fmt_size(fmt) * new_size;
+            int dsize = HSMS_LIB.get_data_fmt_size(fmt);
+            int fsize = dsize * new_size;
 
-            IntPtr tmp_valptr = DSH_Malloc.AllocMem(fsize, 1011);
-            // The element counts here are passed to copy_memory as byte counts.
+            // 追加分の要素は0クリア
+            IntPtr tmp_valptr = DSH_Malloc.CAllocMem(fsize, 1011);
             if (new_size < curr_size)
             {
-                //  1 BYTE領域のコピー
-                copy_memory(tmp_valptr, valptr, new_size);
+                //  new_size 要素分のコピー
+                copy_memory(tmp_valptr, valptr, fsize);
                 DSH_Malloc.FreeMemory(valptr);
                 valptr = tmp_valptr;
             }
             else
             {   //  データ完全コピー
-                copy_memory(tmp_valptr, valptr, curr_size);
+                copy_memory(tmp_valptr, valptr, dsize * curr_size);
                 DSH_Malloc.FreeMemory(valptr);
                 valptr = tmp_valptr;
             }
