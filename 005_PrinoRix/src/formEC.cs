@@ -1286,7 +1286,11 @@ namespace PrinoRix
 			Marshal.Copy(int4_list, 0, v_val, new_asize);
 			int ret_code = ec_class.set_value(v_val);
 			if (ret_code < 0) {OutLog("  !! set error");}
-			else {OutLog("  set OK");}
+			else
+			{
+				EngAPI.M_EC.set_value(idx, v_val);
+				OutLog("  set OK");
+			}
 
 			Marshal.FreeCoTaskMem(v_val);
 		}
@@ -1297,8 +1301,8 @@ namespace PrinoRix
 		{
 			int asize = ec_class.asize;
 
-			// Formats 0 and 16 are treated as L and A and are skipped. Other formats only report
-			// an empty value pointer.
+			// Formats 0 and 16 are treated as L and A and are skipped. Other formats log every
+			// element, or report an empty value pointer.
 			if (ec_class.format == 0 || ec_class.format == 16)		// L, A
 			{
 				OutLog("!! this variable : L or A , no operation");
@@ -1307,6 +1311,16 @@ namespace PrinoRix
 			{
 				if (ec_class.value == IntPtr.Zero)
 				{OutLog(" !! no data");}
+				else
+				{
+					int		fsize = HSMS_LIB.get_data_fmt_size(ec_class.format);
+					String	str_val = "";
+					for (int i = 0; i < asize; i++)
+					{
+						str_val += class_dsh_lib.ptr_to_string_by_format(ec_class.value + fsize * i, ec_class.format) + ", ";
+					}
+					OutLog("    value = " + str_val);
+				}
 			}
 		}
 
@@ -1319,7 +1333,7 @@ namespace PrinoRix
 			uint	idx;
 			idx = get_idx();
 
-			int	i = EngAPI.M_EC.resize_V_Linklist(idx, new_asize);
+			int	i = EngAPI.M_EC.resize_V_array(idx, new_asize);
 			if (i < 0)
 			{
 				OutLog("!! ec_class.resize_array() error");

@@ -446,7 +446,12 @@ namespace PrinoRix
             if (sv_class.value == IntPtr.Zero)
             {
                 OutLog(" !! no data");
+                return;
             }
+            int fsize = HSMS_LIB.get_data_fmt_size(sv_class.format);
+            string s = "";
+            for (int i = 0; i < sv_class.asize; i++) s += class_dsh_lib.ptr_to_string_by_format(sv_class.value + fsize * i, sv_class.format) + ", ";
+            OutLog("    value = " + s);
         }
 
         const int MAX_ARRAY_SIZE = 256;     // array max size
@@ -458,13 +463,17 @@ namespace PrinoRix
         {
             // Test data i + 5: int4_list[0] = 5 and int4_list[255] = 260.
             for (int i = 0; i < MAX_ARRAY_SIZE; i++) int4_list[i] = i + 5;
-            get_idx();
+            uint idx_sts = get_idx();
             if (sv_class.valid == false) return;
 
             IntPtr ptr = Marshal.AllocCoTaskMem(new_asize * 4);
             Marshal.Copy(int4_list, 0, ptr, new_asize);
             if (sv_class.set_value(ptr) < 0) OutLog("  !! set error");
-            else OutLog("  set OK");
+            else
+            {
+                EngAPI.M_SV.set_value(idx_sts, ptr);
+                OutLog("  set OK");
+            }
             Marshal.FreeCoTaskMem(ptr);
         }
 

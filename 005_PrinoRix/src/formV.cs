@@ -399,7 +399,11 @@ namespace PrinoRix
 
 
             if (retc < 0) OutLog("  !! set error");
-            else OutLog("  set OK");
+            else
+            {
+                class_V.set_value(id, val_ptr);
+                OutLog("  set OK");
+            }
 
             Marshal.FreeCoTaskMem(val_ptr);
 
@@ -422,6 +426,16 @@ namespace PrinoRix
             {
                 OutLog(" !! no data");
             }
+            else
+            {
+                int fsize = HSMS_LIB.get_data_fmt_size(v_class.format);
+                string str = "";
+                for (int i = 0; i < kosuu; i++)
+                {
+                    str += class_dsh_lib.ptr_to_string_by_format(v_class.value + fsize * i, v_class.format) + ", ";
+                }
+                OutLog("    value = " + str);
+            }
 
         }
 
@@ -434,7 +448,7 @@ namespace PrinoRix
             new_asize = 100;            // hard coding
             uint id = get_idx();
 
-            int retc = class_V.resize_V_Linklist(id, new_asize);
+            int retc = class_V.resize_V_array(id, new_asize);
             if (retc < 0)
             {
                 OutLog("!! ec_class.resize_array() error");

@@ -541,6 +541,7 @@ Partial Public Class formEC
         If (ec_class.set_value(pt) < 0) Then      '変数保存にset_value()必要 r_p
             OutLog("  !! set error")
         Else
+            EngAPI.M_EC.set_value(ecid, pt)
             OutLog("  set OK")
         End If
         Marshal.FreeCoTaskMem(pt)
@@ -559,6 +560,12 @@ Partial Public Class formEC
             OutLog(" !! no data")
             Exit Sub
         End If
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(ec_class.format)
+        Dim str As String = ""
+        For i As Integer = 0 To asz - 1
+            str = str + class_dsh_lib.ptr_to_string_by_format(ec_class.value + fsize * i, ec_class.format) + ", "
+        Next
+        OutLog("    value = " + str)
     End Sub
 
     '配列ｻｲｽﾞ = 100 変更
@@ -568,7 +575,7 @@ Partial Public Class formEC
         Dim ecid As UInteger
         Dim ei As Integer
         ecid = get_idx()
-        ei = EngAPI.M_EC.resize_V_Linklist(ecid, new_asize)
+        ei = EngAPI.M_EC.resize_V_array(ecid, new_asize)
         If ei < 0 Then
             OutLog("!! ec_class.resize_array() error")
         End If

@@ -506,6 +506,7 @@ Public Class formSV
         If (sv_class.set_value(ptr) < 0) Then
             Me.OutLog("  !! set error")
         Else
+            EngAPI.M_SV.set_value(idx_sts, ptr)
             Me.OutLog("  set OK")
         End If
 
@@ -526,6 +527,13 @@ Public Class formSV
             Me.OutLog(" !! no data")
             Return
         End If
+
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(sv_class.format)
+        Dim s As String = ""
+        For i As Integer = 0 To (size - 1)
+            s = s & class_dsh_lib.ptr_to_string_by_format(sv_class.value + fsize * i, sv_class.format) & ", "
+        Next
+        Me.OutLog("    value = " & s)
 
     End Sub
 

@@ -318,6 +318,7 @@ Public Partial Class formV
         If retc < 0 Then
             OutLog("  !! set error")
         Else
+            class_V.set_value(id, val_ptr)
             OutLog("  set OK")
         End If
         Marshal.FreeCoTaskMem(val_ptr)
@@ -331,6 +332,13 @@ Public Partial Class formV
             OutLog("!! this variable : L or A , no operation")
         ElseIf v_class.value = IntPtr.Zero Then
             OutLog(" !! no data")
+        Else
+            Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(v_class.format)
+            Dim str As String = ""
+            For i As Integer = 0 To kosuu - 1
+                str &= class_dsh_lib.ptr_to_string_by_format(v_class.value + fsize * i, v_class.format) & ", "
+            Next
+            OutLog("    value = " & str)
         End If
     End Sub
     
@@ -338,7 +346,7 @@ Public Partial Class formV
         ' Both resize buttons also set the element count used later by the array-set button.
         new_asize = 100 ' hard coding
         Dim id As UInteger = get_idx()
-        Dim retc As Integer = class_V.resize_V_Linklist(id, new_asize)
+        Dim retc As Integer = class_V.resize_V_array(id, new_asize)
         If retc < 0 Then
             OutLog("!! ec_class.resize_array() error")
         End If
