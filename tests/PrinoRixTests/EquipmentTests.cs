@@ -91,6 +91,43 @@ namespace PrinoRixTests
 			}
 		}
 	
+		[Fact]
+		public void ArraysAndLists()               // J14 J15 J17: array and list buttons, read back from the engine
+		{
+			foreach (var f in new[] { "Ec:formEC:PTNOM:513", "Sv:formSV:SV_LoadportID:8200", "V:formV:LCNOM:512" })
+			{
+				var p = f.Split(':');
+				int m = ui.Mark();
+				Open("btn" + p[0], p[1]);
+				var cb = (ComboBox)ui.Find(p[1], "cbId");
+				ui.On(() => cb.SelectedIndex = cb.Items.IndexOf(p[2]));
+				ui.Type(p[1], "txtVal", "7");
+				foreach (var b in new[] { "btnSetVal", "btnChangeSize", "btnGetArrayVal", "btnSetArrayVal", "btnGetArrayVal" }) ui.Click(p[1], b);
+				Assert.True(ui.WaitLog(@"value = 7(, 0){99}, [\s\S]*set OK[\s\S]*value = 5, 6, (\d+, ){97}104, ", m), p[1]);
+				CYVADOR.class_V.resize_V_array(uint.Parse(p[3]), 1);
+				if (p[0] != "Ec")                  // the list SV: resized to 8, set one by one, then all 3 at once
+				{
+					ui.On(() => cb.SelectedIndex = cb.Items.IndexOf("SV_LinkList"));
+					ui.Click(p[1], "btnVidListSize");
+					ui.Click(p[1], "btnSetListOne");
+					string one = Links();
+					ui.Type(p[1], "txtVidCount", "3");
+					ui.Click(p[1], "btnSetListAll");
+					Assert.True(ui.WaitLog(@"resize_L_VidList\(\) OK[\s\S]*set_L_VidList\(\) OK[\s\S]*set_(L_VidList|V_Linklist_all)\(\) OK", m), p[1]);
+					var ids = Enumerable.Range(0, 8).Select(i => 20000 + (p[0] == "Sv" ? i : 7 - i));
+					Assert.Equal("8:" + string.Join(",", ids) + " 3:" + string.Join(",", ids.Take(3)), one + " " + Links());
+				}
+				Quit("btn" + p[0], p[1]);
+			}
+		}
+
+		static string Links()
+		{
+			var v = new CYVADOR.TV_INFO();
+			CYVADOR.class_V.get(8254, ref v);
+			return v.link_v_size + ":" + string.Join(",", v.link_vid_list.Take(v.link_v_count));
+		}
+
 		// The table view of form: refreshed, its timer on (saved at close), the CE table exported as HTML (J19).
 		void Table(string form, string kind)
 		{

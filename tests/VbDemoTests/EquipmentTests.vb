@@ -115,6 +115,41 @@ Public Class EquipmentTests
         Assert.True(Ui.Wait(Function() ui.Log().Length < mark, 10))
     End Sub
 
+    <Fact>
+    Public Sub ArraysAndLists()               ' J14 J15 J17: array and list buttons, read back from the engine
+        For Each f As String In {"Ec:formEC:PTNOM:513", "Sv:formSV:SV_LoadportID:8200", "V:formV:LCNOM:512"}
+            Dim p As String() = f.Split(":"c)
+            Dim mark As Integer = ui.Log().Length
+            ui.Click("formMain", "btn" & p(0))
+            Dim cb As ComboBox = Application.OpenForms(p(1)).Controls.Find("cbId", True)(0)
+            cb.Invoke(Sub() cb.SelectedIndex = cb.Items.IndexOf(p(2)))
+            ui.Type(p(1), "txtVal", "7")
+            For Each b As String In {"btnSetVal", "btnChangeSize", "btnGetArrayVal", "btnSetArrayVal", "btnGetArrayVal"}
+                ui.Click(p(1), b)
+            Next
+            Assert.True(ui.WaitLog("value = 7(, 0){99}, [\s\S]*set OK[\s\S]*value = 5, 6, (\d+, ){97}104, ", 10, mark), p(1))
+            CYVADOR.class_V.resize_V_array(UInteger.Parse(p(3)), 1)
+            If p(0) <> "Ec" Then            ' the list SV: resized to 8, set one by one, then 3 at once
+                cb.Invoke(Sub() cb.SelectedIndex = cb.Items.IndexOf("SV_LinkList"))
+                ui.Click(p(1), "btnVidListSize")
+                ui.Click(p(1), "btnSetListOne")
+                Dim one As String = Links()
+                ui.Type(p(1), "txtVidCount", "3")
+                ui.Click(p(1), "btnSetListAll")
+                Assert.True(ui.WaitLog("resize_L_VidList\(\) OK[\s\S]*set_L_VidList\(\) OK[\s\S]*set_(L_VidList|V_Linklist_all)\(\) OK", 10, mark), p(1))
+                Dim ids = Enumerable.Range(0, 8).Select(Function(i) 20000 + If(p(0) = "Sv", i, 7 - i))
+                Assert.Equal("8:" & String.Join(",", ids) & " 3:" & String.Join(",", ids.Take(3)), one & " " & Links())
+            End If
+            ui.Click(p(1), "btnQuit")
+        Next
+    End Sub
+
+    Private Shared Function Links() As String
+        Dim v As New CYVADOR.TV_INFO()
+        CYVADOR.class_V.get(8254, v)
+        Return v.link_v_size & ":" & String.Join(",", v.link_vid_list.Take(v.link_v_count))
+    End Function
+
     ' Opens form from formMain, clicks btn and closes it again; pattern shows in the log.
     Private Sub Shows(ByVal main_btn As String, ByVal form As String, ByVal btn As String, ByVal pattern As String)
         Dim mark As Integer = ui.Log().Length
