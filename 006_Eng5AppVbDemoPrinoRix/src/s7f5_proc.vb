@@ -26,8 +26,7 @@ Class s7f5_proc
 
         ' The decode writes the requested PPID straight into sv_pp.ppid.
         ret = class_S7F5.DecodeS7F5(smsg, sv_pp.ppid)
-        ' An object created with New is never Nothing, so only ret decides which branch runs.
-        Dim pp_info As New TPP_INFO(sv_pp.ppid)
+        Dim pp_info As TPP_INFO = EngAPI.M_PP.get_TPP_INFO(sv_pp.ppid)
         If ret = 0 AndAlso Not pp_info Is Nothing Then
             '
             sv_pp.ppbody = pp_info.ppbody
@@ -43,8 +42,13 @@ Class s7f5_proc
 
         ' s7f6 の ack msg set
         Dim rmsg As New DSHMSG()       ' response msg
-        ' On failure, S7F6 still carries the requested PPID, but with an empty body.
-        class_S7F5.EncodeS7F6(rmsg, sv_pp)
+        ' On failure, S7F6 is a zero-length list (request denied).
+        If ret = 0 AndAlso Not pp_info Is Nothing Then
+            class_S7F5.EncodeS7F6(rmsg, sv_pp)
+        Else
+            HSMS_LIB.setup_DSHMSG(rmsg, 7, 6, 0, 64)
+            HSMS.D_PutITEM_L(rmsg, 0)
+        End If
 
         ' s7f6 を ack
         EngAPI.SendResponse(rmsg, trid)

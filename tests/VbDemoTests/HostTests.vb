@@ -137,6 +137,17 @@ Public Class HostTests
         ui.Click("formPP", "btnQuit")
         Dim mark As Integer = Use("btnPp", "formPP", "btnSetInfo", "btnSendS7F1", "btnSendS7F3", "btnSendS7F5", "btnReset", "btnAdd", "btnSendS7F17", "btnSendS7F19", "btnQuit")
         Logged(mark, "S7F1 send_wait\(\) ei = 0", "S7F3 send_wait\(\) ei = 0", "S7F5 send_wait\(\) ei = 0\s+\S+ \S+ ----- PP Information", "S7F17 send_wait\(\) ei = 0", "S7F19 send_wait\(\) ei = 0")
+        ' J32: a program the equipment lacks is refused, and the host keeps its own body
+        ui.Click("formMain", "btnPp")
+        ui.Click("formPP", "btnAlloc")
+        ui.Answer("PP_HOST_ONLY")
+        ui.Type("formPP", "txtPpbody", "BODY_H9")
+        mark = ui.Log().Length
+        For Each b As String In {"btnSetInfo", "btnSendS7F5", "btnGetInfo", "btnQuit"}
+            ui.Click("formPP", b)
+        Next
+        Logged(mark, "S7F5 send_wait\(\) ei = -1[\s\S]+PP get\(\) ei = 0\s+\S+ \S+ ----- PP Information -----\s+\S+ \S+\s+ppid   = PP_HOST_ONLY\s+\S+ \S+\s+ppbody = BODY_H9")
+        Assert.True(d.Remote.WaitLog("ppid not exists"))
     End Sub
 
     <Fact>
