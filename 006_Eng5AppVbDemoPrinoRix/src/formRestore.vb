@@ -43,76 +43,76 @@ Public Class formRestore
     End Sub
 
     Private Sub display_flag()
-        If (ckbEC.Checked = True) Then
-            option_info.EC_flag = 1
+        If (option_info.EC_flag = 1) Then
+            ckbEC.Checked = True
         Else
-            option_info.EC_flag = 0
+            ckbEC.Checked = False
         End If
 
-        If (ckbSV.Checked = True) Then
-            option_info.SV_flag = 1
+        If (option_info.SV_flag = 1) Then
+            ckbSV.Checked = True
         Else
-            option_info.SV_flag = 0
+            ckbSV.Checked = False
         End If
 
-        If (ckbDV.Checked = True) Then
-            option_info.DV_flag = 1
+        If (option_info.DV_flag = 1) Then
+            ckbDV.Checked = True
         Else
-            option_info.DV_flag = 0
+            ckbDV.Checked = False
         End If
 
-        If (ckbRP.Checked = True) Then
-            option_info.RP_flag = 1
+        If (option_info.RP_flag = 1) Then
+            ckbRP.Checked = True
         Else
-            option_info.RP_flag = 0
+            ckbRP.Checked = False
         End If
 
-        If (ckbCE.Checked = True) Then
-            option_info.CE_flag = 1
+        If (option_info.CE_flag = 1) Then
+            ckbCE.Checked = True
         Else
-            option_info.CE_flag = 0
+            ckbCE.Checked = False
         End If
 
-        If (ckbPP.Checked = True) Then
-            option_info.PP_flag = 1
+        If (option_info.PP_flag = 1) Then
+            ckbPP.Checked = True
         Else
-            option_info.PP_flag = 0
+            ckbPP.Checked = False
         End If
 
-        If (ckbFPP.Checked = True) Then
-            option_info.FPP_flag = 1
+        If (option_info.FPP_flag = 1) Then
+            ckbFPP.Checked = True
         Else
-            option_info.FPP_flag = 0
+            ckbFPP.Checked = False
         End If
 
-        If (ckbRCP.Checked = True) Then
-            option_info.RCP_flag = 1
+        If (option_info.RCP_flag = 1) Then
+            ckbRCP.Checked = True
         Else
-            option_info.RCP_flag = 0
+            ckbRCP.Checked = False
         End If
 
-        If (ckbPRJ.Checked = True) Then
-            option_info.PRJ_flag = 1
+        If (option_info.PRJ_flag = 1) Then
+            ckbPRJ.Checked = True
         Else
-            option_info.PRJ_flag = 0
+            ckbPRJ.Checked = False
         End If
 
-        If (ckbCJ.Checked = True) Then
-            option_info.CJ_flag = 1
+        If (option_info.CJ_flag = 1) Then
+            ckbCJ.Checked = True
         Else
-            option_info.CJ_flag = 0
+            ckbCJ.Checked = False
         End If
 
-        If (ckbCAR.Checked = True) Then
-            option_info.CAR_flag = 1
+        If (option_info.CAR_flag = 1) Then
+            ckbCAR.Checked = True
         Else
-            option_info.CAR_flag = 0
+            ckbCAR.Checked = False
         End If
 
-        If (ckbSUBST.Checked = True) Then
-            option_info.SUBST_flag = 1
+        If (option_info.SUBST_flag = 1) Then
+            ckbSUBST.Checked = True
         Else
-            option_info.SUBST_flag = 0
+            ckbSUBST.Checked = False
         End If
     End Sub
 
