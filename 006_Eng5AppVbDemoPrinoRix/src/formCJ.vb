@@ -498,6 +498,10 @@ Public Partial Class formCJ
                 If ei = 0 Then
                     disp_cj_info.disp_TOBJ_S14_ERR_INFO(10, errinfo9)
                     errinfo9.Dispose()
+                    If cont_flag = 1 Then
+                        send_count += 1
+                        WinAPI.SendMessage(h_this, WM_s14f9_count, 0, 0)
+                    End If
                 End If
                 btnS14F9.Enabled = True
             End If
@@ -684,8 +688,8 @@ Public Partial Class formCJ
                         Return
                     End If
                     ready_flag = 0
-                    btnS14F9_Click(sender, e)
                     timer1.Enabled = False
+                    btnS14F9_Click(sender, e)
                 Catch ex As Exception
                     DshLog.log("ERROR-timer_1_tick !!!!!")
                     Throw ex

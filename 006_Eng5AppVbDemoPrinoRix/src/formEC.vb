@@ -276,6 +276,7 @@ Partial Public Class formEC
                 disp_v_info.disp_TV_VALUE_LIST("----- EC value list -----", rsp_info213)
                 rsp_info213.Dispose()
             End If
+            go_flag = 0
         End If
     End Sub
 

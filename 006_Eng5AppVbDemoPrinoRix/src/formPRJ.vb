@@ -544,6 +544,7 @@ Partial Public Class formPRJ
         Else
             ret = send_class.SendS16F11_wait(obj_info, erinfo11)
             OutLog("  S16F11 send_wait() ei = " + ret.ToString())
+            go_flag = 0
             If ret = 0 Then
                 disp_prj_info.disp_TPRJ_ERR_INFO(12, erinfo11)
             End If
@@ -551,8 +552,8 @@ Partial Public Class formPRJ
     End Sub
 
     ''' <summary>
-    ''' This is the repeat-send gate: the timer sets it to 1 before each S16F11, and only
-    ''' callback_S16F11 sets it back to 0.
+    ''' This is the repeat-send gate: the timer sets it to 1 before each S16F11, and
+    ''' callback_S16F11 (or the waiting send) sets it back to 0.
     ''' </summary>
     Private Shared go_flag As Integer = 0
     Private Shared Function callback_S16F11(ByVal end_status As Integer, ByVal errinfo As TPRJ_ERR_INFO, ByVal upara As UInteger) As Integer

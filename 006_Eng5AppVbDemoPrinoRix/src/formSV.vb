@@ -297,7 +297,10 @@ Public Class formSV
             If (sts = 0) Then
                 disp_v_info.disp_TV_VALUE_LIST("----- SV value list -----", Me.rsp_info103)
                 Me.rsp_info103.Dispose()
-
+                If (cont_flag = 1) Then
+                    send_count = send_count + 1
+                    WinAPI.SendMessage(h_this, WM_s1fx_count, 0, 0)
+                End If
             End If
         End If
     End Sub
@@ -348,6 +351,10 @@ Public Class formSV
             If (sts = 0) Then
                 disp_v_info.disp_TSV_NAME_LIST(v_list)
                 v_list.Dispose()
+                If (cont_flag = 1) Then
+                    send_count = send_count + 1
+                    WinAPI.SendMessage(h_this, WM_s1fx_count, 0, 0)
+                End If
             End If
         End If
     End Sub

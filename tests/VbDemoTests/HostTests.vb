@@ -89,16 +89,25 @@ Public Class HostTests
         Next
     End Sub
 
+    ' A repeat started after mark sends msg again once its answer is in (wait mode); stop ends it.
+    Private Sub Repeats(ByVal mark As Integer, ByVal form As String, ByVal [stop] As String, ByVal msg As String)
+        Assert.True(ui.WaitLog("(" & msg & " send_wait\(\) ei = 0[\s\S]+){2}", 30, mark), msg)
+        ui.Click(form, [stop])
+        ui.Click(form, "btnQuit")
+    End Sub
+
     <Fact>
     Public Sub EquipmentConstantsAreRequestedAndSet()
         Dim mark As Integer = Use("btnEc", "formEC", "btnReset", "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29", "btnQuit")
         Logged(mark, "S2F13 send_wait\(\) ei = 0", "S2F15 send_wait\(\) ei = 0", "S2F29 send_wait\(\) ei = 0")
+        Repeats(Use("btnEc", "formEC", "btnAdd", "btnEnable"), "formEC", "btnDisable", "S2F13")
     End Sub
 
     <Fact>
     Public Sub StatusVariablesAreRequested()
         Dim mark As Integer = Use("btnSv", "formSV", "btnReset", "btnAdd", "btnS1f3", "btnS1F11", "btnQuit")
         Logged(mark, "S1F3 send_wait\(\) ei = 0", "S1F11 send_wait\(\) ei = 0")
+        Repeats(Use("btnSv", "formSV", "btnAdd", "btnCont"), "formSV", "btnCont", "S1F3")
     End Sub
 
     <Fact>
@@ -190,6 +199,7 @@ Public Class HostTests
         Dim mark As Integer = Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F17", "btnS16F19", "btnS16F21", "btnS16F5", "btnQuit")
         Logged(mark, "S16F11 send_wait\(\) ei = 0\s+\S+ \S+ ----- TPRJ_ERR_INFO Class - S16F12 -----\s+\S+ \S+\s+acka      = true",
                "S16F15 send_wait\(\) ei = 0", "S16F17 send_wait\(\) ei = 0", "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
+        Repeats(Use("btnPrj", "formPRJ", "btnEnable"), "formPRJ", "btnDisable", "S16F11")
     End Sub
 
     <Fact>
@@ -201,6 +211,7 @@ Public Class HostTests
         ui.Click("formCJ", "btnS14F11")
         ui.Click("formCJ", "btnQuit")
         Logged(mark, "S14F11 send_wait\(\) ei = 0")
+        Repeats(Use("btnCj", "formCJ", "btnCont"), "formCJ", "btnCont", "S14F9")
     End Sub
 
     <Fact>
