@@ -569,6 +569,9 @@ Partial Public Class formCE
                 next_ce_name = name_list(Me.cbId.SelectedIndex)
             Case 3005
                 Me.txtS6F11Count.Text = s6f11_count.ToString()
+            Case 3009       ' the table form closed (formDgv)
+                Me.btnShowDgv.Enabled = True
+                f_dgv = Nothing
         End Select
 
         MyBase.WndProc(m)

@@ -250,7 +250,7 @@ Partial Public Class formDgv
         DshDgvHtml.ShowHtml(fname)
 
     End Sub
-    Dim html_name() As String
+    Dim html_name() As String = {"EC", "SV", "DVVAL", "V", "CE", "Report", "Alarm"}
     Dim SV() As String
     Dim DVVAL() As String
     Dim V() As String

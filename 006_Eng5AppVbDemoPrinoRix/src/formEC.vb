@@ -464,6 +464,9 @@ Partial Public Class formEC
                         btnS2F29.Enabled = ok_flag
                 End Select
                 Me.txtCount.Text = t_count.ToString
+            Case 3009       ' the table form closed (formDgv)
+                Me.btnShowDgv.Enabled = True
+                f_dgv = Nothing
         End Select
 
         MyBase.WndProc(m)
@@ -500,7 +503,7 @@ Partial Public Class formEC
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
         f_dgv.set_XDGV(0)
-        ' The button stays disabled until a WM_btn message re-enables it.
+        ' The button stays disabled until message 3009 (or a WM_btn message) re-enables it.
         Me.btnShowDgv.Enabled = False
 
         f_dgv.Show()

@@ -147,5 +147,17 @@ Public Class EquipmentTests
         Assert.True(ui.Enabled("formSV", "btnShowDgv"))
         Assert.Equal("ON", File.ReadAllLines(Path.Combine(ui.Dir, "timer_sv.txt"))(0))
         ui.Click("formSV", "btnQuit")
+        ' so do the EC and CE table views; the CE table is exported as HTML
+        Dim html As String = Path.Combine(ui.Dir, "CE_info.html")
+        For Each f As String In {"btnEc formEC", "btnCe formCE"}
+            Dim c() As String = f.Split(" "c)
+            ui.Click("formMain", c(0))
+            ui.Click(c(1), "btnShowDgv")
+            If c(1) = "formCE" Then ui.Menu("formDgv", "menuHtml") : ui.SaveAs(html)
+            ui.Menu("formDgv", "menuExit")
+            Assert.True(ui.Enabled(c(1), "btnShowDgv"), c(1))
+            ui.Click(c(1), "btnQuit")
+        Next
+        Assert.Contains("<td>", Ui.ReadFile(html))
     End Sub
 End Class

@@ -80,11 +80,41 @@ Public Class Ui
         If errors <> "" Then Throw New InvalidOperationException(errors)
     End Sub
 
-    ' Clicks an item of a window's menu bar.
+    ' Clicks an item of a window's menu bar; returns once it has run, or while the dialog it opened waits.
     Public Sub Menu(ByVal form As String, ByVal item As String)
         Dim f As Control = Find(form, "")
         Dim bar As List(Of ToolStripMenuItem) = main.Invoke(Function() f.Controls.OfType(Of MenuStrip)().First().Items.OfType(Of ToolStripMenuItem)().ToList())
-        main.Invoke(Sub() bar.Concat(bar.SelectMany(Function(x) x.DropDownItems.OfType(Of ToolStripMenuItem)())).First(Function(x) x.Name = item).PerformClick())
+        Interlocked.Increment(busy)
+        main.BeginInvoke(Sub()
+                             Try
+                                 bar.Concat(bar.SelectMany(Function(x) x.DropDownItems.OfType(Of ToolStripMenuItem)())).First(Function(x) x.Name = item).PerformClick()
+                             Finally
+                                 Interlocked.Decrement(busy)
+                             End Try
+                         End Sub)
+        Wait(Function() busy = 0 OrElse Dialog() IsNot Nothing, 60)
+        If errors <> "" Then Throw New InvalidOperationException(errors)
+    End Sub
+
+    Private Function Dialog() As Form
+        Return main.Invoke(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Modal))
+    End Function
+
+    ' Answers the file dialog a menu opened with file, and returns once the menu has run to its end.
+    Public Sub SaveAs(ByVal file As String)
+        If Not Wait(Function() Dialog() IsNot Nothing, 10) Then Throw New InvalidOperationException("no dialog " & errors)
+        main.Invoke(Sub()
+                        Dim all As New List(Of Control) From {Dialog()}
+                        Dim i As Integer = 0
+                        While i < all.Count
+                            all.AddRange(all(i).Controls.Cast(Of Control)())
+                            i += 1
+                        End While
+                        all.OfType(Of ComboBox)().First(Function(c) c.Text.EndsWith(".html")).Text = file
+                        CType(CType(all(0), Form).AcceptButton, Button).PerformClick()
+                    End Sub)
+        Wait(Function() busy = 0, 60)
+        If errors <> "" Then Throw New InvalidOperationException(errors)
     End Sub
 
     Public Sub Pick(ByVal form As String, ByVal ctrl As String, ByVal index As Integer)
