@@ -194,6 +194,9 @@ Public Partial Class formAL
             Dim ackc5 As Integer = 0
             ei = s5f3_class.SendS5F3_wait(s5f3_info, ackc5)
             OutLog("  s5f3 send_wait() ei = " & ei.ToString())
+            If ei = 0 Then
+                OutLog("     ackc5 = " & ackc5.ToString())
+            End If
         End If
     End Sub
     

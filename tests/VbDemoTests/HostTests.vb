@@ -293,6 +293,7 @@ Public Class HostTests
         Next
         Use("btnAl", "formAL", "btnS5F3", "btnQuit")
         Logged(mark, "send_S2F43 Callback\(\) end_status = 0", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
+        Logged(mark, "s5f3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc5 = \d")
         Assert.True(d.Remote.WaitLog("S2F43 Reset Stream"))
     End Sub
 End Class
