@@ -75,6 +75,7 @@ namespace PrinoRix
             para_count = 0;
             txtCount.Text = para_count.ToString();
             // Ports are 1-based: "Port-1" is index 0 and is sent as 1.
+            port_info.clear();
             port_info.init_set(cbAction.Text, cbPort.SelectedIndex + 1);
             lstPara.Items.Clear();
         }
@@ -207,6 +208,7 @@ namespace PrinoRix
         {
             gpara_count = 0;
             txtGCount.Text = gpara_count.ToString();
+            gport_info.clear();
             gport_info.action = cbGAction.Text;
             gport_info.name = cbGroup.Text;
             lstGPara.Items.Clear();

@@ -110,6 +110,7 @@ Partial Public Class formPort
 		' index is -1 and the port is 0.
 		Dim port As Integer = cbPort.SelectedIndex + 1
 
+		port_info.clear()
 		port_info.init_set(action, port)
            lstPara.Items.Clear()
 	End Sub
@@ -287,6 +288,7 @@ Partial Public Class formPort
 		' Load replaces the designer items, so the name sent is "Group-1" or "Group-2".
 		Dim name As String = cbGroup.Text
 
+		gport_info.clear()
 		gport_info.action = action
 		gport_info.name = name
            lstGPara.Items.Clear()

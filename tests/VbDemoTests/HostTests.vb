@@ -36,13 +36,16 @@ Public Class HostTests
 
     <Fact>
     Public Sub PortActionIsAnsweredWithS3F26()
-        ui.Click("formMain", "btnPort")
-        ui.Click("formPort", "btnSetAll")
-        ui.Click("formPort", "btnSend")
+        ' J49: 全設定 after an added parameter starts the list anew (so does the group's)
+        Dim mark As Integer = Use("btnPort", "formPort", "btnAdd", "btnSetAll", "btnSend")
         Assert.True(ui.WaitLog("S3F25 send_wait\(\) ei = 0"))
         ' the equipment's engine log (..\log of its folder) shows the reply it sent
         Dim eq_log As String = String.Concat(Directory.GetFiles(Path.Combine(d.Root, "log")).Select(AddressOf Ui.ReadFile))
         Assert.Matches("Sent +SECS MSG S3F26", eq_log)
+        For Each b As String In {"btnGAdd", "btnGSetAll", "btnGSend"}
+            ui.Click("formPort", b)
+        Next
+        Logged(mark, "para count = 3\s[\s\S]+S3F25 send_wait[\s\S]+para count = 3\s[\s\S]+S3F23 send_wait")
         ui.Click("formPort", "btnQuit")
     End Sub
 
