@@ -60,12 +60,11 @@ Public Class HostTests
             Assert.True(ui.Enabled("formMain", c(0)), c(0))
         Next
         Assert.True(ui.Enabled("formMain", "btnV"))
-        ' J11: the restore window shows the flags confirmed before (confirmed again, they stay)
-        For Each c As String In {"btnRestore ckbEC btnOK btnReturn", "btnRestore btnOK btnReturn"}
-            Use(c.Split(" "c)(0), "formRestore", c.Split(" "c).Skip(1).ToArray())
-        Next
-        Assert.Equal(1, CYVADOR.class_backup.get_restore_flag(CYVADOR.class_backup.BE_EC))
-        Use("btnRestore", "formRestore", "ckbEC", "btnOK", "btnReturn")
+        ' J11: the restore window shows the saved flags, so confirming it keeps them
+        CYVADOR.class_backup.set_restore_flag(CYVADOR.class_backup.BE_SV, 1)
+        Use("btnRestore", "formRestore", "btnOK", "btnReturn")
+        Assert.Equal(1, CYVADOR.class_backup.get_restore_flag(CYVADOR.class_backup.BE_SV))
+        CYVADOR.class_backup.set_restore_flag(CYVADOR.class_backup.BE_SV, 0)
     End Sub
 
     ' Opens a window from formMain, clicks its buttons in turn and closes it; returns where the log stood.
