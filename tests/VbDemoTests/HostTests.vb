@@ -36,13 +36,16 @@ Public Class HostTests
 
     <Fact>
     Public Sub PortActionIsAnsweredWithS3F26()
-        ui.Click("formMain", "btnPort")
-        ui.Click("formPort", "btnSetAll")
-        ui.Click("formPort", "btnSend")
+        ' J49: 全設定 after an added parameter starts the list anew (so does the group's)
+        Dim mark As Integer = Use("btnPort", "formPort", "btnAdd", "btnSetAll", "btnSend")
         Assert.True(ui.WaitLog("S3F25 send_wait\(\) ei = 0"))
         ' the equipment's engine log (..\log of its folder) shows the reply it sent
         Dim eq_log As String = String.Concat(Directory.GetFiles(Path.Combine(d.Root, "log")).Select(AddressOf Ui.ReadFile))
         Assert.Matches("Sent +SECS MSG S3F26", eq_log)
+        For Each b As String In {"btnGAdd", "btnGSetAll", "btnGSend"}
+            ui.Click("formPort", b)
+        Next
+        Logged(mark, "para count = 3\s[\s\S]+S3F25 send_wait[\s\S]+para count = 3\s[\s\S]+S3F23 send_wait")
         ui.Click("formPort", "btnQuit")
     End Sub
 
@@ -57,6 +60,11 @@ Public Class HostTests
             Assert.True(ui.Enabled("formMain", c(0)), c(0))
         Next
         Assert.True(ui.Enabled("formMain", "btnV"))
+        ' J11: the restore window shows the saved flags, so confirming it keeps them
+        CYVADOR.class_backup.set_restore_flag(CYVADOR.class_backup.BE_SV, 1)
+        Use("btnRestore", "formRestore", "btnOK", "btnReturn")
+        Assert.Equal(1, CYVADOR.class_backup.get_restore_flag(CYVADOR.class_backup.BE_SV))
+        CYVADOR.class_backup.set_restore_flag(CYVADOR.class_backup.BE_SV, 0)
     End Sub
 
     ' Opens a window from formMain, clicks its buttons in turn and closes it; returns where the log stood.
@@ -83,16 +91,25 @@ Public Class HostTests
         Next
     End Sub
 
+    ' A repeat started after mark sends msg again once its answer is in (wait mode); stop ends it.
+    Private Sub Repeats(ByVal mark As Integer, ByVal form As String, ByVal [stop] As String, ByVal msg As String)
+        Assert.True(ui.WaitLog("(" & msg & " send_wait\(\) ei = 0[\s\S]+){2}", 30, mark), msg)
+        ui.Click(form, [stop])
+        ui.Click(form, "btnQuit")
+    End Sub
+
     <Fact>
     Public Sub EquipmentConstantsAreRequestedAndSet()
         Dim mark As Integer = Use("btnEc", "formEC", "btnReset", "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29", "btnQuit")
         Logged(mark, "S2F13 send_wait\(\) ei = 0", "S2F15 send_wait\(\) ei = 0", "S2F29 send_wait\(\) ei = 0")
+        Repeats(Use("btnEc", "formEC", "btnAdd", "btnEnable"), "formEC", "btnDisable", "S2F13")
     End Sub
 
     <Fact>
     Public Sub StatusVariablesAreRequested()
         Dim mark As Integer = Use("btnSv", "formSV", "btnReset", "btnAdd", "btnS1f3", "btnS1F11", "btnQuit")
         Logged(mark, "S1F3 send_wait\(\) ei = 0", "S1F11 send_wait\(\) ei = 0")
+        Repeats(Use("btnSv", "formSV", "btnAdd", "btnCont"), "formSV", "btnCont", "S1F3")
     End Sub
 
     <Fact>
@@ -137,6 +154,17 @@ Public Class HostTests
         ui.Click("formPP", "btnQuit")
         Dim mark As Integer = Use("btnPp", "formPP", "btnSetInfo", "btnSendS7F1", "btnSendS7F3", "btnSendS7F5", "btnReset", "btnAdd", "btnSendS7F17", "btnSendS7F19", "btnQuit")
         Logged(mark, "S7F1 send_wait\(\) ei = 0", "S7F3 send_wait\(\) ei = 0", "S7F5 send_wait\(\) ei = 0\s+\S+ \S+ ----- PP Information", "S7F17 send_wait\(\) ei = 0", "S7F19 send_wait\(\) ei = 0")
+        ' J32: a program the equipment lacks is refused, and the host keeps its own body
+        ui.Click("formMain", "btnPp")
+        ui.Click("formPP", "btnAlloc")
+        ui.Answer("PP_HOST_ONLY")
+        ui.Type("formPP", "txtPpbody", "BODY_H9")
+        mark = ui.Log().Length
+        For Each b As String In {"btnSetInfo", "btnSendS7F5", "btnGetInfo", "btnQuit"}
+            ui.Click("formPP", b)
+        Next
+        Logged(mark, "S7F5 send_wait\(\) ei = -1[\s\S]+PP get\(\) ei = 0\s+\S+ \S+ ----- PP Information -----\s+\S+ \S+\s+ppid   = PP_HOST_ONLY\s+\S+ \S+\s+ppbody = BODY_H9")
+        Assert.True(d.Remote.WaitLog("ppid not exists"))
     End Sub
 
     <Fact>
@@ -173,6 +201,7 @@ Public Class HostTests
         Dim mark As Integer = Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F17", "btnS16F19", "btnS16F21", "btnS16F5", "btnQuit")
         Logged(mark, "S16F11 send_wait\(\) ei = 0\s+\S+ \S+ ----- TPRJ_ERR_INFO Class - S16F12 -----\s+\S+ \S+\s+acka      = true",
                "S16F15 send_wait\(\) ei = 0", "S16F17 send_wait\(\) ei = 0", "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
+        Repeats(Use("btnPrj", "formPRJ", "btnEnable"), "formPRJ", "btnDisable", "S16F11")
     End Sub
 
     <Fact>
@@ -184,6 +213,7 @@ Public Class HostTests
         ui.Click("formCJ", "btnS14F11")
         ui.Click("formCJ", "btnQuit")
         Logged(mark, "S14F11 send_wait\(\) ei = 0")
+        Repeats(Use("btnCj", "formCJ", "btnCont"), "formCJ", "btnCont", "S14F9")
     End Sub
 
     <Fact>
@@ -265,6 +295,7 @@ Public Class HostTests
         Next
         Use("btnAl", "formAL", "btnS5F3", "btnQuit")
         Logged(mark, "send_S2F43 Callback\(\) end_status = 0", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
+        Logged(mark, "s5f3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc5 = \d")
         Assert.True(d.Remote.WaitLog("S2F43 Reset Stream"))
     End Sub
 End Class
