@@ -40,7 +40,7 @@ typedef struct {
 enum { EI_POLL_TRUE = 1, EI_ERROR = -1, EI_DVR_NOT_OPENED = -2,
 	EI_DEVICE_NOT_OPENED = -4, EI_DEVICE_UNDEFINED = -6, EI_PORT_NOT_OPENED = -7, EI_PORT_UNDEFINED = -9,
 	EI_POLL_FALSE = -10, EI_SEND_FAIL = -11, EI_TRID_BUSY = -12, EI_TRID_NOT_FOUND = -13, EI_TR_TIMEOUT = -14,
-	EI_ABORT = -15, EI_DATA_ITEM_ERR = -16, EI_TYPE_ERR = -17, EI_MSG_FORMAT_ERR = -20, EI_MSG_SIZE_ERR = -21 };
+	EI_ABORT = -15, EI_DATA_ITEM_ERR = -16, EI_TYPE_ERR = -17, EI_ARRAY_SIZE_ERR = -19, EI_MSG_FORMAT_ERR = -20, EI_MSG_SIZE_ERR = -21 };
 #define ICODE_L 0
 #define ICODE_END 61
 
@@ -126,8 +126,9 @@ EXPORT int D_GetItem(DSHMSG *m, int icode, void *data, int size)
 	if (es < 0 || fmt != icode) return EI_TYPE_ERR;
 	if (icode == ICODE_L) { set_next(m, q + hl); return len; }
 	if (len % es) return EI_MSG_FORMAT_ERR;
+	/* size: bytes the caller's buffer holds (a scalar's 1 holds one element); an item that does not fit is refused */
+	if (len > (size < es ? es : size)) return EI_ARRAY_SIZE_ERR;
 	n = len / es;
-	if (n > size) n = size < 0 ? 0 : size;
 	if (data) for (i = 0; i < n; i++)          /* big-endian to native */
 		for (k = 0; k < es; k++) ((unsigned char *)data)[i * es + k] = q[hl + i * es + es - 1 - k];
 	if (data && (icode == 16 || icode == 17) && n < size) ((char *)data)[n] = 0;   /* text ends where room allows */

@@ -220,7 +220,7 @@ namespace CYVADOR
             {
                 rv = HSMS.get_fmt_data_size(ref smsg, ref bsize, ref scale);                // bsize is 'int'format size
                 vinfo.sv = DSH_Malloc.AllocMem(scale + 1, 9100);
-                rv = HSMS.D_GetItem(ref smsg, fmt, vinfo.sv, scale);
+                rv = HSMS.D_GetItemExt(ref smsg, fmt, vinfo.sv, scale + 1);
                 if (rv < 0)
                 {
                     DSH_Malloc.FreeMemory(vinfo.sv);

@@ -1500,7 +1500,9 @@ namespace CYVADOR
             string data = "";
             if (ptr == IntPtr.Zero)
                 return data;
-            data = Marshal.PtrToStringAnsi(ptr);
+            int n = 0;
+            while (n < length && Marshal.ReadByte(ptr, n) != 0) n++;
+            data = Marshal.PtrToStringAnsi(ptr, n);
             // The length is measured in shift_jis bytes, not in characters, because the target
             // field is sized in bytes. A double-byte character counts as two toward length.
             byte[] bytes = System.Text.Encoding.GetEncoding("shift_jis").GetBytes(data);

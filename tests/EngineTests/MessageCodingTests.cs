@@ -1,3 +1,4 @@
+using System.Runtime.InteropServices;
 using CYVADOR;
 using Xunit;
 
@@ -31,6 +32,48 @@ namespace EngineTests
             TSPOOL_ERR_INFO got = new TSPOOL_ERR_INFO();
             Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
             Assert.Equal("1 1 7 2 3", got.rsack + " " + got.err_count + " " + got.stre_list[0].stream + " " + got.stre_list[0].strack + " " + got.stre_list[0].func_list[0]);
+        }
+
+        // decoded twice: the second time compiled, over freed blocks of the value's size left unzeroed (as a running program leaves them)
+        static void DecodeOverUsedMemory(int size, System.Func<int> decode)
+        {
+            var ff = new byte[size];
+            for (int i = 0; i < size; i++) ff[i] = 0xFF;
+            for (int k = 0; k < 2; k++)
+            {
+                var p = new System.IntPtr[64];
+                for (int i = 0; i < p.Length; i++) Marshal.Copy(ff, 0, p[i] = Marshal.AllocCoTaskMem(size), size);
+                foreach (var x in p) Marshal.FreeCoTaskMem(x);
+                Assert.Equal(0, decode());
+            }
+        }
+
+        // J73: an A value of trace data ends with its item (the C# demo reads it up to its zero byte)
+        [Fact]
+        public void TraceDataTextEndsWithItsItem()
+        {
+            EngAPI.Create_Var();
+            EngAPI.M_TRACE.set("1", new TTRACE_INFO { trid = "1", svid_count = 1, svid_list = new uint[] { 8200 } });
+            DSHMSG m = new DSHMSG();
+            HSMS_LIB.setup_DSHMSG(ref m, 6, 1, 1, 256);
+            int smpln = 1;
+            HSMS.D_PutITEM_L(ref m, 4); HSMS.D_PutITEM_A(ref m, "1"); HSMS.D_PutItem(ref m, 42, ref smpln, 1);
+            HSMS.D_PutITEM_A(ref m, "2030010203040500"); HSMS.D_PutITEM_L(ref m, 1); HSMS.D_PutITEM_A(ref m, "2030010203040500");
+            TTRACE_DATA d = new TTRACE_DATA();
+            DecodeOverUsedMemory(17, () => class_S6F1.DecodeS6F1(ref m, ref d));
+            Assert.Equal("2030010203040500", Marshal.PtrToStringAnsi(d.sv_list[0].sv));
+        }
+
+        // J16/J77: an A value is read within its length (the VB demo shows it through the engine)
+        [Fact]
+        public void EcTextValueIsReadWithinItsLength()
+        {
+            DSHMSG m = new DSHMSG();
+            HSMS_LIB.setup_DSHMSG(ref m, 2, 14, 0, 64);
+            HSMS.D_PutITEM_L(ref m, 1); HSMS.D_PutITEM_A(ref m, "DEMO-EQUIPMENT-MODEL");
+            TV_VALUE_LIST v = new TV_VALUE_LIST();
+            DecodeOverUsedMemory(21, () => class_S2F13.DecodeS2F14(ref m, ref v));
+            Assert.Equal("DEMO-EQUIPMENT-MODEL", class_data_lib.ptr_to_string_by_format(v.list[0].value, HSMS.ICODE_A, v.list[0].size));
         }
 
         [Fact]

@@ -178,6 +178,14 @@ namespace HsmsTests
 			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255", e.Host.Ask("j80"));
 		}
 
+		// J36/J71: a program parameter too large for the equipment's decode buffer is refused (S7F24 ack 1); both engines go on
+		[Fact]
+		public void OversizedFormattedProgramIsRefusedAndBothGoOn()
+		{
+			Assert.Equal("s7f23 0 1", e.Host.Ask("s7f23"));
+			Assert.Equal("s1f3 0 1", e.Host.Ask("s1f3 8200"));
+		}
+
 		// J82: the equipment's tables (an EC value, an FPP, a recipe) are written under the configured backup path and read back at the next start
 		[Fact]
 		public void BackupIsWrittenAndRestoredAtTheNextStart()

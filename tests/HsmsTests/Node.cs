@@ -68,6 +68,13 @@ namespace HsmsTests
 				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
 				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize) + " " + fi?.mdln + " " + ri?.rcpbody;
 			}
+			if (c[0] == "s7f23")	// J36/J71: a parameter larger than the equipment's 4096-byte decode buffer (formFPP btnSendS7F23_big)
+			{
+				class_S7F23.S7F23_MSG_size = 20064;
+				var big = new TFPP_INFO { fppid = "BIG", mdln = "M1", softrev = "1", ccode_count = 1, ccode_list = new[] { new TFPP_CCODE { ccode_fmt = HSMS.ICODE_A, ccode_size = 3, ccode = class_data_lib.set_value_to_ptr("C10"), para_list = new TFPP_PARA[0] } } };
+				big.ccode_list[0].add_para(new string('7', 16000));
+				return "s7f23 " + new class_SendS7F23().SendS7F23_wait(big, ref ack) + " " + ack;
+			}
 			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
 			ids.count = ids.id_list.Length;
