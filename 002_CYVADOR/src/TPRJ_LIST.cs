@@ -1057,9 +1057,7 @@ namespace CYVADOR {
                 if (pp_info_tab[i] == null) continue;
                 delete(pp_info_tab[i].ppid);
             }
-            // Once every ID is deleted, the table is replaced with an empty array and id_count is
-            // forced to 0.
-            pp_info_tab = new TPP_INFO[0];
+            // Once every ID is deleted, id_count is forced to 0; the table keeps its slots for new IDs.
             id_count = 0;
         }
         //---------------------------------------------------

@@ -157,6 +157,9 @@ namespace HsmsTests
 			s1 = string.Join(",", (pp.ppid_list ?? new string[0]).Take(pp.count));
 			new class_SendS7F17().SendS7F17_wait(new TPPID_LIST { count = 1, ppid_list = new[] { "PP1" } }, ref ack);
 			new class_SendS7F19().SendS7F19_wait(ref pp);
+			int ack4 = 0x55;
+			new class_SendS7F17().SendS7F17_wait(new TPPID_LIST(), ref ack4);	// J33: an empty list deletes all, then a PP is stored again
+			new class_SendS7F3().SendS7F3_wait("PP1", ref ack4);
 			var fpp = new TFPP_INFO();
 			new class_SendS7F25().SendS7F25_wait("FPP1", ref fpp);
 			new class_SendS7F29().SendS7F29_wait(100, ref ack2);
@@ -172,9 +175,9 @@ namespace HsmsTests
 			new class_SendS16F19().SendS16F19_wait(ref prj);
 			int space = 0x55;
 			new class_SendS16F21().SendS16F21_wait(ref space);
-			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
+			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f4={13} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
 				s1, ack, pp.count, fpp.fppid + "," + fpp.mdln, ack2, ack3, f8.rmspace, f10.rcp_rsp?.rmack, f10.rcp_rsp?.err_count > 0 ? f10.rcp_rsp.err_list[0].errcode : -1,
-				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space);
+				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space, ack4);
 		}
 
 		static string Val(TRP_CONTENT r)
