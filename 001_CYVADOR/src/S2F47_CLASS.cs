@@ -261,12 +261,12 @@ namespace CYVADOR
                             ret = HSMS.D_GetItem(ref smsg, vinfo.format, temp, 1);  // Minimum
                             if (ret < 0)
                                 break;
-                            rsp_list.limit_list[i].limit_min = class_data_lib.PtrToFormatData(temp, vinfo.format, 1, 2551);
+                            rsp_list.limit_list[i].limit_min = class_data_lib.PtrToFormatData(temp, vinfo.format, ret, 2551);
 
                             ret = HSMS.D_GetItem(ref smsg, vinfo.format, temp, 1);  // Maximum
                             if (ret < 0)
                                 break;
-                            rsp_list.limit_list[i].limit_max = class_data_lib.PtrToFormatData(temp, vinfo.format, 1, 2552);
+                            rsp_list.limit_list[i].limit_max = class_data_lib.PtrToFormatData(temp, vinfo.format, ret, 2552);
 
                             // Limit ID List
                             ret = HSMS.D_GetITEM_L(ref smsg);  // <L n>
@@ -290,12 +290,12 @@ namespace CYVADOR
                                 ret = HSMS.D_GetItem(ref smsg, vinfo.format, temp, 1);  // Upper numeric limit value
                                 if (ret < 0)
                                     break;
-                                rsp_list.limit_list[i].limitid_list[k].upperdb = class_data_lib.PtrToFormatData(temp, vinfo.format, 1, 2553);
+                                rsp_list.limit_list[i].limitid_list[k].upperdb = class_data_lib.PtrToFormatData(temp, vinfo.format, ret, 2553);
 
                                 ret = HSMS.D_GetItem(ref smsg, vinfo.format, temp, 1);  // Lower numeric limit value
                                 if (ret < 0)
                                     break;
-                                rsp_list.limit_list[i].limitid_list[k].lowerdb = class_data_lib.PtrToFormatData(temp, vinfo.format, 1, 2554);
+                                rsp_list.limit_list[i].limitid_list[k].lowerdb = class_data_lib.PtrToFormatData(temp, vinfo.format, ret, 2554);
                             }
                             if (ret < 0)
                                 break;

@@ -496,6 +496,7 @@ namespace CYVADOR
                         n = -1;     // no data id on local host
                         break;
                     }
+                    list.name_list[i].format = tv_info.format;
 
                     // vname
                     n = HSMS.D_GetITEM_A(ref smsg, ref list.name_list[i].name);
@@ -527,14 +528,14 @@ namespace CYVADOR
                         break;
                     }
                     list.name_list[i].nominal = class_data_lib.PtrToFormatData(tmpp, tv_info.format, n,2504);
+                    list.name_list[i].asize = n;
 
                     // unit
-                    n = HSMS.D_GetItem(ref smsg, 16, tmpp, DATA_SIZE);	// <A>
+                    n = HSMS.D_GetITEM_A(ref smsg, ref list.name_list[i].units);	// <A>
                     if (n < 0)
                     {
                         break;
                     }
-                    list.name_list[i].nominal = class_data_lib.PtrToFormatData(tmpp, 16, n,2505);
 
                 }//for (int i = 0; i < list.count; i++)
 

@@ -1,8 +1,8 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | quit, or a group of
+// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
-// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk" and "get" set and read tables.
+// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "get" and "limit" set and read tables.
 using System;
 using System.Linq;
 using System.Threading;
@@ -75,6 +75,12 @@ namespace HsmsTests
 				big.ccode_list[0].add_para(new string('7', 16000));
 				return "s7f23 " + new class_SendS7F23().SendS7F23_wait(big, ref ack) + " " + ack;
 			}
+			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
+			{
+				var li = new TLIMIT_INFO(0x203A);
+				li.add_limitid(1, class_data_lib.set_value_to_ptr(100), class_data_lib.set_value_to_ptr(10));
+				return "limit " + class_V.set_limit_info(0x203A, li);
+			}
 			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
 			ids.count = ids.id_list.Length;
@@ -122,9 +128,13 @@ namespace HsmsTests
 				HSMS.D_GetItem(ref r, HSMS.ICODE_B, ref ack2, 1);
 				var lim = new TLIMIT_RSP_LIST();
 				int rc = new class_SendS2F47().SendS2F47_wait(Ids(0x203A), ref lim);
+				var n = en.count > 0 ? en.name_list[0] : new TEC_NAME();
+				var l = lim.vid_count > 0 ? lim.limit_list[0] : new TLIMIT_RSP_INFO();
 				return string.Format(" s1f2={0},{1} s1f12={2} s2f16={3} s2f14={4} s2f30={5} s2f40={6} s2f48={7},{8}", s1, s2,
 					sv.count > 0 ? sv.name_list[0].name : "", ack, v.count > 0 ? class_data_lib.ptr_to_string_by_format(v.list[0].value, v.list[0].format, v.list[0].size) : "",
-					en.count > 0 ? en.name_list[0].name : "", ack2, rc, lim.vid_count > 0 ? lim.limit_list[0].vid : 0);
+					string.Join(",", n.name, n.format, n.asize, class_data_lib.ptr_to_string_by_format(n.nominal, n.format, n.asize), n.units ?? "?"), ack2, rc,
+					string.Join(",", l.vid, class_data_lib.ptr_to_string_by_format(l.limit_min, l.format, 1), class_data_lib.ptr_to_string_by_format(l.limit_max, l.format, 1),
+					l.limitid_count > 0 ? class_data_lib.ptr_to_string_by_format(l.limitid_list[0].upperdb, l.format, 1) + "/" + class_data_lib.ptr_to_string_by_format(l.limitid_list[0].lowerdb, l.format, 1) : ""));
 			}
 			if (g == "j78")
 			{
