@@ -203,10 +203,8 @@ namespace CYVADOR{
             Int32 stat = 0;
             cinfo.clear();
             cinfo.ceid = ce_info.ceid;
-            // cinfo must be a different object from this one: clear() above would otherwise zero
-            // this.rp_count before it is read, and no reports would be filled. The count comes
-            // from this object, so ce_info.rpid_list must hold at least that many IDs.
-            Int32 rp_count = cinfo.rp_count = this.rp_count;
+            // The count comes from ce_info, whose rpid_list holds that many IDs (cinfo may be this object).
+            Int32 rp_count = cinfo.rp_count = ce_info.rp_count;
             if (rp_count > 0) {
                 cinfo.rp_list = new TRP_CONTENT[rp_count];
                 for (Int32 i = 0; i < rp_count; i++) {

@@ -41,6 +41,17 @@ namespace EngineTests
             Assert.True(EngAPI.M_AL.get_id_count() > 0);
         }
 
+        // J23: a CE's content lists its linked reports, called as the demos call it (the content object fills itself)
+        [Fact]
+        public void CeContentListsItsLinkedReports()
+        {
+            string err = "";
+            Assert.Equal(0, Load(Cnf("eqinfo.fil"), ref err));
+            TCE_CONTENT c = new TCE_CONTENT();
+            Assert.Equal(0, c.get_content(new TCE_INFO(15600), ref c));
+            Assert.Equal("1 1 7", c.rp_count + " " + c.rp_list[0].rpid + " " + c.rp_list[0].v_list.Length);
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {
