@@ -46,7 +46,7 @@ namespace CYVADOR
                 }
                 break;
             }
-            return 0;
+            return num < 0 ? -1 : 0;
         }
 
         public static int EncodeS5F4(ref DSHMSG smsg, int ack)
@@ -63,11 +63,6 @@ namespace CYVADOR
             while (true)
             {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 5, 3, 1, BUFF_SIZE);
-                if (info.count == 0)
-                {
-                    num = HSMS.D_PutITEM_L(ref smsg, 0);
-                    break;
-                }
                 num = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (num < 0)
                 {
@@ -76,6 +71,11 @@ namespace CYVADOR
                 num = HSMS.D_PutItem(ref smsg, 8, ref info.enabled, 1);
                 if (num < 0)
                 {
+                    break;
+                }
+                if (info.count == 0)
+                {
+                    num = HSMS.D_PutItem(ref smsg, ALID_format, System.IntPtr.Zero, 0);   // all ALIDs: zero-length ALID
                     break;
                 }
                 num = HSMS.D_PutItem(ref smsg, ALID_format, ref info.alid_list[0], 1);

@@ -127,8 +127,8 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Builds an S5F5 request with the reply bit set, holding one ALID item for each id; an
-        /// empty info gives a header-only message.
+        /// Builds an S5F5 request with the reply bit set, holding the ids as one ALID array item; an
+        /// empty info gives a zero-length item (every alarm).
         /// </summary>
         public static int EncodeS5F5(ref DSHMSG smsg, TAL_S5F5_INFO info)
         {
@@ -139,17 +139,11 @@ namespace CYVADOR
             {
                 if (info.count == 0)
                 {
+                    ret = HSMS.D_PutItem(ref smsg, alid_format, IntPtr.Zero, 0);
                 }
                 else
                 {
-                    for (int i = 0; i < info.count; i++)
-                    {
-                        ret = HSMS.D_PutItem(ref smsg, alid_format, ref info.alid_list[i], 1);
-                        if (ret < 0)
-                        {
-                            break;
-                        }
-                    }
+                    ret = HSMS.D_PutItem(ref smsg, alid_format, ref info.alid_list[0], info.count);
                 }
                 break;
             }

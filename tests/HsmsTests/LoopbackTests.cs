@@ -168,7 +168,7 @@ namespace HsmsTests
 		[Fact]
 		public void AlarmManagementIsAnswered()
 		{
-			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm", e.Host.Ask("j79"));
+			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm s5f6=1,2 s5f4=0 s5f8=0 s5f4=1", e.Host.Ask("j79"));
 		}
 
 		[Fact]

@@ -160,7 +160,17 @@ namespace HsmsTests
 				DSHMSG r = Raw(5, 7);
 				var en = new TAL_S5F6_LIST();
 				class_S5F7.DecodeS5F7(ref r, ref en);
-				return string.Format(" s5f4={0} s5f6={1} s5f8={2}", ack, Al(al), Al(en));
+				var all = new TAL_S5F6_LIST();	// J30: an empty list asks for all; a repeated ALID is answered twice
+				new class_SendS5F5().SendS5F5_wait(new TAL_S5F5_INFO(), ref all);
+				var two = new TAL_S5F6_LIST();
+				new class_SendS5F5().SendS5F5_wait(new TAL_S5F5_INFO { count = 2, alid_list = new uint[] { 1, 1 } }, ref two);
+				new class_SendS5F3().SendS5F3_wait(new TAL_S5F3_INFO { enabled = 0 }, ref ack2);	// disables all
+				r = Raw(5, 7);
+				var off = new TAL_S5F6_LIST();
+				class_S5F7.DecodeS5F7(ref r, ref off);
+				r = Raw(5, 3, 1);	// not <L,2>: refused
+				class_S5F3.DecodeS5F4(ref r, ref ack3);
+				return string.Format(" s5f4={0} s5f6={1} s5f8={2} s5f6={3},{4} s5f4={5} s5f8={6} s5f4={7}", ack, Al(al), Al(en), all.count, two.count, ack2, Al(off), ack3);
 			}
 			var pp = new TPPID_LIST();
 			new class_SendS7F19().SendS7F19_wait(ref pp);
