@@ -801,6 +801,7 @@ namespace CYVADOR
             stre_list[stream].stream = stream;
             stre_list[stream].func_list[stre_list[stream].f_count] = func;
             stre_list[stream].f_count++;
+            if (s_count <= stream) s_count = stream + 1;
 
             return 0;
         }

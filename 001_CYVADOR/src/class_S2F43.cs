@@ -109,7 +109,7 @@ namespace CYVADOR {
 
             for (int i = 0; i < info.s_count; i++)
 			{
-				if (info.stre_list != null)
+				if (info.stre_list[i] != null && info.stre_list[i].f_count > 0)
 				{
 					Xsize++; 
 				}
@@ -122,7 +122,7 @@ namespace CYVADOR {
 
                 for (int i = 0; i < info.s_count; i++)
 				{                
-	                if (info.stre_list[i] != null)
+	                if (info.stre_list[i] != null && info.stre_list[i].f_count > 0)
 					{
 						rsp = HSMS.D_PutITEM_L(ref smsg, 2);
 						if (rsp < 0) break;

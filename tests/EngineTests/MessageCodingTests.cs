@@ -21,6 +21,20 @@ namespace EngineTests
             Assert.Equal(0, got.rsack);
         }
 
+        // J45/J65: the host's spool reset names the streams and functions added to it
+        [Fact]
+        public void SpoolResetNamesTheAddedStreams()
+        {
+            TSPOOL_INFO sent = new TSPOOL_INFO();
+            sent.add_spool_SF(6, 11);
+            sent.add_spool_SF(5, 1);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S2F43.EncodeS2F43(ref m, sent));
+            TSPOOL_INFO got = new TSPOOL_INFO();
+            Assert.Equal(0, class_S2F43.DecodeS2F43(ref m, ref got));
+            Assert.Equal("2 S5F1 S6F11", got.s_count + " S" + got.stre_list[0].stream + "F" + got.stre_list[0].func_list[0] + " S" + got.stre_list[1].stream + "F" + got.stre_list[1].func_list[0]);
+        }
+
         [Fact]
         public void RejectedSpoolReplyNamesTheStreamAndFunction()
         {
