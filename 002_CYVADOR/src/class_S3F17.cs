@@ -201,6 +201,7 @@ namespace CYVADOR
             {
                 info = new TCACT_SLOT_INFO();
             }
+            info.count = count;
             info.slot_list = new int[count];
             for (int i = 0; i < count; i++)
             {

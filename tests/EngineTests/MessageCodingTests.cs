@@ -90,6 +90,24 @@ namespace EngineTests
             Assert.Equal("DEMO-EQUIPMENT-MODEL", class_data_lib.ptr_to_string_by_format(v.list[0].value, HSMS.ICODE_A, v.list[0].size));
         }
 
+        // J48/J66: a carrier action's slot map arrives with its slot count
+        [Fact]
+        public void CarrierActionSlotMapKeepsItsCount()
+        {
+            class_CACT_TAB.init_cact_action_tab();
+            class_CACT_TAB.init_cact_attrid_tab();
+            TCACT_INFO sent = new TCACT_INFO(0, "CAR1", 1);
+            TCACT_ATTR a = new TCACT_ATTR(7, 25);
+            a.slot_map.count = 25;
+            a.slot_map.slot_list = new int[25];
+            sent.add_attr(a);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S3F17.EncodeS3F17(ref m, sent));
+            TCACT_INFO got = new TCACT_INFO();
+            Assert.Equal(0, class_S3F17.DecodeS3F17(ref m, ref got));
+            Assert.Equal("SlotMap 25", got.attr_list[0].attrid + " " + got.attr_list[0].slot_map.count);
+        }
+
         [Fact]
         public void RejectedRemoteCommandReplyNamesTheParameter()
         {
