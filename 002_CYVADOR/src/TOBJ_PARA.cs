@@ -85,10 +85,10 @@ namespace CYVADOR
         public int set_para(string name,
                             int format, int size, IntPtr value)
         {
+            this.name = name;
             // Format 0 marks a list-holding parameter in copy, so it cannot be set as plain data.
             if (format == 0)
                 return -1;
-            this.name = name;
             val_data.set_data(format, size, value);
             return 0;
         }

@@ -108,6 +108,22 @@ namespace EngineTests
             Assert.Equal("SlotMap 25", got.attr_list[0].attrid + " " + got.attr_list[0].slot_map.count);
         }
 
+        // J46: a list-valued remote command parameter keeps its name
+        [Fact]
+        public void RemoteCommandListParameterKeepsItsName()
+        {
+            TRCMD_INFO sent = new TRCMD_INFO("PP-SELECT");
+            sent.add_para("PPNAME", "P1");
+            sent.add_para("LIST1", 0, 2, System.IntPtr.Zero);
+            sent.add_link_data("A12345");
+            sent.add_link_data("X12345");
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S2F41.EncodeS2F41(ref m, sent));
+            TRCMD_INFO got = new TRCMD_INFO();
+            Assert.Equal(0, class_S2F41.DecodeS2F41(ref m, ref got));
+            Assert.Equal("2 LIST1", got.count + " " + got.list[1].name);
+        }
+
         [Fact]
         public void RejectedRemoteCommandReplyNamesTheParameter()
         {
