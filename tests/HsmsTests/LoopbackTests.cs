@@ -162,7 +162,7 @@ namespace HsmsTests
 		[Fact]
 		public void EventReportSetupAndRequestsAreAnswered()
 		{
-			Assert.Equal("j78 s2f34=0 s2f36=0 s2f38=0 s6f16=15600,1:0 s6f20=7,0 s6f24=0", e.Host.Ask("j78"));
+			Assert.Equal("j78 s2f34=0 s2f36=0 s2f38=0 s6f16=15600,1:0 s6f20=7,0 s6f20=1,5 s6f24=0", e.Host.Ask("j78"));
 		}
 
 		[Fact]

@@ -138,7 +138,9 @@ namespace HsmsTests
 			}
 			if (g == "j78")
 			{
-				new class_SendS2F33().SendS2F33_wait(new TRP_LIST { count = 1, rp_list = new[] { new TRP_LINK { rpid = 100, count = 1, vid_list = new uint[] { 8193 } } } }, ref ack);
+				var rl = new TRP_LIST { count = 1, rp_list = new[] { new TRP_LINK { rpid = 100, count = 1, vid_list = new uint[] { 8193 } } } };
+				new class_SendS2F33().SendS2F33_wait(rl, ref ack);
+				if (ack == 0) EngAPI.M_RP.update_v_link(rl);	// J27: the host lists the report it defined (formRP)
 				new class_SendS2F35().SendS2F35_wait(new TCE_LIST { count = 1, ce_list = new[] { new TCE_LINK { ceid = 15600, rp_count = 1, rp_list = new uint[] { 1 } } } }, ref ack2);
 				var ed = new TEDER_INFO { ceed = true };
 				ed.add(15600);
@@ -147,10 +149,12 @@ namespace HsmsTests
 				new class_SendS6F15().SendS6F15_wait(15600, ref ce);	// a link both sides know: the host decodes by its own
 				var rp = new TRP_CONTENT();
 				new class_SendS6F19().SendS6F19_wait(1, ref rp);	// the host decodes a report it has defined too
+				var rp2 = new TRP_CONTENT();
+				new class_SendS6F19().SendS6F19_wait(100, ref rp2);
 				int rsda = 0x55;
 				new class_SendS6F23().SendS6F23_wait(0, ref rsda);
-				return string.Format(" s2f34={0} s2f36={1} s2f38={2} s6f16={3},{4} s6f20={5},{6} s6f24={7}", ack, ack2, ack3, ce.ceid,
-					ce.rp_count > 0 ? ce.rp_list[0].rpid + ":" + Val(ce.rp_list[0]) : "", rp.v_count, Val(rp), rsda);
+				return string.Format(" s2f34={0} s2f36={1} s2f38={2} s6f16={3},{4} s6f20={5},{6} s6f20={8},{9} s6f24={7}", ack, ack2, ack3, ce.ceid,
+					ce.rp_count > 0 ? ce.rp_list[0].rpid + ":" + Val(ce.rp_list[0]) : "", rp.v_count, Val(rp), rsda, rp2.v_count, Val(rp2));
 			}
 			if (g == "j79")
 			{
