@@ -1168,13 +1168,14 @@ namespace CYVADOR
         /// </summary>
         public int get_id_list(String[] list_buff, int max_buff)
         {
-            int i = 0;
-            for (; i < id_count; i++)
+            int i = 0, n = 0;
+            for (; i < max_count; i++)
             {
-                if (i >= max_buff) break;
-                list_buff[i] = trid_list[i];
+                if (n >= max_buff) break;
+                if (String.IsNullOrEmpty(trid_list[i])) continue;     // a free or deleted slot
+                list_buff[n++] = trid_list[i];
             }
-            return i;
+            return n;
         }
 
         public int get_id_count()

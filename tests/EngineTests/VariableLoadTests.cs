@@ -52,6 +52,19 @@ namespace EngineTests
             Assert.Equal("1 1 7", c.rp_count + " " + c.rp_list[0].rpid + " " + c.rp_list[0].v_list.Length);
         }
 
+        // J21: a deleted trace leaves the trace id list
+        [Fact]
+        public void DeletedTraceLeavesTheIdList()
+        {
+            EngAPI.Create_Var();
+            EngAPI.M_TRACE.allocate_id("1");
+            EngAPI.M_TRACE.allocate_id("2");
+            EngAPI.M_TRACE.delete("1");
+            string[] ids = new string[8];
+            Assert.Equal(1, EngAPI.M_TRACE.get_id_list(ids, 8));
+            Assert.Equal("2", ids[0]);
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {
