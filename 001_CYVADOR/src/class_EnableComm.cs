@@ -156,6 +156,8 @@ namespace CYVADOR
 					Thread.Sleep(10);
 				}
 			}
+			// Only a run that reached the communicating state reports success (a stop does not).
+			if (EngAPI.GEM_comm_state != 5) end_status = -1;
 			// enable_busy is cleared before the callback runs, so the callback can start a new
 			// Enable.
 			enable_busy = 0;
@@ -186,26 +188,18 @@ namespace CYVADOR
 				{
 					num2 = HSMS.D_GetItem(ref smsg, 8, ref i, 1);
 				}
-				// If the run was cancelled meanwhile, this reports -1 and returns without setting
-				// rsp_flag.
+				// If the run was cancelled meanwhile (the thread has reported), this returns
+				// without setting rsp_flag.
 				if (enable_busy == 0)
 				{
-					callback_x(-1, upara_x);
 					HSMS_LIB.free_DSHMSG(ref smsg);
 					return 0;
 				}
-				// The reply counts as accepted only when parsing succeeded and the item read is 0.
+				// The reply counts as accepted only when parsing succeeded and the item read is 0;
+				// the thread then reports it.
 				if (num2 >= 0 && i == 0)
 				{
 					EngAPI.set_engine_comm_state(5);
-					if (callback_style_x == 0)
-					{
-						callback_x(0, upara_x);
-					}
-					else
-					{
-						dshcallback_x(0, upara_x);
-					}
 				}
 			}
 			HSMS_LIB.free_DSHMSG(ref smsg);

@@ -21,13 +21,12 @@ namespace CYVADOR
             if ( cstate != (int)GEM_COMM_STATE.COMMUNICATING )
             {
                 // Refuses with ack 1 unless an enable request is pending and a callback is
-                // registered; otherwise the state is set to COMMUNICATING before the callback
-                // runs, so the callback sees the new state.
+                // registered; otherwise the state is set to COMMUNICATING, and the enable thread
+                // reports it through the callback.
                 if ( class_EnableComm.get_enable_busy_flag() == 0 || class_EnableComm.callback_x == null ) ack = 1;
                 else
                 {
                     EngAPI.set_engine_comm_state ( (int)GEM_COMM_STATE.COMMUNICATING );
-                    class_EnableComm.callback_x ( 0, class_EnableComm.upara_x );
                 }
             }
 

@@ -113,11 +113,21 @@ namespace HsmsTests
 				Assert.Equal("start -1  !!! This is Trial type progrm, period is expired", plain.Read("start"));
 		}
 
+		// J03: each side's enable callback arrives once; a Cancel with no peer reports a failure
 		[Fact]
 		public void S1F13BringsBothSidesToCommunicating()
 		{
 			Assert.Equal("comm 5", e.EqComm);
 			Assert.Equal("comm 5", e.HostComm);
+			Assert.Equal("enabled 0 comm 5", e.Eq.Ask("enabled"));
+			Assert.Equal("enabled 0 comm 5", e.Host.Ask("enabled"));
+			string lone = Path.Combine(e.Root, "lone");
+			Engines.Layout(Path.Combine(e.Root, "cnf"), lone, "run");
+			using (var eq = new Peer(lone, "eq restore", "run", true))
+			{
+				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("enabled -1 comm 0", eq.Ask("enabled cancel"));
+			}
 		}
 
 		[Fact]

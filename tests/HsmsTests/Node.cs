@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "get" and "limit" set and read tables.
 using System;
@@ -25,7 +25,7 @@ namespace HsmsTests
 			class_Reserved_V.set_reserved_ECID(0, 1);      // MDLN
 			class_Reserved_V.set_reserved_ECID(1, 2);      // SOFTREV
 			class_Reserved_V.set_reserved_SVID(1, 8193);   // communication state
-			class_EnableComm.Enable((s, u) => 0, 0);
+			class_EnableComm.Enable((s, u) => { enabled += " " + s; return 0; }, 0);
 			for (int i = 0; i < 300 && a.Length == 1 && EngAPI.GEM_comm_state != 5; i++) Thread.Sleep(100);
 			Console.WriteLine("comm " + EngAPI.GEM_comm_state);
 			for (string line; (line = Console.ReadLine()) != null && line != "quit"; )
@@ -33,6 +33,8 @@ namespace HsmsTests
 			eng.stop();
 			return 0;
 		}
+
+		static string enabled = "";	// end_status of each enable callback
 
 		static string Do(string[] c)
 		{
@@ -67,6 +69,13 @@ namespace HsmsTests
 				var fi = EngAPI.M_FPP.get_TFPP_INFO("FPP1");
 				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
 				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize) + " " + fi?.mdln + " " + ri?.rcpbody;
+			}
+			if (c[0] == "enabled")	// J03: the enable run's callbacks, after a Cancel if asked
+			{
+				if (c.Length > 1) class_EnableComm.CancelEnable();
+				for (int i = 0; i < 100 && (enabled == "" || class_EnableComm.get_enable_busy_flag() != 0); i++) Thread.Sleep(100);
+				Thread.Sleep(500);
+				return "enabled" + enabled + " comm " + EngAPI.GEM_comm_state;
 			}
 			if (c[0] == "s7f23")	// J36/J71: a parameter larger than the equipment's 4096-byte decode buffer (formFPP btnSendS7F23_big)
 			{
