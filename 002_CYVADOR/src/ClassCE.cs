@@ -203,7 +203,8 @@ namespace CYVADOR{
             Int32 stat = 0;
             cinfo.clear();
             cinfo.ceid = ce_info.ceid;
-            // The count comes from ce_info, whose rpid_list holds that many IDs (cinfo may be this object).
+            // The count comes from ce_info, whose rpid_list holds that many IDs (cinfo may be
+            // this object, as the demos call it).
             Int32 rp_count = cinfo.rp_count = ce_info.rp_count;
             if (rp_count > 0) {
                 cinfo.rp_list = new TRP_CONTENT[rp_count];
