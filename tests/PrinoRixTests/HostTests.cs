@@ -121,7 +121,8 @@ namespace PrinoRixTests
 			ui.Click("formPP", "btnSetInfo");
 			ui.Click("formPP", "btnQuit");
 			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
-			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd(.|\n)*ppbody   = 1111");    // the demo's S7F5 handler answers a test body
+			// the demo's S7F5 handler answers a 10000-character test body, more than the host's 1024-byte buffer holds: refused
+			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd(.|\n)*!! Message format error");
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
