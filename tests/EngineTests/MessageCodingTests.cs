@@ -1,3 +1,4 @@
+using System.Runtime.InteropServices;
 using CYVADOR;
 using Xunit;
 
@@ -20,6 +21,20 @@ namespace EngineTests
             Assert.Equal(0, got.rsack);
         }
 
+        // J45/J65: the host's spool reset names the streams and functions added to it
+        [Fact]
+        public void SpoolResetNamesTheAddedStreams()
+        {
+            TSPOOL_INFO sent = new TSPOOL_INFO();
+            sent.add_spool_SF(6, 11);
+            sent.add_spool_SF(5, 1);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S2F43.EncodeS2F43(ref m, sent));
+            TSPOOL_INFO got = new TSPOOL_INFO();
+            Assert.Equal(0, class_S2F43.DecodeS2F43(ref m, ref got));
+            Assert.Equal("2 S5F1 S6F11", got.s_count + " S" + got.stre_list[0].stream + "F" + got.stre_list[0].func_list[0] + " S" + got.stre_list[1].stream + "F" + got.stre_list[1].func_list[0]);
+        }
+
         [Fact]
         public void RejectedSpoolReplyNamesTheStreamAndFunction()
         {
@@ -31,6 +46,82 @@ namespace EngineTests
             TSPOOL_ERR_INFO got = new TSPOOL_ERR_INFO();
             Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
             Assert.Equal("1 1 7 2 3", got.rsack + " " + got.err_count + " " + got.stre_list[0].stream + " " + got.stre_list[0].strack + " " + got.stre_list[0].func_list[0]);
+        }
+
+        // decoded twice: the second time compiled, over freed blocks of the value's size left unzeroed (as a running program leaves them)
+        static void DecodeOverUsedMemory(int size, System.Func<int> decode)
+        {
+            var ff = new byte[size];
+            for (int i = 0; i < size; i++) ff[i] = 0xFF;
+            for (int k = 0; k < 2; k++)
+            {
+                var p = new System.IntPtr[64];
+                for (int i = 0; i < p.Length; i++) Marshal.Copy(ff, 0, p[i] = Marshal.AllocCoTaskMem(size), size);
+                foreach (var x in p) Marshal.FreeCoTaskMem(x);
+                Assert.Equal(0, decode());
+            }
+        }
+
+        // J73: an A value of trace data ends with its item (the C# demo reads it up to its zero byte)
+        [Fact]
+        public void TraceDataTextEndsWithItsItem()
+        {
+            EngAPI.Create_Var();
+            EngAPI.M_TRACE.set("1", new TTRACE_INFO { trid = "1", svid_count = 1, svid_list = new uint[] { 8200 } });
+            DSHMSG m = new DSHMSG();
+            HSMS_LIB.setup_DSHMSG(ref m, 6, 1, 1, 256);
+            int smpln = 1;
+            HSMS.D_PutITEM_L(ref m, 4); HSMS.D_PutITEM_A(ref m, "1"); HSMS.D_PutItem(ref m, 42, ref smpln, 1);
+            HSMS.D_PutITEM_A(ref m, "2030010203040500"); HSMS.D_PutITEM_L(ref m, 1); HSMS.D_PutITEM_A(ref m, "2030010203040500");
+            TTRACE_DATA d = new TTRACE_DATA();
+            DecodeOverUsedMemory(17, () => class_S6F1.DecodeS6F1(ref m, ref d));
+            Assert.Equal("2030010203040500", Marshal.PtrToStringAnsi(d.sv_list[0].sv));
+        }
+
+        // J16/J77: an A value is read within its length (the VB demo shows it through the engine)
+        [Fact]
+        public void EcTextValueIsReadWithinItsLength()
+        {
+            DSHMSG m = new DSHMSG();
+            HSMS_LIB.setup_DSHMSG(ref m, 2, 14, 0, 64);
+            HSMS.D_PutITEM_L(ref m, 1); HSMS.D_PutITEM_A(ref m, "DEMO-EQUIPMENT-MODEL");
+            TV_VALUE_LIST v = new TV_VALUE_LIST();
+            DecodeOverUsedMemory(21, () => class_S2F13.DecodeS2F14(ref m, ref v));
+            Assert.Equal("DEMO-EQUIPMENT-MODEL", class_data_lib.ptr_to_string_by_format(v.list[0].value, HSMS.ICODE_A, v.list[0].size));
+        }
+
+        // J48/J66: a carrier action's slot map arrives with its slot count
+        [Fact]
+        public void CarrierActionSlotMapKeepsItsCount()
+        {
+            class_CACT_TAB.init_cact_action_tab();
+            class_CACT_TAB.init_cact_attrid_tab();
+            TCACT_INFO sent = new TCACT_INFO(0, "CAR1", 1);
+            TCACT_ATTR a = new TCACT_ATTR(7, 25);
+            a.slot_map.count = 25;
+            a.slot_map.slot_list = new int[25];
+            sent.add_attr(a);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S3F17.EncodeS3F17(ref m, sent));
+            TCACT_INFO got = new TCACT_INFO();
+            Assert.Equal(0, class_S3F17.DecodeS3F17(ref m, ref got));
+            Assert.Equal("SlotMap 25", got.attr_list[0].attrid + " " + got.attr_list[0].slot_map.count);
+        }
+
+        // J46: a list-valued remote command parameter keeps its name
+        [Fact]
+        public void RemoteCommandListParameterKeepsItsName()
+        {
+            TRCMD_INFO sent = new TRCMD_INFO("PP-SELECT");
+            sent.add_para("PPNAME", "P1");
+            sent.add_para("LIST1", 0, 2, System.IntPtr.Zero);
+            sent.add_link_data("A12345");
+            sent.add_link_data("X12345");
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S2F41.EncodeS2F41(ref m, sent));
+            TRCMD_INFO got = new TRCMD_INFO();
+            Assert.Equal(0, class_S2F41.DecodeS2F41(ref m, ref got));
+            Assert.Equal("2 LIST1", got.count + " " + got.list[1].name);
         }
 
         [Fact]

@@ -41,6 +41,30 @@ namespace EngineTests
             Assert.True(EngAPI.M_AL.get_id_count() > 0);
         }
 
+        // J23: a CE's content lists its linked reports, called as the demos call it (the content object fills itself)
+        [Fact]
+        public void CeContentListsItsLinkedReports()
+        {
+            string err = "";
+            Assert.Equal(0, Load(Cnf("eqinfo.fil"), ref err));
+            TCE_CONTENT c = new TCE_CONTENT();
+            Assert.Equal(0, c.get_content(new TCE_INFO(15600), ref c));
+            Assert.Equal("1 1 7", c.rp_count + " " + c.rp_list[0].rpid + " " + c.rp_list[0].v_list.Length);
+        }
+
+        // J21: a deleted trace leaves the trace id list
+        [Fact]
+        public void DeletedTraceLeavesTheIdList()
+        {
+            EngAPI.Create_Var();
+            EngAPI.M_TRACE.allocate_id("1");
+            EngAPI.M_TRACE.allocate_id("2");
+            EngAPI.M_TRACE.delete("1");
+            string[] ids = new string[8];
+            Assert.Equal(1, EngAPI.M_TRACE.get_id_list(ids, 8));
+            Assert.Equal("2", ids[0]);
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {

@@ -113,11 +113,21 @@ namespace HsmsTests
 				Assert.Equal("start -1  !!! This is Trial type progrm, period is expired", plain.Read("start"));
 		}
 
+		// J03: each side's enable callback arrives once; a Cancel with no peer reports a failure
 		[Fact]
 		public void S1F13BringsBothSidesToCommunicating()
 		{
 			Assert.Equal("comm 5", e.EqComm);
 			Assert.Equal("comm 5", e.HostComm);
+			Assert.Equal("enabled 0 comm 5", e.Eq.Ask("enabled"));
+			Assert.Equal("enabled 0 comm 5", e.Host.Ask("enabled"));
+			string lone = Path.Combine(e.Root, "lone");
+			Engines.Layout(Path.Combine(e.Root, "cnf"), lone, "run");
+			using (var eq = new Peer(lone, "eq restore", "run", true))
+			{
+				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("enabled -1 comm 0", eq.Ask("enabled cancel"));
+			}
 		}
 
 		[Fact]
@@ -155,19 +165,20 @@ namespace HsmsTests
 		[Fact]
 		public void StatusAndVariableQueriesAreAnswered()
 		{
-			Assert.Equal("j77 s1f2=DEMO01,REV001 s1f12=CommState s2f16=0 s2f14=77 s2f30=LCNOM s2f40=0 s2f48=0,8250", e.Host.Ask("j77"));
+			Assert.Equal("limit 0", e.Eq.Ask("limit"));
+			Assert.Equal("j77 s1f2=DEMO01,REV001 s1f12=CommState s2f16=0 s2f14=77 s2f30=LCNOM,44,1,0, s2f40=0 s2f48=0,8250,(null),(null),100/10", e.Host.Ask("j77"));
 		}
 
 		[Fact]
 		public void EventReportSetupAndRequestsAreAnswered()
 		{
-			Assert.Equal("j78 s2f34=0 s2f36=0 s2f38=0 s6f16=15600,1:0 s6f20=7,0 s6f24=0", e.Host.Ask("j78"));
+			Assert.Equal("j78 s2f34=0 s2f36=0 s2f38=0 s6f16=15600,1:0 s6f20=7,0 s6f20=1,5 s6f24=0", e.Host.Ask("j78"));
 		}
 
 		[Fact]
 		public void AlarmManagementIsAnswered()
 		{
-			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm", e.Host.Ask("j79"));
+			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm s5f6=1,2 s5f4=0 s5f8=0 s5f4=1", e.Host.Ask("j79"));
 		}
 
 		[Fact]
@@ -175,7 +186,15 @@ namespace HsmsTests
 		{
 			Assert.Equal("data 0", e.Eq.Ask("data"));
 			Assert.Equal("data 0", e.Host.Ask("data"));	// the host's senders of S7F25/S15F7/S15F9 look the id up in its own tables first
-			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255", e.Host.Ask("j80"));
+			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f4=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255", e.Host.Ask("j80"));
+		}
+
+		// J36/J71: a program parameter too large for the equipment's decode buffer is refused (S7F24 ack 1); both engines go on
+		[Fact]
+		public void OversizedFormattedProgramIsRefusedAndBothGoOn()
+		{
+			Assert.Equal("s7f23 0 1", e.Host.Ask("s7f23"));
+			Assert.Equal("s1f3 0 1", e.Host.Ask("s1f3 8200"));
 		}
 
 		// J82: the equipment's tables (an EC value, an FPP, a recipe) are written under the configured backup path and read back at the next start

@@ -1,8 +1,8 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
-// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk" and "get" set and read tables.
+// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "get" and "limit" set and read tables.
 using System;
 using System.Linq;
 using System.Threading;
@@ -25,7 +25,7 @@ namespace HsmsTests
 			class_Reserved_V.set_reserved_ECID(0, 1);      // MDLN
 			class_Reserved_V.set_reserved_ECID(1, 2);      // SOFTREV
 			class_Reserved_V.set_reserved_SVID(1, 8193);   // communication state
-			class_EnableComm.Enable((s, u) => 0, 0);
+			class_EnableComm.Enable((s, u) => { enabled += " " + s; return 0; }, 0);
 			for (int i = 0; i < 300 && a.Length == 1 && EngAPI.GEM_comm_state != 5; i++) Thread.Sleep(100);
 			Console.WriteLine("comm " + EngAPI.GEM_comm_state);
 			for (string line; (line = Console.ReadLine()) != null && line != "quit"; )
@@ -33,6 +33,8 @@ namespace HsmsTests
 			eng.stop();
 			return 0;
 		}
+
+		static string enabled = "";	// end_status of each enable callback
 
 		static string Do(string[] c)
 		{
@@ -67,6 +69,26 @@ namespace HsmsTests
 				var fi = EngAPI.M_FPP.get_TFPP_INFO("FPP1");
 				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
 				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize) + " " + fi?.mdln + " " + ri?.rcpbody;
+			}
+			if (c[0] == "enabled")	// J03: the enable run's callbacks, after a Cancel if asked
+			{
+				if (c.Length > 1) class_EnableComm.CancelEnable();
+				for (int i = 0; i < 100 && (enabled == "" || class_EnableComm.get_enable_busy_flag() != 0); i++) Thread.Sleep(100);
+				Thread.Sleep(500);
+				return "enabled" + enabled + " comm " + EngAPI.GEM_comm_state;
+			}
+			if (c[0] == "s7f23")	// J36/J71: a parameter larger than the equipment's 4096-byte decode buffer (formFPP btnSendS7F23_big)
+			{
+				class_S7F23.S7F23_MSG_size = 20064;
+				var big = new TFPP_INFO { fppid = "BIG", mdln = "M1", softrev = "1", ccode_count = 1, ccode_list = new[] { new TFPP_CCODE { ccode_fmt = HSMS.ICODE_A, ccode_size = 3, ccode = class_data_lib.set_value_to_ptr("C10"), para_list = new TFPP_PARA[0] } } };
+				big.ccode_list[0].add_para(new string('7', 16000));
+				return "s7f23 " + new class_SendS7F23().SendS7F23_wait(big, ref ack) + " " + ack;
+			}
+			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
+			{
+				var li = new TLIMIT_INFO(0x203A);
+				li.add_limitid(1, class_data_lib.set_value_to_ptr(100), class_data_lib.set_value_to_ptr(10));
+				return "limit " + class_V.set_limit_info(0x203A, li);
 			}
 			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
@@ -115,13 +137,19 @@ namespace HsmsTests
 				HSMS.D_GetItem(ref r, HSMS.ICODE_B, ref ack2, 1);
 				var lim = new TLIMIT_RSP_LIST();
 				int rc = new class_SendS2F47().SendS2F47_wait(Ids(0x203A), ref lim);
+				var n = en.count > 0 ? en.name_list[0] : new TEC_NAME();
+				var l = lim.vid_count > 0 ? lim.limit_list[0] : new TLIMIT_RSP_INFO();
 				return string.Format(" s1f2={0},{1} s1f12={2} s2f16={3} s2f14={4} s2f30={5} s2f40={6} s2f48={7},{8}", s1, s2,
 					sv.count > 0 ? sv.name_list[0].name : "", ack, v.count > 0 ? class_data_lib.ptr_to_string_by_format(v.list[0].value, v.list[0].format, v.list[0].size) : "",
-					en.count > 0 ? en.name_list[0].name : "", ack2, rc, lim.vid_count > 0 ? lim.limit_list[0].vid : 0);
+					string.Join(",", n.name, n.format, n.asize, class_data_lib.ptr_to_string_by_format(n.nominal, n.format, n.asize), n.units ?? "?"), ack2, rc,
+					string.Join(",", l.vid, class_data_lib.ptr_to_string_by_format(l.limit_min, l.format, 1), class_data_lib.ptr_to_string_by_format(l.limit_max, l.format, 1),
+					l.limitid_count > 0 ? class_data_lib.ptr_to_string_by_format(l.limitid_list[0].upperdb, l.format, 1) + "/" + class_data_lib.ptr_to_string_by_format(l.limitid_list[0].lowerdb, l.format, 1) : ""));
 			}
 			if (g == "j78")
 			{
-				new class_SendS2F33().SendS2F33_wait(new TRP_LIST { count = 1, rp_list = new[] { new TRP_LINK { rpid = 100, count = 1, vid_list = new uint[] { 8193 } } } }, ref ack);
+				var rl = new TRP_LIST { count = 1, rp_list = new[] { new TRP_LINK { rpid = 100, count = 1, vid_list = new uint[] { 8193 } } } };
+				new class_SendS2F33().SendS2F33_wait(rl, ref ack);
+				if (ack == 0) EngAPI.M_RP.update_v_link(rl);	// J27: the host lists the report it defined (formRP)
 				new class_SendS2F35().SendS2F35_wait(new TCE_LIST { count = 1, ce_list = new[] { new TCE_LINK { ceid = 15600, rp_count = 1, rp_list = new uint[] { 1 } } } }, ref ack2);
 				var ed = new TEDER_INFO { ceed = true };
 				ed.add(15600);
@@ -130,10 +158,12 @@ namespace HsmsTests
 				new class_SendS6F15().SendS6F15_wait(15600, ref ce);	// a link both sides know: the host decodes by its own
 				var rp = new TRP_CONTENT();
 				new class_SendS6F19().SendS6F19_wait(1, ref rp);	// the host decodes a report it has defined too
+				var rp2 = new TRP_CONTENT();
+				new class_SendS6F19().SendS6F19_wait(100, ref rp2);
 				int rsda = 0x55;
 				new class_SendS6F23().SendS6F23_wait(0, ref rsda);
-				return string.Format(" s2f34={0} s2f36={1} s2f38={2} s6f16={3},{4} s6f20={5},{6} s6f24={7}", ack, ack2, ack3, ce.ceid,
-					ce.rp_count > 0 ? ce.rp_list[0].rpid + ":" + Val(ce.rp_list[0]) : "", rp.v_count, Val(rp), rsda);
+				return string.Format(" s2f34={0} s2f36={1} s2f38={2} s6f16={3},{4} s6f20={5},{6} s6f20={8},{9} s6f24={7}", ack, ack2, ack3, ce.ceid,
+					ce.rp_count > 0 ? ce.rp_list[0].rpid + ":" + Val(ce.rp_list[0]) : "", rp.v_count, Val(rp), rsda, rp2.v_count, Val(rp2));
 			}
 			if (g == "j79")
 			{
@@ -143,13 +173,26 @@ namespace HsmsTests
 				DSHMSG r = Raw(5, 7);
 				var en = new TAL_S5F6_LIST();
 				class_S5F7.DecodeS5F7(ref r, ref en);
-				return string.Format(" s5f4={0} s5f6={1} s5f8={2}", ack, Al(al), Al(en));
+				var all = new TAL_S5F6_LIST();	// J30: an empty list asks for all; a repeated ALID is answered twice
+				new class_SendS5F5().SendS5F5_wait(new TAL_S5F5_INFO(), ref all);
+				var two = new TAL_S5F6_LIST();
+				new class_SendS5F5().SendS5F5_wait(new TAL_S5F5_INFO { count = 2, alid_list = new uint[] { 1, 1 } }, ref two);
+				new class_SendS5F3().SendS5F3_wait(new TAL_S5F3_INFO { enabled = 0 }, ref ack2);	// disables all
+				r = Raw(5, 7);
+				var off = new TAL_S5F6_LIST();
+				class_S5F7.DecodeS5F7(ref r, ref off);
+				r = Raw(5, 3, 1);	// not <L,2>: refused
+				class_S5F3.DecodeS5F4(ref r, ref ack3);
+				return string.Format(" s5f4={0} s5f6={1} s5f8={2} s5f6={3},{4} s5f4={5} s5f8={6} s5f4={7}", ack, Al(al), Al(en), all.count, two.count, ack2, Al(off), ack3);
 			}
 			var pp = new TPPID_LIST();
 			new class_SendS7F19().SendS7F19_wait(ref pp);
 			s1 = string.Join(",", (pp.ppid_list ?? new string[0]).Take(pp.count));
 			new class_SendS7F17().SendS7F17_wait(new TPPID_LIST { count = 1, ppid_list = new[] { "PP1" } }, ref ack);
 			new class_SendS7F19().SendS7F19_wait(ref pp);
+			int ack4 = 0x55;
+			new class_SendS7F17().SendS7F17_wait(new TPPID_LIST(), ref ack4);	// J33: an empty list deletes all, then a PP is stored again
+			new class_SendS7F3().SendS7F3_wait("PP1", ref ack4);
 			var fpp = new TFPP_INFO();
 			new class_SendS7F25().SendS7F25_wait("FPP1", ref fpp);
 			new class_SendS7F29().SendS7F29_wait(100, ref ack2);
@@ -165,9 +208,9 @@ namespace HsmsTests
 			new class_SendS16F19().SendS16F19_wait(ref prj);
 			int space = 0x55;
 			new class_SendS16F21().SendS16F21_wait(ref space);
-			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
+			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f4={13} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
 				s1, ack, pp.count, fpp.fppid + "," + fpp.mdln, ack2, ack3, f8.rmspace, f10.rcp_rsp?.rmack, f10.rcp_rsp?.err_count > 0 ? f10.rcp_rsp.err_list[0].errcode : -1,
-				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space);
+				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space, ack4);
 		}
 
 		static string Val(TRP_CONTENT r)
