@@ -85,6 +85,12 @@ namespace ElriVanTests
             string err = "";
             Assert.Equal(-1, dsh_job_list.JOB_setup_job_list(file, ref err));
             Assert.Equal("carrier :  err, colour", err);
+            // a job without a recipe: refused, and no half-read job is left for the host's WP start
+            File.WriteAllText(file, File.ReadAllText(Cnf("JobSche.txt")).Replace("  id RCP_02", ""));
+            Assert.Equal(-1, dsh_job_list.JOB_setup_job_list(file, ref err));
+            Assert.Equal(" no recipe id\n", err);
+            Assert.Equal(0, dsh_job_list.JOB_set_info_on_engine(1));
+            Assert.Equal(-1, dsh_job_list.JOB_get_carid(0, ref err));
             File.Delete(file);
         }
     }

@@ -89,8 +89,9 @@ namespace ElriVan
 
 		public static void free_job_list()
 		{
-
-
+			// 読みかけのジョブを残さない: 件数 0、空のリスト
+			prilavel_job_list.sim_job_count = prilavel_job_list.sim_job_list.job_count = 0;
+			prilavel_job_list.sim_job_list.job_list = new class_struct.TTJOB_INFO[0];
 		}
 
 		/// <summary>

@@ -109,8 +109,8 @@ namespace ElriVan
             log.Flush();
 
             errstr = "";
-            // sim_job_count is set before parsing, so it already holds the new count even if
-            // make_job_list later fails.
+            // sim_job_count is set before parsing; free_job_list sets it back to 0 if make_job_list
+            // fails.
             sim_job_count = n = class_setting.get_no_of_job(file, ref errstr);
             log2.WriteLine("sim_obj_count = " + sim_job_count.ToString());
             log2.Flush();
