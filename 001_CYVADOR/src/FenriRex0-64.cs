@@ -835,6 +835,7 @@ using System.Windows.Forms;
 				dst_info.max_asize = src_info.max_asize;
 				dst_info.min_asize = src_info.min_asize;
 				dst_info.units = src_info.units;
+				dst_info.flag = src_info.flag;	// 削除フラグ
 
 				class_data_lib.CopyPtrToFormatData_B(ref dst_info.value, src_info.value, src_info.format, dst_info.asize);
 

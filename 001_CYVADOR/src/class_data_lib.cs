@@ -1024,6 +1024,7 @@ namespace CYVADOR
             {
                 switch (fmt)
                 {
+                    case HSMS.ICODE_L:      // L の値は件数 (int)
                     case HSMS_DEFINE.VAR_INT32:
                         ret = IntPtr_to_i32(ptr).ToString();
                         break;
@@ -1098,6 +1099,7 @@ namespace CYVADOR
             {
                 switch (fmt)
                 {
+                    case HSMS.ICODE_L:      // L の値は件数 (int)
                     case HSMS_DEFINE.VAR_INT32:
                         ret = IntPtr_to_i32(ptr).ToString();
                         break;

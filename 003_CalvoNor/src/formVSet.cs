@@ -369,7 +369,7 @@ namespace CalvoNor
             switch (vtype) {
                 case (int)VTYPE.EC_TYPE:
                     for (int i = 0; i < dgvList.RowCount; i++) {
-                        if (dgvList[2, i].Value.ToString() == "***") {
+                        if (class_dgv.get_dgv_cell_str(dgvList, 2, i) == "***") {
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_EC.get(vid, ref v_info);
                             if (rtn == 0) {
@@ -389,7 +389,7 @@ namespace CalvoNor
                     break;
                 case (int)VTYPE.SV_TYPE:
                     for (int i = 0; i < dgvList.RowCount; i++) {
-                        if (dgvList[2, i].Value.ToString() == "***") {
+                        if (class_dgv.get_dgv_cell_str(dgvList, 2, i) == "***") {
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_SV.get(vid, ref v_info);
                             if (rtn == 0) {
@@ -409,7 +409,7 @@ namespace CalvoNor
                     break;
                 case (int)VTYPE.DVVAL_TYPE:
                     for (int i = 0; i < dgvList.RowCount; i++) {
-                        if (dgvList[2, i].Value.ToString() == "***") {
+                        if (class_dgv.get_dgv_cell_str(dgvList, 2, i) == "***") {
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_DV.get(vid, ref v_info);
                             if (rtn == 0) {
@@ -949,11 +949,13 @@ namespace CalvoNor
                     vx_info.ce_count = i_value;
                     if ( i_value > 0 ) {
                         vx_info.ceid_list = new UInt32[i_value];
+                        vx_info.ce_name_list = new String[i_value];  //保存は名前で書く
                         int l_value = 0;
                         int k = 0;
                         while ( l_value < i_value) {
                             if ( class_dgv.get_dgv_cell_str( dgvDef, 2, 18 + k ) != "" ) {
                                 vx_info.ceid_list[l_value++] = (uint)Convert.ToInt32( dgvDef[2, 18 + k].Value.ToString().Trim() );
+                                vx_info.ce_name_list[l_value - 1] = CYVADOR.EngAPI.M_CE.get_name( vx_info.ceid_list[l_value - 1] );
                             }
                             k++;
                         }
@@ -963,15 +965,15 @@ namespace CalvoNor
 
                 switch (vtype) {
                     case (int)VTYPE.EC_TYPE:
-                        rtn = CYVADOR.EngAPI.M_EC.allocate_id( vx_info.vid );  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
+                        if (CYVADOR.EngAPI.M_EC.get_TV_INFO(vx_info.vid) == null) rtn = CYVADOR.EngAPI.M_EC.allocate_id( vx_info.vid );  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
                         rtn = CYVADOR.EngAPI.M_EC.set( vx_info.vid, vx_info );
                         break;
                     case (int)VTYPE.SV_TYPE:
-                        rtn = CYVADOR.EngAPI.M_SV.allocate_id(vx_info.vid);  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
+                        if (CYVADOR.EngAPI.M_SV.get_TV_INFO(vx_info.vid) == null) rtn = CYVADOR.EngAPI.M_SV.allocate_id(vx_info.vid);  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
                         rtn = CYVADOR.EngAPI.M_SV.set( vx_info.vid, vx_info );
                         break;
                     case (int)VTYPE.DVVAL_TYPE:
-                        rtn = CYVADOR.EngAPI.M_DV.allocate_id(vx_info.vid);  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
+                        if (CYVADOR.EngAPI.M_DV.get_TV_INFO(vx_info.vid) == null) rtn = CYVADOR.EngAPI.M_DV.allocate_id(vx_info.vid);  //back-endでもやっているが、ここでやっておくと、fmtによる期待値処理の前に存在確認
                         rtn = CYVADOR.EngAPI.M_DV.set( vx_info.vid, vx_info );
                         break;
                 }

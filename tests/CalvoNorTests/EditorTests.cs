@@ -23,12 +23,16 @@ namespace CalvoNorTests
         readonly List<KeyValuePair<Func<Form, bool>, Action<Form>>> handlers = new List<KeyValuePair<Func<Form, bool>, Action<Form>>>();
         Exception error;
         bool disposed;
-        public int boxes;           // message boxes shown (and closed)
+        public int boxes;           // message boxes shown (and answered)
 
         public Ui()
         {
             foreach (Form f in Application.OpenForms) { seen.Add(f); initial.Add(f); }
-            On(f => f.GetType().Name == "MessageBoxForm", f => { boxes++; f.Close(); });
+            On(f => f.GetType().Name == "MessageBoxForm", f => {     // a question is answered Yes
+                boxes++;
+                var yes = f.Controls.OfType<Button>().FirstOrDefault(b => b.Text == "Yes");
+                if (yes != null) yes.PerformClick(); else f.Close();
+            });
             Application.ThreadException += (s, e) => error = e.Exception;
             timer.Interval = 50;
             timer.Tick += (s, e) => {
@@ -107,6 +111,14 @@ namespace CalvoNorTests
         static void Click(Control f, string name) { Ctl<Button>(f, name).PerformClick(); }
         static void Set(Control f, string name, string text) { Ctl<Control>(f, name).Text = text; }
         static T Top<T>() where T : Form { return Application.OpenForms.OfType<T>().Last(); }
+        // a click on a grid row (by index, or the row whose column 1 holds id), as the list windows take it
+        static void ClickCell(DataGridView g, int row)
+        {
+            typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(g, new object[] { new DataGridViewCellEventArgs(1, row) });
+        }
+        static int Row(DataGridView g, string id) { return g.Rows.Cast<DataGridViewRow>().First(r => "" + r.Cells[1].Value == id).Index; }
+        static void Pick(DataGridView g, string id) { ClickCell(g, Row(g, id)); }
 
         // formMain opens formVConf; the cnf and the source are given there and Go is clicked
         void Start(string conf, string file, Action<formVConf> then = null)
@@ -160,6 +172,8 @@ namespace CalvoNorTests
         [Fact]
         public void EditedEcIsSavedAndLoadsBack()
         {
+            File.AppendAllText("eqinfo.txt", "\ndef_ec  EC_List{\n        ecid:     301\n        format:   L[0]\n"
+                + "          vid:    ANIM\n          vid:    PTNOM\n        }\n");
             Menu(m => {
                 Click(m, "btnEC");
                 var f = Top<formVSet>();
@@ -175,12 +189,35 @@ namespace CalvoNorTests
                 def[2, 5].Value = "7";
                 Click(f, "btnOK");
                 Assert.Equal(1, m.changed);
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Pick(list, "4"); Click(f, "btnEdit"); Click(f, "btnOK");         // a known EC: no second entry
+                Pick(list, "301"); Click(f, "btnEdit");
+                Assert.Equal("2", def[2, 5].Value);                             // an L EC's nominal: its link count
+                Click(f, "btnOK");
+                Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
+                Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
+                Pick(list, "7"); Click(f, "btnDel");
+                Click(m, "btnSV");                                              // a new SV with a CE linked
+                var sv = Top<formVSet>();
+                Click(sv, "btnNew");
+                Set(sv, "edtID", "9000");
+                Set(sv, "edtName", "SV_Test");
+                Ctl<DataGridView>(sv, "dgvDef")[2, 0].Value = "U4";
+                Ctl<DataGridView>(sv, "dgvDef")[2, 18].Value = "15862";
+                Click(sv, "btnOK");
             });
             Reload();
             TV_INFO v = new TV_INFO();
             Assert.Equal(0, EngAPI.M_EC.get(300, ref v));
             Assert.Equal("EC_Speed", v.name);
             Assert.Equal("7", class_data_lib.ptr_to_string_by_format(v.nominal, v.format));
+            uint[] ids = new uint[64];
+            var ecs = ids.Take(EngAPI.M_EC.get_id_list(ids, 64)).ToList();
+            Assert.Single(ecs, x => x == 4);
+            Assert.DoesNotContain(7u, ecs);
+            Assert.Contains(512u, ecs);
+            Assert.Equal(2, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
+            Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
         }
 
         [Fact]
@@ -215,8 +252,7 @@ namespace CalvoNorTests
                 var vars = Ctl<DataGridView>(f, "dgvVar");
                 while (vars[1, count].Value.ToString() != "") count++;
                 // the first free row is clicked, and the first variable of the pick list goes there
-                typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
-                    .Invoke(vars, new object[] { new DataGridViewCellEventArgs(1, count) });
+                ClickCell(vars, count);
                 vid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
                 Click(f, "btnReplace");
                 Click(f, "btnOK");
