@@ -153,6 +153,7 @@ namespace CYVADOR
             dst_info.ceid = src_info.ceid;
             dst_info.name = src_info.name;
             dst_info.enabled = src_info.enabled;
+            dst_info.flag = src_info.flag;
 
             dst_info.rp_count = src_info.rp_count;
             dst_info.rpid_list = new UInt32[src_info.rp_count];

@@ -166,6 +166,7 @@ namespace CYVADOR
             get_mutex();
             dst_info.name = src_info.name;
             dst_info.enabled = src_info.enabled;
+            dst_info.flag = src_info.flag;
             dst_info.rp_count = src_info.rp_count;
             // With rp_count 0, the existing report lists are kept.
             if (dst_info.rp_count > 0)

@@ -303,8 +303,9 @@ namespace CalvoNor
             {
 
                 // The return value is not checked, so a failed get writes whatever the reused
-                // ceinfo struct already holds.
+                // ceinfo struct already holds. A deleted CE (flag 1) is not written.
                 EngAPI.M_CE.get(id_list[i], ref ceinfo);
+                if (ceinfo.flag != 0) continue;
                 line = "def_ce  " + ceinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        ceid:     " + ceinfo.ceid.ToString();

@@ -120,6 +120,7 @@ namespace CalvoNor
             int r = 0;
             r = EngAPI.M_CE.get(t_ceid, ref ce_info);
             if (r == 0) {
+                ce_info.flag = 1;
                 r = EngAPI.M_CE.set(t_ceid, ce_info);
                 ce_info.Dispose();
             }
@@ -379,6 +380,7 @@ namespace CalvoNor
                     ce_info.rpname_list[i] = report_name_list[i];
                 }
             }
+            ce_info.enabled = EngAPI.M_CE.get_TCE_INFO(ce_info.ceid) == null || EngAPI.M_CE.get_ceed(ce_info.ceid) == 1;  // 新規は有効、既存はそのまま
             EngAPI.M_CE.set(ce_info.ceid, ce_info);
             ce_info.Dispose();
 
@@ -557,7 +559,7 @@ namespace CalvoNor
 
         private void init_dgvSelRpid()
         {
-            class_dgv.dgv_init(dgvSelRpid, 3, rpid_count, 18, class_const.cl_EC_header);
+            class_dgv.dgv_init(dgvSelRpid, 3, rpid_count + 1, 18, class_const.cl_EC_header);   // +1: 追加用の空行
 
             for (int i = 0; i < 3; i++)
             {

@@ -726,9 +726,9 @@ namespace CalvoNor
 
         void init_dgvSelVid()
         {
-            // The reference grid gets exactly vid_count rows, unlike the other two grids, which
-            // get ROW_MAX rows.
-            class_dgv.dgv_init(dgvSelVid, 3, vid_count, ROW_HEIGHT, class_const.cl_EC_header);
+            // The reference grid gets vid_count rows and the grid's empty add row, unlike the other
+            // two grids, which get ROW_MAX rows.
+            class_dgv.dgv_init(dgvSelVid, 3, vid_count + 1, ROW_HEIGHT, class_const.cl_EC_header);
             for (int ii = 0; ii < 3; ii++)
             {
                 dgvSelVid.Columns[ii].HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter;

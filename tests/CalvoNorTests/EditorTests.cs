@@ -223,27 +223,37 @@ namespace CalvoNorTests
         [Fact]
         public void EditedCeWithItsReportIsSavedAndLoadsBack()
         {
-            string rpid = null;
+            string rpid = null, last = null;
             Menu(m => {
                 Click(m, "btnCE");
                 var f = Top<formCE>();
                 Click(f, "btnNew");
                 Set(f, "edtID", "16000");
                 Set(f, "edtName", "CE_Test");
-                rpid = Ctl<DataGridView>(f, "dgvSelRpid")[1, 0].Value.ToString();
+                var sel = Ctl<DataGridView>(f, "dgvSelRpid");
+                rpid = sel[1, 0].Value.ToString();
+                Click(f, "btnRpIns");
+                ClickCell(sel, EngAPI.M_RP.get_id_count() - 1);     // the last report of the pick list
+                last = "" + sel[1, EngAPI.M_RP.get_id_count() - 1].Value;
                 Click(f, "btnRpIns");
                 Click(f, "btnOK");
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Pick(list, "15600"); Click(f, "btnEdit"); Click(f, "btnOK");    // an enabled CE stays enabled
+                Pick(list, "999"); Click(f, "btnDel");
             });
             Reload();
             uint[] list = new uint[8];
-            Assert.Equal(1, EngAPI.M_CE.get_rp_list(16000, ref list));
+            Assert.Equal(2, EngAPI.M_CE.get_rp_list(16000, ref list));
             Assert.Equal(rpid, list[0].ToString());
+            Assert.Equal(last, list[1].ToString());
+            Assert.Equal(1, EngAPI.M_CE.get_ceed(15600));
+            Assert.Null(EngAPI.M_CE.get_TCE_INFO(999));
         }
 
         [Fact]
         public void EditedReportIsSavedAndLoadsBack()
         {
-            string vid = null;
+            string vid = null, last = null;
             int count = 0;
             Menu(m => {
                 Click(m, "btnReport");
@@ -253,7 +263,12 @@ namespace CalvoNorTests
                 while (vars[1, count].Value.ToString() != "") count++;
                 // the first free row is clicked, and the first variable of the pick list goes there
                 ClickCell(vars, count);
-                vid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
+                var sel = Ctl<DataGridView>(f, "dgvSelVid");
+                vid = sel[1, 0].Value.ToString();
+                Click(f, "btnReplace");
+                Click(f, "btnDV");                                  // then the last DV of the pick list
+                ClickCell(sel, EngAPI.M_DV.get_id_count() - 1);
+                last = "" + sel[1, EngAPI.M_DV.get_id_count() - 1].Value;
                 Click(f, "btnReplace");
                 Click(f, "btnOK");
             });
@@ -263,8 +278,9 @@ namespace CalvoNorTests
             string[] names = new string[8];
             EngAPI.M_RP.get_id_name_list(ids, names, 8);
             Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
-            Assert.Equal(count + 1, rp.v_count);
+            Assert.Equal(count + 2, rp.v_count);
             Assert.Equal(vid, rp.vid_list[count].ToString());
+            Assert.Equal(last, rp.vid_list[count + 1].ToString());
         }
 
         [Fact]
