@@ -249,11 +249,10 @@ namespace CYVADOR
       info.alcd = src_info.alcd ;
       info.altx = src_info.altx ;
       info.enabled = src_info.enabled ;
-      // Event IDs are reset to uint.MaxValue and only the event names are taken from src_info.
-      // set_ceid_on and set_ceid_off are needed to give the IDs values again.
-      info.ceid_off   = uint.MaxValue ;
+      // Event IDs and names are taken from src_info (uint.MaxValue: none).
+      info.ceid_off   = src_info.ceid_off ;
       info.ceoff_name = src_info.ceoff_name ;
-      info.ceid_on    = uint.MaxValue ;
+      info.ceid_on    = src_info.ceid_on ;
       info.ceon_name  = src_info.ceon_name ;
 
 	  return 0 ;

@@ -419,13 +419,13 @@ namespace CalvoNor
 			    line = "        altx:     \"" + alinfo.altx + "\"";
 			    strmW.WriteLine(line);
 
-			    // A ceid of 0 means no linked event, so the line is skipped.
-			    if ( alinfo.ceid_on != 0) {
+			    // A ceid of uint.MaxValue means no linked event, so the line is skipped.
+			    if ( alinfo.ceid_on != uint.MaxValue) {
 				    line = "        ce_on:    \"" + alinfo.ceon_name + "\"";
 						line = line.PadRight(indent) + "// =" + alinfo.ceid_on.ToString();
 						strmW.WriteLine(line);
 			    }
-			    if ( alinfo.ceid_off != 0) {
+			    if ( alinfo.ceid_off != uint.MaxValue) {
 				    line = "        ce_off:   \"" +  alinfo.ceoff_name + "\"";
 						line = line.PadRight(indent) + "// =" + alinfo.ceid_off.ToString();
 						strmW.WriteLine(line);

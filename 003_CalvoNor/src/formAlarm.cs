@@ -240,7 +240,7 @@ namespace CalvoNor
             CYVADOR.TAL_INFO t = new CYVADOR.TAL_INFO();
             string str;
             // Clears the fields first, so values from the previously edited alarm do not remain if
-            // the get fails or a CE ID is 0.
+            // the get fails or a CE ID is none.
             this.reset_prop();
             string id_s = class_dgv.get_dgv_cell_str(dgvList, 1, row_list);
             // An empty ID cell is an unused grid row.
@@ -275,13 +275,13 @@ namespace CalvoNor
                 {
                     cbAled.SelectedIndex = 1;
                 }
-                // A CE ID of 0 means no event is linked, so its field stays blank.
-                if (t.ceid_off != 0)
+                // A CE ID of uint.MaxValue means no event is linked, so its field stays blank.
+                if (t.ceid_off != uint.MaxValue)
                 {
                     labCeoff.Text = t.ceoff_name;
                     edtCeoff.Text = t.ceid_off.ToString();
                 }
-                if (t.ceid_on != 0)
+                if (t.ceid_on != uint.MaxValue)
                 {
                     edtCeon.Text = t.ceid_on.ToString();
                     labCeon.Text = t.ceon_name;
@@ -296,8 +296,8 @@ namespace CalvoNor
             string str;
             int alcd_i = 0;
             int enbl_i = 0;
-            UInt32 off_u = 0;
-            UInt32 on_u = 0;
+            UInt32 off_u = uint.MaxValue;
+            UInt32 on_u = uint.MaxValue;
             string off_s = "";
             string on_s = "";
             string text = "";
@@ -320,7 +320,7 @@ namespace CalvoNor
 
             // SelectedIndex is stored directly: 0 means disabled and 1 means enabled.
             enbl_i = cbAled.SelectedIndex;
-            // A blank CE field is stored as 0, which btnEdit reads back as "none".
+            // A blank CE field is stored as uint.MaxValue, which btnEdit reads back as "none".
             if (edtCeoff.Text.Trim() != "")
             {
                 off_u = Convert.ToUInt32(edtCeoff.Text.Trim());

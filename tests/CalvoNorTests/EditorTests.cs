@@ -304,7 +304,15 @@ namespace CalvoNorTests
                     .Invoke(Ctl<TextBox>(f, "edtCeon"), new object[] { EventArgs.Empty });
                 Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
                 Click(f, "btnOK");
+                Pick(Ctl<DataGridView>(f, "dgvList"), "2");
+                Click(f, "btnEdit");                                // the CE ids read back as set, "none" as blank
+                Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
+                Assert.Equal("", Ctl<TextBox>(f, "edtCeoff").Text);
+                Pick(Ctl<DataGridView>(f, "dgvList"), "1");
+                Click(f, "btnEdit");
+                Assert.Equal("", Ctl<TextBox>(f, "edtCeon").Text);
             });
+            Assert.DoesNotContain("ce_o", File.ReadAllText("eqinfo.txt").Split(new[] { "AL_Demo" }, 0)[1].Split('}')[0]);
             Reload();
             TAL_INFO al = new TAL_INFO();
             Assert.Equal(0, EngAPI.M_AL.get(2, ref al));
