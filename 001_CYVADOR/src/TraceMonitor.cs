@@ -1131,6 +1131,7 @@ namespace CYVADOR
 
             dst.index = src.index;
             dst.state = src.state;
+            dst.name = src.name;
             dst.trid = src.trid;
             dst.format = src.format;
             dst.dsper = src.dsper;

@@ -19,6 +19,7 @@ namespace CYVADOR
         { 
 
             tr_info = new TTRACE_INFO();
+            tr_info.name = vname;
 
             string sstr;
 

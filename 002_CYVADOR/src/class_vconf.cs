@@ -415,7 +415,6 @@ namespace CYVADOR
                     // Commands without an ID field go straight to their loaders with id 0. MF and
                     // SP lines match none of the branches below, so they are accepted without
                     // being loaded.
-                    text2 = "";
                     if (num8 == 7)
                     {
                         num3 = class_load_PP.load_pp(num8, text, 0u, text3, num, array, ref num7, ref b);
@@ -430,7 +429,7 @@ namespace CYVADOR
                     }
                     else if (num8 == 11)
                     {
-                        num3 = class_load_TRACE.load_trace(num8, text, 0u, text3, num, array, ref num7, ref b);
+                        num3 = class_load_TRACE.load_trace(num8, text2, 0u, text3, num, array, ref num7, ref b);
                     }
                 }
             }

@@ -624,8 +624,6 @@ namespace CalvoNor
             {
                 // -----------
                 EngAPI.M_TRACE.get(aid_list[i], ref traceinfo);
-                // As with PP, the trace label is taken from the trid.
-                traceinfo.name = traceinfo.trid;
                 line = "def_trace " + traceinfo.name + "{";
 			    strmW.WriteLine(line);
 

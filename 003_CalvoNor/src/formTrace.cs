@@ -147,7 +147,7 @@ namespace CalvoNor
             // id_list at the same row index, so the grid rows must stay in step with id_list.
             for (int i = 0; i < dgvList.RowCount; i++)
             {
-                if (dgvList[2, i].Value.ToString() == "***")
+                if (class_dgv.get_dgv_cell_str(dgvList, 2, i) == "***")
                 {
                     string id = id_list[i];
 
@@ -263,6 +263,7 @@ namespace CalvoNor
             CYVADOR.TTRACE_INFO trace_info = new CYVADOR.TTRACE_INFO();
 
             trace_info.trid = edtID.Text.Trim();
+            trace_info.name = edtName.Text.Trim();
             string s = edtDsper.Text.Trim();
             // dsper is padded to 8 digits to match the HHMMSSCC label. For example, "100" becomes
             // "00000100".
@@ -401,15 +402,15 @@ namespace CalvoNor
         }
 
         /// <summary>
-        /// name_list is filled with the IDs themselves, so the name column shows each TRID. Up to
-        /// 1024 IDs are read, which matches the array size.
+        /// name_list is filled with each trace's stored name. Up to 1024 IDs are read, which
+        /// matches the array size.
         /// </summary>
         private int get_trid_list()
         {
             int len = CYVADOR.EngAPI.M_TRACE.get_id_list(id_list, 1024);
             for (int i = 0; i < len; i++)
             {
-                name_list[i] = id_list[i];
+                name_list[i] = CYVADOR.EngAPI.M_TRACE.get_TTRACE_INFO(id_list[i]).name;
             }
             return len;
         }
