@@ -356,7 +356,7 @@ namespace CalvoNor
 			//-- setting fppid
 			string fppid = edtID.Text.Trim();
 
-			if (fppid == "")
+			if (fppid == "" || fppid == "FPP_")
 			{
 				MessageBox.Show("FPPIDを設定してください。");
 				return ret;
@@ -440,7 +440,7 @@ namespace CalvoNor
 					dgvList[0, n].Value = (n + 1).ToString();
 					dgvList.Columns[1].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
 					dgvList[1, n].Value = id_list[n];
-					dgvList[2, n].Value = name_list[n];
+					dgvList[2, n].Value = id_list[n];		// FPP の名前は FPPID (保存もそう書く)
 				}
 			}
 		}

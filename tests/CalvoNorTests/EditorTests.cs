@@ -352,9 +352,15 @@ namespace CalvoNorTests
         [Fact]
         public void EditedFppIsSavedAndLoadsBack()
         {
+            File.AppendAllText("eqinfo.txt", "\ndef_fpp FPP01{\n        ppid:     A[5],\"FPP01\"\n        }\n");
             Menu(m => {
                 Click(m, "btnFPP");
                 var f = Top<formFPP>();
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Assert.Equal("FPP01", list[2, 0].Value);
+                Click(f, "btnNew");
+                Click(f, "btnOK");                                  // the placeholder id is refused, and not listed
+                Assert.Equal("", list[1, 1].Value);
                 Click(f, "btnNew");
                 Set(f, "edtID", "FPP02");
                 var def = Ctl<DataGridView>(f, "dgvDef");
@@ -363,6 +369,8 @@ namespace CalvoNorTests
                 def[2, 2].Value = "RUN";
                 def[2, 3].Value = "5";
                 Click(f, "btnOK");
+                Click(f, "btnRefresh");
+                Assert.Equal("FPP02", list[2, 1].Value);
             });
             Reload();
             TFPP_INFO fpp = new TFPP_INFO();
