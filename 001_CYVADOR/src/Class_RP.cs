@@ -79,6 +79,7 @@ namespace CYVADOR
 
             dst_info.rpid = src_info.rpid;
             dst_info.name = src_info.name;
+            dst_info.flag = src_info.flag;
 
             dst_info.v_count = src_info.v_count;
 

@@ -1132,6 +1132,7 @@ namespace CYVADOR
             dst.index = src.index;
             dst.state = src.state;
             dst.name = src.name;
+            dst.flag = src.flag;
             dst.trid = src.trid;
             dst.format = src.format;
             dst.dsper = src.dsper;

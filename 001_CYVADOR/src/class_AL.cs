@@ -246,6 +246,7 @@ namespace CYVADOR
       }
 
       info.name = src_info.name ;
+      info.flag = src_info.flag ;
       info.alcd = src_info.alcd ;
       info.altx = src_info.altx ;
       info.enabled = src_info.enabled ;
@@ -273,6 +274,7 @@ namespace CYVADOR
       }
 
       info.name = src_info.name ;
+      info.flag = src_info.flag ;
       info.alid = id ;
       info.alcd = src_info.alcd ;
       info.altx = src_info.altx ;

@@ -496,7 +496,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 		
 		/// <summary>
 		/// dst is cleared first, which frees its unmanaged buffers, and is then refilled with fresh
-		/// copies. name, flag and index are not copied.
+		/// copies. name and index are not copied.
 		/// </summary>
 		public static int copy(ref TFPP_INFO dst, TFPP_INFO src)
 		{
@@ -509,6 +509,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 				dst.clear();
 			
 			dst.state		= src.state;
+			dst.flag		= src.flag;
 			dst.fppid		= src.fppid;
 			dst.mdln		= src.mdln;
 			dst.softrev		= src.softrev;

@@ -148,6 +148,7 @@ namespace CYVADOR {
 				dst_info = get_TRP_INFO(id);
 			}
 			dst_info.name = src_info.name;
+			dst_info.flag = src_info.flag;
 			dst_info.v_count = src_info.v_count;
 			if(dst_info.v_count > 0) {
 				dst_info.vid_list = new UInt32[dst_info.v_count];

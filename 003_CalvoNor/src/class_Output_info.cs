@@ -361,6 +361,7 @@ namespace CalvoNor
             {
 
                 EngAPI.M_RP.get(id_list[i], ref rpinfo);
+                if (rpinfo.flag != 0) continue;     // 削除済み
                 line = "def_report " + rpinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        rptid:   " + rpinfo.rpid.ToString();
@@ -407,6 +408,7 @@ namespace CalvoNor
             {
 
                 EngAPI.M_AL.get(id_list[i], ref alinfo);
+                if (alinfo.flag != 0) continue;     // 削除済み
                 line = "def_alarm  " + alinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        alid:     " + alinfo.alid.ToString();
@@ -506,6 +508,7 @@ namespace CalvoNor
             {
                 // -----------
                 EngAPI.M_FPP.get(aid_list[i], ref fppinfo);
+                if (fppinfo.flag != 0) continue;    // 削除済み
                 fppinfo.name = fppinfo.fppid;
                 line = "def_fpp " + fppinfo.name + "{";
 			    strmW.WriteLine(line);
@@ -624,6 +627,7 @@ namespace CalvoNor
             {
                 // -----------
                 EngAPI.M_TRACE.get(aid_list[i], ref traceinfo);
+                if (traceinfo.flag != 0) continue;  // 削除済み
                 line = "def_trace " + traceinfo.name + "{";
 			    strmW.WriteLine(line);
 

@@ -271,6 +271,11 @@ namespace CalvoNorTests
                 last = "" + sel[1, EngAPI.M_DV.get_id_count() - 1].Value;
                 Click(f, "btnReplace");
                 Click(f, "btnOK");
+                Click(f, "btnNew");                                 // a new report, then deleted
+                Set(f, "edtID", "3");
+                Set(f, "edtName", "RP_Del");
+                Click(f, "btnOK");
+                Pick(Ctl<DataGridView>(f, "dgvList"), "3"); Click(f, "btnDel");
             });
             Reload();
             TRP_INFO rp = new TRP_INFO();
@@ -281,6 +286,7 @@ namespace CalvoNorTests
             Assert.Equal(count + 2, rp.v_count);
             Assert.Equal(vid, rp.vid_list[count].ToString());
             Assert.Equal(last, rp.vid_list[count + 1].ToString());
+            Assert.Null(EngAPI.M_RP.get_TRP_INFO(3));
         }
 
         [Fact]
@@ -311,19 +317,23 @@ namespace CalvoNorTests
                 Pick(Ctl<DataGridView>(f, "dgvList"), "1");
                 Click(f, "btnEdit");
                 Assert.Equal("", Ctl<TextBox>(f, "edtCeon").Text);
+                Click(f, "btnDel");
             });
-            Assert.DoesNotContain("ce_o", File.ReadAllText("eqinfo.txt").Split(new[] { "AL_Demo" }, 0)[1].Split('}')[0]);
+            Assert.DoesNotContain("ce_off", File.ReadAllText("eqinfo.txt"));
             Reload();
             TAL_INFO al = new TAL_INFO();
             Assert.Equal(0, EngAPI.M_AL.get(2, ref al));
             Assert.Equal("Test alarm", al.altx.Trim());
             Assert.Equal("CE_LimitEvent", al.ceon_name);
+            Assert.Null(EngAPI.M_AL.get_TAL_INFO(1));
         }
 
         [Fact]
         public void EditedTraceIsSavedAndLoadsBack()
         {
             string svid = null;
+            File.AppendAllText("eqinfo.txt", "\ndef_trace TR_One{\n trid: A[4],\"TR01\"\n dsper: \"10\"\n totsmp: \"3\"\n"
+                + " repgsz: \"1\"\n svname: \"Clock\"\n }\n");
             Menu(m => {
                 Click(m, "btnTrace");
                 var f = Top<formTrace>();
@@ -339,6 +349,7 @@ namespace CalvoNorTests
                 var list = Ctl<DataGridView>(f, "dgvList");
                 Pick(list, "TR02"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("Trace_Two", list[2, Row(list, "TR02")].Value);
+                Pick(list, "TR01"); Click(f, "btnDel");
             });
             Reload();
             TTRACE_INFO tr = new TTRACE_INFO();
@@ -347,6 +358,7 @@ namespace CalvoNorTests
             Assert.Equal(5, tr.totsmp);
             Assert.Equal(1, tr.svid_count);
             Assert.Equal(svid, tr.svid_list[0].ToString());
+            Assert.Null(EngAPI.M_TRACE.get_TTRACE_INFO("TR01"));
         }
 
         [Fact]
@@ -371,6 +383,7 @@ namespace CalvoNorTests
                 Click(f, "btnOK");
                 Click(f, "btnRefresh");
                 Assert.Equal("FPP02", list[2, 1].Value);
+                Pick(list, "FPP01"); Click(f, "btnDel");
             });
             Reload();
             TFPP_INFO fpp = new TFPP_INFO();
@@ -378,6 +391,7 @@ namespace CalvoNorTests
             Assert.Equal("DEMO01", fpp.mdln);
             Assert.Equal(1, fpp.ccode_count);
             Assert.Equal(1, fpp.ccode_list[0].para_count);
+            Assert.Equal(-1, EngAPI.M_FPP.get("FPP01", ref fpp));
         }
 
         [Fact]
