@@ -539,7 +539,9 @@ namespace CalvoNor
                     i = 3;
                 }
                 for (int k = 0; k < i; k++) {
-                    dgvDef[2, 18 + k].Value = v_info.ceid_list[k].ToString();
+                    UInt32 ceid = v_info.ceid_list[k];
+                    CYVADOR.EngAPI.M_CE.get_id_by_name(v_info.ce_name_list[k], ref ceid);  //読込んだ定義は名前だけを持つ
+                    dgvDef[2, 18 + k].Value = ceid.ToString();
                 }
             }
 

@@ -173,7 +173,7 @@ namespace CalvoNorTests
         public void EditedEcIsSavedAndLoadsBack()
         {
             File.AppendAllText("eqinfo.txt", "\ndef_ec  EC_List{\n        ecid:     301\n        format:   L[0]\n"
-                + "          vid:    ANIM\n          vid:    PTNOM\n        }\n");
+                + "          vid:    ANIM\n          vid:    PTNOM\n        }\ndef_sv SV_Ev{\n svid: 9001\n format: U4[1]\n event: CE_LimitEvent\n }\n");
             Menu(m => {
                 Click(m, "btnEC");
                 var f = Top<formVSet>();
@@ -205,6 +205,7 @@ namespace CalvoNorTests
                 Ctl<DataGridView>(sv, "dgvDef")[2, 0].Value = "U4";
                 Ctl<DataGridView>(sv, "dgvDef")[2, 18].Value = "15862";
                 Click(sv, "btnOK");
+                Pick(Ctl<DataGridView>(sv, "dgvList"), "9001"); Click(sv, "btnEdit"); Click(sv, "btnOK");   // a loaded SV's CE
             });
             Reload();
             TV_INFO v = new TV_INFO();
@@ -218,6 +219,7 @@ namespace CalvoNorTests
             Assert.Contains(512u, ecs);
             Assert.Equal(2, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
+            Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9001).ce_name_list[0]);
         }
 
         [Fact]
