@@ -1025,6 +1025,7 @@ namespace CYVADOR
             {
                 switch (fmt)
                 {
+                    case HSMS.ICODE_L:      // L の値は件数 (int)
                     case HSMS_DEFINE.VAR_INT32:
                         ret = IntPtr_to_i32(ptr).ToString();
                         break;
@@ -1099,6 +1100,7 @@ namespace CYVADOR
             {
                 switch (fmt)
                 {
+                    case HSMS.ICODE_L:      // L の値は件数 (int)
                     case HSMS_DEFINE.VAR_INT32:
                         ret = IntPtr_to_i32(ptr).ToString();
                         break;

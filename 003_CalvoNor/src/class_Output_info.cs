@@ -303,8 +303,9 @@ namespace CalvoNor
             {
 
                 // The return value is not checked, so a failed get writes whatever the reused
-                // ceinfo struct already holds.
+                // ceinfo struct already holds. A deleted CE (flag 1) is not written.
                 EngAPI.M_CE.get(id_list[i], ref ceinfo);
+                if (ceinfo.flag != 0) continue;
                 line = "def_ce  " + ceinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        ceid:     " + ceinfo.ceid.ToString();
@@ -360,6 +361,7 @@ namespace CalvoNor
             {
 
                 EngAPI.M_RP.get(id_list[i], ref rpinfo);
+                if (rpinfo.flag != 0) continue;     // 削除済み
                 line = "def_report " + rpinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        rptid:   " + rpinfo.rpid.ToString();
@@ -406,6 +408,7 @@ namespace CalvoNor
             {
 
                 EngAPI.M_AL.get(id_list[i], ref alinfo);
+                if (alinfo.flag != 0) continue;     // 削除済み
                 line = "def_alarm  " + alinfo.name + "{";
 			    strmW.WriteLine(line);
 			    line = "        alid:     " + alinfo.alid.ToString();
@@ -418,13 +421,13 @@ namespace CalvoNor
 			    line = "        altx:     \"" + alinfo.altx + "\"";
 			    strmW.WriteLine(line);
 
-			    // A ceid of 0 means no linked event, so the line is skipped.
-			    if ( alinfo.ceid_on != 0) {
+			    // A ceid of uint.MaxValue means no linked event, so the line is skipped.
+			    if ( alinfo.ceid_on != uint.MaxValue) {
 				    line = "        ce_on:    \"" + alinfo.ceon_name + "\"";
 						line = line.PadRight(indent) + "// =" + alinfo.ceid_on.ToString();
 						strmW.WriteLine(line);
 			    }
-			    if ( alinfo.ceid_off != 0) {
+			    if ( alinfo.ceid_off != uint.MaxValue) {
 				    line = "        ce_off:   \"" +  alinfo.ceoff_name + "\"";
 						line = line.PadRight(indent) + "// =" + alinfo.ceid_off.ToString();
 						strmW.WriteLine(line);
@@ -505,6 +508,7 @@ namespace CalvoNor
             {
                 // -----------
                 EngAPI.M_FPP.get(aid_list[i], ref fppinfo);
+                if (fppinfo.flag != 0) continue;    // 削除済み
                 fppinfo.name = fppinfo.fppid;
                 line = "def_fpp " + fppinfo.name + "{";
 			    strmW.WriteLine(line);
@@ -623,8 +627,7 @@ namespace CalvoNor
             {
                 // -----------
                 EngAPI.M_TRACE.get(aid_list[i], ref traceinfo);
-                // As with PP, the trace label is taken from the trid.
-                traceinfo.name = traceinfo.trid;
+                if (traceinfo.flag != 0) continue;  // 削除済み
                 line = "def_trace " + traceinfo.name + "{";
 			    strmW.WriteLine(line);
 

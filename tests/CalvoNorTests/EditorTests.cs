@@ -23,12 +23,16 @@ namespace CalvoNorTests
         readonly List<KeyValuePair<Func<Form, bool>, Action<Form>>> handlers = new List<KeyValuePair<Func<Form, bool>, Action<Form>>>();
         Exception error;
         bool disposed;
-        public int boxes;           // message boxes shown (and closed)
+        public int boxes;           // message boxes shown (and answered)
 
         public Ui()
         {
             foreach (Form f in Application.OpenForms) { seen.Add(f); initial.Add(f); }
-            On(f => f.GetType().Name == "MessageBoxForm", f => { boxes++; f.Close(); });
+            On(f => f.GetType().Name == "MessageBoxForm", f => {     // a question is answered Yes
+                boxes++;
+                var yes = f.Controls.OfType<Button>().FirstOrDefault(b => b.Text == "Yes");
+                if (yes != null) yes.PerformClick(); else f.Close();
+            });
             Application.ThreadException += (s, e) => error = e.Exception;
             timer.Interval = 50;
             timer.Tick += (s, e) => {
@@ -107,6 +111,14 @@ namespace CalvoNorTests
         static void Click(Control f, string name) { Ctl<Button>(f, name).PerformClick(); }
         static void Set(Control f, string name, string text) { Ctl<Control>(f, name).Text = text; }
         static T Top<T>() where T : Form { return Application.OpenForms.OfType<T>().Last(); }
+        // a click on a grid row (by index, or the row whose column 1 holds id), as the list windows take it
+        static void ClickCell(DataGridView g, int row)
+        {
+            typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                .Invoke(g, new object[] { new DataGridViewCellEventArgs(1, row) });
+        }
+        static int Row(DataGridView g, string id) { return g.Rows.Cast<DataGridViewRow>().First(r => "" + r.Cells[1].Value == id).Index; }
+        static void Pick(DataGridView g, string id) { ClickCell(g, Row(g, id)); }
 
         // formMain opens formVConf; the cnf and the source are given there and Go is clicked
         void Start(string conf, string file, Action<formVConf> then = null)
@@ -160,6 +172,8 @@ namespace CalvoNorTests
         [Fact]
         public void EditedEcIsSavedAndLoadsBack()
         {
+            File.AppendAllText("eqinfo.txt", "\ndef_ec  EC_List{\n        ecid:     301\n        format:   L[0]\n"
+                + "          vid:    ANIM\n          vid:    PTNOM\n        }\ndef_sv SV_Ev{\n svid: 9001\n format: U4[1]\n event: CE_LimitEvent\n }\n");
             Menu(m => {
                 Click(m, "btnEC");
                 var f = Top<formVSet>();
@@ -175,38 +189,73 @@ namespace CalvoNorTests
                 def[2, 5].Value = "7";
                 Click(f, "btnOK");
                 Assert.Equal(1, m.changed);
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Pick(list, "4"); Click(f, "btnEdit"); Click(f, "btnOK");         // a known EC: no second entry
+                Pick(list, "301"); Click(f, "btnEdit");
+                Assert.Equal("2", def[2, 5].Value);                             // an L EC's nominal: its link count
+                Click(f, "btnOK");
+                Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
+                Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
+                Pick(list, "7"); Click(f, "btnDel");
+                Click(m, "btnSV");                                              // a new SV with a CE linked
+                var sv = Top<formVSet>();
+                Click(sv, "btnNew");
+                Set(sv, "edtID", "9000");
+                Set(sv, "edtName", "SV_Test");
+                Ctl<DataGridView>(sv, "dgvDef")[2, 0].Value = "U4";
+                Ctl<DataGridView>(sv, "dgvDef")[2, 18].Value = "15862";
+                Click(sv, "btnOK");
+                Pick(Ctl<DataGridView>(sv, "dgvList"), "9001"); Click(sv, "btnEdit"); Click(sv, "btnOK");   // a loaded SV's CE
             });
             Reload();
             TV_INFO v = new TV_INFO();
             Assert.Equal(0, EngAPI.M_EC.get(300, ref v));
             Assert.Equal("EC_Speed", v.name);
             Assert.Equal("7", class_data_lib.ptr_to_string_by_format(v.nominal, v.format));
+            uint[] ids = new uint[64];
+            var ecs = ids.Take(EngAPI.M_EC.get_id_list(ids, 64)).ToList();
+            Assert.Single(ecs, x => x == 4);
+            Assert.DoesNotContain(7u, ecs);
+            Assert.Contains(512u, ecs);
+            Assert.Equal(2, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
+            Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
+            Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9001).ce_name_list[0]);
         }
 
         [Fact]
         public void EditedCeWithItsReportIsSavedAndLoadsBack()
         {
-            string rpid = null;
+            string rpid = null, last = null;
             Menu(m => {
                 Click(m, "btnCE");
                 var f = Top<formCE>();
                 Click(f, "btnNew");
                 Set(f, "edtID", "16000");
                 Set(f, "edtName", "CE_Test");
-                rpid = Ctl<DataGridView>(f, "dgvSelRpid")[1, 0].Value.ToString();
+                var sel = Ctl<DataGridView>(f, "dgvSelRpid");
+                rpid = sel[1, 0].Value.ToString();
+                Click(f, "btnRpIns");
+                ClickCell(sel, EngAPI.M_RP.get_id_count() - 1);     // the last report of the pick list
+                last = "" + sel[1, EngAPI.M_RP.get_id_count() - 1].Value;
                 Click(f, "btnRpIns");
                 Click(f, "btnOK");
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Pick(list, "15600"); Click(f, "btnEdit"); Click(f, "btnOK");    // an enabled CE stays enabled
+                Pick(list, "999"); Click(f, "btnDel");
             });
             Reload();
             uint[] list = new uint[8];
-            Assert.Equal(1, EngAPI.M_CE.get_rp_list(16000, ref list));
+            Assert.Equal(2, EngAPI.M_CE.get_rp_list(16000, ref list));
             Assert.Equal(rpid, list[0].ToString());
+            Assert.Equal(last, list[1].ToString());
+            Assert.Equal(1, EngAPI.M_CE.get_ceed(15600));
+            Assert.Null(EngAPI.M_CE.get_TCE_INFO(999));
         }
 
         [Fact]
         public void EditedReportIsSavedAndLoadsBack()
         {
-            string vid = null;
+            string vid = null, last = null;
             int count = 0;
             Menu(m => {
                 Click(m, "btnReport");
@@ -215,11 +264,20 @@ namespace CalvoNorTests
                 var vars = Ctl<DataGridView>(f, "dgvVar");
                 while (vars[1, count].Value.ToString() != "") count++;
                 // the first free row is clicked, and the first variable of the pick list goes there
-                typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
-                    .Invoke(vars, new object[] { new DataGridViewCellEventArgs(1, count) });
-                vid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
+                ClickCell(vars, count);
+                var sel = Ctl<DataGridView>(f, "dgvSelVid");
+                vid = sel[1, 0].Value.ToString();
+                Click(f, "btnReplace");
+                Click(f, "btnDV");                                  // then the last DV of the pick list
+                ClickCell(sel, EngAPI.M_DV.get_id_count() - 1);
+                last = "" + sel[1, EngAPI.M_DV.get_id_count() - 1].Value;
                 Click(f, "btnReplace");
                 Click(f, "btnOK");
+                Click(f, "btnNew");                                 // a new report, then deleted
+                Set(f, "edtID", "3");
+                Set(f, "edtName", "RP_Del");
+                Click(f, "btnOK");
+                Pick(Ctl<DataGridView>(f, "dgvList"), "3"); Click(f, "btnDel");
             });
             Reload();
             TRP_INFO rp = new TRP_INFO();
@@ -227,8 +285,10 @@ namespace CalvoNorTests
             string[] names = new string[8];
             EngAPI.M_RP.get_id_name_list(ids, names, 8);
             Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
-            Assert.Equal(count + 1, rp.v_count);
+            Assert.Equal(count + 2, rp.v_count);
             Assert.Equal(vid, rp.vid_list[count].ToString());
+            Assert.Equal(last, rp.vid_list[count + 1].ToString());
+            Assert.Null(EngAPI.M_RP.get_TRP_INFO(3));
         }
 
         [Fact]
@@ -252,44 +312,69 @@ namespace CalvoNorTests
                     .Invoke(Ctl<TextBox>(f, "edtCeon"), new object[] { EventArgs.Empty });
                 Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
                 Click(f, "btnOK");
+                Pick(Ctl<DataGridView>(f, "dgvList"), "2");
+                Click(f, "btnEdit");                                // the CE ids read back as set, "none" as blank
+                Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
+                Assert.Equal("", Ctl<TextBox>(f, "edtCeoff").Text);
+                Pick(Ctl<DataGridView>(f, "dgvList"), "1");
+                Click(f, "btnEdit");
+                Assert.Equal("", Ctl<TextBox>(f, "edtCeon").Text);
+                Click(f, "btnDel");
             });
+            Assert.DoesNotContain("ce_off", File.ReadAllText("eqinfo.txt"));
             Reload();
             TAL_INFO al = new TAL_INFO();
             Assert.Equal(0, EngAPI.M_AL.get(2, ref al));
             Assert.Equal("Test alarm", al.altx.Trim());
             Assert.Equal("CE_LimitEvent", al.ceon_name);
+            Assert.Null(EngAPI.M_AL.get_TAL_INFO(1));
         }
 
         [Fact]
         public void EditedTraceIsSavedAndLoadsBack()
         {
             string svid = null;
+            File.AppendAllText("eqinfo.txt", "\ndef_trace TR_One{\n trid: A[4],\"TR01\"\n dsper: \"10\"\n totsmp: \"3\"\n"
+                + " repgsz: \"1\"\n svname: \"Clock\"\n }\n");
             Menu(m => {
                 Click(m, "btnTrace");
                 var f = Top<formTrace>();
                 Click(f, "btnNew");
                 Set(f, "edtID", "TR02");
+                Set(f, "edtName", "Trace_Two");
                 Set(f, "edtDsper", "20");
                 Set(f, "edtTotSmp", "5");
                 Set(f, "edtRepgsz", "1");
                 svid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
                 Click(f, "btnReplace");
                 Click(f, "btnOK");
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Pick(list, "TR02"); Click(f, "btnDel"); Click(f, "btnRestore");
+                Assert.Equal("Trace_Two", list[2, Row(list, "TR02")].Value);
+                Pick(list, "TR01"); Click(f, "btnDel");
             });
             Reload();
             TTRACE_INFO tr = new TTRACE_INFO();
             Assert.Equal(0, EngAPI.M_TRACE.get("TR02", ref tr));
+            Assert.Equal("Trace_Two", tr.name);
             Assert.Equal(5, tr.totsmp);
             Assert.Equal(1, tr.svid_count);
             Assert.Equal(svid, tr.svid_list[0].ToString());
+            Assert.Null(EngAPI.M_TRACE.get_TTRACE_INFO("TR01"));
         }
 
         [Fact]
         public void EditedFppIsSavedAndLoadsBack()
         {
+            File.AppendAllText("eqinfo.txt", "\ndef_fpp FPP01{\n        ppid:     A[5],\"FPP01\"\n        }\n");
             Menu(m => {
                 Click(m, "btnFPP");
                 var f = Top<formFPP>();
+                var list = Ctl<DataGridView>(f, "dgvList");
+                Assert.Equal("FPP01", list[2, 0].Value);
+                Click(f, "btnNew");
+                Click(f, "btnOK");                                  // the placeholder id is refused, and not listed
+                Assert.Equal("", list[1, 1].Value);
                 Click(f, "btnNew");
                 Set(f, "edtID", "FPP02");
                 var def = Ctl<DataGridView>(f, "dgvDef");
@@ -298,6 +383,9 @@ namespace CalvoNorTests
                 def[2, 2].Value = "RUN";
                 def[2, 3].Value = "5";
                 Click(f, "btnOK");
+                Click(f, "btnRefresh");
+                Assert.Equal("FPP02", list[2, 1].Value);
+                Pick(list, "FPP01"); Click(f, "btnDel");
             });
             Reload();
             TFPP_INFO fpp = new TFPP_INFO();
@@ -305,6 +393,7 @@ namespace CalvoNorTests
             Assert.Equal("DEMO01", fpp.mdln);
             Assert.Equal(1, fpp.ccode_count);
             Assert.Equal(1, fpp.ccode_list[0].para_count);
+            Assert.Equal(-1, EngAPI.M_FPP.get("FPP01", ref fpp));
         }
 
         [Fact]
