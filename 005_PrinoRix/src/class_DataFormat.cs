@@ -7,7 +7,7 @@ namespace PrinoRix {
 		const int debug_casex = 1;
     	/// <summary>
     	/// For fmt_index 2, sets the item format of ID kinds 0, 1, 2, 3, 4, 8, 9 and 10 to 42, then
-    	/// moves kind 9 to 44. The formats are always printed at the end.
+    	/// moves kind 9 to 44; otherwise sets them to 44. The formats are always printed at the end.
     	/// </summary>
     	public static void setup_data_format(formMain fm , EngAPI gem_class, int fmt_index) {
             /*------------------------------
@@ -27,6 +27,9 @@ namespace PrinoRix {
                 // other kind stays at 42.
                 HSMS_LIB.set_data_format(9, 44);
                 fm.OutLog("** data format after setting");
+            } else {
+                foreach (int i in new int[] { 0, 8, 9, 1, 2, 4, 3, 10 })
+                    HSMS_LIB.set_data_format(i, 44);
             }
 
 

@@ -231,7 +231,6 @@ namespace PrinoRix
 			if (sys_err != 0)
 				return;
 
-			control_enable_by_H_E();
 			timerGC.Interval = 60000;
 			timerGC.Enabled = true;
 
@@ -244,9 +243,6 @@ namespace PrinoRix
 			// control_side must be set before eng_class.start so the engine starts in the chosen
 			// role.
 			CYVADOR.EngAPI.control_side = SIDE;
-
-			btnStart.Enabled = false;
-			btnStop.Enabled = true;
 
 			restore_SW = cbBackup.SelectedIndex;
 			// The flags are read once before start and again after it, so the restore options are
@@ -779,9 +775,9 @@ namespace PrinoRix
 		/// </summary>
 		private void btnDisable_Click(object sender, EventArgs e)
 		{
-			// Enable is not re-enabled here; callback_disable does that only when the disable
-			// fails.
+			// Enable comes back here, not in callback_disable, which the engine stop also runs.
 			class_EnableComm.Disable(cback_disable, 0);
+			btnEnable.Enabled = true;
 			btnCancel.Enabled = false;
 			btnDisable.Enabled = false;
 		}
@@ -1549,7 +1545,16 @@ namespace PrinoRix
 
 		private void btnMonitor_Click(object sender, EventArgs e)
 		{
-
+			// class_wp_ope.start_WP と同じくﾓﾆﾀｰ画面を開く
+			if (class_wp_ope.f_monitor == null)
+			{
+				class_wp_ope.f_monitor = new formMonitor();
+				class_wp_ope.h_monitor = class_wp_ope.f_monitor.Handle;
+				set_form_prop(class_wp_ope.f_monitor);
+				class_wp_ope.f_monitor.Show(this);
+				class_form_info.set_form_info(19, class_wp_ope.f_monitor);
+			}
+			btnMonitor.Enabled = false;
 		}
 
 		private void timer2_Tick(object sender, EventArgs e)
