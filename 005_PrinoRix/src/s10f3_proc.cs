@@ -27,6 +27,7 @@ namespace PrinoRix
 			rcstat	= CYVADOR.class_S10F3.DecodeS10F3(ref smsg, ref term_info);
 			if(rcstat == 0) {
 				disp_DshTMsg.disp_TTERM_INFO(term_info);
+				rcstat = formAckSet.get_ack_data(formAckSet.ACK_S10F3);
 				if(DshWpInfo.wp_monitor != null) {
 					IntPtr h_monitor = class_wp_ope.h_monitor;
 					IntPtr p_text = Marshal.StringToCoTaskMemAnsi(term_info.text);

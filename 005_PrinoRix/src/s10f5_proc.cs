@@ -25,6 +25,7 @@ namespace PrinoRix
 			rcstat	= CYVADOR.class_S10F5.DecodeS10F5(ref smsg, ref term_info);
 			if(rcstat == 0) {
 				disp_DshTMsg.disp_TTERM_MULTI_INFO(term_info);
+				rcstat = formAckSet.get_ack_data(formAckSet.ACK_S10F5);
 			} else {
 				OutLog("  !! S10F5 decode error");
 				rcstat = 1;

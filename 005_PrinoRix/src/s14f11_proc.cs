@@ -35,6 +35,7 @@ namespace PrinoRix
 					err_info.objack = 3;			// didn't exist object
 				} else {
 					EngAPI.M_CJ.delete(c_tcj.cjid);
+					err_info.objack = formAckSet.get_ack_data(formAckSet.ACK_S14F11);
 				}
 			}
 

@@ -37,6 +37,7 @@ namespace PrinoRix
 				rcpid	= recipe.rcpid;
 				rc = EngAPI.M_RCP.set(rcpid, recipe);
 				if(rc < 0) rmack = 1;
+				else rmack = formAckSet.get_ack_data(formAckSet.ACK_S15F13);
 			}
 
 			// When decoding fails, rcpid is still empty, so the error entry carries an empty id.

@@ -36,6 +36,7 @@ namespace PrinoRix
 					// leaves the original in place.
 					if(rc == 0) {
 						EngAPI.M_RCP.delete(rename_info.rmnsspec);
+						err_info.rmack = formAckSet.get_ack_data(formAckSet.ACK_S15F5);
 					}
 				}
 			}

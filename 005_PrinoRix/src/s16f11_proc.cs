@@ -52,6 +52,7 @@ namespace PrinoRix
 				}
 			}
 
+			if(acka) acka = formAckSet.get_ack_data(formAckSet.ACK_S16F11) != 0;
 			err_prj_info.acka	= acka;
 			err_prj_info.prjid	= prjid;
 

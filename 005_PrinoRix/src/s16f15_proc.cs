@@ -65,6 +65,7 @@ namespace PrinoRix
 				}
 			}
 
+			if(acka) acka = formAckSet.get_ack_data(formAckSet.ACK_S16F15) != 0;
 			err_prj_info.acka	= acka;
 			CYVADOR.class_S16F15.EncodeS16F16(ref mmsg, err_prj_info);
 			rc = CYVADOR.EngAPI.SendResponse(ref mmsg, trid);

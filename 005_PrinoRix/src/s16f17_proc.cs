@@ -28,12 +28,13 @@ namespace PrinoRix
 			rc	= CYVADOR.class_S16F17.DecodeS16F17(ref smsg, ref prj_info);
 			if(rc < 0) {
 				// On decode failure, only acka is set, and no job is removed.
-				err_prj_info.acka = true;
+				err_prj_info.acka = false;
 				
 			} else {
 				for(int i = 0 ; i < prj_info.prj_count ; i++) {
 					EngAPI.M_PRJ.delete(prj_info.prj_list[i]);
 				}
+				err_prj_info.acka = formAckSet.get_ack_data(formAckSet.ACK_S16F17) != 0;
 				
 			}
 

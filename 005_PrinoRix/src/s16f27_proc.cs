@@ -35,9 +35,9 @@ namespace PrinoRix
             }
             else
             {
-                // Any non-negative decode status is accepted without further checks on the control
-                // job.
-                cj_err_info.acka = 1;
+                // Any non-negative decode status gets the acknowledge set in formAckSet, with no
+                // further checks on the control job.
+                cj_err_info.acka = formAckSet.get_ack_data(formAckSet.ACK_S16F27);
             }
 
             class_S16F27.EncodeS16F28(ref rmsg, cj_err_info);		//*** ENCODE S16F28 ***

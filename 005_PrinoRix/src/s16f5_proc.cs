@@ -54,6 +54,7 @@ namespace PrinoRix
 
             // The reply carries the accept flag and the job ID together; a rejected request still
             // echoes the requested ID.
+            if (rack) rack = formAckSet.get_ack_data(formAckSet.ACK_S16F5) != 0;
             err_info.acka = rack;
             err_info.prjid = erred_prjid;
 

@@ -9,7 +9,7 @@ namespace PrinoRix
             DshLog.log(" S2F23 : Trace Condition Received***\n");
 
             int sts = 0;
-            int ack = 0;
+            int ack = formAckSet.get_ack_data(formAckSet.ACK_S2F23);
             DSHMSG rmsg = new DSHMSG();
             TTRACE_INFO tr_info = new TTRACE_INFO();
 

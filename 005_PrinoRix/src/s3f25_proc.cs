@@ -43,8 +43,8 @@ namespace PrinoRix
 
             if (aack != 0)
             {
-                cact_err_info.err_count = 1;
-                for (int i = 0; i < cact_err_info.err_count; i++)
+                cact_err_info.caack = aack;
+                for (int i = 0; i < 1; i++)
                 {
                     // A single error entry is added with code 3.
                     cact_err_info.add_err(i + 3, error_obj);

@@ -46,8 +46,8 @@ namespace PrinoRix
 
             if (aack != 0)
             {
-                access_err_info.err_count = 1;
-                for (int i = 0; i < access_err_info.err_count; i++)
+                access_err_info.caack = aack;
+                for (int i = 0; i < 1; i++)
                 {
                     // A single error entry is added with code 3.
                     access_err_info.add_err(err_lcd, i + 3, error_obj);

@@ -15,7 +15,7 @@ namespace PrinoRix
         public static void s7f1(uint trid, ref DSHMSG smsg)
         {
             DSHMSG rmsg = new DSHMSG();
-            int ack = 0;
+            int ack = formAckSet.get_ack_data(formAckSet.ACK_S7F1);
             int sts = 0;
             OutLog(" S7F1 : Process Program Inquire");
             TPPINQ_INFO inq_info = new TPPINQ_INFO();
