@@ -12,11 +12,11 @@ namespace PrinoRix
             DshLog.log(str + "\n");
         }
 
-        public static void disp_S5F1(TAL_INFO info)
+        public static void disp_S5F1(TAL_INFO info, int on_off)
         {
             OutLog("----- DshAlarm Class Information -----");
             OutLog("    alid  = " + info.alid.ToString() + "  " + info.name);
-            OutLog("    on_off= " + info.enabled.ToString());
+            OutLog("    on_off= " + on_off.ToString());
             // alcd is printed as two lowercase hex digits, such as 0x8a.
             OutLog("    alcd  = 0x" + info.alcd.ToString("x2"));
             OutLog("    altx  = " + info.altx);

@@ -191,7 +191,7 @@ namespace PrinoRix
             // The combo index is used directly as the value, where 0 means disabled and 1 means
             // enabled.
             val = cbOnOff.SelectedIndex;
-            obj_info.enabled = val;
+            EngAPI.M_AL.set_enabled(id, val);
             if (val == 1) OutLog("    ON");
             else OutLog("    OFF");
         }

@@ -376,6 +376,7 @@ namespace PrinoRix
             if (r_count == 0)
             {
                 // 送信ﾘﾝｸ情報数=0 でも OK
+                cee_list.count++;
                 set_flag = 3;
             }
             else

@@ -438,6 +438,7 @@ namespace PrinoRix
 
 			string kobjdubj = txtObjspec.Text;		/// objspec
 			string kobjtype = txtObjtype.Text;		/// objtype
+			obj_info.clear();
 			obj_info.init_set( kcjid, kobjdubj, kobjtype );
 
 
@@ -501,6 +502,7 @@ namespace PrinoRix
 				
 				attr.mtrl_out_state_list = new TMTRL_OUT_STAT_LIST();
 				attr.mtrl_out_state_list.mtr_list = new TMTRL_OUT_STAT[1];
+				attr.mtrl_out_state_list.count = 1;
 
 				attr.mtrl_out_state_list.mtr_list[0] = new TMTRL_OUT_STAT();
 				attr.mtrl_out_state_list.mtr_list[0].initial_set( kmtrl_status, kcarid_status );

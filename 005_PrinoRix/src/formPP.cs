@@ -437,6 +437,7 @@ namespace PrinoRix
         if (id == "") return;
 
         CYVADOR.TPP_PVS_LIST list01 = new TPP_PVS_LIST();
+        list01.ppid = id;
 
         // Test data: three fixed entries built from the loop index, not from the selected ID.
         // err_count must match the length of err_list.

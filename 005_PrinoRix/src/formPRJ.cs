@@ -1077,6 +1077,8 @@ namespace PrinoRix
 			}
 			obj_info.set_rcp_info(obj_info2);
 			obj_info2.Dispose();
+			for (i = 0; i < mid_count; i++)
+				obj_info.add_mid_list(mid_list[i]);
 
 			// ｷｬﾘｱ情報設定
 			for (i = 0; i < car_count; i++)

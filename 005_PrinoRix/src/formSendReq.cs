@@ -272,8 +272,6 @@ namespace PrinoRix
                 msg.buffer = ptr;
                 msg.length =1024;
                 HSMS.D_InitItemPut(ref msg);
-                stat = HSMS.D_PutItem(ref msg, DataItem.L, IntPtr.Zero, 1); if (stat < 0) break;
-
                 // The recipe id goes out as an ANSI copy; its length is the .NET string length,
                 // which equals the byte count only for single-byte text.
                 IntPtr ptr1 = Marshal.StringToCoTaskMemAnsi(pp_class.ppid);

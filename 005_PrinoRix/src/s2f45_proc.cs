@@ -69,9 +69,9 @@ namespace PrinoRix
                             lvack = 2;
                             break;
                         }
-                        // Existing limits for this VID are dropped so the request replaces them.
-                        if (vid_info.limit != null) vid_info.limit.clear();
-                        else vid_info.limit = new TLIMIT_INFO();
+                        // Existing limits for this VID are dropped so the request replaces them;
+                        // a new limit object takes this VID's format for the bounds.
+                        vid_info.limit = new TLIMIT_INFO(err_vid);
 
                         for (int j = 0; j < limit_list.limit_list[i].limitid_count; j++)
                         {
@@ -89,10 +89,6 @@ namespace PrinoRix
                         }
                         // Any error stops the outer loop as well, so later VIDs are not processed.
                         if (lacd != 0) break;
-                    }
-                    // Only the last VID handled is stored back through class_V.set.
-                    if (lacd == 0)
-                    {
                         lacd = class_V.set(err_vid, vid_info);
                     }
                 }

@@ -33,7 +33,7 @@ namespace PrinoRix
             }
             else
             {
-                disp_alarm.disp_S5F1(al_info);
+                disp_alarm.disp_S5F1(al_info, alarm_number);
                 // The alarm text is forwarded only when the monitor form exists.
                 if (class_wp_ope.f_monitor != null)     //Disp WP Monitor List
                 {
