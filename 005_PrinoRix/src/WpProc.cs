@@ -172,13 +172,13 @@ namespace PrinoRix
                             EngAPI.M_SV.set_value(8228, prj_state);
                             // The status value 8228 is written before the report so the report
                             // carries the new job state.
+                            set_state(WP_SUB.EQ_PROC_Ready_Check_Pressed_Start);
                             res = send_s6f11_wait(CEID.CE_PrJobPooled);
                             if (res != 0)
                             {
                                 error_abort("S6F11 send error CEID = CE_PrJobPooled");
                                 break;
                             }
-                            set_state(WP_SUB.EQ_PROC_Ready_Check_Pressed_Start);
                             disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち");
                         }
                         break;
@@ -311,13 +311,13 @@ namespace PrinoRix
 
                         EngAPI.M_CJ.set_state(cjid, cj_state);
 
+                        set_state(WP_SUB.EQ_CJ_DELETE);
                         res = send_s6f11_wait(CEID.CE_CJobComplete);
                         if (res != 0)
                         {
                             error_abort("S6F11 send error CEID = CE_CJobComplete");
                             break;
                         }
-                        set_state(WP_SUB.EQ_CJ_DELETE);
                         disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち");
                         // No looping here. The thread blocks until the host asks for the control
                         // job to be deleted.
