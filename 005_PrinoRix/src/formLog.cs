@@ -162,6 +162,8 @@ namespace PrinoRix
         {
             // Newlines inside the message are dropped and exactly one Environment.NewLine is
             // appended, so each received message becomes one display line and one LogList entry.
+            // txtLog wraps its lines: Mono measures an unwrapped line prefix by prefix, so one line of
+            // 10,000 characters took ~40 s.
             string s=str.Replace("\n","")+Environment.NewLine;
 
             if(cbLogOnOff.SelectedIndex==1){
@@ -250,7 +252,7 @@ namespace PrinoRix
             this.txtLog.Size = new System.Drawing.Size(384, 638);
             this.txtLog.TabIndex = 102;
             this.txtLog.Text = "textBox1";
-            this.txtLog.WordWrap = false;
+            this.txtLog.WordWrap = true;
             // 
             // label6
             // 
