@@ -89,6 +89,10 @@ namespace PrinoRixTests
 				if (ui.Find(p[1], "btnShowDgv") != null) Table(p[1], p[0].ToLower());
 				Quit("btn" + p[0], p[1]);
 			}
+			Open("btnAl", "formAL");                   // J28: 無効 is kept, then 有効 again
+			foreach (var i in new[] { 0, 1 }) { ui.Pick("formAL", "cbOnOff", i); ui.Click("formAL", "btnSetEnable"); ui.Click("formAL", "btnGetEnabled"); }
+			Assert.True(ui.WaitLog(@"aled get \(on/off\) -----\n.*OFF(.|\n)*aled get \(on/off\) -----\n.*ON", m));
+			Quit("btnAl", "formAL");
 		}
 	
 		// The table view of form: refreshed, its timer on (saved at close), the CE table exported as HTML (J19).
@@ -129,9 +133,17 @@ namespace PrinoRixTests
 			ui.Click(form, "btnAlloc");
 			ui.Answer(id);
 			if (form == "formTRACE") ui.Click(form, "btnAddSvid");
+			if (form == "formPRJ") { ui.Pick(form, "cbMF", 1); ui.Type(form, "txtMidCount", "2"); }    // J40: MF 14 with its MIDs
 			ui.Click(form, set);
 			ui.Click(form, get);
 			Assert.True(ui.WaitLog(@"alloc_id\(\) ei = \d+(.|\n)*set\(\)  ei=0(.|\n)*" + got, m), form);
+			if (form == "formCJ")      // J42: a second CJ set in the same form holds only its own 11 attributes
+			{
+				ui.Click(form, "btnAlloc");
+				ui.Answer(id + "B");
+				ui.Click(form, set);
+				Assert.True(ui.WaitLog(@"objid      = " + id + @"B\n.*state      = \d+\n.*attr_count = 11\s", m));
+			}
 			int r = d.Remote.Mark();
 			if (form == "formTRACE") ui.Click(form, "btnEnable");     // J21: the engine sends the samples, host J73
 			Assert.True(form != "formTRACE" || ui.WaitLog("trace enable\\(\\) ei = 0", m) && d.Remote.WaitLog("S6F1 : Trace Data", r, 60));
@@ -161,8 +173,8 @@ namespace PrinoRixTests
 			Quit("btnRcp", "formRCP");
 			AllocSetGet("btnCar", "formCAR", "CAR_T1", "carid = CAR_T1  ei=0");
 			AllocSetGet("btnSubst", "formSUBST", "SUBST_T1", "hist_count");
-			AllocSetGet("btnPrj", "formPRJ", "PRJ_T1", "get\\(\\) ei=0");
-			AllocSetGet("btnCj", "formCJ", "CJ_T1", "get\\(\\) ei=0");
+			AllocSetGet("btnPrj", "formPRJ", "PRJ_T1", @"get\(\) ei=0(.|\n)*mid_count      = 2");
+			AllocSetGet("btnCj", "formCJ", "CJ_T1", @"get\(\) ei=0(.|\n)*count   = 1\n.*0\. status ");     // MtrlOutByStatus
 			AllocSetGet("btnFpp", "formFPP", "FPP_T1", "get\\(\\) ei=0");
 			AllocSetGet("btnTrace", "formTRACE", "9", "get\\(\\) ei = 0", "btnSet", "btnGet");
 		}
@@ -180,9 +192,10 @@ namespace PrinoRixTests
 			Assert.Equal("2", ui.Text("formCE", "txtS6F11Count"));
 			Quit("btnCe", "formCE");
 			Open("btnAl", "formAL");
-			ui.Pick("formAL", "cbAlFlag", 1);
+			ui.Pick("formAL", "cbAlFlag", 0);           // J29: a clear reaches the host as one
 			ui.Click("formAL", "btnNAlarm");
-			Assert.True(d.Remote.WaitLog("S5F1 : Alarm Report", r));
+			Assert.True(d.Remote.WaitLog("S5F1 : Alarm Report(.|\n)*on_off= 0", r));
+			ui.Pick("formAL", "cbAlFlag", 1);
 			ui.Click("formAL", "btnContS5F1");           // J29 continuous send until stopped
 			Assert.True(Ui.Wait(() => int.TryParse(ui.Text("formAL", "txtS5F1Count"), out int n) && n >= 2, 30), "S5F1 count");
 			ui.Click("formAL", "btnContS5F1");
@@ -191,7 +204,7 @@ namespace PrinoRixTests
 			int s = ui.Mark();
 			Open("btnMsgSend", "formSendReq");           // J51: S6F11 repeat, S5F1, S1F65 (callback mode)
 			ui.Click("formSendReq", "button1");
-			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(s), "ackc6 = ").Count >= 3, 30), "S6F11 repeat");   // the host's tables lack its RPTID 15792: ACKC6 1
+			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(s), "ackc6 = 0").Count >= 3, 30), "S6F11 repeat");   // cnf holds its RPTID 15792
 			ui.Click("formSendReq", "button2");
 			Assert.True(ui.Enabled("formSendReq", "button1"));
 			ui.Click("formSendReq", "btnMsgSend");
@@ -212,7 +225,7 @@ namespace PrinoRixTests
 			ui.Answer("PP_E1");
 			ui.Click("formPP", "btnSendS7F27");
 			ui.Click("formPP", "btnSendS7F29");
-			Assert.True(d.Remote.WaitLog("S7F27 : Process Program Send(.|\n)*S7F29 : Process Program Verification", r));
+			Assert.True(d.Remote.WaitLog(@"S7F27 : Process Program Send(.|\n)*ppid    = PP_E1\s(.|\n)*S7F29 : Process Program Verification", r));
 			Assert.True(ui.WaitLog(@"S7F27 send_wait\(\) ei = 0(.|\n)*S7F29 send_wait\(\) ei = 0", m));
 			Quit("btnPp", "formPP");
 			Open("btnFpp", "formFPP");                 // J36, host J71 J80
@@ -234,8 +247,16 @@ namespace PrinoRixTests
 			foreach (var b in new[] { "btnFreeTrid", "btnGetMemBusyCount", "btnEng5Info", "btnHSMSMon", "btnCkBackup", "btnGC", "btnToPtr64" })
 				ui.Click("formMain", b);
 			Assert.True(ui.WaitLog("free MGR_TAB(.|\n)*malloc mem busy count(.|\n)*pass_app_list(.|\n)*logmon2.exeを起動しました(.|\n)*Backup File Check Result", m));
-			Open("btnAck", "formAckSet");
+			Open("btnAck", "formAckSet");               // J10, host J49 J50 J43: the chosen ACKs are answered
+			foreach (var c in new[] { "cbS3F27:1", "cbS10F3:2", "cbS16F27:0" }) ui.Pick("formAckSet", c.Split(':')[0], int.Parse(c.Split(':')[1]));
 			ui.Click("formAckSet", "btnSet");
+			int r = d.Remote.Mark();
+			foreach (var c in new[] { "click formMain btnPort", "click formPort btnAddAllPort", "click formPort btnSendA", "click formPort btnQuit",
+				"click formMain btnTermMsg", "click formS10F1 btnSendS10F3", "click formS10F1 btnCancel",
+				"click formMain btnCj", "click formCJ btnAlloc", "answer CJ_A1", "click formCJ btnS16F27", "click formCJ btnQuit" })
+				d.Remote.Do(c);
+			foreach (var a in new[] { "caack    = 1", "ackc10     = 2", "acka      = false" }) Assert.True(d.Remote.WaitLog(a, r), a);
+			ui.Click("formAckSet", "btnDefault");
 			Quit("btnAck", "formAckSet");
 			Assert.True(File.Exists(Path.Combine(ui.Dir, "ack_list.txt")));
 			Open("btnRestore", "formRestore");

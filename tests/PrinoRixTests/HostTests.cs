@@ -1,5 +1,6 @@
 // This process's demo is the host, the peer demo the equipment. Sends wait for the reply (cbBlock 1),
 // so "SxFy send_wait() ei = 0" in the host's log means the equipment answered.
+using System;
 using System.Text.RegularExpressions;
 using Xunit;
 
@@ -54,12 +55,22 @@ namespace PrinoRixTests
 		{
 			int m = ui.Mark(), r = d.Remote.Mark();
 			ui.Click("formMain", "btnLimit");
-			ui.Pick("formLIMIT", "cbId", 2);             // ANIM (U4), one limit row made at run time
-			ui.Pick("formLIMIT", "cbCount", 1);
-			foreach (var t in new[] { "txtId1=1", "txtLow1=10", "txtUpp1=20" }) ui.Type("formLIMIT", t.Split('=')[0], t.Split('=')[1]);
-			foreach (var b in new[] { "btnSetVLimit", "btnReset", "btnAdd", "btnS2F45", "btnQuit" }) ui.Click("formLIMIT", b);
+			foreach (var v in new[] { 2, 4 })           // ANIM and LCNOM (U4), one limit row made at run time
+			{
+				ui.Pick("formLIMIT", "cbId", v);
+				ui.Pick("formLIMIT", "cbCount", 1);
+				foreach (var t in new[] { "txtId1=1", "txtLow1=" + v * 10, "txtUpp1=" + v * 20 }) ui.Type("formLIMIT", t.Split('=')[0], t.Split('=')[1]);
+				ui.Click("formLIMIT", "btnSetVLimit");
+			}
+			ui.Click("formLIMIT", "btnReset");
+			foreach (var v in new[] { 2, 4 }) { ui.Pick("formLIMIT", "cbId", v); ui.Click("formLIMIT", "btnAdd"); }
+			foreach (var b in new[] { "btnS2F45", "btnQuit" }) ui.Click("formLIMIT", b);
 			Assert.True(ui.WaitLog(@"obj_info.set\(\) ei = 0(.|\n)*S2F45 send_wait\(\) ei = 0(.|\n)*vlaack   = 0", m));
 			Assert.True(d.Remote.WaitLog(@"s2f45 : Define Variable Limit Attribute(.|\n)*vlaack   = 0", r));
+			r = d.Remote.Mark();
+			foreach (var c in new[] { "click formMain btnLimit", "pick formLIMIT cbId 2", "click formLIMIT btnGetVLimt", "pick formLIMIT cbId 4", "click formLIMIT btnGetVLimt", "click formLIMIT btnQuit" })
+				d.Remote.Do(c);                         // both VIDs hold their own limits on the equipment
+			Assert.True(d.Remote.WaitLog(@"upperdb  = 40\n.*lowerdb  = 20(.|\n)*upperdb  = 80\n.*lowerdb  = 40", r));
 		}
 
 		[Fact]
@@ -100,10 +111,14 @@ namespace PrinoRixTests
 			d.Remote.Do("click formMain btnWpStop");
 			ui.Click("formMain", "btnWpStop");
 			Assert.True(ui.Enabled("formMain", "btnWpStart"));
+			ui.On(() => { ((System.Windows.Forms.Form)ui.Find("formMonitor", "")).Close(); return 0; });   // ﾓﾆﾀｰ画面 opens it again
+			ui.Click("formMain", "btnMonitor");
+			Assert.True(ui.IsOpen("formMonitor"));
+			Assert.False(ui.Enabled("formMain", "btnMonitor"));
 		}
 	
 		[Fact]
-		public void HostFormsSendTheirRequests()   // J32 J47 J50 J51, eq J61 J64 J67 J71
+		public void HostFormsSendTheirRequests()   // J06 J32 J47 J50 J51, eq J61 J64 J67 J71
 		{
 			int m = ui.Mark(), r = d.Remote.Mark();
 			ui.Click("formMain", "btnMsgSend");
@@ -121,7 +136,10 @@ namespace PrinoRixTests
 			ui.Click("formPP", "btnSetInfo");
 			ui.Click("formPP", "btnQuit");
 			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
-			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd(.|\n)*ppbody   = 1111");    // the demo's S7F5 handler answers a test body
+			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd(.|\n)*ppid     = PP_H1\n.*ppbody   = 1111");    // the demo's S7F5 handler answers a test body
+			var t0 = DateTime.Now;
+			Send("btnPp", "formPP", new[] { "btnSendS7F5" }, @"ppbody = 1{10000}");
+			Assert.True(DateTime.Now - t0 < TimeSpan.FromSeconds(15), "the log window took " + (DateTime.Now - t0));   // 10,000 characters in one line
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
@@ -167,7 +185,7 @@ namespace PrinoRixTests
 			Alloc("btnRcp", "formRCP", "RCP_H2");
 			Alloc("btnPrj", "formPRJ", "PRJ_H2");
 			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
-				"S16F11", "S16F15", "S16F5", "S16F17", "S16F19", "S16F21");
+				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F18 -----\n.*prj_count = \d+\n(.*prjid .*\n)*.*acka      = true", "S16F19", "S16F21");
 			Repeat("btnPrj", "formPRJ", null, "S16F11");
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
@@ -175,6 +193,14 @@ namespace PrinoRixTests
 			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25" },
 				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
+			int m = ui.Mark();
+			ui.Click("formMain", "btnCe");               // a CE unlinked (0 RPIDs) alone; the others keep their reports
+			ui.Type("formCE", "txtRpidCount", "0");
+			foreach (var b in new[] { "btnInit", "btnInitLink", "btnS2F35", "getAllRpid" }) ui.Click("formCE", b);
+			ui.Pick("formCE", "cbId", 3);
+			ui.Click("formCE", "getAllRpid");
+			ui.Click("formCE", "btnQuit");
+			Assert.True(ui.WaitLog(@"lrack = 0(.|\n)*rpcount = 0(.|\n)*rpcount = 1", m));
 			Send("btnRp", "formRP", new[] { "btnS6F19" }, "S6F19");
 			Send("btnSpool", "formSPOOL", new[] { "cbRsdc=転送要求", "btnS6F23" }, @"send_S6F23 Callback\(\) end_status = 0");
 			Send("btnAl", "formAL", new[] { "btnS5F3" }, @"s5f3 send_wait\(\) ei = 0");

@@ -33,6 +33,7 @@ namespace PrinoRixTests
 			ui.Start(1);
 			Assert.True(ui.WaitLog("Engine Start Failed"));
 			Assert.True(ui.Enabled("formMain", "btnStart"));
+			Assert.False(ui.Enabled("formMain", "btnEc"));
 			Done(ui);
 		}
 
@@ -40,11 +41,16 @@ namespace PrinoRixTests
 		public void MissingStartFileIsReported()         // J01 error path
 		{
 			var ui = Demo("nocnf", true);
-			File.Delete(Path.Combine(ui.Dir, "..", "cnf", "equip.cnf"));
+			string cnf = Path.Combine(ui.Dir, "..", "cnf", "equip.cnf"), text = File.ReadAllText(cnf);
+			File.Delete(cnf);
 			ui.Start(1);
 			Assert.True(Ui.Wait(() => ui.On(() => Application.OpenForms.Count) > 2, 10));  // the MessageBox
 			ui.On(() => { foreach (Form f in Application.OpenForms) if (f.Modal) { f.Close(); break; } return 0; });
 			Assert.DoesNotContain("Engine Started", ui.Log());
+			Assert.False(ui.Enabled("formMain", "btnStop"));
+			File.WriteAllText(cnf, text);                 // the file put back, the start goes on
+			ui.Start(1);
+			Assert.True(ui.WaitLog("Engine Started successfully"));
 			Done(ui);
 		}
 	}
@@ -58,7 +64,7 @@ namespace PrinoRixTests
 		public StopTests(CommDemos d) { this.d = d; }
 
 		[Fact]
-		public void DisableStopAndRestart()        // J02 J03, J31 unknown id
+		public void DisableStopAndRestart()        // J01 J02 J03, J31 unknown id
 		{
 			var ui = d.Local;
 			int m = ui.Mark();
@@ -66,6 +72,7 @@ namespace PrinoRixTests
 			ui.Click("formMain", "btnDisable");
 			Assert.True(ui.WaitLog(@"disable callback\(\) end_status = 0", m));
 			Assert.Equal(Color.Black, ui.Color("formMain", "lampGEMconnection"));
+			Assert.True(ui.Enabled("formMain", "btnEnable"));
 			ui.Click("formMain", "btnPp");
 			ui.Click("formPP", "btnGetInfo");
 			Assert.True(ui.WaitLog("!! no PPID", m));
@@ -77,8 +84,14 @@ namespace PrinoRixTests
 			Assert.True(File.Exists(Path.Combine(ui.Dir, "restore.txt")));
 			Assert.Equal("1", File.ReadAllText(Path.Combine(ui.Dir, "side.txt")));
 			m = ui.Mark();
+			ui.Pick("formMain", "cbFormat", 1);          // U2, then U4 after a stop
 			ui.Start(1);
-			Assert.True(ui.WaitLog(@"Engine Started successfully(.|\n)*enable callback\(\) end_status = 0", m, 60));
+			Assert.True(ui.WaitLog("VID format    = U2", m, 60));
+			ui.Click("formMain", "btnStop");
+			m = ui.Mark();
+			ui.Pick("formMain", "cbFormat", 0);
+			ui.Start(1);
+			Assert.True(ui.WaitLog(@"VID format    = U4(.|\n)*Engine Started successfully(.|\n)*enable callback\(\) end_status = 0", m, 60));
 		}
 	}
 }
