@@ -1,7 +1,7 @@
 Class class_DataFormat
     ''' <summary>
-    ''' fmt_index 2 applies one format code to eight identifier kinds. Any other index only logs the
-    ''' current formats.
+    ''' fmt_index 2 applies one format code (U2) to eight identifier kinds; any other index puts them
+    ''' back to U4. The formats are logged at the end.
     ''' </summary>
     Public Shared Sub setup_data_format(ByVal fm As formMain, ByVal gem_class As CYVADOR.EngAPI, ByVal fmt_index As Integer)
 
@@ -16,6 +16,10 @@ Class class_DataFormat
             CYVADOR.HSMS_LIB.set_data_format(10, 42)
             ' The log written next shows the formats as the library reports them after the calls.
             fm.OutLog("** data format after setting")
+        Else
+            For Each kind As Integer In New Integer() {0, 8, 9, 1, 2, 4, 3, 10}
+                CYVADOR.HSMS_LIB.set_data_format(kind, CYVADOR.HSMS_LIB.DSH_FMT_U4)
+            Next
         End If
 
         show_data_format(fm, gem_class)

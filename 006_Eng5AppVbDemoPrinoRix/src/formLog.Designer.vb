@@ -53,7 +53,7 @@ Partial Class formLog
         Me.txtLog.Size = New System.Drawing.Size(384, 638)
         Me.txtLog.TabIndex = 109
         Me.txtLog.Text = "textBox1"
-        Me.txtLog.WordWrap = False
+        Me.txtLog.WordWrap = True
         '
         'label6
         '

@@ -177,9 +177,6 @@ Public Partial Class formMain
 
         If sys_err <> 0 Then Return
 
-        ' ホスト、装置の両用
-        control_enable_by_H_E()
-
         ' Eng本体からのメッセージはこのアプリの formMain.wndProc で受信する。
         ' そのためウインドのハンドルを渡しておく
         EngAPI.set_log_handle(Me.Handle, 3001)
@@ -189,8 +186,6 @@ Public Partial Class formMain
 
 
         ret_val = 0
-        Me.btnStart.Enabled = False
-        Me.btnStop.Enabled = True
         eng_class = New EngAPI
         ' cbBackup has "なし" at index 0 and "あり" at index 1. The index goes straight to
         ' eng_class.start.
@@ -575,6 +570,8 @@ Public Partial Class formMain
 
     Private Sub btnDisable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDisable.Click
         class_EnableComm.Disable(cback_disable, 0)
+        ' Enable comes back here, not in callback_disable, which the engine stop also runs.
+        btnEnable.Enabled = True
         btnCancel.Enabled = False
         btnDisable.Enabled = False
     End Sub
@@ -1156,6 +1153,15 @@ close_file:
     End Sub
 
     Private Sub btnMonitor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMonitor.Click
+        ' The monitor is opened as class_wp_ope.start_WP does; closing it gives the button back.
+        If class_wp_ope.f_monitor Is Nothing Then
+            class_wp_ope.f_monitor = New formMonitor
+            class_wp_ope.h_monitor = class_wp_ope.f_monitor.Handle
+            Me.set_form_prop(class_wp_ope.f_monitor)
+            class_wp_ope.f_monitor.Show(Me)
+            class_form_info.set_form_info(19, class_wp_ope.f_monitor)
+        End If
+        Me.btnMonitor.Enabled = False
     End Sub
 
 
