@@ -27,8 +27,6 @@ Friend Class s3f17_proc
         ret = CYVADOR.class_S3F17.DecodeS3F17(smsg, cact_info)
         If ret < 0 Then
             ack = 1
-            ' caack is set to 1 only on a decode failure. A nonzero form value leaves caack as
-            ' created and adds the error entry below.
             err_info.caack = ack
             errtext = "Decode error"
         Else
@@ -38,18 +36,14 @@ Friend Class s3f17_proc
             errtext = "Intentional error"
         End If
 
-        ' Exactly one error entry is added. Its code is i + 3 with i = 0, which gives the fixed
-        ' value 3.
+        ' Exactly one error entry is added, with the fixed code 3.
         If ack <> 0 Then
             '' in case of ack=1~6
             ''    carrier_listack, carrier_idack, signalack, portackb
             ''    the all parameter are set 3 (fixed)
             ''    in the following case =7  the other parameters are set the value defined in the case(C7F8)
-            err_info.err_count = 1
-            Dim i As Integer
-            For i = 0 To err_info.err_count - 1
-                err_info.add_err(i + 3, errtext)
-            Next
+            err_info.caack = ack
+            err_info.add_err(3, errtext)
         End If
 
         ret = CYVADOR.class_S3F17.EncodeS3F18(ackmsg, err_info)
@@ -116,11 +110,8 @@ Friend Class s3f23_proc
             ''    carrier_listack, carrier_idack, signalack, portackb
             ''    the all parameter are set 3 (fixed)
             ''    in the following case =7  the other parameters are set the value defined in the case(C7F8)
-            err_info.err_count = 1
-            Dim i As Integer
-            For i = 0 To err_info.err_count - 1
-                err_info.add_err(i + 3, errtext)
-            Next
+            err_info.caack = ack
+            err_info.add_err(3, errtext)
         End If
 
         ret = CYVADOR.class_S3F23.EncodeS3F24(ackmsg, err_info)
@@ -171,11 +162,8 @@ Friend Class s3f25_proc
             ''    carrier_listack, carrier_idack, signalack, portackb
             ''    the all parameter are set 3 (fixed)
             ''    in the following case =7  the other parameters are set the value defined in the case(C7F8)
-            err_info.err_count = 1
-            Dim i As Integer
-            For i = 0 To err_info.err_count - 1
-                err_info.add_err(i + 3, errtext)
-            Next
+            err_info.caack = ack
+            err_info.add_err(3, errtext)
 
         End If
 
@@ -231,11 +219,8 @@ Friend Class s3f27_proc
             ''    carrier_listack, carrier_idack, signalack, portackb
             ''    the all parameter are set 3 (fixed)
             ''    in the following case =7  the other parameters are set the value defined in the case(C7F8)
-            err_info.err_count = 1
-            Dim i As Integer
-            For i = 0 To err_info.err_count - 1
-                err_info.add_err(portid, i + 3, errtext)
-            Next
+            err_info.caack = ack
+            err_info.add_err(portid, 3, errtext)
         End If
 
         ret = CYVADOR.class_S3F27.EncodeS3F28(ackmsg, err_info)
@@ -290,7 +275,7 @@ Friend Class s5f1_proc
         If ret < 0 Then
             acka = 1
         Else
-            disp_alarm.disp_S5F1(al_info)
+            disp_alarm.disp_S5F1(al_info, almcd)
             If class_wp_ope.f_monitor IsNot Nothing Then
                 Dim uret As IntPtr = class_wp_ope.h_monitor
                 ' The alarm text is copied into unmanaged ANSI memory for the window message.

@@ -11,7 +11,7 @@ Friend Class s16f15_proc
     Public Shared Sub s16f15(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
         OutLog("  S16F15 : Multi PRJob Create")
 
-        Dim acka As Boolean = True
+        Dim acka As Boolean = formAckSet.get_ack_data(formAckSet.ACK_S16F15) <> 0
         Dim ret As Integer
         Dim terr_info As CYVADOR.TMPRJ_ERR_INFO
         Dim errcode As Integer
@@ -41,6 +41,8 @@ Friend Class s16f15_proc
         ElseIf prj_list.prj_count > 0 Then
             Dim i As Integer
 
+            ' S16F16 lists the jobs stored.
+            ReDim terr_info.prj_list(prj_list.prj_count - 1)
             For i = 0 To prj_list.prj_count - 1
                 prjid = prj_list.prj_list(i).prjid
                 ' An existing job with the same id is cleared before the new definition is passed
@@ -64,10 +66,13 @@ Friend Class s16f15_proc
                     ' One failed job makes the whole reply negative, but the loop continues and
                     ' the remaining jobs are still stored.
                     acka = False
+                Else
+                    terr_info.prj_list(terr_info.prj_count) = prjid
+                    terr_info.prj_count += 1
                 End If
             Next
         End If
-        ' A request that decodes with zero jobs leaves acka True and is answered positively.
+        ' A request that decodes with zero jobs keeps the acka set on formAckSet.
         terr_info.acka = acka
         ' The reply goes out before any process state change, so the host has its S16F16 before
         ' the start is requested.
@@ -122,7 +127,7 @@ Friend Class s16f17_proc
         '-----------------------------------------------------
         ret = CYVADOR.class_S16F17.DecodeS16F17(smsg, deq_prj_info)
         If ret < 0 Then
-            rsp.acka = True
+            rsp.acka = False
         Else
             '-----------------------------------------------------
             '   delete prj
@@ -132,6 +137,7 @@ Friend Class s16f17_proc
                 ' stored.
                 CYVADOR.EngAPI.M_PRJ.delete(deq_prj_info.prj_list(i))
             Next
+            rsp.set(deq_prj_info.prj_list, deq_prj_info.prj_count, formAckSet.get_ack_data(formAckSet.ACK_S16F17) <> 0)
         End If
         '-----------------------------------------------------
         '   make S16F18 message 
@@ -184,7 +190,7 @@ Friend Class s16f27_proc
             err.rsp_info.errcode = 1
             err.rsp_info.errtext = cmd_info.ctljobid
         Else
-            err.acka = 1
+            err.acka = formAckSet.get_ack_data(formAckSet.ACK_S16F27)
         End If
         ret = CYVADOR.class_S16F27.EncodeS16F28(ackmsg, err)
         ret = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
@@ -234,7 +240,7 @@ Friend Class s16f5_proc
                 errcode = 1
                 terr_info.add_err(errcode, prjid)
             Else
-                acka = True
+                acka = formAckSet.get_ack_data(formAckSet.ACK_S16F5) <> 0
             End If
         End If
         terr_info.acka = acka

@@ -1,12 +1,13 @@
 ''' <summary>
-''' Handles S1F15. Offline is always acknowledged with 0, and the request body is not read.
+''' Handles S1F15. Offline is acknowledged with the code set on formAckSet, and the request body
+''' is not read.
 ''' </summary>
 Friend Class s1f15_proc
     Public Shared Sub s1f15(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
         DshLog.log(" S1F15 : Offline Request" + ControlChars.Lf)
 
         Dim ret As Integer = 0
-        Dim onst As Integer = 0
+        Dim onst As Integer = formAckSet.get_ack_data(formAckSet.ACK_S1F15)
         Dim ackmsg As New CYVADOR.DSHMSG 'response message set 
         ret = CYVADOR.class_S1F15.EncodeS1F16(ackmsg, onst)
 
@@ -16,12 +17,13 @@ Friend Class s1f15_proc
 End Class
 
 ''' <summary>
-''' Handles S1F17. Online is always acknowledged with 0, and no local state is changed here.
+''' Handles S1F17. Online is acknowledged with the code set on formAckSet, and no local state is
+''' changed here.
 ''' </summary>
 Friend Class s1f17_proc
     Public Shared Sub s1f17(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
         Dim ret As Integer = 0
-        Dim onst As Integer = 0
+        Dim onst As Integer = formAckSet.get_ack_data(formAckSet.ACK_S1F17)
         Dim ackmsg As New CYVADOR.DSHMSG 'response message set 
         ret = CYVADOR.class_S1F17.EncodeS1F18(ackmsg, onst)
 
@@ -54,9 +56,9 @@ Friend Class s2f23_proc
         Dim ret As Integer = 0
         Dim ackmsg As New CYVADOR.DSHMSG 'response message set 
 
-        ' 0 means the trace was accepted. It becomes 1 when decode, store or enable returns a
+        ' The code set on formAckSet. It becomes 1 when decode, store or enable returns a
         ' negative value.
-        Dim ackc7 As Integer = 0
+        Dim ackc7 As Integer = formAckSet.get_ack_data(formAckSet.ACK_S2F23)
         '--- decode condition info ---
         Dim tinfo As New CYVADOR.TTRACE_INFO
         ret = CYVADOR.class_S2F23.DecodeS2F23(smsg, tinfo)
@@ -332,11 +334,8 @@ Friend Class s2f45_proc
                     If rsp_ack <> 0 Then
                         Exit For
                     End If
-                Next
-
-                If rsp_ack = 0 Then
                     ret = CYVADOR.class_V.set(vid, v_info)
-                End If
+                Next
             End If
             v_info.Dispose()
             If rsp_ack = 0 Then

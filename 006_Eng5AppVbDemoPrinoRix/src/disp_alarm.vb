@@ -7,13 +7,13 @@ Class disp_alarm
     End sub
 
     ''' <summary>
-    ''' Writes one alarm to the log. alcd is shown as two lowercase hex digits, so 10 prints as
-    ''' 0x0a.
+    ''' Writes one alarm to the log, with on_off 1 for a set and 0 for a clear. alcd is shown as
+    ''' two lowercase hex digits, so 10 prints as 0x0a.
     ''' </summary>
-    Public Shared Sub disp_S5F1(info as CYVADOR.TAL_INFO)
+    Public Shared Sub disp_S5F1(info as CYVADOR.TAL_INFO, on_off As Integer)
         Call OutLog("----- DshAlarm Class Information -----")
         Call OutLog("    alid  = " & info.alid.ToString & "  " & info.name)
-        Call OutLog("    on_off= " & info.enabled.ToString)
+        Call OutLog("    on_off= " & on_off.ToString)
         Call OutLog("    alcd  = 0x" & info.alcd.ToString("x2"))
         Call OutLog("    altx  = " & info.altx)
         Call OutLog("")

@@ -12,10 +12,10 @@ Friend Class s10f3_proc
 
     ''' <summary>
     ''' Shows the decoded terminal text and forwards it to the monitor window when one is open. It
-    ''' always answers S10F4 with ack 0 or 1.
+    ''' always answers S10F4, with the ack set on formAckSet or 1.
     ''' </summary>
     Public Shared Sub s10f3(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
-        Dim ack As Integer = 0
+        Dim ack As Integer = formAckSet.get_ack_data(formAckSet.ACK_S10F3)
         Dim rtn As Integer
         Dim tinfo As CYVADOR.TTERM_INFO
         Dim rmsg As CYVADOR.DSHMSG = Nothing

@@ -13,7 +13,7 @@ Friend Class s10f5_proc
     ''' sent, with ack 1 when decoding fails.
     ''' </summary>
     Public Shared Sub s10f5(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
-        Dim ack As Integer = 0
+        Dim ack As Integer = formAckSet.get_ack_data(formAckSet.ACK_S10F5)
         Dim rtn As Integer
         Dim tinfo As CYVADOR.TTERM_MULTI_INFO
         Dim rmsg As CYVADOR.DSHMSG = Nothing

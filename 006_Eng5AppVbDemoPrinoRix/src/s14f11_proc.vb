@@ -9,8 +9,8 @@ Friend Class s14f11_proc
     End Sub
 
     ''' <summary>
-    ''' Deletes the host-named control job from M_CJ. objack is 0 when deleted, 1 when decode fails
-    ''' and 3 when no job has that cjid.
+    ''' Deletes the host-named control job from M_CJ. objack is the code set on formAckSet when
+    ''' deleted, 1 when decode fails and 3 when no job has that cjid.
     ''' </summary>
     Public Shared Sub s14f11(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
         Call OutLog("  S14F11 : Delete Object Request(Cj)")
@@ -22,6 +22,7 @@ Friend Class s14f11_proc
 
         cj = New CYVADOR.TCJ_INFO
         ack = New CYVADOR.TOBJ_S14_ERR_INFO
+        ack.objack = formAckSet.get_ack_data(formAckSet.ACK_S14F11)
         rtn = 0
 
         rtn = CYVADOR.class_S14F11.DecodeS14F11(smsg, cj)

@@ -14,7 +14,7 @@ Friend Class s15f13_proc
     Public Shared Sub s15f13(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
         Call OutLog("  S15F13 : Create / Update Recipe Request")
 
-        Dim rmack As Integer = 0
+        Dim rmack As Integer = formAckSet.get_ack_data(formAckSet.ACK_S15F13)
         Dim rtn As Integer
         Dim err_info As CYVADOR.TRCP_ERR_INFO
         Dim err_param_num As Integer = 1

@@ -37,9 +37,9 @@ Public Shared Sub s15f3(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
         err_info.err_list(0).errtext = "not found"
     Else
         disp_rcp_info.disp_TRCP_ACT_INFO(act_info)
-        ' The value read from ack slot 18 is kept in ack only. The reply is built from
-        ' err_info.
+        ' The value read from ack slot 18 goes into the reply.
         ack = formAckSet.get_ack_data(18)
+        err_info.rmack = ack
     End If
 
     CYVADOR.class_S15F3.EncodeS15F4(rDms, err_info)

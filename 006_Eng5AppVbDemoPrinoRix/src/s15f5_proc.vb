@@ -21,6 +21,7 @@ Friend Class s15f5_proc
         rtn = 0
         rinfo = New CYVADOR.TRCP_RENAME_INFO
         err_info = New CYVADOR.TRCP_ERR_INFO
+        err_info.rmack = formAckSet.get_ack_data(formAckSet.ACK_S15F5)
 
         rtn = CYVADOR.class_S15F5.DecodeS15F5(smsg, rinfo)
         '

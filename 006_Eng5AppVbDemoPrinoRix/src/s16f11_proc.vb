@@ -15,7 +15,7 @@ Friend Class s16f11_proc
     Public Shared Sub s16f11(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
         Call OutLog("  S16F11 : PRJob Create")
 
-        Dim ack As Boolean = True
+        Dim ack As Boolean = formAckSet.get_ack_data(formAckSet.ACK_S16F11) <> 0
         Dim rtn As Integer
         Dim err_info As CYVADOR.TPRJ_ERR_INFO
         Dim errcode As Integer

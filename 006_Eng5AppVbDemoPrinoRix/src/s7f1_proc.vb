@@ -1,5 +1,6 @@
 ''' <summary>
-''' Handles S7F1 (process program inquiry). ackc is 0 after a clean decode and 1 otherwise.
+''' Handles S7F1 (process program inquiry). ackc is the code set on formAckSet after a clean
+''' decode and 1 otherwise.
 ''' </summary>
 Friend Class s7f1_proc
 #Region "log"
@@ -10,7 +11,7 @@ Friend Class s7f1_proc
     Public Shared Sub s7f1(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
         Dim ret As Integer
         Dim pproc As CYVADOR.TPPINQ_INFO
-        Dim ackc As Integer = 0
+        Dim ackc As Integer = formAckSet.get_ack_data(formAckSet.ACK_S7F1)
         Dim ackmsg As New CYVADOR.DSHMSG
 
         OutLog(" S7F1 : Process Program Inquire")
