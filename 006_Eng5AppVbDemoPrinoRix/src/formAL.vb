@@ -119,7 +119,7 @@ Public Partial Class formAL
         ' The combo index is used directly as the value, where 0 means disabled and 1 means
         ' enabled.
         val = cbOnOff.SelectedIndex
-        obj_info.enabled = val
+        EngAPI.M_AL.set_enabled(id, val)
         If val = 1 Then
             OutLog("    ON")
         Else

@@ -317,7 +317,9 @@ Partial Public Class formCE
         cee_list.ce_list(cee_list.count) = New TCE_LINK()
         cee_list.ce_list(cee_list.count).ceid = id
         If (r_count = 0)
-            set_flag = 3
+            ' A CEID with no RPIDs (unlink) is complete at once, as formRP does with no VIDs.
+            cee_list.count += 1
+            set_flag = If(cee_list.count >= ce_count, 3, 1)
         Else
             set_flag = 2
             With cee_list.ce_list(cee_list.count)

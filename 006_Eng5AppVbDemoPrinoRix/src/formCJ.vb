@@ -261,6 +261,8 @@ Public Partial Class formCJ
         Dim kobjtype As String = txtObjtype.Text
         ''' objtype
         obj_info.init_set(kcjid, kobjdubj, kobjtype)
+        ' init_set keeps the attributes of the job set before; this job's own are added below.
+        obj_info.attr_count = 0
         ''' attr_index 0 : ObjID
         Dim attr As TOBJ_ATTR_INFO = New TOBJ_ATTR_INFO()
         Dim i As Integer
@@ -301,6 +303,7 @@ Public Partial Class formCJ
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.mtrl_out_state_list = New TMTRL_OUT_STAT_LIST()
         attr.mtrl_out_state_list.mtr_list = New TMTRL_OUT_STAT(0) {}
+        attr.mtrl_out_state_list.count = 1
         attr.mtrl_out_state_list.mtr_list(0) = New TMTRL_OUT_STAT()
         attr.mtrl_out_state_list.mtr_list(0).initial_set(kmtrl_status, kcarid_status)
         attr.mtrl_out_state_list.mtr_list(0).slotid_list = New Integer(24) {}

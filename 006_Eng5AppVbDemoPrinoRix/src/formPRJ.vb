@@ -393,6 +393,9 @@ Partial Public Class formPRJ
             car_info.Dispose()
             index = index + 1
         End While
+        For index = 0 To mid_count - 1
+            obj_info.add_mid_list([mid](index))
+        Next
 
         index = 0
         While index < chcount

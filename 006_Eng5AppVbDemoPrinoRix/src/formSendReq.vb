@@ -245,10 +245,7 @@ Partial Public Class formSendReq
         sendmsg.length = 1024
 
         D_InitItemPut(sendmsg)              ' データアイテム書き込み準備
-        ret = D_PutItem(sendmsg, 0, IntPtr.Zero, 1)   ' L, 1
-        If (ret >= 0) Then
-            ret = D_PutITEM_A(sendmsg, pp_class.ppid)   '   <a[20] "TEST04">
-        End If
+        ret = D_PutITEM_A(sendmsg, pp_class.ppid)   ' <a[20] "TEST04">
 
         If (ret < 0) Then
             Marshal.FreeCoTaskMem(buf)
