@@ -153,15 +153,17 @@ Public Class WpProc
                         ' change, so the value is already in place when the event goes out. The
                         ' same order holds for every state change below.
                         Call CYVADOR.EngAPI.M_SV.set_value(8228UI, prj_state)
+                        ' The state moves on before the event goes out: the host's S14F9 may
+                        ' come before the S6F12, and s14f9_proc takes it only in state 10.
+                        Call Me.set_state(10)
                         '============== CE_PrJobPooled
                         ret = Me.send_s6f11_wait(15801UI)
-                        ' On a failed send the state is not advanced. error_abort raises
-                        ' abort_flag, so the While test ends the thread after Exit Select.
+                        ' error_abort raises abort_flag, so the While test ends the thread after
+                        ' Exit Select.
                         If ret <> 0 Then
                             Call Me.error_abort("S6F11 send error CEID = CE_PrJobPooled")
                             Exit Select
                         End If
-                        Call Me.set_state(10)
                         Call Me.disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち")
                     End If
                 '-------------------------------------------- wait cj seup
@@ -275,14 +277,14 @@ Public Class WpProc
                     cj_state = 5    'COMPLITED
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                     Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
+                    ' No immed here, so state 16 waits for a real message. Any code other than
+                    ' 3595 leaves the state at 16. It is set before the event, as state 10 is.
+                    Call Me.set_state(16)
                     ret = Me.send_s6f11_wait(15826UI) '============== CE_CJobComplete
                     If ret <> 0 Then
                         Call Me.error_abort("S6F11 send error CEID = CE_CJobComplete")
                         Exit Select
                     End If
-                    ' No immed here, so state 16 waits for a real message. Any code other than
-                    ' 3595 leaves the state at 16.
-                    Call Me.set_state(16)
                     Call Me.disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち")
                 '----------------------------------------------------------- id=16
                 Case 16
