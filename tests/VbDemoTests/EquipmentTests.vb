@@ -20,9 +20,19 @@ Public Class EquipmentTests
     Public Sub AlarmReportReachesTheHost()
         ui.Click("formMain", "btnAl")
         Assert.False(ui.Enabled("formMain", "btnAl"))
+        ' J28: 有効/無効設定 OFF is what get then shows
+        Dim mark As Integer = ui.Log().Length
+        For Each s As String In {"0 btnSetEnable", "0 btnGetEnabled", "1 btnSetEnable"}
+            ui.Pick("formAL", "cbOnOff", CInt(s.Split(" "c)(0)))
+            ui.Click("formAL", s.Split(" "c)(1))
+        Next
+        Assert.True(ui.WaitLog("aled get \(on/off\) -----\s+\S+ \S+\s+OFF", 10, mark))
         ui.Pick("formAL", "cbAlFlag", 1)
         ui.Click("formAL", "btnNAlarm")
         Assert.True(d.Remote.WaitLog("S5F1 : Alarm Report"))
+        ui.Pick("formAL", "cbAlFlag", 0)        ' J29: a clear shows as on_off = 0
+        ui.Click("formAL", "btnNAlarm")
+        Assert.True(d.Remote.WaitLog("on_off= 1[\s\S]+on_off= 0"))
         ui.Click("formAL", "btnQuit")
         Assert.False(ui.IsOpen("formAL"))
         Assert.True(ui.Enabled("formMain", "btnAl"))
@@ -34,7 +44,7 @@ Public Class EquipmentTests
         ui.Click("formPP", "btnAlloc")
         ui.Answer("PP_E1")
         ui.Click("formPP", "btnSendS7F27")
-        Assert.True(d.Remote.WaitLog("S7F27 : Process Program Send"))
+        Assert.True(d.Remote.WaitLog("S7F27 : Process Program Send[\s\S]+ppid    = PP_E1"))
         Assert.True(ui.WaitLog("S7F27 send_wait\(\) ei = 0"))
         ui.Click("formPP", "btnSendS7F29")
         Assert.True(d.Remote.WaitLog("S7F29 : Process Program Verification Send"))
@@ -93,18 +103,34 @@ Public Class EquipmentTests
         Assert.True(ui.WaitLog("s6f11 ceid=15827  CE_CJobDeleted", 30))
         Assert.True(ui.WaitLog("s6f11 ceid=15861", 30))
         Assert.True(Ui.Wait(Function() Not ui.Enabled("formMain", "btnWpStop"), 10))
-        ' J58 J59 J61: the host goes offline and online again from its monitor window
+        ' J58 J59 J61: the host goes offline and online again from its monitor window,
+        ' answered with the acks set here (J10)
         ui.Click("formMain", "btnState")
+        ui.Click("formMain", "btnAck")
+        ui.Pick("formAckSet", "cbS1F15", 1)
+        ui.Pick("formAckSet", "cbS1F17", 1)
+        ui.Click("formAckSet", "btnSet")
         d.Remote.Do("click formMonitor btnOffline")
         d.Remote.Do("click formMonitor btnOnline")
         Assert.True(ui.WaitLog("load    state    : "))
         Assert.True(ui.WaitLog(" S1F15 : Offline Request"))
-        Assert.True(d.Remote.WaitLog("send_s1f15 callback\(\) end_status = 0\s+\S+ \S+\s+oflack = 0[\s\S]+s1f17_send callback  end_status = 0"))
+        Assert.True(d.Remote.WaitLog("send_s1f15 callback\(\) end_status = 0\s+\S+ \S+\s+oflack = 1[\s\S]+s1f17_send callback  end_status = 0\s+\S+ \S+\s+onlack = 1"))
+        ui.Click("formAckSet", "btnDefault")
+        ui.Click("formAckSet", "btnQuit")
         d.Remote.Do("click formMain btnWpStop")
     End Sub
 
     <Fact>
     Public Sub MainWindowTools()              ' J06 J07 J08 J09 J12
+        ' a very long line reaches the log window (and its file) at once
+        Dim sw As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Eng5AppVbDemo.PrinoRix.DshLog.log(" para = " & String.Concat(Enumerable.Range(0, 2000).Select(Function(i) i.ToString("x04"))) & vbLf)
+        Assert.InRange(sw.ElapsedMilliseconds, 0, 5000)
+        Assert.Contains("07ce07cf", ui.Text("formLog", "txtLog"))
+        ' ﾓﾆﾀｰ画面 opens the monitor and is off while it is open
+        ui.Click("formMain", "btnMonitor")
+        Assert.True(ui.IsOpen("formMonitor"))
+        Assert.False(ui.Enabled("formMain", "btnMonitor"))
         Dim mark As Integer = ui.Log().Length
         For Each b As String In {"btnSN", "btnFreeTrid", "btnGetMemBusyCount", "btnHSMSMon", "btnCkBackup"}
             ui.Click("formMain", b)

@@ -30,6 +30,12 @@ Public Class HostTests
         ui.Click("formCJ", "btnGetInfo")
         Assert.True(ui.WaitLog("obj_info.get\(\) ei=0", skip:=mark))
         Assert.True(ui.WaitLog("objid      = CJ_T1", skip:=mark))
+        ' a second job carries its own attributes only, MtrlOutByStatus with its one entry
+        ui.Click("formCJ", "btnAlloc")
+        ui.Answer("CJ_T2")
+        mark = ui.Log().Length
+        ui.Click("formCJ", "btnSetInfo")
+        Assert.True(ui.WaitLog("objid      = CJ_T2\s+\S+ \S+\s+state .*\s+\S+ \S+\s+attr_count = 11\s[\s\S]+0\. status    = ", skip:=mark))
         ui.Click("formCJ", "btnQuit")
         Assert.True(ui.Enabled("formMain", "btnCj"))
     End Sub
@@ -121,11 +127,19 @@ Public Class HostTests
         Logged(mark, "S6F19 send_wait\(\) ei = 0\s+\S+ \S+ ----- TRP_CONTENT Class Information-----\s+\S+ \S+\s+rpid      = 1 .*\s+\S+ \S+\s+v count   = 7")
         mark = Use("btnCe", "formCE", "btnS2F35AllSend", "btnS2F37", "btnS6F15", "btnQuit")
         Logged(mark, "lrack = 0", "erack = 0", "S6F15 send_wait\(\) ei = 0")
+        ' J24: a CE linked to one RP, then unlinked by an S2F35 with no RPIDs
+        ui.Click("formMain", "btnCe")
+        For Each b As String In {"btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnCount", "txtRpidCount", "btnInit", "btnInitLink", "btnS2F35", "btnCount", "btnQuit"}
+            If b.StartsWith("txt") Then ui.Type("formCE", b, "0") Else ui.Click("formCE", b)
+        Next
+        Logged(mark, "rp_count = 1[\s\S]+S2F35 send_wait\(\) ei = 0\s+\S+ \S+\s+lrack = 0[\s\S]+rp_count = 0")
         ui.Pick("formMain", "cbCeDisp", 0)       ' J05: the simple S6F11 line
         d.Remote.Do("click formMain btnCe")
+        d.Remote.Do("click formCE btnCount")
         d.Remote.Do("click formCE btnNEvent")
         d.Remote.Do("click formCE btnQuit")
         Logged(mark, "-----> S6F11 trid", "S6F11 received ceid=\d+ name = ")
+        Assert.True(d.Remote.WaitLog("rp_count = 0"))    ' J24: the equipment's CE was unlinked too
         ui.Pick("formMain", "cbCeDisp", 1)
     End Sub
 
@@ -149,15 +163,56 @@ Public Class HostTests
         ui.Click("formFPP", "btnS7F23")
         ui.Click("formFPP", "btnS7F25")
         Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0")
-        ' J10: the ack set on the equipment's formAckSet answers the same program
-        For Each c As String In {"click formMain btnAck", "pick formAckSet cbS7F23 2", "click formAckSet btnSet"}
-            d.Remote.Do(c)
+        ' J10: the acks set on the equipment's formAckSet answer the same program and the other
+        ' requests (code 2, the S16 ones False); J66: a refused port action is answered too
+        d.Remote.Do("click formMain btnAck")
+        For Each c As String In {"S7F23", "S7F1", "S2F23", "S10F3", "S10F5", "S14F11", "S3F17", "S3F23", "S3F25", "S3F27", "S16F5", "S16F11", "S16F15", "S16F17", "S16F27"}
+            d.Remote.Do("pick formAckSet cb" & c & If(c.StartsWith("S16"), " 0", " 2"))
         Next
-        ui.Click("formFPP", "btnS7F23")
-        Logged(mark, "ackc7 = 2")
-        d.Remote.Do("click formAckSet btnDefault")
-        d.Remote.Do("click formAckSet btnQuit")
-        ui.Click("formFPP", "btnQuit")
+        d.Remote.Do("click formAckSet btnSet")
+        Try
+            ui.Click("formFPP", "btnS7F23")
+            ui.Click("formFPP", "btnQuit")
+            Logged(mark, "ackc7 = 2")
+            ui.Click("formMain", "btnPp")
+            ui.Click("formPP", "btnAlloc")
+            ui.Answer("PP_H6")
+            ui.Click("formPP", "btnSendS7F1")
+            ui.Click("formPP", "btnQuit")
+            ui.Click("formMain", "btnTrace")
+            ui.Click("formTRACE", "btnAlloc")
+            ui.Answer("6")
+            ui.Type("formTRACE", "txtTotSmp", "1")
+            For Each b As String In {"btnAddSvid", "btnSet", "btnS2F23", "btnQuit"}
+                ui.Click("formTRACE", b)
+            Next
+            Use("btnTermMsg", "formS10F1", "btnSendS10F3", "btnAdd", "btnSendS10F5", "btnCancel")
+            Use("btnS3F17", "formS3F17", "btnSetAll", "btnSend", "btnQuit")
+            Use("btnPort", "formPort", "btnGSetAll", "btnGSend", "btnAddAllPort", "btnSendA", "btnSetAll", "btnSend", "btnQuit")
+            Alloc("btnCar", "formCAR", "CAR_H6")
+            ui.Click("formMain", "btnRcp")
+            ui.Click("formRCP", "btnAlloc")
+            ui.Answer("RCP_H6")
+            ui.Type("formRCP", "txtRcpbody", "BODY_H6")
+            ui.Click("formRCP", "btnSetInfo")
+            ui.Click("formRCP", "btnQuit")
+            Alloc("btnPrj", "formPRJ", "PRJ_H6")
+            Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnQuit")
+            Alloc("btnCj", "formCJ", "CJ_H6")
+            Use("btnCj", "formCJ", "btnS14F9", "btnS16F27")
+            Dim no As String = "\s+\S+ \S+\s+acka      = false"
+            Logged(mark, "Class TCJ_CMD_ERR_INFO ------" & no)     ' its callback logs before the next waiting send
+            ui.Click("formCJ", "btnS14F11")
+            ui.Click("formCJ", "btnQuit")
+            Logged(mark, "S7F1 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc7 = 2", "tiaack = 2", "S10F3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 2",
+                   "S10F5 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 2", "S3F17 send_wait\(\) ei = 0[\s\S]+?caack    = 2",
+                   "S3F23 send_wait\(\) ei = 0[\s\S]+?caack    = 2", "S3F27 send_wait\(\) ei = 0[\s\S]+?caack    = 2", "S3F25 send_wait\(\) ei = 0[\s\S]+?caack    = 2",
+                   "S16F12 -----" & no, "S16F16 -----[\s\S]+?acka      = false", "S16F6 -----\s+\S+ \S+\s+prjobid .*" & no, "S16F18 -----[\s\S]+?acka      = false",
+                   "S14F11 send_wait\(\) ei = 0\s+\S+ \S+ ----- Class TOBJ_S14_ERR_INFO - S14F12 -----\s+\S+ \S+\s+objack    = 2")
+        Finally
+            d.Remote.Do("click formAckSet btnDefault")
+            d.Remote.Do("click formAckSet btnQuit")
+        End Try
     End Sub
 
     <Fact>
@@ -169,10 +224,22 @@ Public Class HostTests
         ui.Type("formRCP", "txtRcpbody", "BODY_H1")
         ui.Click("formRCP", "btnSetInfo")
         ui.Click("formRCP", "btnQuit")
-        Alloc("btnPrj", "formPRJ", "PRJ_H1")
-        Dim mark As Integer = Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F17", "btnS16F19", "btnS16F21", "btnS16F5", "btnQuit")
+        ' a job on material (MF 14) with two MIDs
+        ui.Click("formMain", "btnPrj")
+        ui.Click("formPRJ", "btnAlloc")
+        ui.Answer("PRJ_H1")
+        ui.Pick("formPRJ", "cbMF", 1)
+        ui.Type("formPRJ", "txtMidCount", "2")
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formPRJ", "btnSetInfo")
+        ui.Click("formPRJ", "btnQuit")
+        Logged(mark, "mid_count      = 2")
+        mark = Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F17", "btnS16F19", "btnS16F21", "btnS16F5", "btnQuit")
+        Dim job As String = "prj_count = 1\s+\S+ \S+\s+0\. prjid   = PRJ_\S+\s+\S+ \S+\s+acka      = true"
         Logged(mark, "S16F11 send_wait\(\) ei = 0\s+\S+ \S+ ----- TPRJ_ERR_INFO Class - S16F12 -----\s+\S+ \S+\s+acka      = true",
-               "S16F15 send_wait\(\) ei = 0", "S16F17 send_wait\(\) ei = 0", "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
+               "S16F15 send_wait\(\) ei = 0\s+\S+ \S+ ----- TMPRJ_ERR_INFO Class - S16F16 -----\s+\S+ \S+\s+" & job,
+               "S16F17 send_wait\(\) ei = 0\s+\S+ \S+ ----- TMPRJ_ERR_INFO Class - S16F18 -----\s+\S+ \S+\s+" & job,
+               "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
     End Sub
 
     <Fact>
@@ -222,18 +289,28 @@ Public Class HostTests
 
     <Fact>
     Public Sub LimitsAreDefinedOnTheEquipment()
-        ' the limit rows are made at run time (txtId1, txtLow1, txtUpp1 in grpSet); one row on ANIM (U4)
+        ' the limit rows are made at run time (txtId1, txtLow1, txtUpp1 in grpSet); one row each on
+        ' ANIM and LCNOM (U4), both in one S2F45, then asked back with S2F47
         ui.Click("formMain", "btnLimit")
-        ui.Pick("formLIMIT", "cbId", 2)
-        ui.Pick("formLIMIT", "cbCount", 1)
-        For Each t As String In {"txtId1 1", "txtLow1 10", "txtUpp1 20"}
-            ui.Type("formLIMIT", t.Split(" "c)(0), t.Split(" "c)(1))
-        Next
         Dim mark As Integer = ui.Log().Length
-        For Each b As String In {"btnSetVLimit", "btnReset", "btnAdd", "btnS2F45", "btnQuit"}
+        For Each v As Integer In {2, 4}
+            ui.Pick("formLIMIT", "cbId", v)
+            ui.Pick("formLIMIT", "cbCount", 1)
+            For Each t As String In {"txtId1 1", "txtLow1 10", "txtUpp1 20"}
+                ui.Type("formLIMIT", t.Split(" "c)(0), t.Split(" "c)(1))
+            Next
+            ui.Click("formLIMIT", "btnSetVLimit")
+        Next
+        ui.Click("formLIMIT", "btnReset")
+        For Each v As Integer In {2, 4}
+            ui.Pick("formLIMIT", "cbId", v)
+            ui.Click("formLIMIT", "btnAdd")
+        Next
+        For Each b As String In {"btnS2F45", "btnS2F47", "btnQuit"}
             ui.Click("formLIMIT", b)
         Next
-        Logged(mark, "obj_info.set\(\) ei = 0", "S2F45 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_ERR_LIST Class Information -----\s+\S+ \S+\s+vlaack   = 0")
+        Logged(mark, "obj_info.set\(\) ei = 0", "S2F45 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_ERR_LIST Class Information -----\s+\S+ \S+\s+vlaack   = 0",
+               "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 2[\s\S]+limitid count  = 1[\s\S]+limitid count  = 1")
         Assert.True(d.Remote.WaitLog("s2f45 : Define Variable Limit Attribute[\s\S]+vlaack   = 0"))
     End Sub
 
@@ -245,8 +322,20 @@ Public Class HostTests
 
     <Fact>
     Public Sub TimeIsSetOnTheEquipment()
+        ui.Click("formMain", "btnPp")
+        ui.Click("formPP", "btnAlloc")
+        ui.Answer("PP_H5")
+        For Each b As String In {"btnSetInfo", "btnSendS7F3", "btnQuit"}
+            ui.Click("formPP", b)
+        Next
+        Dim ids(255) As String
+        CYVADOR.EngAPI.M_PP.get_id_list(ids, 256)
         Dim mark As Integer = Use("btnMsgSend", "formSendReq", "btnS2F31", "btnS2F17")
         Logged(mark, "S2F32 ack = 0", "S2F17 SendRequest_wait\(\) ei=0[\s\S]+DateTime = ")
+        ' J51: the hand-built S7F5 asks for a program the equipment holds
+        ui.Pick("formSendReq", "cbPpid", Array.IndexOf(ids, "PP_H5"))
+        ui.Click("formSendReq", "btnS7F5")
+        Logged(mark, "S7F5 SendRequest_wait\(\) ei=0[\s\S]+ppid     = PP_H5")
         ' J05: with the callback send mode the answer comes through the callback
         ui.Pick("formMain", "cbBlock", 0)
         ui.Click("formSendReq", "btnS1F1")

@@ -2,7 +2,7 @@
 ''' The peer demo of the tests: "VbDemoTests.exe eq|host" starts the VB demo's formMain in the
 ''' current folder in that role, presses Start, and then does each command read from stdin,
 ''' answering "ok" or "err text": click form ctrl | pick form ctrl index | type form ctrl text |
-''' answer text | quit.
+''' answer text | disabled form ctrl | quit.
 ''' </summary>
 Public Module Peer
     Public Function Main(ByVal args() As String) As Integer
@@ -18,6 +18,7 @@ Public Module Peer
                     Case "pick" : ui.Pick(c(1), c(2), CInt(c(3)))
                     Case "type" : ui.Type(c(1), c(2), If(c.Length > 3, c(3), ""))
                     Case "answer" : ui.Answer(c(1))
+                    Case "disabled" : If ui.Enabled(c(1), c(2)) Then Throw New InvalidOperationException(c(2) & " is enabled")
                 End Select
                 Console.WriteLine("ok")
             Catch ex As Exception

@@ -7,6 +7,7 @@ Public Class StartTests
         Using peer As New PeerDemo(Path.Combine(root, "eq"), "eq", False)
             Assert.True(peer.WaitLog("Engine Start Failed"))
             Assert.DoesNotContain("Engine Started successfully", peer.Log())
+            peer.Do("disabled formMain btnEc")      ' the run-only buttons stay off
         End Using
         Directory.Delete(root, True)
     End Sub

@@ -26,13 +26,15 @@ Public Class StopTests
         Ui.Wait(Function() CYVADOR.class_EnableComm.get_enable_busy_flag() = 0, 10)
         ui.Click("formMain", "btnDisable")
         Assert.True(ui.WaitLog("disable callback\(\) end_status = 0"))
+        Assert.True(ui.Enabled("formMain", "btnEnable"))
         Assert.Equal(Drawing.Color.Black, ui.Color("formMain", "lampGEMconnection"))
         ui.Click("formMain", "btnStop")
         Assert.True(ui.WaitLog("Engine Stopped"))
         Dim mark As Integer = ui.Log().Length
         ui.Pick("formMain", "cbBackup", 1)
+        CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_VID, 42)    ' as a start with U2 leaves it
         ui.Start(1)
-        Assert.True(ui.WaitLog("Engine Started successfully[\s\S]+enable callback\(\) end_status = 0", 60, mark))
+        Assert.True(ui.WaitLog("VID format    = U4 44[\s\S]+Engine Started successfully[\s\S]+enable callback\(\) end_status = 0", 60, mark))
         ui.Click("formMain", "btnEc")
         ui.Click("formEC", "btnGetVal")
         ui.Click("formEC", "btnQuit")
