@@ -98,7 +98,7 @@ namespace PrinoRixTests
 		[Fact]
 		public void ArraysAndLists()               // J14 J15 J17: array and list buttons, read back from the engine
 		{
-			foreach (var f in new[] { "Ec:formEC:PTNOM:513", "Sv:formSV:SV_LoadportID:8200", "V:formV:LCNOM:512" })
+			foreach (var f in new[] { "Ec:formEC:PTNOM:513", "Sv:formSV:SV_UnloadAccessStatus:8206", "V:formV:LCNOM:512" })
 			{
 				var p = f.Split(':');
 				int m = ui.Mark();

@@ -138,8 +138,8 @@ namespace PrinoRixTests
 			ui.Click("formPP", "btnQuit");
 			Send("btnPp", "formPP", new[] { "btnSendS7F1", "btnSendS7F3" }, "S7F1", "S7F3");
 			// the demo's S7F5 handler answers the PPID it decoded with a 10000-character test body, more than the
-			// host's 1024-byte buffer holds (refused); length = L,2 (2) + A PP_H1 (2+5) + A body (4+10000)
-			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd\n.*length=10013 (.|\n)*!! Message format error");
+			// host's 1024-byte buffer holds (refused); length = L,2 (2) + A PP_H1 (2+5) + A body (3+10000)
+			Send("btnMsgSend", "formSendReq", new[] { "btnS7F5" }, @"S7F5 SendRequest_wait\(\) ei=0(.|\n)*APP S7F6 rcvd\n.*length=10012 (.|\n)*!! Message format error");
 			var t0 = DateTime.Now;
 			Send("btnPp", "formPP", new[] { "btnSendS7F5" }, @"ppbody = 1{10000}");
 			Assert.True(DateTime.Now - t0 < TimeSpan.FromSeconds(15), "the log window took " + (DateTime.Now - t0));   // 10,000 characters in one line

@@ -53,6 +53,16 @@ Public Class EquipmentTests
     End Sub
 
     <Fact>
+    Public Sub HandBuiltEventReportIsAccepted()
+        ' J51: the shipped definitions hold the report (RPTID 15792 of CE 15794) the hand-built S6F11 names
+        ui.Click("formMain", "btnMsgSend")
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formSendReq", "button1")
+        Assert.True(ui.WaitLog("ackc6 = 0", 10, mark))
+        ui.Click("formSendReq", "btnQuit")
+    End Sub
+
+    <Fact>
     Public Sub TerminalRequestReachesTheHost()
         ui.Click("formMain", "btnTermMsg")
         ui.Click("formS10F1", "btnSendS10F1")
@@ -143,7 +153,7 @@ Public Class EquipmentTests
 
     <Fact>
     Public Sub ArraysAndLists()               ' J14 J15 J17: array and list buttons, read back from the engine
-        For Each f As String In {"Ec:formEC:PTNOM:513", "Sv:formSV:SV_LoadportID:8200", "V:formV:LCNOM:512"}
+        For Each f As String In {"Ec:formEC:PTNOM:513", "Sv:formSV:SV_UnloadAccessStatus:8206", "V:formV:LCNOM:512"}
             Dim p As String() = f.Split(":"c)
             Dim mark As Integer = ui.Log().Length
             ui.Click("formMain", "btn" & p(0))
