@@ -319,8 +319,9 @@ Partial Public Class formSendReq
                 ret = D_GetItem(rmsg, DEF_ASCII, pbuf, 1024)      '   <a ppbody >
                 If (ret < 0) Then
                     ei = -1
+                Else
+                    rcv_ppbody = class_dsh_lib.DshPtrToString(pbuf, 1024, ret)
                 End If
-                rcv_ppbody = class_dsh_lib.DshPtrToString(pbuf, 1024, ret)
             End If
         End If
 

@@ -355,6 +355,11 @@ Public Class HostTests
         ui.Click("formMain", "btnPp")
         ui.Click("formPP", "btnAlloc")
         ui.Answer("PP_H5")
+        For Each b As String In {"btnSetInfo", "btnSendS7F3", "btnAlloc"}
+            ui.Click("formPP", b)
+        Next
+        ui.Answer("PP_H7")          ' a body longer than the hand-built S7F5's 1024-byte buffer
+        ui.Type("formPP", "txtPpbody", New String("7"c, 2000))
         For Each b As String In {"btnSetInfo", "btnSendS7F3", "btnQuit"}
             ui.Click("formPP", b)
         Next
@@ -366,6 +371,10 @@ Public Class HostTests
         ui.Pick("formSendReq", "cbPpid", Array.IndexOf(ids, "PP_H5"))
         ui.Click("formSendReq", "btnS7F5")
         Logged(mark, "S7F5 SendRequest_wait\(\) ei=0[\s\S]+ppid     = PP_H5")
+        mark = ui.Log().Length
+        ui.Pick("formSendReq", "cbPpid", Array.IndexOf(ids, "PP_H7"))
+        ui.Click("formSendReq", "btnS7F5")
+        Logged(mark, "S7F5 SendRequest_wait\(\) ei=0[\s\S]+!! Message format error")
         ' J05: with the callback send mode the answer comes through the callback
         ui.Pick("formMain", "cbBlock", 0)
         ui.Click("formSendReq", "btnS1F1")
