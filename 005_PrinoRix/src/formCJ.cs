@@ -810,6 +810,11 @@ namespace PrinoRix
 						disp_cj_info.disp_TOBJ_S14_ERR_INFO(10, ref errinfo9 );
 						
 						errinfo9.Dispose();
+						if ( cont_flag == 1 )
+						{
+							send_count++;
+							WinAPI.SendMessage(h_this, WM_s14f9_count, 0, 0);
+						}
 					}
 					
 					btnS14F9.Enabled = true;
@@ -1063,8 +1068,8 @@ namespace PrinoRix
 						if ( ei < 0 ) return;
 		
 						ready_flag = 0;
-						btnS14F9_Click(sender, e);
 						timer1.Enabled = false;
+						btnS14F9_Click(sender, e);
 					}
 					catch(Exception ex)
 					{

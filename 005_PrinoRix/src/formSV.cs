@@ -293,6 +293,11 @@ namespace PrinoRix
                 {
                     disp_v_info.disp_TV_VALUE_LIST("----- SV value list -----", ref rsp_info103);
                     rsp_info103.Dispose();
+                    if (cont_flag == 1)
+                    {
+                        send_count++;
+                        WinAPI.SendMessage(h_this, WM_s1fx_count, 0, 0);
+                    }
                 }
             }
         }
@@ -335,6 +340,11 @@ namespace PrinoRix
                 {
                     disp_v_info.disp_TSV_NAME_LIST(v_list);
                     v_list.Dispose();
+                    if (cont_flag == 1)
+                    {
+                        send_count++;
+                        WinAPI.SendMessage(h_this, WM_s1fx_count, 0, 0);
+                    }
                 }
             }
         }

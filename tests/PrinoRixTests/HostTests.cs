@@ -25,16 +25,16 @@ namespace PrinoRixTests
 			Assert.True(ui.Enabled("formMain", button));
 		}
 
-		// Starts form's repeat (btnEnable: its timer sends msg), waits for two answers, stops it.
-		void Repeat(string button, string form, string pre, string msg)
+		// Starts form's repeat (start: its timer sends msg), waits for two answers, stops it.
+		void Repeat(string button, string form, string pre, string msg, string start = "btnEnable", string stop = "btnDisable")
 		{
 			int m = ui.Mark();
 			ui.Click("formMain", button);
 			if (pre != null) ui.Click(form, pre);
-			ui.Click(form, "btnEnable");
+			ui.Click(form, start);
 			Assert.True(Ui.Wait(() => Regex.Matches(ui.Log().Substring(m), msg + @" send_wait\(\) ei = 0").Count >= 2, 30), form);
-			ui.Click(form, "btnDisable");
-			Assert.True(ui.Enabled(form, "btnEnable"));
+			ui.Click(form, stop);
+			Assert.True(ui.Enabled(form, start));
 			ui.Click(form, "btnQuit");
 		}
 
@@ -44,6 +44,7 @@ namespace PrinoRixTests
 			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29" }, "S2F13", "S2F15", "S2F29");
 			Repeat("btnEc", "formEC", "btnAdd", "S2F13");
 			Send("btnSv", "formSV", new[] { "btnAdd", "btnS1f3", "btnS1F11" }, "S1F3", "S1F11");
+			Repeat("btnSv", "formSV", "btnAdd", "S1F3", "btnCont", "btnCont");
 			Send("btnCe", "formCE", new[] { "btnS2F37", "btnS6F15" }, "S2F37", "S6F15");
 			Send("btnAl", "formAL", new[] { "btnS5F5" }, "S5F5");
 			Send("btnPp", "formPP", new[] { "btnSendS7F19" }, "S7F19");
@@ -192,6 +193,7 @@ namespace PrinoRixTests
 			Repeat("btnPrj", "formPRJ", null, "S16F11");
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
+			Repeat("btnCj", "formCJ", null, "S14F9", "btnCont", "btnCont");
 			Alloc("btnFpp", "formFPP", "FPP_H2");
 			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25" },
 				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
