@@ -279,6 +279,7 @@ namespace PrinoRix
                 int ackc5 = 0;
                 ei = s5f3_class.SendS5F3_wait(s5f3_info, ref ackc5);
                 OutLog("  s5f3 send_wait() ei = " + ei.ToString());
+                if (ei == 0) OutLog("     ackc5 = " + ackc5.ToString());
             }
         }
 

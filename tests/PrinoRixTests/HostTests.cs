@@ -208,7 +208,7 @@ namespace PrinoRixTests
 			Assert.True(ui.WaitLog(@"lrack = 0(.|\n)*rpcount = 0(.|\n)*rpcount = 1", m));
 			Send("btnRp", "formRP", new[] { "btnS6F19" }, "S6F19");
 			Send("btnSpool", "formSPOOL", new[] { "cbRsdc=転送要求", "btnS6F23" }, @"send_S6F23 Callback\(\) end_status = 0");
-			Send("btnAl", "formAL", new[] { "btnS5F3" }, @"s5f3 send_wait\(\) ei = 0");
+			Send("btnAl", "formAL", new[] { "btnS5F3" }, @"s5f3 send_wait\(\) ei = 0\n.*ackc5 = \d");
 			Send("btnPp", "formPP", new[] { "btnSendS7F17" }, "S7F17");
 		}
 	}
