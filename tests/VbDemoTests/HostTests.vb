@@ -83,10 +83,11 @@ Public Class HostTests
         Return mark
     End Function
 
-    Private Sub Alloc(ByVal main_btn As String, ByVal form As String, ByVal id As String)
+    Private Sub Alloc(ByVal main_btn As String, ByVal form As String, ByVal id As String, Optional ByVal box As String = Nothing, Optional ByVal text As String = Nothing)
         ui.Click("formMain", main_btn)
         ui.Click(form, "btnAlloc")
         ui.Answer(id)
+        If box IsNot Nothing Then ui.Type(form, box, text)
         ui.Click(form, "btnSetInfo")
         ui.Click(form, "btnQuit")
     End Sub
@@ -218,12 +219,7 @@ Public Class HostTests
             Use("btnS3F17", "formS3F17", "btnSetAll", "btnSend", "btnQuit")
             Use("btnPort", "formPort", "btnGSetAll", "btnGSend", "btnAddAllPort", "btnSendA", "btnSetAll", "btnSend", "btnQuit")
             Alloc("btnCar", "formCAR", "CAR_H6")
-            ui.Click("formMain", "btnRcp")
-            ui.Click("formRCP", "btnAlloc")
-            ui.Answer("RCP_H6")
-            ui.Type("formRCP", "txtRcpbody", "BODY_H6")
-            ui.Click("formRCP", "btnSetInfo")
-            ui.Click("formRCP", "btnQuit")
+            Alloc("btnRcp", "formRCP", "RCP_H6", "txtRcpbody", "BODY_H6")
             Alloc("btnPrj", "formPRJ", "PRJ_H6")
             Use("btnPrj", "formPRJ", "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnQuit")
             Alloc("btnCj", "formCJ", "CJ_H6")
@@ -246,12 +242,7 @@ Public Class HostTests
     <Fact>
     Public Sub ProcessJobMessages()
         Alloc("btnCar", "formCAR", "CAR_H1")
-        ui.Click("formMain", "btnRcp")
-        ui.Click("formRCP", "btnAlloc")
-        ui.Answer("RCP_H1")
-        ui.Type("formRCP", "txtRcpbody", "BODY_H1")
-        ui.Click("formRCP", "btnSetInfo")
-        ui.Click("formRCP", "btnQuit")
+        Alloc("btnRcp", "formRCP", "RCP_H1", "txtRcpbody", "BODY_H1")
         ' a job on material (MF 14) with two MIDs
         ui.Click("formMain", "btnPrj")
         ui.Click("formPRJ", "btnAlloc")
