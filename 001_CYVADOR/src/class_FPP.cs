@@ -460,7 +460,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			{
 				for(int i=0; i<ccode_count; i++)
 				{
-					ccode_list[i].clear();
+					ccode_list[i]?.clear();
 				}
 			}
 
@@ -574,7 +574,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 			if(para_count > 0)
 			{
 				for(int i=0; i<para_count; i++)
-					para_list[i].clear();
+					para_list[i]?.clear();
 			}
 			para_count	= 0;
 			para_list	= null;

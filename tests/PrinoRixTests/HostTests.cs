@@ -195,8 +195,8 @@ namespace PrinoRixTests
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
 			Repeat("btnCj", "formCJ", null, "S14F9", "btnCont", "btnCont");
 			Alloc("btnFpp", "formFPP", "FPP_H2");
-			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25" },
-				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
+			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25", "btnSendS7F23_big" },     // big: refused, the sends below answered
+				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0", "ackc7 = 1");
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
 			int m = ui.Mark();
 			ui.Click("formMain", "btnCe");               // a CE unlinked (0 RPIDs) alone; the others keep their reports

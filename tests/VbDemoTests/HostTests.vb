@@ -191,7 +191,8 @@ Public Class HostTests
         ui.Click("formFPP", "btnSetInfo")
         ui.Click("formFPP", "btnS7F23")
         ui.Click("formFPP", "btnS7F25")
-        Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0")
+        ui.Click("formFPP", "btnSendS7F23_big")     ' refused (ackc7 1); the requests below are answered
+        Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0", "ackc7 = 1")
         ' J10: the acks set on the equipment's formAckSet answer the same program and the other
         ' requests (code 2, the S16 ones False); J66: a refused port action is answered too
         d.Remote.Do("click formMain btnAck")
