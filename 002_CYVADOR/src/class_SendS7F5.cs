@@ -110,8 +110,9 @@ namespace CYVADOR
 		public int SendS7F5_wait(string ppid, ref TPP_INFO info)
 		{
 			// The local entry must exist, or -1 is returned before sending; the reply decode then
-			// overwrites info.
-			info = EngAPI.M_PP.get_TPP_INFO( ppid );
+			// overwrites info, a copy of the entry, so the table keeps its own.
+			info = null;
+			TPP_INFO.copy( ref info, EngAPI.M_PP.get_TPP_INFO( ppid ) );
 
 			if ( info == null ) return -1;
 			

@@ -144,6 +144,7 @@ namespace PrinoRixTests
 			var t0 = DateTime.Now;
 			Send("btnPp", "formPP", new[] { "btnSendS7F5" }, @"ppbody = 1{10000}");
 			Assert.True(DateTime.Now - t0 < TimeSpan.FromSeconds(15), "the log window took " + (DateTime.Now - t0));   // 10,000 characters in one line
+			Send("btnPp", "formPP", new[] { "btnGetInfo" }, @"ppid   = PP_H1\n.*ppbody = BODY_H1");     // the table's PP outlives the wait-mode form
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));

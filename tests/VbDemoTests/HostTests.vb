@@ -171,6 +171,9 @@ Public Class HostTests
         Logged(mark, "S7F1 send_wait\(\) ei = 0", "S7F3 send_wait\(\) ei = 0", "S7F5 send_wait\(\) ei = 0\s+\S+ \S+ ----- PP Information", "S7F17 send_wait\(\) ei = 0", "S7F19 send_wait\(\) ei = 0")
         ' J32: a program the equipment lacks is refused, and the host keeps its own body
         ui.Click("formMain", "btnPp")
+        mark = ui.Log().Length
+        ui.Click("formPP", "btnGetInfo")       ' the program asked for in wait mode keeps its id once its form is closed
+        Logged(mark, "PP get\(\) ei = 0\s+\S+ \S+ ----- PP Information -----\s+\S+ \S+\s+ppid   = PP_")
         ui.Click("formPP", "btnAlloc")
         ui.Answer("PP_HOST_ONLY")
         ui.Type("formPP", "txtPpbody", "BODY_H9")
