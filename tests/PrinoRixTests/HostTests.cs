@@ -144,6 +144,7 @@ namespace PrinoRixTests
 			var t0 = DateTime.Now;
 			Send("btnPp", "formPP", new[] { "btnSendS7F5" }, @"ppbody = 1{10000}");
 			Assert.True(DateTime.Now - t0 < TimeSpan.FromSeconds(15), "the log window took " + (DateTime.Now - t0));   // 10,000 characters in one line
+			Send("btnPp", "formPP", new[] { "btnGetInfo" }, @"ppid   = PP_H1\n.*ppbody = BODY_H1");     // the table's PP outlives the wait-mode form
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
@@ -195,8 +196,8 @@ namespace PrinoRixTests
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
 			Repeat("btnCj", "formCJ", null, "S14F9", "btnCont", "btnCont");
 			Alloc("btnFpp", "formFPP", "FPP_H2");
-			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25" },
-				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0");
+			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25", "btnSendS7F23_big" },     // big: refused, the sends below answered
+				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0", "ackc7 = 1");
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
 			int m = ui.Mark();
 			ui.Click("formMain", "btnCe");               // a CE unlinked (0 RPIDs) alone; the others keep their reports

@@ -171,6 +171,9 @@ Public Class HostTests
         Logged(mark, "S7F1 send_wait\(\) ei = 0", "S7F3 send_wait\(\) ei = 0", "S7F5 send_wait\(\) ei = 0\s+\S+ \S+ ----- PP Information", "S7F17 send_wait\(\) ei = 0", "S7F19 send_wait\(\) ei = 0")
         ' J32: a program the equipment lacks is refused, and the host keeps its own body
         ui.Click("formMain", "btnPp")
+        mark = ui.Log().Length
+        ui.Click("formPP", "btnGetInfo")       ' the program asked for in wait mode keeps its id once its form is closed
+        Logged(mark, "PP get\(\) ei = 0\s+\S+ \S+ ----- PP Information -----\s+\S+ \S+\s+ppid   = PP_")
         ui.Click("formPP", "btnAlloc")
         ui.Answer("PP_HOST_ONLY")
         ui.Type("formPP", "txtPpbody", "BODY_H9")
@@ -191,7 +194,8 @@ Public Class HostTests
         ui.Click("formFPP", "btnSetInfo")
         ui.Click("formFPP", "btnS7F23")
         ui.Click("formFPP", "btnS7F25")
-        Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0")
+        ui.Click("formFPP", "btnSendS7F23_big")     ' refused (ackc7 1); the requests below are answered
+        Logged(mark, "send s7f23 Callback\(\) end_status = 0\s+\S+ \S+\s+ackc7 = 0", "s7f25_send callback\(\) end_status = 0", "ackc7 = 1")
         ' J10: the acks set on the equipment's formAckSet answer the same program and the other
         ' requests (code 2, the S16 ones False); J66: a refused port action is answered too
         d.Remote.Do("click formMain btnAck")
