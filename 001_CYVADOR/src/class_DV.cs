@@ -1961,7 +1961,7 @@ namespace CYVADOR
         public int set_V_Linklist(uint id, uint link_id,int pos)
         {
             TV_INFO v_info = get_TV_INFO(id);
-            return class_V_ope.add_V_Linklist(v_info, link_id);
+            return class_V_ope.set_V_Linklist(v_info, link_id, pos);
         }
         /// <summary>
         /// VID_listを順に設定する

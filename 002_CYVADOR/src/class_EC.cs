@@ -1060,7 +1060,7 @@ namespace CYVADOR
 		{
 			TV_INFO v_info = this.get_TV_INFO(id);
 
-			return class_V_ope.add_V_Linklist(v_info, link_id);
+			return class_V_ope.set_V_Linklist(v_info, link_id, pos);
 		}
 		public int set_V_Linklist_all(uint id, uint[] vid_list, int size)
 		{

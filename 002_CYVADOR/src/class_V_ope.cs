@@ -772,14 +772,15 @@ namespace CYVADOR
             if (v_info == null) return -1;
             if (v_info.format != V_FORMAT.LIST_FMT) return -1;
 
-            // pos must be below link_v_size. link_v_count is not changed, so this write does not
-            // extend the list count.
+            // pos must be below link_v_size. A write at link_v_count (the next free slot) extends
+            // the list count by one; a write below it rewrites that slot and keeps the count.
             if (pos >= v_info.link_v_size) return -1;
 
             TV_INFO info = class_V.get_TV_INFO(xid);
             if(info == null) return -1;
 
             v_info.link_vid_list[pos] = xid;
+            if (pos == v_info.link_v_count) v_info.link_v_count++;
 
             return 0;
         }
