@@ -603,14 +603,14 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Resizes an item of new_size elements. VAR_CHAR and VAR_BOOLEAN are left unchanged. A
-        /// zero new_size frees the buffer and clears valptr. An equal size does nothing.
+        /// Resizes an item of new_size elements. VAR_CHAR and VAR_BOOLEAN are refused (-1) and left
+        /// unchanged. A zero new_size frees the buffer and clears valptr. An equal size does nothing.
         /// </summary>
         public static int realloc_v_data(int fmt, ref IntPtr valptr, int curr_size, int new_size)
         {
             int ret = 0;
             if (fmt == HSMS_DEFINE.VAR_CHAR || fmt == HSMS_DEFINE.VAR_BOOLEAN)
-                return ret;
+                return -1;
             if (new_size == 0)
             {
                 if (valptr != IntPtr.Zero)
