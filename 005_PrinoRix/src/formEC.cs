@@ -1279,11 +1279,18 @@ namespace PrinoRix
 			idx = get_idx();
 			if (!ec_class.valid) return;
 
-			// Each element is a 4-byte int. With new_asize at 256 this is 1024 bytes; after
-			// btnChangeSize sets it to 100, only 400 bytes and 100 elements are copied. new_asize
+			// Each element is written in the EC's own format (fsize bytes each, as
+			// get_array_value_by_format reads them), and a 0 byte follows the last one. new_asize
 			// must never exceed MAX_ARRAY_SIZE.
-			IntPtr v_val = Marshal.AllocCoTaskMem(new_asize * 4);	/// 配列は常にL形式、int=4byteなので、４倍
-			Marshal.Copy(int4_list, 0, v_val, new_asize);
+			int		fsize = HSMS_LIB.get_data_fmt_size(ec_class.format);
+			IntPtr	v_val = Marshal.AllocCoTaskMem(new_asize * fsize + 1);
+			Marshal.WriteByte(v_val, new_asize * fsize, 0);
+			for (int i = 0; i < new_asize; i++)
+			{
+				IntPtr	one = class_dsh_lib.StringToFormatData(int4_list[i].ToString(), ec_class.format);
+				class_data_lib.copy_memory(v_val + fsize * i, one, fsize);
+				Marshal.FreeCoTaskMem(one);
+			}
 			int ret_code = ec_class.set_value(v_val);
 			if (ret_code < 0) {OutLog("  !! set error");}
 			else

@@ -538,10 +538,17 @@ Partial Public Class formEC
             Exit Sub
         End If
 
-        ' Each Int32 takes 4 bytes, so with new_asize = 100 this is 400 bytes. new_asize must not
-        ' exceed MAX_ARRAY_SIZE, because int4_list has only that many elements to copy.
-        Dim pt As IntPtr = Marshal.AllocCoTaskMem(new_asize * 4)
-        Marshal.Copy(int4_list, 0, pt, new_asize)
+        ' Each element is written in the EC's own format (fsize bytes each, as
+        ' get_array_value_by_format reads them), and a 0 byte follows the last one. new_asize must
+        ' not exceed MAX_ARRAY_SIZE, because int4_list has only that many elements.
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(ec_class.format)
+        Dim pt As IntPtr = Marshal.AllocCoTaskMem(new_asize * fsize + 1)
+        Marshal.WriteByte(pt, new_asize * fsize, 0)
+        For i As Integer = 0 To new_asize - 1
+            Dim one As IntPtr = class_dsh_lib.StringToFormatData(int4_list(i).ToString(), ec_class.format)
+            class_data_lib.copy_memory(pt + fsize * i, one, fsize)
+            Marshal.FreeCoTaskMem(one)
+        Next
         If (ec_class.set_value(pt) < 0) Then      '変数保存にset_value()必要 r_p
             OutLog("  !! set error")
         Else

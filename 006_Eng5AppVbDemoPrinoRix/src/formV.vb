@@ -309,11 +309,17 @@ Public Partial Class formV
         If v_class Is Nothing Then
             Return
         End If
-        ' The buffer is 4 bytes per int element. For example, a new_asize of 5000 allocates
-        ' 20000 bytes and one of 100 allocates 400. new_asize must not exceed int4_list's 5000
-        ' elements, or Marshal.Copy throws.
-        Dim val_ptr As IntPtr = Marshal.AllocCoTaskMem(new_asize * 4)
-        Marshal.Copy(int4_list, 0, val_ptr, new_asize)
+        ' Each element is written in the variable's own format (fsize bytes each, as
+        ' get_array_value_by_format reads them), and a 0 byte follows the last one.
+        ' new_asize must not exceed int4_list's 5000 elements.
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(v_class.format)
+        Dim val_ptr As IntPtr = Marshal.AllocCoTaskMem(new_asize * fsize + 1)
+        Marshal.WriteByte(val_ptr, new_asize * fsize, 0)
+        For i As Integer = 0 To new_asize - 1
+            Dim one As IntPtr = class_dsh_lib.StringToFormatData(int4_list(i).ToString(), v_class.format)
+            class_data_lib.copy_memory(val_ptr + fsize * i, one, fsize)
+            Marshal.FreeCoTaskMem(one)
+        Next
         Dim retc As Integer = v_class.set_value(val_ptr)
         If retc < 0 Then
             OutLog("  !! set error")
