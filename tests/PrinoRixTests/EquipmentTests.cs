@@ -98,28 +98,38 @@ namespace PrinoRixTests
 		[Fact]
 		public void ArraysAndLists()               // J14 J15 J17: array and list buttons, read back from the engine
 		{
-			foreach (var f in new[] { "Ec:formEC:PTNOM:513", "Sv:formSV:SV_UnloadAccessStatus:8206", "V:formV:LCNOM:512" })
-			{
+			foreach (var f in new[] { "Ec:formEC:OBJ:7", "Sv:formSV:SV_LoadportID:8200", "V:formV:SV_LoadportTransferStatus:8199" })
+			{                                       // U2, U1, U1: set in the variable's own format
 				var p = f.Split(':');
 				int m = ui.Mark();
 				Open("btn" + p[0], p[1]);
 				var cb = (ComboBox)ui.Find(p[1], "cbId");
+				if (p[0] == "Ec")                  // an A value (MDLN) is not resized: it stays A[6]
+				{
+					ui.On(() => cb.SelectedIndex = cb.Items.IndexOf("MDLN"));
+					ui.Click(p[1], "btnChangeSize");
+					Assert.True(ui.WaitLog(@"resize_array\(\) error", m));
+					var a = new CYVADOR.TV_INFO();
+					CYVADOR.class_V.get(1, ref a);
+					Assert.Equal(6, a.asize);
+				}
 				ui.On(() => cb.SelectedIndex = cb.Items.IndexOf(p[2]));
 				ui.Type(p[1], "txtVal", "7");
 				foreach (var b in new[] { "btnSetVal", "btnChangeSize", "btnGetArrayVal", "btnSetArrayVal", "btnGetArrayVal" }) ui.Click(p[1], b);
 				Assert.True(ui.WaitLog(@"value = 7(, 0){99}, [\s\S]*set OK[\s\S]*value = 5, 6, (\d+, ){97}104, ", m), p[1]);
 				CYVADOR.class_V.resize_V_array(uint.Parse(p[3]), 1);
-				if (p[0] != "Ec")                  // the list SV: resized to 8, set one by one, then all 3 at once
+				if (p[0] != "Ec")                  // the list SV: resized to 8, 3 set one by one twice (the same slots), then all 3 at once
 				{
 					ui.On(() => cb.SelectedIndex = cb.Items.IndexOf("SV_LinkList"));
 					ui.Click(p[1], "btnVidListSize");
+					ui.Type(p[1], "txtVidCount", "3");
+					ui.Click(p[1], "btnSetListOne");
 					ui.Click(p[1], "btnSetListOne");
 					string one = Links();
-					ui.Type(p[1], "txtVidCount", "3");
 					ui.Click(p[1], "btnSetListAll");
 					Assert.True(ui.WaitLog(@"resize_L_VidList\(\) OK[\s\S]*set_L_VidList\(\) OK[\s\S]*set_(L_VidList|V_Linklist_all)\(\) OK", m), p[1]);
-					var ids = Enumerable.Range(0, 8).Select(i => 20000 + (p[0] == "Sv" ? i : 7 - i));
-					Assert.Equal("8:" + string.Join(",", ids) + " 3:" + string.Join(",", ids.Take(3)), one + " " + Links());
+					string ids = string.Join(",", Enumerable.Range(0, 3).Select(i => 20000 + (p[0] == "Sv" ? i : 7 - i)));
+					Assert.Equal("8:" + ids + " 3:" + ids, one + " " + Links());
 				}
 				Quit("btn" + p[0], p[1]);
 			}

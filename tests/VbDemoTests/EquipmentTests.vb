@@ -153,11 +153,19 @@ Public Class EquipmentTests
 
     <Fact>
     Public Sub ArraysAndLists()               ' J14 J15 J17: array and list buttons, read back from the engine
-        For Each f As String In {"Ec:formEC:PTNOM:513", "Sv:formSV:SV_UnloadAccessStatus:8206", "V:formV:LCNOM:512"}
-            Dim p As String() = f.Split(":"c)
+        For Each f As String In {"Ec:formEC:OBJ:7", "Sv:formSV:SV_LoadportID:8200", "V:formV:SV_LoadportTransferStatus:8199"}
+            Dim p As String() = f.Split(":"c)       ' U2, U1, U1: set in the variable's own format
             Dim mark As Integer = ui.Log().Length
             ui.Click("formMain", "btn" & p(0))
             Dim cb As ComboBox = Application.OpenForms(p(1)).Controls.Find("cbId", True)(0)
+            If p(0) = "Ec" Then             ' an A value (MDLN) is not resized: it stays A[6]
+                cb.Invoke(Sub() cb.SelectedIndex = cb.Items.IndexOf("MDLN"))
+                ui.Click(p(1), "btnChangeSize")
+                Assert.True(ui.WaitLog("resize_array\(\) error", 10, mark))
+                Dim a As New CYVADOR.TV_INFO()
+                CYVADOR.class_V.get(1, a)
+                Assert.Equal(6, a.asize)
+            End If
             cb.Invoke(Sub() cb.SelectedIndex = cb.Items.IndexOf(p(2)))
             ui.Type(p(1), "txtVal", "7")
             For Each b As String In {"btnSetVal", "btnChangeSize", "btnGetArrayVal", "btnSetArrayVal", "btnGetArrayVal"}
@@ -165,16 +173,17 @@ Public Class EquipmentTests
             Next
             Assert.True(ui.WaitLog("value = 7(, 0){99}, [\s\S]*set OK[\s\S]*value = 5, 6, (\d+, ){97}104, ", 10, mark), p(1))
             CYVADOR.class_V.resize_V_array(UInteger.Parse(p(3)), 1)
-            If p(0) <> "Ec" Then            ' the list SV: resized to 8, set one by one, then 3 at once
+            If p(0) <> "Ec" Then            ' the list SV: resized to 8, 3 set one by one twice (the same slots), then 3 at once
                 cb.Invoke(Sub() cb.SelectedIndex = cb.Items.IndexOf("SV_LinkList"))
                 ui.Click(p(1), "btnVidListSize")
+                ui.Type(p(1), "txtVidCount", "3")
+                ui.Click(p(1), "btnSetListOne")
                 ui.Click(p(1), "btnSetListOne")
                 Dim one As String = Links()
-                ui.Type(p(1), "txtVidCount", "3")
                 ui.Click(p(1), "btnSetListAll")
                 Assert.True(ui.WaitLog("resize_L_VidList\(\) OK[\s\S]*set_L_VidList\(\) OK[\s\S]*set_(L_VidList|V_Linklist_all)\(\) OK", 10, mark), p(1))
-                Dim ids = Enumerable.Range(0, 8).Select(Function(i) 20000 + If(p(0) = "Sv", i, 7 - i))
-                Assert.Equal("8:" & String.Join(",", ids) & " 3:" & String.Join(",", ids.Take(3)), one & " " & Links())
+                Dim ids As String = String.Join(",", Enumerable.Range(0, 3).Select(Function(i) 20000 + If(p(0) = "Sv", i, 7 - i)))
+                Assert.Equal("8:" & ids & " 3:" & ids, one & " " & Links())
             End If
             ui.Click(p(1), "btnQuit")
         Next
