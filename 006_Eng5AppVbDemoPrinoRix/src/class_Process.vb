@@ -313,11 +313,7 @@ Friend Class s2f45_proc
                     End If
                     ' The variable's existing limit set is emptied first, so the request replaces
                     ' it rather than adding to it.
-                    If v_info.limit IsNot Nothing Then
-                        v_info.limit.clear()
-                    Else
-                        v_info.limit = New CYVADOR.TLIMIT_INFO
-                    End If
+                    v_info.limit = New CYVADOR.TLIMIT_INFO(vid)
                     Dim j As Integer
                     For j = 0 To d_limit_list.limit_list(i).limitid_count - 1
                         id_tmp = d_limit_list.limit_list(i).limitid_list(j)

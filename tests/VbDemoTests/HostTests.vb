@@ -331,7 +331,7 @@ Public Class HostTests
             ui.Click("formLIMIT", b)
         Next
         Logged(mark, "obj_info.set\(\) ei = 0", "S2F45 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_ERR_LIST Class Information -----\s+\S+ \S+\s+vlaack   = 0",
-               "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 2[\s\S]+limitid count  = 1[\s\S]+limitid count  = 1")
+               "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 2([\s\S]+limitid count  = 1[\s\S]+upperdb  = 20\s+\S+ \S+\s+lowerdb  = 10){2}")
         Assert.True(d.Remote.WaitLog("s2f45 : Define Variable Limit Attribute[\s\S]+vlaack   = 0"))
     End Sub
 
