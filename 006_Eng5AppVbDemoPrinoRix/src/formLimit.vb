@@ -19,10 +19,9 @@ Partial Public Class formLIMIT
     Private vid_info As TV_INFO
 
     ''' <summary>
-    ''' index and vid_list are Shared, so the VID list survives closing and reopening the form while
-    ''' lstId starts empty. btnReset clears both.
+    ''' index and vid_list hold the VIDs lstId shows. btnReset clears both.
     ''' </summary>
-    Private Shared index As Integer
+    Private index As Integer
     Private rsp_list As TLIMIT_ERR_LIST
     Private list As TLIMIT_LIST
 
@@ -286,7 +285,7 @@ Partial Public Class formLIMIT
         index += 1
 
     End Sub
-    Private Shared vid_list() As UInteger = New UInteger(255) {}
+    Private vid_list() As UInteger = New UInteger(255) {}
 
     Private Sub btnS2F45_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnS2F45.Click
         Dim ei As Integer = 0
@@ -300,6 +299,7 @@ Partial Public Class formLIMIT
         Dim vinfo As New TV_INFO
         ' The first VID with no limit definition stops the send, and nothing goes to the host.
         For i = 0 To index - 1
+            vinfo = New TV_INFO
             ei = class_V.get(vid_list(i), vinfo)
             If vinfo.limit IsNot Nothing Then
                 list.add(vinfo.limit)

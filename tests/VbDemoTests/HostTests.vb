@@ -333,6 +333,24 @@ Public Class HostTests
         Logged(mark, "obj_info.set\(\) ei = 0", "S2F45 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_ERR_LIST Class Information -----\s+\S+ \S+\s+vlaack   = 0",
                "S2F47 send_wait\(\) ei = 0\s+\S+ \S+ ----- TLIMIT_RSP_LIST Class Information -----\s+\S+ \S+\s+count    = 2([\s\S]+limitid count  = 1[\s\S]+upperdb  = 20\s+\S+ \S+\s+lowerdb  = 10){2}")
         Assert.True(d.Remote.WaitLog("s2f45 : Define Variable Limit Attribute[\s\S]+vlaack   = 0"))
+        ' a VID without limits (Clock) stops the S2F45; a reopened window sends what its list shows
+        mark = ui.Log().Length
+        Dim r As Integer = d.Remote.Log().Length
+        ui.Click("formMain", "btnLimit")
+        For Each v As Integer In {4, 6}
+            ui.Pick("formLIMIT", "cbId", v)
+            ui.Click("formLIMIT", "btnAdd")
+        Next
+        ui.Click("formLIMIT", "btnS2F45")
+        Logged(mark, "!! vid = Clock has no limit definition")
+        ui.Click("formLIMIT", "btnQuit")
+        ui.Click("formMain", "btnLimit")
+        ui.Pick("formLIMIT", "cbId", 4)
+        For Each b As String In {"btnAdd", "btnS2F45", "btnQuit"}
+            ui.Click("formLIMIT", b)
+        Next
+        Logged(mark, "S2F45 send_wait\(\) ei = 0")
+        Assert.Matches("\A(?![\s\S]*vid count  = [^1])[\s\S]*vid count  = 1\s", Mid(d.Remote.Log(), r + 1))
     End Sub
 
     <Fact>
