@@ -41,6 +41,7 @@ namespace PrinoRix
 				
 			} else {
 				if(prj_list.prj_count > 0) {
+					err_prj_info.prj_list = new string[prj_list.prj_count];	// S16F16 lists the jobs stored.
 					for(int i = 0 ; i <prj_list.prj_count ; i++) {
 						prjid	= prj_list.prj_list[i].prjid;
 						prj_info	= EngAPI.M_PRJ.get_TPRJ_INFO(prjid);
@@ -60,6 +61,8 @@ namespace PrinoRix
 							err_prj_info.err_list.err_list[err_prj_info.err_count].errcode	= PRJ_ERR.PJ_DupID;
 							err_prj_info.err_list.err_list[err_prj_info.err_count].errtext	= prjid;
 							acka	= false;
+						} else {
+							err_prj_info.prj_list[err_prj_info.prj_count++] = prjid;
 						}
 					}
 				}

@@ -34,7 +34,7 @@ namespace PrinoRix
 				for(int i = 0 ; i < prj_info.prj_count ; i++) {
 					EngAPI.M_PRJ.delete(prj_info.prj_list[i]);
 				}
-				err_prj_info.acka = formAckSet.get_ack_data(formAckSet.ACK_S16F17) != 0;
+				err_prj_info.set(prj_info.prj_list, prj_info.prj_count, formAckSet.get_ack_data(formAckSet.ACK_S16F17) != 0);
 				
 			}
 
