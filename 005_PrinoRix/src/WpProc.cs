@@ -629,7 +629,7 @@ namespace PrinoRix
             {
                 if (rcp.rmack != 0)
                 {
-                    OutLog("  !! S15F13 rmack = " + rcp.ToString());
+                    OutLog("  !! S15F13 rmack = " + rcp.rmack.ToString());
                     ret = -1;
                 }
                 rcp.Dispose();

@@ -117,6 +117,15 @@ namespace PrinoRixTests
 			ui.Click("formMain", "btnMonitor");
 			Assert.True(ui.IsOpen("formMonitor"));
 			Assert.False(ui.Enabled("formMain", "btnMonitor"));
+			foreach (var c in new[] { "click formMain btnAck", "pick formAckSet cbS15F13 1", "click formAckSet btnSet", "click formAckSet btnQuit", "click formMain btnWpStart" })
+				d.Remote.Do(c);                         // J70: a refused S15F13 ends the host's run with its rmack
+			m = ui.Mark();
+			ui.Click("formMain", "btnWpStart");
+			Assert.True(ui.WaitLog(@"!! S15F13 rmack = 1
+", m, 60));
+			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
+				d.Remote.Do(c);
+			ui.Click("formMain", "btnWpStop");
 		}
 	
 		[Fact]
