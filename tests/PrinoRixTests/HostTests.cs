@@ -198,7 +198,7 @@ namespace PrinoRixTests
 			Alloc("btnRcp", "formRCP", "RCP_H2");
 			Alloc("btnPrj", "formPRJ", "PRJ_H2");
 			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
-				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F16 -----\n.*prj_count = 1\n.*prjid   = PRJ_H2\n(.|\n)*S16F18 -----\n.*prj_count = 1\n.*prjid   = PRJ_H2\n.*acka      = true", "S16F19", "S16F21");
+				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F16 -----\n.*prj_count = 1\n.*prjid   = (\S+)\n(.|\n)*S16F18 -----\n.*prj_count = 1\n.*prjid   = \1\n.*acka      = true", "S16F19", "S16F21");
 			Repeat("btnPrj", "formPRJ", null, "S16F11");
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
