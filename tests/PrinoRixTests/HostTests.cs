@@ -117,6 +117,15 @@ namespace PrinoRixTests
 			ui.Click("formMain", "btnMonitor");
 			Assert.True(ui.IsOpen("formMonitor"));
 			Assert.False(ui.Enabled("formMain", "btnMonitor"));
+			foreach (var c in new[] { "click formMain btnAck", "pick formAckSet cbS15F13 1", "click formAckSet btnSet", "click formAckSet btnQuit", "click formMain btnWpStart" })
+				d.Remote.Do(c);                         // J70: a refused S15F13 ends the host's run with its rmack
+			m = ui.Mark();
+			ui.Click("formMain", "btnWpStart");
+			Assert.True(ui.WaitLog(@"!! S15F13 rmack = 1
+", m, 60));
+			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
+				d.Remote.Do(c);
+			ui.Click("formMain", "btnWpStop");
 		}
 	
 		[Fact]
@@ -190,7 +199,7 @@ namespace PrinoRixTests
 			Alloc("btnRcp", "formRCP", "RCP_H2");
 			Alloc("btnPrj", "formPRJ", "PRJ_H2");
 			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
-				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F18 -----\n.*prj_count = \d+\n(.*prjid .*\n)*.*acka      = true", "S16F19", "S16F21");
+				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F16 -----\n.*prj_count = 1\n.*prjid   = (\S+)\n(.|\n)*S16F18 -----\n.*prj_count = 1\n.*prjid   = \1\n.*acka      = true", "S16F19", "S16F21");
 			Repeat("btnPrj", "formPRJ", null, "S16F11");
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
