@@ -26,11 +26,10 @@ namespace PrinoRix
         private const uint UNDEFID = uint.MaxValue;
 
         /// <summary>
-        /// index and vid_list are static, so the VID list survives closing and reopening the form
-        /// while lstId starts empty. btnReset clears both.
+        /// index and vid_list hold the VIDs lstId shows. btnReset clears both.
         /// </summary>
-        private static int index;
-        private static uint[] vid_list = new uint[256];
+        private int index;
+        private uint[] vid_list = new uint[256];
         private TLIMIT_ERR_LIST rsp_list;
         private TLIMIT_LIST list;
         private TLIMIT_RSP_LIST rsp_s2f48_list;
@@ -242,6 +241,7 @@ namespace PrinoRix
             // The first VID with no limit definition stops the send, and nothing goes to the host.
             for (int i = 0; i < index; i++)
             {
+                vinfo = new TV_INFO();
                 ei = class_V.get(vid_list[i], ref vinfo);
                 if (vinfo.limit == null)
                 {

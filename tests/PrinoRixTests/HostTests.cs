@@ -72,6 +72,17 @@ namespace PrinoRixTests
 			foreach (var c in new[] { "click formMain btnLimit", "pick formLIMIT cbId 2", "click formLIMIT btnGetVLimt", "pick formLIMIT cbId 4", "click formLIMIT btnGetVLimt", "click formLIMIT btnQuit" })
 				d.Remote.Do(c);                         // both VIDs hold their own limits on the equipment
 			Assert.True(d.Remote.WaitLog(@"upperdb  = 40\n.*lowerdb  = 20(.|\n)*upperdb  = 80\n.*lowerdb  = 40", r));
+			m = ui.Mark(); r = d.Remote.Mark();       // a VID without limits (Clock) stops the S2F45; a reopened window sends what its list shows
+			ui.Click("formMain", "btnLimit");
+			foreach (var v in new[] { 4, 6 }) { ui.Pick("formLIMIT", "cbId", v); ui.Click("formLIMIT", "btnAdd"); }
+			ui.Click("formLIMIT", "btnS2F45");
+			Assert.True(ui.WaitLog("!! vid = Clock has no limit definition", m));
+			ui.Click("formLIMIT", "btnQuit");
+			ui.Click("formMain", "btnLimit");
+			ui.Pick("formLIMIT", "cbId", 4);
+			foreach (var b in new[] { "btnAdd", "btnS2F45", "btnQuit" }) ui.Click("formLIMIT", b);
+			Assert.True(ui.WaitLog(@"S2F45 send_wait\(\) ei = 0", m) && d.Remote.WaitLog(@"vid count  = 1\s", r));
+			Assert.DoesNotMatch(@"vid count  = [^1]", Ui.ReadLog(d.Remote.Dir).Substring(r));
 		}
 
 		[Fact]

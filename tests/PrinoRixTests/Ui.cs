@@ -69,6 +69,7 @@ namespace PrinoRixTests
 			if (!Enabled(form, ctrl)) throw new InvalidOperationException(form + "." + ctrl + " is disabled");
 			var r = pending = main.BeginInvoke((Action)(() => c.PerformClick()));
 			Wait(() => r.IsCompleted || On(() => Application.OpenForms.Cast<Form>().Any(f => f.Modal)), 60);
+			if (r.IsCompleted) main.EndInvoke(r);     // a handler that threw fails the test
 			Check();
 		}
 

@@ -72,6 +72,8 @@ Public Class Ui
         main.BeginInvoke(Sub()
                              Try
                                  If TypeOf c Is CheckBox Then CType(c, CheckBox).Checked = Not CType(c, CheckBox).Checked Else DirectCast(c, Button).PerformClick()
+                             Catch ex As Exception     ' a handler that throws fails the test
+                                 errors &= ex.ToString() & vbLf
                              Finally
                                  Interlocked.Decrement(busy)
                              End Try
