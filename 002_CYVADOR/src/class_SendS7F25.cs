@@ -118,9 +118,10 @@ namespace CYVADOR
 
 		public int SendS7F25_wait(string fppid, ref TFPP_INFO info)
 		{
-			// info is first filled from the local table; a missing entry returns -1 before
-			// anything is sent.
-			info = EngAPI.M_FPP.get_TFPP_INFO( fppid );
+			// info is first filled with a copy of the local entry, so the table keeps its own; a
+			// missing entry returns -1 before anything is sent.
+			info = null;
+			TFPP_INFO.copy( ref info, EngAPI.M_FPP.get_TFPP_INFO( fppid ) );
 
 			if ( info == null ) return -1;
 			

@@ -218,6 +218,11 @@ namespace PrinoRixTests
 			Alloc("btnFpp", "formFPP", "FPP_H2");
 			Send("btnFpp", "formFPP", new[] { "btnS7F23", "btnS7F25", "btnSendS7F23_big" },     // big: refused, the sends below answered
 				@"s7f23 Callback\(\) end_status = 0", @"s7f25_send callback\(\) end_status = 0", "ackc7 = 1");
+			int f = ui.Mark();                         // a wait-mode S7F25 leaves the table's own program as it was
+			ui.Click("formMain", "btnFpp");
+			ui.Pick("formFPP", "cbBlock", 1);
+			foreach (var b in new[] { "btnS7F25", "btnGetInfo", "btnQuit" }) ui.Click("formFPP", b);
+			Assert.True(ui.WaitLog(@"S7F25 send_wait\(block mode\) ei=0(.|\n)*fpp_class.get\(\) ei=0\s+\S+ \S+ -----.*\s+\S+ \S+\s+id         = FPP_H2\s", f));
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
 			int m = ui.Mark();
 			ui.Click("formMain", "btnCe");               // a CE unlinked (0 RPIDs) alone; the others keep their reports
