@@ -388,7 +388,7 @@ namespace CYVADOR {
 		/// <summary>
 		/// An empty rp_list empties the variable lists of slots 0 to id_count-1. Otherwise each
 		/// listed report gets new ids and names looked up from class_V; an unknown rpid is allocated
-		/// first (as the equipment's S2F33 does). A full table returns -1, with earlier reports in
+		/// first and named RP_<rpid> (as the equipment's S2F33 does). A full table returns -1, with earlier reports in
 		/// the list already updated.
 		/// </summary>
 		public int update_v_link(TRP_LIST rp_list)
@@ -404,6 +404,7 @@ namespace CYVADOR {
 					TRP_INFO rp_info = get_TRP_INFO(rp_list.rp_list[ix].rpid);
 					if(rp_info == null && allocate_id(rp_list.rp_list[ix].rpid) >= 0) {
 						rp_info = get_TRP_INFO(rp_list.rp_list[ix].rpid);
+						rp_info.name = "RP_" + rp_info.rpid.ToString();
 					}
 					if(rp_info == null) {
 						rls_mutex();

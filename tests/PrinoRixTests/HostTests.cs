@@ -169,7 +169,15 @@ namespace PrinoRixTests
 			ui.Click("formRP", "btnAddVid");
 			ui.Click("formRP", "btnS2F33");
 			Assert.True(ui.WaitLog(@"S2F33 send_wait\(\) ei = 0(.|\n)*drack = 0", m));
+			ui.Click("formRP", "btnRefresh");
 			ui.Click("formRP", "btnQuit");
+			foreach (var f in new[] { "RP/cbId", "CE/cbRpId" })   // the new report is listed under the equipment's name
+			{
+				ui.Click("formMain", "btn" + f.Substring(0, 2));
+				var c = (System.Windows.Forms.ComboBox)ui.Find("form" + f.Split('/')[0], f.Split('/')[1]);
+				Assert.True(ui.On(() => c.Items.Contains("RP_5000")), f);
+				ui.Click("form" + f.Split('/')[0], "btnQuit");
+			}
 		}
 
 		// Allocates id in form (the ID dialog) and stores the form's values under it.

@@ -143,6 +143,15 @@ Public Class HostTests
         ui.Click("formRP", "btnS6F19")
         ui.Click("formRP", "btnQuit")
         Logged(mark, "S6F19 send_wait\(\) ei = 0\s+\S+ \S+ ----- TRP_CONTENT Class Information-----\s+\S+ \S+\s+rpid      = 1 .*\s+\S+ \S+\s+v count   = 7")
+        ' J26 J27: a report the host defines is listed by the name the equipment gives it; formRP and formCE open again
+        mark = Use("btnRp", "formRP")
+        ui.Type("formRP", "txtNewRpid", "300")
+        For Each b As String In {"btnNewRpid", "btnInitLink", "btnAddVid", "btnS2F33", "btnRefresh", "btnQuit"}
+            ui.Click("formRP", b)
+        Next
+        Use("btnRp", "formRP", "btnGetList", "btnQuit")
+        Use("btnCe", "formCE", "btnRefresh", "btnQuit")
+        Logged(mark, "drack = 0", "\d\. =   300 RP_300")
         mark = Use("btnCe", "formCE", "btnS2F35AllSend", "btnS2F37", "btnS6F15", "btnQuit")
         Logged(mark, "lrack = 0", "erack = 0", "S6F15 send_wait\(\) ei = 0")
         ' J24: a CE linked to one RP, then unlinked by an S2F35 with no RPIDs
