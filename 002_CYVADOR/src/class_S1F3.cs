@@ -105,6 +105,8 @@ namespace CYVADOR
                             if (rc > 0)
                             {
                                 list.list[loop].V_L_list = new TV_VALUE_LIST();
+                                list.list[loop].V_L_list.list = new TV_VALUE[rc];
+                                list.list[loop].V_L_list.count = rc;
                                 rc = decode_v_list_data(ref smsg, ref list.list[loop].V_L_list, rc);
                             }
                         }
@@ -162,6 +164,8 @@ namespace CYVADOR
                     if (rc > 0)
                     {
                         list.list[loop].V_L_list = new TV_VALUE_LIST();
+                        list.list[loop].V_L_list.list = new TV_VALUE[rc];
+                        list.list[loop].V_L_list.count = rc;
                         rc = decode_v_list_data(ref smsg, ref list.list[loop].V_L_list, rc);
                         if (rc < 0)
                         {

@@ -17,8 +17,10 @@ namespace CYVADOR
         /// <returns> 0 is normal end. -1 is error. </returns>
         public static int DecodeS2F13(ref DSHMSG smsg, ref TVID_LIST sv_list)
         {
-            // The decoding work is done entirely by class_V_LIB, and its result is returned to the
-            // caller unchanged.
+            // An empty list asks for every EC: count 0 lets EncodeS2F14 take the EC ids (the SVID
+            // decoder would fill in every SV id).
+            HSMS.D_InitItemGet(ref smsg);
+            if (HSMS.D_GetITEM_L(ref smsg) == 0) { sv_list.count = 0; return 0; }
             return class_V_LIB.Deocde_SVID_LIST(ref smsg, ref sv_list);
         }
 

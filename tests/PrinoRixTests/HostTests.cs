@@ -43,8 +43,14 @@ namespace PrinoRixTests
 		{
 			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29" }, "S2F13", "S2F15", "S2F29");
 			Repeat("btnEc", "formEC", "btnAdd", "S2F13");
+			Send("btnEc", "formEC", new[] { "btnReset", "btnS2F13" }, @"S2F13 send_wait\(\) ei = 0\n.*\n.*vid count = 6\n");     // J16: an empty list asks for every EC
 			Send("btnSv", "formSV", new[] { "btnAdd", "btnS1f3", "btnS1F11" }, "S1F3", "S1F11");
 			Repeat("btnSv", "formSV", "btnAdd", "S1F3", "btnCont", "btnCont");
+			int m = ui.Mark();                          // J17: the list SV alone, then every SV (an empty list)
+			ui.Click("formMain", "btnSv");
+			ui.Pick("formSV", "cbId", 28);
+			foreach (var b in new[] { "btnReset", "btnAdd", "btnS1f3", "btnReset", "btnS1f3", "btnQuit" }) ui.Click("formSV", b);
+			Assert.True(ui.WaitLog(@"vid count = 1\n(.*\n){4}.* 0\. vid = 0 (.|\n)*vid count = \d+(.|\n)*size   = 2\n.*\n.* 0\. vid = 0 ", m));
 			Send("btnCe", "formCE", new[] { "btnS2F37", "btnS6F15" }, "S2F37", "S6F15");
 			Send("btnAl", "formAL", new[] { "btnS5F5" }, "S5F5");
 			Send("btnPp", "formPP", new[] { "btnSendS7F19" }, "S7F19");

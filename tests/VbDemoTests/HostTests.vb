@@ -109,6 +109,8 @@ Public Class HostTests
     Public Sub EquipmentConstantsAreRequestedAndSet()
         Dim mark As Integer = Use("btnEc", "formEC", "btnReset", "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29", "btnQuit")
         Logged(mark, "S2F13 send_wait\(\) ei = 0", "S2F15 send_wait\(\) ei = 0", "S2F29 send_wait\(\) ei = 0")
+        ' J16: an empty list asks for every EC
+        Logged(Use("btnEc", "formEC", "btnReset", "btnS2F13", "btnQuit"), "S2F13 send_wait\(\) ei = 0\s+.*EC value list -----\s+.*vid count = 6\s")
         Repeats(Use("btnEc", "formEC", "btnAdd", "btnEnable"), "formEC", "btnDisable", "S2F13")
     End Sub
 
@@ -117,6 +119,13 @@ Public Class HostTests
         Dim mark As Integer = Use("btnSv", "formSV", "btnReset", "btnAdd", "btnS1f3", "btnS1F11", "btnQuit")
         Logged(mark, "S1F3 send_wait\(\) ei = 0", "S1F11 send_wait\(\) ei = 0")
         Repeats(Use("btnSv", "formSV", "btnAdd", "btnCont"), "formSV", "btnCont", "S1F3")
+        ' J17: the list SV alone, then every SV (an empty list); the list comes with its linked values
+        mark = Use("btnSv", "formSV")
+        ui.Pick("formSV", "cbId", 28)
+        For Each b As String In {"btnReset", "btnAdd", "btnS1f3", "btnReset", "btnS1f3", "btnQuit"}
+            ui.Click("formSV", b)
+        Next
+        Logged(mark, "vid count = 1\s+(.*\s+){4}.* 0\. vid = 0 [\s\S]*vid count = \d+[\s\S]*size   = 2\s+.*\s+.* 0\. vid = 0 ")
     End Sub
 
     <Fact>
