@@ -212,7 +212,7 @@ namespace CYVADOR{
                     cinfo.rp_list[i] = new TRP_CONTENT();
                     cinfo.rp_list[i].rpid = ce_info.rpid_list[i];
                     TRP_INFO rpinfo = new TRP_INFO(ce_info.rpid_list[i]);
-                    Int32 V_count = rpinfo.v_count;
+                    Int32 V_count = cinfo.rp_list[i].v_count = rpinfo.v_count;
                     cinfo.rp_list[i].v_list = new TV_CONTENT[V_count];
                     for (Int32 j = 0; j < V_count; j++) {
                         UInt32 vid = rpinfo.vid_list[j];
@@ -240,7 +240,7 @@ namespace CYVADOR{
 
         private Int32 set_v_content(ref TV_CONTENT cinfo, TV_INFO vinfo) {
             Int32 stat = 0;
-            Int32 link_v_count = vinfo.link_v_count;
+            Int32 link_v_count = cinfo.count = vinfo.link_v_count;
             // The array is sized by link_v_count, so link_vid_list must hold at least that many
             // IDs.
             cinfo.link_list = new TV_CONTENT[link_v_count];

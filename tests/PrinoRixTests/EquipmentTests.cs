@@ -89,6 +89,13 @@ namespace PrinoRixTests
 				if (ui.Find(p[1], "btnShowDgv") != null) Table(p[1], p[0].ToLower());
 				Quit("btn" + p[0], p[1]);
 			}
+			m = ui.Mark();
+			Open("btnCe", "formCE");                   // J23: a CE's content holds its report's values
+			var ce = (ComboBox)ui.Find("formCE", "cbId");
+			ui.On(() => ce.SelectedIndex = ce.Items.IndexOf("CE_ReadyToLoad"));
+			ui.Click("formCE", "btnGetContent");
+			Assert.True(ui.WaitLog(@"RP_LoadPort\n.*v count = 7\n", m));
+			Quit("btnCe", "formCE");
 			Open("btnAl", "formAL");                   // J28: 無効 is kept, then 有効 again
 			foreach (var i in new[] { 0, 1 }) { ui.Pick("formAL", "cbOnOff", i); ui.Click("formAL", "btnSetEnable"); ui.Click("formAL", "btnGetEnabled"); }
 			Assert.True(ui.WaitLog(@"aled get \(on/off\) -----\n.*OFF(.|\n)*aled get \(on/off\) -----\n.*ON", m));

@@ -201,6 +201,13 @@ Public Class EquipmentTests
         Shows("btnSv", "formSV", "btnGetFormat", "fmt   = ")
         Shows("btnDv", "formDV", "btnGetFormat", "fmt   = ")
         Shows("btnCe", "formCE", "btnGetContent", "TCE_CONTENT Class Information")
+        ' J23: CE_ReadyToLoad's content holds the 7 values of its report
+        ui.Click("formMain", "btnCe")
+        ui.Pick("formCE", "cbId", 3)
+        Dim at As Integer = ui.Log().Length
+        ui.Click("formCE", "btnGetContent")
+        Assert.True(ui.WaitLog("RP_LoadPort\s+\S+ \S+\s+v count = 7\s", 10, at))
+        ui.Click("formCE", "btnQuit")
         Shows("btnRp", "formRP", "btnGetContent", "TRP_CONTENT Class Information")
         Shows("btnAl", "formAL", "btnName", "name = ")
         Shows("btnSpool", "formSPOOL", "btnSet", "req_class.set\(\) OK")
