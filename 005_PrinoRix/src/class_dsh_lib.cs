@@ -668,5 +668,23 @@ namespace PrinoRix
             Marshal.FreeCoTaskMem(nptr);
             return (str);
         }
+
+        /// <summary>
+        /// Writes count elements of list in format fmt (the format's size each) into a newly
+        /// allocated block, with a 0 byte after the last one.
+        /// </summary>
+        public static IntPtr IntsToFormatData(int[] list, int count, int fmt)
+        {
+            int fsize = CYVADOR.HSMS_LIB.get_data_fmt_size(fmt);
+            IntPtr p = Marshal.AllocCoTaskMem(count * fsize + 1);
+            Marshal.WriteByte(p, count * fsize, 0);
+            for (int i = 0; i < count; i++)
+            {
+                IntPtr one = StringToFormatData(list[i].ToString(), fmt);
+                CYVADOR.class_data_lib.copy_memory(p + fsize * i, one, fsize);
+                Marshal.FreeCoTaskMem(one);
+            }
+            return (p);
+        }
     }
 }

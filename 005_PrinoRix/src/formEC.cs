@@ -1279,18 +1279,8 @@ namespace PrinoRix
 			idx = get_idx();
 			if (!ec_class.valid) return;
 
-			// Each element is written in the EC's own format (fsize bytes each, as
-			// get_array_value_by_format reads them), and a 0 byte follows the last one. new_asize
-			// must never exceed MAX_ARRAY_SIZE.
-			int		fsize = HSMS_LIB.get_data_fmt_size(ec_class.format);
-			IntPtr	v_val = Marshal.AllocCoTaskMem(new_asize * fsize + 1);
-			Marshal.WriteByte(v_val, new_asize * fsize, 0);
-			for (int i = 0; i < new_asize; i++)
-			{
-				IntPtr	one = class_dsh_lib.StringToFormatData(int4_list[i].ToString(), ec_class.format);
-				class_data_lib.copy_memory(v_val + fsize * i, one, fsize);
-				Marshal.FreeCoTaskMem(one);
-			}
+			// Each element is written in the variable's own format, a 0 byte after the last one.
+			IntPtr	v_val = class_dsh_lib.IntsToFormatData(int4_list, new_asize, ec_class.format);
 			int ret_code = ec_class.set_value(v_val);
 			if (ret_code < 0) {OutLog("  !! set error");}
 			else

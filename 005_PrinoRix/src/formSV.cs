@@ -476,17 +476,8 @@ namespace PrinoRix
             uint idx_sts = get_idx();
             if (sv_class.valid == false) return;
 
-            // Each element is written in the SV's own format (fsize bytes each, as btnGetArrayVal
-            // reads them), and a 0 byte follows the last one.
-            int fsize = HSMS_LIB.get_data_fmt_size(sv_class.format);
-            IntPtr ptr = Marshal.AllocCoTaskMem(new_asize * fsize + 1);
-            Marshal.WriteByte(ptr, new_asize * fsize, 0);
-            for (int i = 0; i < new_asize; i++)
-            {
-                IntPtr one = class_dsh_lib.StringToFormatData(int4_list[i].ToString(), sv_class.format);
-                class_data_lib.copy_memory(ptr + fsize * i, one, fsize);
-                Marshal.FreeCoTaskMem(one);
-            }
+            // Each element is written in the variable's own format, a 0 byte after the last one.
+            IntPtr ptr = class_dsh_lib.IntsToFormatData(int4_list, new_asize, sv_class.format);
             if (sv_class.set_value(ptr) < 0) OutLog("  !! set error");
             else
             {

@@ -389,18 +389,8 @@ namespace PrinoRix
             uint id = get_idx();
             if (v_class == null) return;
 
-            // Each element is written in the variable's own format (fsize bytes each, as
-            // get_array_value_by_format reads them), and a 0 byte follows the last one.
-            // new_asize must not exceed int4_list's 5000 elements.
-            int fsize = HSMS_LIB.get_data_fmt_size(v_class.format);
-            IntPtr val_ptr = Marshal.AllocCoTaskMem(new_asize * fsize + 1);
-            Marshal.WriteByte(val_ptr, new_asize * fsize, 0);
-            for (int i = 0; i < new_asize; i++)
-            {
-                IntPtr one = class_dsh_lib.StringToFormatData(int4_list[i].ToString(), v_class.format);
-                class_data_lib.copy_memory(val_ptr + fsize * i, one, fsize);
-                Marshal.FreeCoTaskMem(one);
-            }
+            // Each element is written in the variable's own format, a 0 byte after the last one.
+            IntPtr val_ptr = class_dsh_lib.IntsToFormatData(int4_list, new_asize, v_class.format);
 
             int retc = v_class.set_value(val_ptr);
 

@@ -476,4 +476,20 @@ Public Class class_dsh_lib
         Return str
     End Function
 
+    ''' <summary>
+    ''' Writes count elements of list in format fmt (the format's size each) into a newly allocated
+    ''' block, with a 0 byte after the last one.
+    ''' </summary>
+    Public Shared Function IntsToFormatData(ByVal list() As Integer, ByVal count As Integer, ByVal fmt As Integer) As IntPtr
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(fmt)
+        Dim p As IntPtr = Marshal.AllocCoTaskMem(count * fsize + 1)
+        Marshal.WriteByte(p, count * fsize, 0)
+        For i As Integer = 0 To count - 1
+            Dim one As IntPtr = StringToFormatData(list(i).ToString(), fmt)
+            class_data_lib.copy_memory(p + fsize * i, one, fsize)
+            Marshal.FreeCoTaskMem(one)
+        Next
+        Return p
+    End Function
+
 End Class

@@ -538,17 +538,8 @@ Partial Public Class formEC
             Exit Sub
         End If
 
-        ' Each element is written in the EC's own format (fsize bytes each, as
-        ' get_array_value_by_format reads them), and a 0 byte follows the last one. new_asize must
-        ' not exceed MAX_ARRAY_SIZE, because int4_list has only that many elements.
-        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(ec_class.format)
-        Dim pt As IntPtr = Marshal.AllocCoTaskMem(new_asize * fsize + 1)
-        Marshal.WriteByte(pt, new_asize * fsize, 0)
-        For i As Integer = 0 To new_asize - 1
-            Dim one As IntPtr = class_dsh_lib.StringToFormatData(int4_list(i).ToString(), ec_class.format)
-            class_data_lib.copy_memory(pt + fsize * i, one, fsize)
-            Marshal.FreeCoTaskMem(one)
-        Next
+        ' Each element is written in the variable's own format, a 0 byte after the last one.
+        Dim pt As IntPtr = class_dsh_lib.IntsToFormatData(int4_list, new_asize, ec_class.format)
         If (ec_class.set_value(pt) < 0) Then      '変数保存にset_value()必要 r_p
             OutLog("  !! set error")
         Else

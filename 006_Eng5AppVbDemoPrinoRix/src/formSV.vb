@@ -505,17 +505,8 @@ Public Class formSV
         End If
 
         Dim ptr As IntPtr
-        ' Copies new_asize elements in the SV's own format (fsize bytes each, as
-        ' get_array_value_by_format reads them), then a 0 byte. new_asize must stay at or below
-        ' MAX_ARRAY_SIZE.
-        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(sv_class.format)
-        ptr = Marshal.AllocCoTaskMem(new_asize * fsize + 1)
-        Marshal.WriteByte(ptr, new_asize * fsize, 0)
-        For i As Integer = 0 To new_asize - 1
-            Dim one As IntPtr = class_dsh_lib.StringToFormatData(int4_list(i).ToString(), sv_class.format)
-            class_data_lib.copy_memory(ptr + fsize * i, one, fsize)
-            Marshal.FreeCoTaskMem(one)
-        Next
+        ' Each element is written in the variable's own format, a 0 byte after the last one.
+        ptr = class_dsh_lib.IntsToFormatData(int4_list, new_asize, sv_class.format)
 
         If (sv_class.set_value(ptr) < 0) Then
             Me.OutLog("  !! set error")

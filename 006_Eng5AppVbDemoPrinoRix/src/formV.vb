@@ -309,17 +309,8 @@ Public Partial Class formV
         If v_class Is Nothing Then
             Return
         End If
-        ' Each element is written in the variable's own format (fsize bytes each, as
-        ' get_array_value_by_format reads them), and a 0 byte follows the last one.
-        ' new_asize must not exceed int4_list's 5000 elements.
-        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(v_class.format)
-        Dim val_ptr As IntPtr = Marshal.AllocCoTaskMem(new_asize * fsize + 1)
-        Marshal.WriteByte(val_ptr, new_asize * fsize, 0)
-        For i As Integer = 0 To new_asize - 1
-            Dim one As IntPtr = class_dsh_lib.StringToFormatData(int4_list(i).ToString(), v_class.format)
-            class_data_lib.copy_memory(val_ptr + fsize * i, one, fsize)
-            Marshal.FreeCoTaskMem(one)
-        Next
+        ' Each element is written in the variable's own format, a 0 byte after the last one.
+        Dim val_ptr As IntPtr = class_dsh_lib.IntsToFormatData(int4_list, new_asize, v_class.format)
         Dim retc As Integer = v_class.set_value(val_ptr)
         If retc < 0 Then
             OutLog("  !! set error")
