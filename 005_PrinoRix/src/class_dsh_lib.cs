@@ -670,6 +670,18 @@ namespace PrinoRix
         }
 
         /// <summary>
+        /// The count elements at ptr in format fmt (the format's size each) as text, each followed
+        /// by ", ".
+        /// </summary>
+        public static string FormatDataToString(IntPtr ptr, int count, int fmt)
+        {
+            int fsize = CYVADOR.HSMS_LIB.get_data_fmt_size(fmt);
+            string str = "";
+            for (int i = 0; i < count; i++) str += ptr_to_string_by_format(ptr + fsize * i, fmt) + ", ";
+            return (str);
+        }
+
+        /// <summary>
         /// Writes count elements of list in format fmt (the format's size each) into a newly
         /// allocated block, with a 0 byte after the last one.
         /// </summary>

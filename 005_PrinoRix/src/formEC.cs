@@ -1310,13 +1310,7 @@ namespace PrinoRix
 				{OutLog(" !! no data");}
 				else
 				{
-					int		fsize = HSMS_LIB.get_data_fmt_size(ec_class.format);
-					String	str_val = "";
-					for (int i = 0; i < asize; i++)
-					{
-						str_val += class_dsh_lib.ptr_to_string_by_format(ec_class.value + fsize * i, ec_class.format) + ", ";
-					}
-					OutLog("    value = " + str_val);
+					OutLog("    value = " + class_dsh_lib.FormatDataToString(ec_class.value, asize, ec_class.format));
 				}
 			}
 		}

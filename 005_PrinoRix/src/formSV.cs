@@ -458,10 +458,7 @@ namespace PrinoRix
                 OutLog(" !! no data");
                 return;
             }
-            int fsize = HSMS_LIB.get_data_fmt_size(sv_class.format);
-            string s = "";
-            for (int i = 0; i < sv_class.asize; i++) s += class_dsh_lib.ptr_to_string_by_format(sv_class.value + fsize * i, sv_class.format) + ", ";
-            OutLog("    value = " + s);
+            OutLog("    value = " + class_dsh_lib.FormatDataToString(sv_class.value, sv_class.asize, sv_class.format));
         }
 
         const int MAX_ARRAY_SIZE = 256;     // array max size

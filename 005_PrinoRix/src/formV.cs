@@ -425,13 +425,7 @@ namespace PrinoRix
             }
             else
             {
-                int fsize = HSMS_LIB.get_data_fmt_size(v_class.format);
-                string str = "";
-                for (int i = 0; i < kosuu; i++)
-                {
-                    str += class_dsh_lib.ptr_to_string_by_format(v_class.value + fsize * i, v_class.format) + ", ";
-                }
-                OutLog("    value = " + str);
+                OutLog("    value = " + class_dsh_lib.FormatDataToString(v_class.value, kosuu, v_class.format));
             }
 
         }

@@ -477,6 +477,18 @@ Public Class class_dsh_lib
     End Function
 
     ''' <summary>
+    ''' The count elements at ptr in format fmt (the format's size each) as text, each followed by ", ".
+    ''' </summary>
+    Public Shared Function FormatDataToString(ByVal ptr As IntPtr, ByVal count As Integer, ByVal fmt As Integer) As String
+        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(fmt)
+        Dim str As String = ""
+        For i As Integer = 0 To count - 1
+            str &= ptr_to_string_by_format(ptr + fsize * i, fmt) & ", "
+        Next
+        Return str
+    End Function
+
+    ''' <summary>
     ''' Writes count elements of list in format fmt (the format's size each) into a newly allocated
     ''' block, with a 0 byte after the last one.
     ''' </summary>

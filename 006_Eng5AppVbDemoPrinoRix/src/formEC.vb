@@ -562,12 +562,7 @@ Partial Public Class formEC
             OutLog(" !! no data")
             Exit Sub
         End If
-        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(ec_class.format)
-        Dim str As String = ""
-        For i As Integer = 0 To asz - 1
-            str = str + class_dsh_lib.ptr_to_string_by_format(ec_class.value + fsize * i, ec_class.format) + ", "
-        Next
-        OutLog("    value = " + str)
+        OutLog("    value = " + class_dsh_lib.FormatDataToString(ec_class.value, asz, ec_class.format))
     End Sub
 
     '配列ｻｲｽﾞ = 100 変更

@@ -533,12 +533,7 @@ Public Class formSV
             Return
         End If
 
-        Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(sv_class.format)
-        Dim s As String = ""
-        For i As Integer = 0 To (size - 1)
-            s = s & class_dsh_lib.ptr_to_string_by_format(sv_class.value + fsize * i, sv_class.format) & ", "
-        Next
-        Me.OutLog("    value = " & s)
+        Me.OutLog("    value = " & class_dsh_lib.FormatDataToString(sv_class.value, size, sv_class.format))
 
     End Sub
 

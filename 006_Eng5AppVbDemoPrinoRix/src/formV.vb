@@ -330,12 +330,7 @@ Public Partial Class formV
         ElseIf v_class.value = IntPtr.Zero Then
             OutLog(" !! no data")
         Else
-            Dim fsize As Integer = HSMS_LIB.get_data_fmt_size(v_class.format)
-            Dim str As String = ""
-            For i As Integer = 0 To kosuu - 1
-                str &= class_dsh_lib.ptr_to_string_by_format(v_class.value + fsize * i, v_class.format) & ", "
-            Next
-            OutLog("    value = " & str)
+            OutLog("    value = " & class_dsh_lib.FormatDataToString(v_class.value, kosuu, v_class.format))
         End If
     End Sub
     
