@@ -630,7 +630,7 @@ namespace CalvoNor
             {
                 row_L_vid = row_curr;
 
-                for (int ii = row_L_vid; ii != L_vid_count; ii++)
+                for (int ii = L_vid_count - 1; ii >= row_L_vid; ii--)
                 {
                     L_vid_list[ii + 1] = L_vid_list[ii];
                     L_vname_list[ii + 1] = L_vname_list[ii];

@@ -255,7 +255,7 @@ namespace CalvoNorTests
         [Fact]
         public void EditedReportIsSavedAndLoadsBack()
         {
-            string vid = null, last = null;
+            string vid = null, last = null, ins = null;
             int count = 0;
             Menu(m => {
                 Click(m, "btnReport");
@@ -272,6 +272,9 @@ namespace CalvoNorTests
                 ClickCell(sel, EngAPI.M_DV.get_id_count() - 1);
                 last = "" + sel[1, EngAPI.M_DV.get_id_count() - 1].Value;
                 Click(f, "btnReplace");
+                ClickCell(vars, count); ClickCell(sel, 0);          // the first DV inserted at the first new row
+                ins = "" + sel[1, 0].Value;
+                Click(f, "btnVIns");
                 Click(f, "btnOK");
                 Click(f, "btnNew");                                 // a new report, then deleted
                 Set(f, "edtID", "3");
@@ -285,9 +288,10 @@ namespace CalvoNorTests
             string[] names = new string[8];
             EngAPI.M_RP.get_id_name_list(ids, names, 8);
             Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
-            Assert.Equal(count + 2, rp.v_count);
-            Assert.Equal(vid, rp.vid_list[count].ToString());
-            Assert.Equal(last, rp.vid_list[count + 1].ToString());
+            Assert.Equal(count + 3, rp.v_count);
+            Assert.Equal(ins, rp.vid_list[count].ToString());
+            Assert.Equal(vid, rp.vid_list[count + 1].ToString());
+            Assert.Equal(last, rp.vid_list[count + 2].ToString());
             Assert.Null(EngAPI.M_RP.get_TRP_INFO(3));
         }
 
