@@ -66,7 +66,7 @@ namespace PrinoRix
 					// Only a fresh process window, with no job yet, adopts the new job as current.
 					if(proc_state == (int) PROC_STATE.STATE_NOTEXIST) {
 						CYVADOR.EngAPI.M_SV.set_value((uint) SVID.CURR_CJ_ID, c_tcj.cjid);
-						DshWpInfo.v_cjid = c_tcj.cjid;
+						DshWpInfo.set_cjid(c_tcj.cjid);
 						DshWpInfo.send_wp_msg((int) WP_COM_ID.PROC,
 							PrinoRix.resource.MSG_PROC_CJCREATED, 0, 0, IntPtr.Zero, IntPtr.Zero);
 					} 

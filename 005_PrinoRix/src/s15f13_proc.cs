@@ -56,7 +56,7 @@ namespace PrinoRix
 					// Advances the process window only while it is waiting for a recipe.
 					if(proc_state == (int) PROC_STATE.STATE_RECIPEREAD) {
 						EngAPI.M_SV.set_value((uint) SVID.CURR_RCP_ID, recipe.rcpid);
-						DshWpInfo.v_rcpid = recipe.rcpid;
+						DshWpInfo.set_rcpid(recipe.rcpid);
 						DshWpInfo.send_wp_msg((int) WP_COM_ID.PROC,
 							PrinoRix.resource.MSG_PROC_RCPRECEIVED, 0, 0, IntPtr.Zero, IntPtr.Zero);
 					}

@@ -64,6 +64,7 @@ namespace PrinoRix
 					int	proc_state = DshWpInfo.get_proc_state();
 					if(proc_state == (int) PROC_STATE.STATE_CJRECEIVED) {
 						EngAPI.M_SV.set_value((uint) SVID.CURR_PRJ_ID, prj_info.prjid);
+						DshWpInfo.set_prjid(prj_info.prjid);
 						DshWpInfo.send_wp_msg((int) WP_COM_ID.PROC,
 							PrinoRix.resource.MSG_PROC_PRJCREATED, 0, 0, IntPtr.Zero, IntPtr.Zero);
 					}

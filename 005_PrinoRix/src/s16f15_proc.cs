@@ -83,7 +83,7 @@ namespace PrinoRix
 						// least one decoded job.
 						EngAPI.M_SV.set_value((uint) SVID.CURR_PRJ_ID, prj_list.prj_list[0].prjid);
 						DshWpInfo.set_proc_state((int) PROC_STATE.STATE_PRJRECEIVED);
-						DshWpInfo.v_prjid = prj_list.prj_list[0].prjid;
+						DshWpInfo.set_prjid(prj_list.prj_list[0].prjid);
 						DshWpInfo.send_wp_msg((int) WP_COM_ID.PROC,
 							PrinoRix.resource.MSG_PROC_PRJCREATED, 0, 0, IntPtr.Zero, IntPtr.Zero);
 					}

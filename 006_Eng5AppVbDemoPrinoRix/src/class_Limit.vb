@@ -89,7 +89,7 @@ Friend Class s16f15_proc
                 ' current recipe job status variable before the state moves to starting.
                 CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prj_list.prj_list(0).prjid)
                 DshWpInfo.set_proc_state(DshWpInfo.WPST_PROC_STARTING)
-                DshWpInfo.v_prjid = prj_list.prj_list(0).prjid
+                DshWpInfo.set_prjid(prj_list.prj_list(0).prjid)
                 DshWpInfo.send_wp_msg(DshWpInfo.WPTYPE_PROC, DshWpInfo.PROCWP_START, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If

@@ -69,7 +69,7 @@ Friend Class s14f9_proc
                 ' notified. Without a work process the job is only displayed.
                 If proc_state = 10 Then
                     CYVADOR.EngAPI.M_SV.set_value(8229UI, cj.cjid)
-                    DshWpInfo.v_cjid = cj.cjid
+                    DshWpInfo.set_cjid(cj.cjid)
                     DshWpInfo.send_wp_msg(2, 3593, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             Else

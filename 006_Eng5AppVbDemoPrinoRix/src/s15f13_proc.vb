@@ -59,7 +59,7 @@ Friend Class s15f13_proc
             ' the process is notified.
             If proc_state = 101 Then
                 CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpinfo.rcpid)
-                DshWpInfo.v_rcpid = rcpinfo.rcpid
+                DshWpInfo.set_rcpid(rcpinfo.rcpid)
                 DshWpInfo.send_wp_msg(2, 3853, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If

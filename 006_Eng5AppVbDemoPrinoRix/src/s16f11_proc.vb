@@ -67,6 +67,7 @@ Friend Class s16f11_proc
             ' notified.
             If proc_state = 9 Then
                 CYVADOR.EngAPI.M_SV.set_value(8227UI, tPRJ.prjid)
+                DshWpInfo.set_prjid(tPRJ.prjid)
                 DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If

@@ -117,6 +117,7 @@ namespace PrinoRixTests
 			ui.Click("formMain", "btnWpStart");
 			Assert.True(ui.IsOpen("formMonitor"));
 			Assert.True(d.Remote.WaitLog("s6f11 ceid=15861", r, 180));
+			Assert.Matches(@"v value= RCP_01(.|\n)*v value= PJ_01(.|\n)*v value= CJ_01", ui.Log().Substring(m));    // eq's RP_Job carries the host's ids
 			ui.Click("formMonitor", "btnOffline");
 			ui.Click("formMonitor", "btnOnline");
 			Assert.True(d.Remote.WaitLog("S1F15 : Offline Request(.|\n)*S1F17", r));

@@ -111,6 +111,8 @@ Public Class EquipmentTests
         ' ends with CE_LoadNotAssociated, and then the simulation stops by itself
         ui.Click("formMain", "btnLoadStop")
         Assert.True(ui.WaitLog("s6f11 ceid=15827  CE_CJobDeleted", 30))
+        ' the monitor shows the recipe, process job and control job the host sent (J54 J59)
+        Assert.Equal("RCP_01 PJ_01 CJ_01", String.Join(" ", {"txtPPID", "txtPrjId", "txtCjId"}.Select(Function(t) ui.Text("formMonitor", t))))
         Assert.True(ui.WaitLog("s6f11 ceid=15861", 30))
         Assert.True(Ui.Wait(Function() Not ui.Enabled("formMain", "btnWpStop"), 10))
         ' J58 J59 J61: the host goes offline and online again from its monitor window,
