@@ -65,10 +65,12 @@ namespace CYVADOR
                             {
                                 info.rp_count = reqlist.ce_list[x].rp_count;
                                 info.rpid_list = new uint[info.rp_count];
+                                info.rpname_list = new string[info.rp_count];
 
                                 for ( int y = 0; y < info.rp_count; y++ )
                                 {
                                     info.rpid_list[y] = reqlist.ce_list[x].rp_list[y];
+                                    info.rpname_list[y] = EngAPI.M_RP.get_TRP_INFO ( info.rpid_list[y] ).name;
                                 }
                             }
 

@@ -218,7 +218,7 @@ namespace PrinoRixTests
 		}
 
 		[Fact]
-		public void HostSendsJobsAndQueries()      // J24 J27 J30 J33 J36 J41 J43 J45, eq J68 J69 J71 J78 J79 J80
+		public void HostSendsJobsAndQueries()      // J24 J27 J30 J33 J36 J41 J43 J45, eq J23 J68 J69 J71 J78 J79 J80
 		{
 			Alloc("btnCar", "formCAR", "CAR_H2");      // a process job names a carrier and a recipe
 			Alloc("btnRcp", "formRCP", "RCP_H2");
@@ -238,6 +238,9 @@ namespace PrinoRixTests
 			foreach (var b in new[] { "btnS7F25", "btnGetInfo", "btnQuit" }) ui.Click("formFPP", b);
 			Assert.True(ui.WaitLog(@"S7F25 send_wait\(block mode\) ei=0(.|\n)*fpp_class.get\(\) ei=0\s+\S+ \S+ -----.*\s+\S+ \S+\s+id         = FPP_H2\s", f));
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
+			int r = d.Remote.Mark();
+			foreach (var c in new[] { "click formMain btnCe", "click formCE getAllRpid", "click formCE btnQuit" }) d.Remote.Do(c);
+			Assert.True(d.Remote.WaitLog(@"CE_ControlState\s+\S+ \S+\s+rpcount = 1\s+\S+ \S+\s+0\.  rpid=\s+1 RP_LoadPort\s", r));   // the equipment holds the linked report's own name
 			int m = ui.Mark();
 			ui.Click("formMain", "btnCe");               // a CE unlinked (0 RPIDs) alone; the others keep their reports
 			ui.Type("formCE", "txtRpidCount", "0");
