@@ -199,6 +199,7 @@ Friend Class s2f43_proc
                         ret = check_spool_SF(stream, func)
                         If ret < 0 Then
                             ReDim err_info.stre_list(0)
+                            err_info.stre_list(0) = New CYVADOR.TSTRE_ERR_INFO()
                             err_info.stre_list(0).strack = 1
                             err_info.stre_list(0).stream = stream
                             err_info.stre_list(0).f_count = 1
