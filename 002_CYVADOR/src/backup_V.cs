@@ -110,7 +110,7 @@ namespace CYVADOR
                                 Marshal.Copy(info.value, data, 0, size);
                                 EngAPI.OutLog("============");
                                 d = HSMS.D_PutItem(ref smsg, ff, info.value, info.asize);
-                                Marshal.Copy(ptr, data, 0, 20);
+                                Marshal.Copy(ptr, data, 0, size);
                                 ret = d;
                             }
                             else

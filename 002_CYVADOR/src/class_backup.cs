@@ -931,8 +931,8 @@ namespace CYVADOR
                 TPRJ_INFO info = EngAPI.M_PRJ.get_TPRJ_INFO(id);
 
                 HSMS.D_PutITEM_L(ref smsg, 3);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.index, 1);
-                HSMS.D_PutItem(ref smsg, (int)DA_TYPES.ITEM_U1, ref info.state, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.index, 1);
+                HSMS.D_PutItem(ref smsg, FORMAT_TYPE.U4, ref info.state, 1);
                 HSMS.D_PutITEM_L(ref smsg, 6);
                 ret = class_S16F11.EncodePrj(ref smsg, info);
                 if (ret < 0) break;

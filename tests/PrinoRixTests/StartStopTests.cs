@@ -64,11 +64,24 @@ namespace PrinoRixTests
 		public StopTests(CommDemos d) { this.d = d; }
 
 		[Fact]
-		public void DisableStopAndRestart()        // J01 J02 J03, J31 unknown id
+		public void DisableStopAndRestart()        // J01 J02 J03, J31 unknown id, J11 J12 J17 J82 backup restored at the start
 		{
 			var ui = d.Local;
 			int m = ui.Mark();
 			Ui.Wait(() => CYVADOR.class_EnableComm.get_enable_busy_flag() == 0, 10);   // the enable run is over
+			foreach (var f in new[] { "Car:CAR", "Rcp:RCP", "Prj:PRJ" })   // J11 J82: a process job (the host's S16F11) and an SV resized to U2[3], restored at the next start
+			{
+				string form = "click form" + f.Substring(4);
+				foreach (var c in new[] { "click formMain btn" + f.Remove(3), form + " btnAlloc", "answer " + f.Substring(4) + "_S", form + " btnSetInfo", form + (f[0] == 'P' ? " btnS16F11" : " btnQuit") })
+					d.Remote.Do(c);
+			}
+			d.Remote.Do("click formPRJ btnQuit");
+			Assert.True(Ui.Wait(() => CYVADOR.EngAPI.M_PRJ.get_id_count() == 1, 10));
+			foreach (var b in new[] { "formMain:btnSv", "formSV:btnSetArray", "formSV:btnQuit", "formMain:btnRestore" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
+			ui.On(() => ((CheckBox)ui.Find("formRestore", "ckbPRJ")).Checked = ((CheckBox)ui.Find("formRestore", "ckbSV")).Checked = true);
+			ui.Click("formRestore", "btnOK");
+			ui.Click("formRestore", "btnReturn");
+			ui.Pick("formMain", "cbBackup", 1);
 			ui.Click("formMain", "btnDisable");
 			Assert.True(ui.WaitLog(@"disable callback\(\) end_status = 0", m));
 			Assert.Equal(Color.Black, ui.Color("formMain", "lampGEMconnection"));
@@ -87,6 +100,9 @@ namespace PrinoRixTests
 			ui.Pick("formMain", "cbFormat", 1);          // U2, then U4 after a stop
 			ui.Start(1);
 			Assert.True(ui.WaitLog("VID format    = U2", m, 60));
+			ui.Pick("formMain", "cbInfo", 10);           // J12: the PRJ backup reads back; the SV array and the job are restored
+			foreach (var b in new[] { "formMain:btnCkBackup", "formMain:btnSv", "formSV:btnGetArray", "formSV:btnQuit", "formMain:btnPrj", "formPRJ:btnGetList", "formPRJ:btnQuit" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
+			Assert.True(ui.WaitLog(@"check_backup_PRJ  : result = 0(.|\n)*val = 2  1(.|\n)*0\. = PRJ_S", m));
 			ui.Click("formMain", "btnStop");
 			m = ui.Mark();
 			ui.Pick("formMain", "cbFormat", 0);
