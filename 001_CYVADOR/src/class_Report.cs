@@ -190,27 +190,29 @@ namespace CYVADOR {
 			return id_count;
 		}
 		/// <summary>
-		/// Slots 0 to id_count-1 are read by position and must each hold an entry.
+		/// The filled slots are listed in slot order; slots freed by delete are skipped.
 		/// </summary>
 		public int get_id_list(UInt32[] list_buff, int max_buff) {
 			int ix = 0;
-			while(ix < id_count) {
+			for(int sx = 0; sx < max_count; sx++) {
 				if(ix >= max_buff) {
 					break;
 				}
-				list_buff[ix] = rp_info_tab[ix].rpid;
+				if(rp_info_tab[sx] == null) continue;
+				list_buff[ix] = rp_info_tab[sx].rpid;
 				ix++;
 			}
 			return ix;
 		}
 		public int get_id_name_list(UInt32[] list_buff, string[] name_buff, int max_buff) {
 			int ix = 0;
-			while(ix < id_count) {
+			for(int sx = 0; sx < max_count; sx++) {
 				if(ix >= max_buff) {
 					break;
 				}
-				list_buff[ix] = rp_info_tab[ix].rpid;
-				name_buff[ix] = rp_info_tab[ix].name;
+				if(rp_info_tab[sx] == null) continue;
+				list_buff[ix] = rp_info_tab[sx].rpid;
+				name_buff[ix] = rp_info_tab[sx].name;
 				ix++;
 			}
 			return ix;
@@ -262,7 +264,8 @@ namespace CYVADOR {
 		}
 
 		public void delete_all_id() {
-			for(int ix = 0; ix < id_count; ix++) {
+			for(int ix = 0; ix < max_count; ix++) {
+				if(rp_info_tab[ix] == null) continue;
 				delete(rpid_list[ix]);
 				class_Report.hash_tab.hash_tab_delete(ix, rpid_list[ix]);
 				rp_info_tab[ix] = null;
@@ -286,6 +289,7 @@ namespace CYVADOR {
 				index_id_list[bottom_ptr] = x;
 				bottom_ptr = x;
 				free_count++;
+				id_count--;
 			}
 			rls_mutex();
 		}
@@ -386,7 +390,7 @@ namespace CYVADOR {
 		}
 
 		/// <summary>
-		/// An empty rp_list empties the variable lists of slots 0 to id_count-1. Otherwise each
+		/// An empty rp_list empties the variable lists of every report. Otherwise each
 		/// listed report gets new ids and names looked up from class_V; an unknown rpid is allocated
 		/// first and named RP_<rpid> (as the equipment's S2F33 does). A full table returns -1, with earlier reports in
 		/// the list already updated.
@@ -395,7 +399,8 @@ namespace CYVADOR {
 		{
 			get_mutex();
 			if(rp_list.count == 0) {
-				for(int ix = 0; ix < id_count; ix++) {
+				for(int ix = 0; ix < max_count; ix++) {
+					if(rp_info_tab[ix] == null) continue;
 					rp_info_tab[ix].v_count = 0;
 					rp_info_tab[ix].vid_list = new UInt32[0];
 				}

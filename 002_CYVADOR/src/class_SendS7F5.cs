@@ -109,12 +109,13 @@ namespace CYVADOR
 
 		public int SendS7F5_wait(string ppid, ref TPP_INFO info)
 		{
-			// The local entry must exist, or -1 is returned before sending; the reply decode then
-			// overwrites info, a copy of the entry, so the table keeps its own.
-			info = null;
-			TPP_INFO.copy( ref info, EngAPI.M_PP.get_TPP_INFO( ppid ) );
+			// The local entry must exist, or -1 is returned before sending and info is left as it
+			// was; the reply decode then overwrites info, a copy of the entry, so the table keeps its own.
+			TPP_INFO pp_info = EngAPI.M_PP.get_TPP_INFO( ppid );
 
-			if ( info == null ) return -1;
+			if ( pp_info == null ) return -1;
+			info = null;
+			TPP_INFO.copy( ref info, pp_info );
 			
 			DSHMSG smsg = new DSHMSG();
 			DSHMSG rmsg = new DSHMSG();

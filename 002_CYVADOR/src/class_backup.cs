@@ -1021,8 +1021,9 @@ namespace CYVADOR
 
 
             HSMS.D_PutITEM_L(ref smsg, count = EngAPI.M_RP.get_id_count());
-            for (int i = 0; i < count; i++)
+            for (int i = 0; i < EngAPI.M_RP.max_count; i++)
             {
+                if (EngAPI.M_RP.rp_info_tab[i] == null) continue;
                 UInt32 id = EngAPI.M_RP.rpid_list[i];
                 TRP_INFO info = EngAPI.M_RP.get_TRP_INFO(id);
                 ret = do_backup_rp(ref smsg, info);

@@ -171,6 +171,7 @@ namespace PrinoRixTests
 			Send("btnPp", "formPP", new[] { "btnSendS7F5" }, @"ppbody = 1{10000}");
 			Assert.True(DateTime.Now - t0 < TimeSpan.FromSeconds(15), "the log window took " + (DateTime.Now - t0));   // 10,000 characters in one line
 			Send("btnPp", "formPP", new[] { "btnGetInfo" }, @"ppid   = PP_H1\n.*ppbody = BODY_H1");     // the table's PP outlives the wait-mode form
+			Send("btnPp", "formPP", new[] { "cbId=PP_NONE", "btnSendS7F5" }, @"S7F5 send_wait\(\) ei = -1");     // a PPID the host lacks: nothing sent, the form still closes
 			Send("btnS2F49", "formS2F49", new[] { "btnCmdSet", "btnCpName", "btnCpName", "btnCpName", "btnCpName", "btnSend" }, "S2F49");
 			Send("btnTermMsg", "formS10F1", new[] { "btnAdd", "btnSendS10F5" }, "S10F5");
 			Assert.True(d.Remote.WaitLog("S7F1 : Process Program Inquire(.|\n)*S7F3(.|\n)*S2F49(.|\n)*para count = [2-9](.|\n)*S10F5", r));
@@ -188,14 +189,19 @@ namespace PrinoRixTests
 			Assert.True(d.Remote.WaitLog("S2F23 : Trace Condition Received", r));
 			ui.Click("formTRACE", "btnQuit");
 			ui.Click("formMain", "btnRp");
-			ui.Type("formRP", "txtNewRpid", "5000");
-			ui.Type("formRP", "txtCount", "1");
-			ui.Click("formRP", "btnNewRpid");
-			ui.Type("formRP", "txtVidCount", "1");
-			ui.Click("formRP", "btnInitLink");
-			ui.Click("formRP", "btnAddVid");
-			ui.Click("formRP", "btnS2F33");
-			Assert.True(ui.WaitLog(@"S2F33 send_wait\(\) ei = 0(.|\n)*drack = 0", m));
+			var t = DateTime.Now;
+			foreach (var v in new[] { "5000/1", "5000/0", "5001/1" })   // no VIDs deletes 5000 on the equipment, 5001 comes after its slot
+			{
+				t = DateTime.Now;                        // the report backup after the last one runs after the deletion
+				ui.Type("formRP", "txtNewRpid", v.Split('/')[0]);
+				ui.Type("formRP", "txtCount", "1");
+				ui.Click("formRP", "btnNewRpid");
+				ui.Type("formRP", "txtVidCount", v.Split('/')[1]);
+				ui.Click("formRP", "btnInitLink");
+				if (v.EndsWith("1")) ui.Click("formRP", "btnAddVid");
+				ui.Click("formRP", "btnS2F33");
+			}
+			Assert.Equal(3, Regex.Matches(ui.Log().Substring(m), @"S2F33 send_wait\(\) ei = 0\s+\S+ \S+\s+drack = 0").Count);
 			ui.Click("formRP", "btnRefresh");
 			ui.Click("formRP", "btnQuit");
 			foreach (var f in new[] { "RP/cbId", "CE/cbRpId" })   // the new report is listed under the equipment's name
@@ -205,6 +211,12 @@ namespace PrinoRixTests
 				Assert.True(ui.On(() => c.Items.Contains("RP_5000")), f);
 				ui.Click("form" + f.Split('/')[0], "btnQuit");
 			}
+			r = d.Remote.Mark();                          // the equipment lists the reports left and backs them up
+			foreach (var c in new[] { "click formMain btnRp", "click formRP btnGetList", "click formRP btnQuit", "click formMain btnCe", "click formCE btnQuit" })
+				d.Remote.Do(c);
+			Assert.True(d.Remote.WaitLog(@"no. of Report = \d+\s(.|\n)*\d\. =  5001 RP_5001", r));
+			Assert.DoesNotContain("RP_5000", Ui.ReadLog(d.Remote.Dir).Substring(r));
+			Assert.True(Ui.Wait(() => System.IO.File.GetLastWriteTime(System.IO.Path.Combine(d.Root, "backup", "RP_bkup0.bkp")) > t, 40), "no report backup");
 		}
 
 		// Allocates id in form (the ID dialog) and stores the form's values under it.

@@ -177,6 +177,20 @@ Public Class HostTests
         Logged(mark, "-----> S6F11 trid", "S6F11 received ceid=\d+ name = ")
         Assert.True(d.Remote.WaitLog("rp_count = 0"))    ' J24: the equipment's CE was unlinked too
         ui.Pick("formMain", "cbCeDisp", 1)
+        ' J27: a report defined with no VIDs is deleted on the equipment; its formRP and formCE list the others
+        mark = Use("btnRp", "formRP")
+        ui.Type("formRP", "txtNewRpid", "300")
+        ui.Type("formRP", "txtVidCount", "0")
+        For Each b As String In {"btnNewRpid", "btnInitLink", "btnS2F33", "btnQuit"}
+            ui.Click("formRP", b)
+        Next
+        Logged(mark, "drack = 0")
+        mark = d.Remote.Log().Length
+        For Each c As String In {"click formMain btnRp", "click formRP btnGetList", "click formRP btnQuit", "click formMain btnCe", "click formCE btnQuit"}
+            d.Remote.Do(c)
+        Next
+        Assert.Matches("no. of Report = \d+\s", d.Remote.Log().Substring(mark))
+        Assert.DoesNotContain("RP_300", d.Remote.Log().Substring(mark))
     End Sub
 
     <Fact>
