@@ -46,19 +46,7 @@ namespace CYVADOR
                 goto return_here;
             }            
 
-            count = EngAPI.M_RP.get_id_count();
-
-
-            if(count != id_count)
-            {
-                r = -1;
-                goto return_here;
-            }
-
-
-            UInt32[] ce_i= new UInt32[count];
-            
-            EngAPI.M_RP.get_id_list(ce_i, count);         
+            count = id_count;	/* S2F33 may have defined or deleted reports: each entry is restored by its id */
 
             for(int i=0;i<count;i++)
             {
@@ -67,12 +55,6 @@ namespace CYVADOR
                 r = class_RP_lib.DecodeTRP_INFO(ref smsg, ref info);
                 if(r < 0)
                     break;
-
-                if(info.rpid!= ce_i[i])
-                {
-                    r = -1;
-                    break; /* M_RP data could be changed */
-                }
 
                 if(flag!=0)
                 {

@@ -62,8 +62,8 @@ namespace CYVADOR
                 rtn = HSMS.D_GetITEM_L(ref smsg);
                 if (rtn < 0) break;
                 info.v_count = rtn;
-                // The pairs are written into vname_list and vid_list as they stand. Those arrays
-                // must already hold v_count items.
+                info.vname_list = new string[info.v_count];
+                info.vid_list = new uint[info.v_count];
                 if (rtn > 0)
                 {
                     for (int i = 0; i < info.v_count; i++)

@@ -76,9 +76,14 @@ namespace PrinoRixTests
 					d.Remote.Do(c);
 			}
 			d.Remote.Do("click formPRJ btnQuit");
+			int r = d.Remote.Mark();                     // J27 J82: the host defines 5000 and 5001, then deletes 5000 (no VIDs)
+			foreach (var v in new[] { "5000 1", "5001 1", "5000 0" })
+				foreach (var c in new[] { "click formMain btnRp", "type formRP txtNewRpid " + v.Remove(4), "type formRP txtCount 1", "click formRP btnNewRpid", "type formRP txtVidCount " + v.Substring(5), "click formRP btnInitLink", v.EndsWith("1") ? "click formRP btnAddVid" : "", "click formRP btnS2F33", "click formRP btnQuit" })
+					if (c != "") d.Remote.Do(c);
+			Assert.True(d.Remote.WaitLog(@"drack += 0(.|\n)*drack += 0(.|\n)*drack += 0", r));
 			Assert.True(Ui.Wait(() => CYVADOR.EngAPI.M_PRJ.get_id_count() == 1, 10));
 			foreach (var b in new[] { "formMain:btnSv", "formSV:btnSetArray", "formSV:btnQuit", "formMain:btnRestore" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
-			ui.On(() => ((CheckBox)ui.Find("formRestore", "ckbPRJ")).Checked = ((CheckBox)ui.Find("formRestore", "ckbSV")).Checked = true);
+			ui.On(() => ((CheckBox)ui.Find("formRestore", "ckbPRJ")).Checked = ((CheckBox)ui.Find("formRestore", "ckbSV")).Checked = ((CheckBox)ui.Find("formRestore", "ckbRP")).Checked = true);
 			ui.Click("formRestore", "btnOK");
 			ui.Click("formRestore", "btnReturn");
 			ui.Pick("formMain", "cbBackup", 1);
@@ -101,8 +106,9 @@ namespace PrinoRixTests
 			ui.Start(1);
 			Assert.True(ui.WaitLog("VID format    = U2", m, 60));
 			ui.Pick("formMain", "cbInfo", 10);           // J12: the PRJ backup reads back; the SV array and the job are restored
-			foreach (var b in new[] { "formMain:btnCkBackup", "formMain:btnSv", "formSV:btnGetArray", "formSV:btnQuit", "formMain:btnPrj", "formPRJ:btnGetList", "formPRJ:btnQuit" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
-			Assert.True(ui.WaitLog(@"check_backup_PRJ  : result = 0(.|\n)*val = 2  1(.|\n)*0\. = PRJ_S", m));
+			foreach (var b in new[] { "formMain:btnCkBackup", "formMain:btnSv", "formSV:btnGetArray", "formSV:btnQuit", "formMain:btnPrj", "formPRJ:btnGetList", "formPRJ:btnQuit", "formMain:btnRp", "formRP:btnGetList", "formRP:btnQuit" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
+			Assert.True(ui.WaitLog(@"check_backup_PRJ  : result = 0(.|\n)*val = 2  1(.|\n)*0\. = PRJ_S(.|\n)*=  5001 RP_5001", m));
+			Assert.DoesNotContain("RP_5000", ui.Log().Substring(m));
 			ui.Click("formMain", "btnStop");
 			m = ui.Mark();
 			ui.Pick("formMain", "cbFormat", 0);
