@@ -120,9 +120,9 @@ namespace CYVADOR
 					
 					wk_info.asize = rc;
 
-					// An empty string leaves value unset.
+					// An empty string leaves value unset; the text is kept zero-ended, as its readers take it.
 					if (rc > 0){
-						wk_info.value = DSH_Malloc.AllocMem(rc, 7011);
+						wk_info.value = DSH_Malloc.CAllocMem(rc + 1, 7011);
 					
 						class_data_lib.copy_memory( wk_info.value, 
 							tmp, rc);
