@@ -118,7 +118,7 @@ namespace CYVADOR
                                 int alloc_size = size;
                                 if (format == 16) alloc_size++; // just plus one 
 
-                                list.list[loop].value = DSH_Malloc.AllocMem(alloc_size, 1791);
+                                list.list[loop].value = DSH_Malloc.CAllocMem(alloc_size, 1791);
                             }
 
                             rc = HSMS.D_GetItem(ref smsg, format, list.list[loop].value, size);
@@ -181,7 +181,7 @@ namespace CYVADOR
                     {
                         int alloc_size = size;
                         if (format == 16) alloc_size++; // just plus one 
-                        list.list[loop].value = DSH_Malloc.AllocMem(alloc_size, 1792);
+                        list.list[loop].value = DSH_Malloc.CAllocMem(alloc_size, 1792);
                     }
                     rc = HSMS.D_GetItem(ref smsg, format, list.list[loop].value, size);
                     if (rc < 0) break;

@@ -179,10 +179,10 @@ namespace CYVADOR
                             if (size > 0)
                             {
                                 asize = size;
-                                // ASCII values get one extra byte, presumably room for a
-                                // terminator; e.g. a size of 5 allocates 6 bytes.
+                                // ASCII values get one extra byte, zeroed, that ends the text
+                                // (the display reads it up to its terminator); e.g. a size of 5 allocates 6 bytes.
                                 if (format == HSMS.LdataFormatCode.ASCII) asize++;
-                                list.list[i].value = DSH_Malloc.AllocMem(asize, 2212);
+                                list.list[i].value = DSH_Malloc.CAllocMem(asize, 2212);
                             }
                             ret = HSMS.D_GetItem(ref smsg, format, list.list[i].value, size);
                             if (ret < 0) break;
@@ -247,7 +247,7 @@ namespace CYVADOR
                     {
                         asize = size;
                         if (format == HSMS.LdataFormatCode.ASCII) asize++;
-                        list.list[i].value = DSH_Malloc.AllocMem(asize, 2213);
+                        list.list[i].value = DSH_Malloc.CAllocMem(asize, 2213);
                     }
                     size = HSMS.D_GetItem(ref smsg, format, list.list[i].value, size);
                     if (size < 0) break;
