@@ -468,6 +468,7 @@ namespace CalvoNor
             class_dgv.put_bin_id_list(dgvList, ref row_list, edtID.Text.Trim(), edtName.Text.Trim(), ref id_count, id_list, name_list);
 
             class_lib.beep();
+            f_menu.set_changed();
         }
 
         void free_rp_info()
@@ -595,11 +596,11 @@ namespace CalvoNor
                 return;
             }
 
-            // An empty target row means a new entry, so the count grows. An occupied row is
-            // overwritten and the count stays the same.
+            // An empty target row means a new entry, appended after the last one, so the count
+            // grows. An occupied row is overwritten and the count stays the same.
             if (class_dgv.get_dgv_cell_str(dgvVar, 1, row_L_vid) == "")
             {
-                L_vid_count ++;
+                row_L_vid = L_vid_count++;
             }
             L_vid_list[row_L_vid]   = vvid;
             L_vname_list[row_L_vid] = vv_name;
@@ -623,7 +624,7 @@ namespace CalvoNor
                 return;
             }
 
-            // On an empty row nothing is shifted, so inserting there acts like appending.
+            // On an empty row nothing is shifted and the VID is appended after the last one.
             int row_curr = row_L_vid;
 
             if (class_dgv.get_dgv_cell_str(dgvVar, 1, row_curr) != "")
@@ -635,6 +636,10 @@ namespace CalvoNor
                     L_vid_list[ii + 1] = L_vid_list[ii];
                     L_vname_list[ii + 1] = L_vname_list[ii];
                 }
+            }
+            else
+            {
+                row_L_vid = L_vid_count;
             }
 
             L_vid_list[row_L_vid]   = vvid;

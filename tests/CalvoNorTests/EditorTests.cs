@@ -255,7 +255,7 @@ namespace CalvoNorTests
         [Fact]
         public void EditedReportIsSavedAndLoadsBack()
         {
-            string vid = null, last = null, ins = null;
+            string vid = null, last = null, ins = null, app = null;
             int count = 0;
             Menu(m => {
                 Click(m, "btnReport");
@@ -263,8 +263,8 @@ namespace CalvoNorTests
                 Click(f, "btnEdit");            // the first report of the list
                 var vars = Ctl<DataGridView>(f, "dgvVar");
                 while (vars[1, count].Value.ToString() != "") count++;
-                // the first free row is clicked, and the first variable of the pick list goes there
-                ClickCell(vars, count);
+                // an empty row below the last is clicked, and the first variable of the pick list is appended
+                ClickCell(vars, count + 2);
                 var sel = Ctl<DataGridView>(f, "dgvSelVid");
                 vid = sel[1, 0].Value.ToString();
                 Click(f, "btnReplace");
@@ -275,7 +275,11 @@ namespace CalvoNorTests
                 ClickCell(vars, count); ClickCell(sel, 0);          // the first DV inserted at the first new row
                 ins = "" + sel[1, 0].Value;
                 Click(f, "btnVIns");
+                ClickCell(vars, count + 5); ClickCell(sel, 1);      // a DV inserted on an empty row: appended too
+                app = "" + sel[1, 1].Value;
+                Click(f, "btnVIns");
                 Click(f, "btnOK");
+                Assert.Equal(1, m.changed);
                 Click(f, "btnNew");                                 // a new report, then deleted
                 Set(f, "edtID", "3");
                 Set(f, "edtName", "RP_Del");
@@ -288,10 +292,11 @@ namespace CalvoNorTests
             string[] names = new string[8];
             EngAPI.M_RP.get_id_name_list(ids, names, 8);
             Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
-            Assert.Equal(count + 3, rp.v_count);
+            Assert.Equal(count + 4, rp.v_count);
             Assert.Equal(ins, rp.vid_list[count].ToString());
             Assert.Equal(vid, rp.vid_list[count + 1].ToString());
             Assert.Equal(last, rp.vid_list[count + 2].ToString());
+            Assert.Equal(app, rp.vid_list[count + 3].ToString());
             Assert.Null(EngAPI.M_RP.get_TRP_INFO(3));
         }
 
