@@ -1148,6 +1148,7 @@ namespace CalvoNor
                 MessageBox.Show( "上書き対象の変数指定が無効です。" );
                 return;
             }
+            L_vname_list[row_nest] = vname;
             if (class_dgv.get_dgv_cell_str( dgvNest, 1, row_nest ) != "" ) {
                 //上書きモード
                 L_vid_list[row_nest] = vid;

@@ -193,6 +193,12 @@ namespace CalvoNorTests
                 Pick(list, "4"); Click(f, "btnEdit"); Click(f, "btnOK");         // a known EC: no second entry
                 Pick(list, "301"); Click(f, "btnEdit");
                 Assert.Equal("2", def[2, 5].Value);                             // an L EC's nominal: its link count
+                var nest = Ctl<DataGridView>(f, "dgvNest");
+                Ctl<ListBox>(Top<formL_V>(), "lbVar").SelectedIndex = 0;          // the picker's first EC overwrites
+                ClickCell(nest, 2); Click(f, "btnReplace");                     // the empty row after the list,
+                ClickCell(nest, 0); Click(f, "btnReplace");                     // then ANIM, and PTNOM is deleted
+                ClickCell(nest, 1); Click(f, "btnVDel");
+                Assert.Equal("1 MDLN 1 MDLN", $"{nest[1, 0].Value} {nest[2, 0].Value} {nest[1, 1].Value} {nest[2, 1].Value}");
                 Click(f, "btnOK");
                 Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
@@ -218,6 +224,7 @@ namespace CalvoNorTests
             Assert.DoesNotContain(7u, ecs);
             Assert.Contains(512u, ecs);
             Assert.Equal(2, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
+            Assert.Equal(new uint[] { 1, 1 }, EngAPI.M_EC.get_TV_INFO(301).link_vid_list.Take(2));
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9001).ce_name_list[0]);
         }
