@@ -21,7 +21,7 @@ namespace PrinoRix
             DSHMSG rmsg = new DSHMSG();
             int s, f;
             TSPOOL_INFO spool_info = new TSPOOL_INFO();
-            TSPOOL_ERR_INFO spool_err_info = new TSPOOL_ERR_INFO();
+            TSPOOL_ERR_INFO spool_err_info = new TSPOOL_ERR_INFO(0);
 
             // Only a fully decoded request changes the spool table; a decode failure sends an
             // empty error reply.
@@ -47,16 +47,10 @@ namespace PrinoRix
                             sfcd = check_spool_SF(s, f);
                             if (sfcd < 0)//** not supported **
                             {
-                                // The error list is rebuilt with just the first rejected stream
-                                // and function.
-                                spool_err_info.stre_list = new TSTRE_ERR_INFO[1];
-                                spool_err_info.stre_list[0] = new TSTRE_ERR_INFO();
-
-                                spool_err_info.stre_list[0].strack = 1;
-                                spool_err_info.stre_list[0].stream = s;
-                                spool_err_info.stre_list[0].f_count = 1;
-                                spool_err_info.stre_list[0].func_list = new int[1];
-                                spool_err_info.stre_list[0].func_list[0] = f;
+                                // The first rejected stream and function are the only error
+                                // entry, with strack 1.
+                                spool_err_info.set_strack(s, 1);
+                                spool_err_info.add_err(s, f);
                                 ack = 1;
                                 // Leaves the function loop; the check on ack below then leaves the
                                 // stream loop too.
@@ -70,13 +64,11 @@ namespace PrinoRix
                             }
                         }
                     }
+                    spool_err_info.rsack = ack;
                     if (ack != 0)
                     {
                         break; //** for i
                     }
-                    // rsack is written only while ack is 0, so an error path leaves it at its
-                    // default.
-                    spool_err_info.rsack = ack;
                 }
             }
 

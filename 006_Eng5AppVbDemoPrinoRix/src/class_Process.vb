@@ -177,7 +177,7 @@ Friend Class s2f43_proc
         rsp_ack = 0
         ret = 0
         spool_info = New CYVADOR.TSPOOL_INFO
-        err_info = New CYVADOR.TSPOOL_ERR_INFO
+        err_info = New CYVADOR.TSPOOL_ERR_INFO(0)
 
         '--- decode ---
         ret = CYVADOR.class_S2F43.DecodeS2F43(smsg, spool_info)
@@ -198,15 +198,10 @@ Friend Class s2f43_proc
                         ' the only reported entry, with strack 1.
                         ret = check_spool_SF(stream, func)
                         If ret < 0 Then
-                            ReDim err_info.stre_list(0)
-                            err_info.stre_list(0) = New CYVADOR.TSTRE_ERR_INFO()
-                            err_info.stre_list(0).strack = 1
-                            err_info.stre_list(0).stream = stream
-                            err_info.stre_list(0).f_count = 1
-                            ReDim err_info.stre_list(0).func_list(0)
-                            err_info.stre_list(0).func_list(0) = func
+                            err_info.set_strack(stream, 1)
+                            err_info.add_err(stream, func)
                             rsp_ack = 1
-                            Exit While
+                            Exit For
                         End If
                         disp_spool.disp_DshSpool(spool_info)
                         rsp_ack = formAckSet.get_ack_data(4)
@@ -216,10 +211,10 @@ Friend Class s2f43_proc
                     Next
                 End If
 
+                err_info.rsack = rsp_ack
                 If rsp_ack <> 0 Then
                     Exit While
                 End If
-                err_info.rsack = rsp_ack
                 i = i + 1
             End While
         End If

@@ -284,8 +284,13 @@ namespace PrinoRixTests
 			int m = ui.Mark(), r = d.Remote.Mark();
 			ui.Click("formMain", "btnSpool");
 			ui.Click("formSPOOL", "btnS2F43");
-			Assert.True(ui.WaitLog(@"send_S2F43 Callback\(\) end_status = 0", m));
+			Assert.True(ui.WaitLog(@"send_S2F43 Callback\(\) end_status = 0[\s\S]+rsack   = 0\s+\S+ \S+\s+count   = 0", m));   // no pair: accepted
 			Assert.True(d.Remote.WaitLog("S2F43 Reset Stream", r));
+			ui.Pick("formSPOOL", "cbStream", 4);          // S5F1: the equipment refuses every pair
+			ui.Click("formSPOOL", "btnAdd");
+			m = ui.Mark();
+			ui.Click("formSPOOL", "btnS2F43");
+			Assert.True(ui.WaitLog(@"rsack   = 1\s+\S+ \S+\s+count   = 1\s+\S+ \S+\s+stream  = S5\s+\S+ \S+\s+strack  = 1[\s\S]+?  S5F1", m));
 			ui.Click("formSPOOL", "btnQuit");
 		}
 	}

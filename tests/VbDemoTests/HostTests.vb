@@ -432,14 +432,14 @@ Public Class HostTests
     Public Sub SpoolAndAlarmEnableAreAnswered()   ' J30 J45, eq J65 J79
         ui.Click("formMain", "btnSpool")
         ui.Pick("formSPOOL", "cbRsdc", 0)
-        ui.Pick("formSPOOL", "cbStream", 2)           ' S7F1: a pair the equipment refuses; it answers and goes on
+        ui.Pick("formSPOOL", "cbStream", 2)           ' S7F1: a pair the equipment refuses: rsack 1, S7F1 strack 1
         ui.Click("formSPOOL", "btnAdd")
         Dim mark As Integer = ui.Log().Length
         For Each b As String In {"btnS2F43", "btnS6F23", "btnQuit"}
             ui.Click("formSPOOL", b)
         Next
         Use("btnAl", "formAL", "btnS5F3", "btnQuit")
-        Logged(mark, "S7F1[\s\S]+send_S2F43 Callback\(\) end_status = 0", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
+        Logged(mark, "S7F1[\s\S]+send_S2F43 Callback\(\) end_status = 0[\s\S]+?rsack   = 1\s+\S+ \S+\s+count   = 1\s+\S+ \S+\s+stream  = S7\s+\S+ \S+\s+strack  = 1[\s\S]+?  S7F1", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
         Logged(mark, "s5f3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc5 = \d")
         Assert.True(d.Remote.WaitLog("S2F43 Reset Stream"))
     End Sub
