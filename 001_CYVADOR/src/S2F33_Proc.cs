@@ -14,6 +14,7 @@ namespace CYVADOR {
 			{
 				if (I2F33info.count == 0) {
 					EngAPI.M_RP.init(EngAPI.M_RP.max_count);
+					class_Report.v_change = 1;
 				}
 				else {
 					for(int i = 0;i < I2F33info.count;i++){
@@ -24,6 +25,7 @@ namespace CYVADOR {
 						//No V page -삭제
 						if (I2F33info.rp_list[i].count == 0) {
 							EngAPI.M_RP.delete(rpid);
+							class_Report.v_change = 1;
 							continue;
 						}
 

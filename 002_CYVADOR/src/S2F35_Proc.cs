@@ -76,6 +76,7 @@ namespace CYVADOR
 
                             EngAPI.M_CE.set ( ceid, info );
                         }
+                        class_CE.v_change = 1;
                     }
                 }
             }

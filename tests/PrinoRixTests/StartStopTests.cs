@@ -64,7 +64,7 @@ namespace PrinoRixTests
 		public StopTests(CommDemos d) { this.d = d; }
 
 		[Fact]
-		public void DisableStopAndRestart()        // J01 J02 J03, J31 unknown id, J11 J12 J17 J82 backup restored at the start
+		public void DisableStopAndRestart()        // J01 J02 J03, J31 unknown id, J11 J12 J17 J23 J27 J82 backup restored at the start
 		{
 			var ui = d.Local;
 			int m = ui.Mark();
@@ -76,14 +76,19 @@ namespace PrinoRixTests
 					d.Remote.Do(c);
 			}
 			d.Remote.Do("click formPRJ btnQuit");
-			int r = d.Remote.Mark();                     // J27 J82: the host defines 5000 and 5001, then deletes 5000 (no VIDs)
+			int r = d.Remote.Mark();                     // J27 J82: the host defines 5000 and 5001, then, once both are backed up, deletes 5000 alone (no VIDs)
 			foreach (var v in new[] { "5000 1", "5001 1", "5000 0" })
+			{
+				if (v == "5000 0") Assert.True(d.Remote.WaitLog(@"drack += 0(.|\n)*drack += 0", r) && Ui.Wait(() => CYVADOR.class_Report.v_change == 0, 30));   // the periodic backup (a 28 s round) wrote them
 				foreach (var c in new[] { "click formMain btnRp", "type formRP txtNewRpid " + v.Remove(4), "type formRP txtCount 1", "click formRP btnNewRpid", "type formRP txtVidCount " + v.Substring(5), "click formRP btnInitLink", v.EndsWith("1") ? "click formRP btnAddVid" : "", "click formRP btnS2F33", "click formRP btnQuit" })
 					if (c != "") d.Remote.Do(c);
-			Assert.True(d.Remote.WaitLog(@"drack += 0(.|\n)*drack += 0(.|\n)*drack += 0", r));
+			}
+			foreach (var c in new[] { "click formMain btnCe", "click formCE btnInit", "click formCE btnInitLink", "click formCE btnAddRpid", "click formCE btnS2F35", "click formCE btnQuit" })
+				d.Remote.Do(c);                          // J23 J82: the host links CE_ControlState to RP_LoadPort (S2F35, no S2F37)
+			Assert.True(d.Remote.WaitLog(@"drack += 0(.|\n)*drack += 0(.|\n)*drack += 0(.|\n)*lrack += 0", r));
 			Assert.True(Ui.Wait(() => CYVADOR.EngAPI.M_PRJ.get_id_count() == 1, 10));
 			foreach (var b in new[] { "formMain:btnSv", "formSV:btnSetArray", "formSV:btnQuit", "formMain:btnRestore" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
-			ui.On(() => ((CheckBox)ui.Find("formRestore", "ckbPRJ")).Checked = ((CheckBox)ui.Find("formRestore", "ckbSV")).Checked = ((CheckBox)ui.Find("formRestore", "ckbRP")).Checked = true);
+			ui.On(() => ((CheckBox)ui.Find("formRestore", "ckbPRJ")).Checked = ((CheckBox)ui.Find("formRestore", "ckbSV")).Checked = ((CheckBox)ui.Find("formRestore", "ckbRP")).Checked = ((CheckBox)ui.Find("formRestore", "ckbCE")).Checked = true);
 			ui.Click("formRestore", "btnOK");
 			ui.Click("formRestore", "btnReturn");
 			ui.Pick("formMain", "cbBackup", 1);
@@ -106,8 +111,8 @@ namespace PrinoRixTests
 			ui.Start(1);
 			Assert.True(ui.WaitLog("VID format    = U2", m, 60));
 			ui.Pick("formMain", "cbInfo", 10);           // J12: the PRJ backup reads back; the SV array and the job are restored
-			foreach (var b in new[] { "formMain:btnCkBackup", "formMain:btnSv", "formSV:btnGetArray", "formSV:btnQuit", "formMain:btnPrj", "formPRJ:btnGetList", "formPRJ:btnQuit", "formMain:btnRp", "formRP:btnGetList", "formRP:btnQuit" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
-			Assert.True(ui.WaitLog(@"check_backup_PRJ  : result = 0(.|\n)*val = 2  1(.|\n)*0\. = PRJ_S(.|\n)*=  5001 RP_5001", m));
+			foreach (var b in new[] { "formMain:btnCkBackup", "formMain:btnSv", "formSV:btnGetArray", "formSV:btnQuit", "formMain:btnPrj", "formPRJ:btnGetList", "formPRJ:btnQuit", "formMain:btnRp", "formRP:btnGetList", "formRP:btnQuit", "formMain:btnCe", "formCE:getAllRpid", "formCE:btnQuit" }) ui.Click(b.Split(':')[0], b.Split(':')[1]);
+			Assert.True(ui.WaitLog(@"check_backup_PRJ  : result = 0(.|\n)*val = 2  1(.|\n)*0\. = PRJ_S(.|\n)*=  5001 RP_5001(.|\n)*rpcount = 1\s+\S+ \S+\s+0\.  rpid=\s+1 RP_LoadPort\s", m));
 			Assert.DoesNotContain("RP_5000", ui.Log().Substring(m));
 			ui.Click("formMain", "btnStop");
 			m = ui.Mark();
