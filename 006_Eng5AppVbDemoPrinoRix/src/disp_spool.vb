@@ -51,6 +51,7 @@ Friend Class disp_spool
             End If
 
             OutLog(" " & a.ToString & " stream  = S" & b.ToString)
+            a += 1
             For f = 0 To info.stre_list(b).f_count - 1
                 OutLog("      S" & b.ToString & "F" & info.stre_list(b).func_list(f))
             Next
