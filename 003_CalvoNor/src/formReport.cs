@@ -724,6 +724,7 @@ namespace CalvoNor
             disp_vid_list();
 
             dgvSelVid[1, 0].Selected = true;
+            row_sel_vid = 0;
             // This assumes the reference grid has a first row holding a number.
             vid = Convert.ToUInt32(dgvSelVid[1,0].Value.ToString());
 

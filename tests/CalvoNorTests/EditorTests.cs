@@ -279,7 +279,9 @@ namespace CalvoNorTests
                 ClickCell(sel, EngAPI.M_DV.get_id_count() - 1);
                 last = "" + sel[1, EngAPI.M_DV.get_id_count() - 1].Value;
                 Click(f, "btnReplace");
-                ClickCell(vars, count); ClickCell(sel, 0);          // the first DV inserted at the first new row
+                // an SV row beyond the DV list clicked, then DV参照: the DV shown selected (row 0) is inserted at the first new row
+                Click(f, "btnSV"); ClickCell(sel, EngAPI.M_DV.get_id_count() + 1); Click(f, "btnDV");
+                ClickCell(vars, count);
                 ins = "" + sel[1, 0].Value;
                 Click(f, "btnVIns");
                 ClickCell(vars, count + 5); ClickCell(sel, 1);      // a DV inserted on an empty row: appended too
