@@ -604,10 +604,10 @@ namespace CalvoNor
             if (get_dgv_vid() == 0xffffffff)	// check
                 return;
 
-            // Writing into an empty row adds an entry, so the count grows. Writing into a filled
-            // row overwrites it and the count stays the same.
+            // Writing into an empty row adds an entry after the last one, so the count grows.
+            // Writing into a filled row overwrites it and the count stays the same.
             if (dgvVar[1, row_L_vid].Value.ToString() == "")
-                L_vid_count++;
+                row_L_vid = L_vid_count++;
 
             L_vid_list[row_L_vid] = vvid;
             L_vname_list[row_L_vid] = vv_name;
@@ -636,7 +636,8 @@ namespace CalvoNor
 
             // Entries are shifted down only when the target row is occupied, which frees index
             // row_L_vid. For example, with 3 entries and row 1 chosen, entries 1 and 2 move to 2
-            // and 3, the new SVID goes in at 1, and the count becomes 4.
+            // and 3, the new SVID goes in at 1, and the count becomes 4. On an empty row the SVID
+            // is appended after the last one.
             if (dgvVar[1, j].Value.ToString() != "")
             {
                 row_L_vid = j;
@@ -646,6 +647,8 @@ namespace CalvoNor
                     L_vname_list[i + 1] = L_vname_list[i];
                 }
             }
+            else
+                row_L_vid = L_vid_count;
 
             L_vid_list[row_L_vid] = vvid;
             L_vname_list[row_L_vid] = vv_name;

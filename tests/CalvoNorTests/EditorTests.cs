@@ -349,7 +349,7 @@ namespace CalvoNorTests
         [Fact]
         public void EditedTraceIsSavedAndLoadsBack()
         {
-            string svid = null;
+            string svid = null, rep = null, ins = null;
             File.AppendAllText("eqinfo.txt", "\ndef_trace TR_One{\n trid: A[4],\"TR01\"\n dsper: \"10\"\n totsmp: \"3\"\n"
                 + " repgsz: \"1\"\n svname: \"Clock\"\n }\n");
             Menu(m => {
@@ -361,8 +361,17 @@ namespace CalvoNorTests
                 Set(f, "edtDsper", "20");
                 Set(f, "edtTotSmp", "5");
                 Set(f, "edtRepgsz", "1");
-                svid = Ctl<DataGridView>(f, "dgvSelVid")[1, 0].Value.ToString();
+                var sel = Ctl<DataGridView>(f, "dgvSelVid");
+                svid = sel[1, 0].Value.ToString();
                 Click(f, "btnReplace");
+                // 上書き and 挿入 on empty rows well below the last SVID: both appended after it
+                var vars = Ctl<DataGridView>(f, "dgvVar");
+                ClickCell(vars, 6); ClickCell(sel, 5); rep = "" + sel[1, 5].Value;
+                Click(f, "btnReplace");
+                ClickCell(vars, 10); ClickCell(sel, 4); ins = "" + sel[1, 4].Value;
+                Click(f, "btnRpIns");
+                Assert.Equal(new object[] { rep, "" + sel[2, 5].Value, ins, "" + sel[2, 4].Value },
+                    new[] { vars[1, 1].Value, vars[2, 1].Value, vars[1, 2].Value, vars[2, 2].Value });
                 Click(f, "btnOK");
                 var list = Ctl<DataGridView>(f, "dgvList");
                 Pick(list, "TR02"); Click(f, "btnDel"); Click(f, "btnRestore");
@@ -374,8 +383,8 @@ namespace CalvoNorTests
             Assert.Equal(0, EngAPI.M_TRACE.get("TR02", ref tr));
             Assert.Equal("Trace_Two", tr.name);
             Assert.Equal(5, tr.totsmp);
-            Assert.Equal(1, tr.svid_count);
-            Assert.Equal(svid, tr.svid_list[0].ToString());
+            Assert.Equal(3, tr.svid_count);
+            Assert.Equal(new[] { svid, rep, ins }, tr.svid_list.Select(v => v.ToString()));
             Assert.Null(EngAPI.M_TRACE.get_TTRACE_INFO("TR01"));
         }
 
