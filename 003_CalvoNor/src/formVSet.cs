@@ -1132,7 +1132,8 @@ namespace CalvoNor
 
         /// <summary>
         /// Uses the variable currently selected in the picker form. A filled row is overwritten. A
-        /// blank row is treated as an append, so the count grows and the cursor moves down one row.
+        /// blank row is treated as an append after the last entry, so the count grows and the cursor
+        /// moves to the row after it.
         /// </summary>
         private void btnReplace_Click(object sender, EventArgs e)
         {
@@ -1148,6 +1149,7 @@ namespace CalvoNor
                 MessageBox.Show( "上書き対象の変数指定が無効です。" );
                 return;
             }
+            if (class_dgv.get_dgv_cell_str( dgvNest, 1, row_nest ) == "" ) row_nest = L_vid_count;  //空き行なら最終行の後に追加
             L_vname_list[row_nest] = vname;
             if (class_dgv.get_dgv_cell_str( dgvNest, 1, row_nest ) != "" ) {
                 //上書きモード

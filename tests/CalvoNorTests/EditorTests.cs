@@ -198,7 +198,9 @@ namespace CalvoNorTests
                 ClickCell(nest, 2); Click(f, "btnReplace");                     // the empty row after the list,
                 ClickCell(nest, 0); Click(f, "btnReplace");                     // then ANIM, and PTNOM is deleted
                 ClickCell(nest, 1); Click(f, "btnVDel");
-                Assert.Equal("1 MDLN 1 MDLN", $"{nest[1, 0].Value} {nest[2, 0].Value} {nest[1, 1].Value} {nest[2, 1].Value}");
+                Ctl<ListBox>(Top<formL_V>(), "lbVar").SelectedIndex = 1;          // an empty row well below the list:
+                ClickCell(nest, 6); Click(f, "btnReplace");                     // appended after the last entry
+                Assert.Equal("1 MDLN 1 MDLN 2 SOFTREV", $"{nest[1, 0].Value} {nest[2, 0].Value} {nest[1, 1].Value} {nest[2, 1].Value} {nest[1, 2].Value} {nest[2, 2].Value}");
                 Click(f, "btnOK");
                 Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
@@ -223,8 +225,8 @@ namespace CalvoNorTests
             Assert.Single(ecs, x => x == 4);
             Assert.DoesNotContain(7u, ecs);
             Assert.Contains(512u, ecs);
-            Assert.Equal(2, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
-            Assert.Equal(new uint[] { 1, 1 }, EngAPI.M_EC.get_TV_INFO(301).link_vid_list.Take(2));
+            Assert.Equal(3, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
+            Assert.Equal(new uint[] { 1, 1, 2 }, EngAPI.M_EC.get_TV_INFO(301).link_vid_list.Take(3));
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9001).ce_name_list[0]);
         }
