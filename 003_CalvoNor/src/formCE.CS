@@ -198,6 +198,7 @@ namespace CalvoNor
             t_ceid = (uint)Convert.ToInt32(ceid);
             L_rpid_count = 0;
             r = EngAPI.M_CE.get_rp_list(t_ceid, ref L_rpid_list);
+            Array.Resize(ref L_rpid_list, MAX_SIZE);     // 上書き・挿入で追加できるよう MAX_SIZE を確保
             if (r > 0)
             {
                 L_rpid_count = r;
@@ -475,7 +476,7 @@ namespace CalvoNor
             if (get_dgv_rpid() == uint.MaxValue)
                 return;
             if (class_dgv.get_dgv_cell_str(dgvRpt, 1, row_L_rpid) == "")
-                L_rpid_count++;
+                row_L_rpid = L_rpid_count++;    // 空行は最後のレポートの後に追加
 
             L_rpid_list[row_L_rpid] = rrpid;
             L_rpname_list[row_L_rpid] = rrp_name;
@@ -502,6 +503,8 @@ namespace CalvoNor
                     L_rpname_list[i + 1] = L_rpname_list[i];
                 }
             }
+            else
+                row_L_rpid = L_rpid_count;      // 空行は最後のレポートの後に追加
 
             L_rpid_list[row_L_rpid] = rrpid;
             L_rpname_list[row_L_rpid] = rrp_name;

@@ -244,10 +244,15 @@ namespace CalvoNorTests
                 Click(f, "btnRpIns");
                 ClickCell(sel, EngAPI.M_RP.get_id_count() - 1);     // the last report of the pick list
                 last = "" + sel[1, EngAPI.M_RP.get_id_count() - 1].Value;
+                var rpt = Ctl<DataGridView>(f, "dgvRpt");
+                ClickCell(rpt, 3);                                  // inserted on an empty row below: appended
                 Click(f, "btnRpIns");
                 Click(f, "btnOK");
                 var list = Ctl<DataGridView>(f, "dgvList");
-                Pick(list, "15600"); Click(f, "btnEdit"); Click(f, "btnOK");    // an enabled CE stays enabled
+                Pick(list, "15600"); Click(f, "btnEdit");           // an enabled CE stays enabled
+                ClickCell(rpt, 2); Pick(sel, "2"); Click(f, "btnReplace");      // after its one report, RP_Job appended
+                ClickCell(rpt, 0); Pick(sel, "15792"); Click(f, "btnRpIns");    // and RP_LoadPortClock inserted first
+                Click(f, "btnOK");
                 Pick(list, "999"); Click(f, "btnDel");
             });
             Reload();
@@ -255,6 +260,8 @@ namespace CalvoNorTests
             Assert.Equal(2, EngAPI.M_CE.get_rp_list(16000, ref list));
             Assert.Equal(rpid, list[0].ToString());
             Assert.Equal(last, list[1].ToString());
+            Assert.Equal(3, EngAPI.M_CE.get_rp_list(15600, ref list));
+            Assert.Equal(new uint[] { 15792, 1, 2 }, list);
             Assert.Equal(1, EngAPI.M_CE.get_ceed(15600));
             Assert.Null(EngAPI.M_CE.get_TCE_INFO(999));
         }
