@@ -72,6 +72,7 @@ namespace CYVADOR {
 
 						//invalid vid count
 						if (ecode == 1) {
+							if (pRpt == null) EngAPI.M_RP.delete(rpid);
 							break;
 						}
 

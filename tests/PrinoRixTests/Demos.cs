@@ -57,6 +57,7 @@ namespace PrinoRixTests
 			// the equipment listens, so it starts first
 			if (local_side == 1) Local = StartLocal(local_dir, local_side);
 			Remote = new PeerDemo(Path.Combine(Root, remote_dir), remote_dir);
+			if (local_side == 0) File.AppendAllText(Path.Combine(Root, "cnf", "eqinfo.fil"), "DV: NAME0000000BDV_HostOnlyID  0001869FFORM0000002CSIZE00000001NOMI000000010\r\n");   // the host alone holds DV 99999: the equipment read the file before
 			if (local_side == 0) Local = StartLocal(local_dir, local_side);
 			Assert.True(Local.WaitLog(@"enable callback\(\) end_status = 0", 0, 60), "communication not established");
 		}

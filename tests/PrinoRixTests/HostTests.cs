@@ -191,7 +191,7 @@ namespace PrinoRixTests
 			ui.Click("formTRACE", "btnQuit");
 			ui.Click("formMain", "btnRp");
 			var t = DateTime.Now;
-			foreach (var v in new[] { "5000/1", "5000/0", "5001/1" })   // no VIDs deletes 5000 on the equipment, 5001 comes after its slot
+			foreach (var v in new[] { "5000/1", "5000/0", "5200/1", "5001/1" })   // no VIDs deletes 5000 on the equipment, 5200 with the DV the equipment lacks is refused, 5001 comes after its slot
 			{
 				t = DateTime.Now;                        // the report backup after the last one runs after the deletion
 				ui.Type("formRP", "txtNewRpid", v.Split('/')[0]);
@@ -199,10 +199,12 @@ namespace PrinoRixTests
 				ui.Click("formRP", "btnNewRpid");
 				ui.Type("formRP", "txtVidCount", v.Split('/')[1]);
 				ui.Click("formRP", "btnInitLink");
+				if (v == "5200/1") ui.Type("formRP", "cbVid", "DV_HostOnly");
 				if (v.EndsWith("1")) ui.Click("formRP", "btnAddVid");
 				ui.Click("formRP", "btnS2F33");
 			}
 			Assert.Equal(3, Regex.Matches(ui.Log().Substring(m), @"S2F33 send_wait\(\) ei = 0\s+\S+ \S+\s+drack = 0").Count);
+			Assert.Matches(@"S2F33 send_wait\(\) ei = 0\s+\S+ \S+\s+drack = 1", ui.Log().Substring(m));
 			ui.Click("formRP", "btnRefresh");
 			ui.Click("formRP", "btnQuit");
 			foreach (var f in new[] { "RP/cbId", "CE/cbRpId" })   // the new report is listed under the equipment's name
@@ -212,8 +214,8 @@ namespace PrinoRixTests
 				Assert.True(ui.On(() => c.Items.Contains("RP_5000")), f);
 				ui.Click("form" + f.Split('/')[0], "btnQuit");
 			}
-			r = d.Remote.Mark();                          // the equipment lists the reports left and backs them up
-			foreach (var c in new[] { "click formMain btnRp", "click formRP btnGetList", "click formRP btnQuit", "click formMain btnCe", "click formCE btnQuit" })
+			r = d.Remote.Mark();                          // the equipment lists the reports left (none left by the refused 5200) and backs them up
+			foreach (var c in new[] { "click formMain btnRp", "click formRP btnGetList", "click formRP btnRefresh", "click formRP btnQuit", "click formMain btnCe", "click formCE btnRefresh", "click formCE btnQuit" })
 				d.Remote.Do(c);
 			Assert.True(d.Remote.WaitLog(@"no. of Report = \d+\s(.|\n)*\d\. =  5001 RP_5001", r));
 			Assert.DoesNotContain("RP_5000", Ui.ReadLog(d.Remote.Dir).Substring(r));
