@@ -176,6 +176,7 @@ namespace CalvoNor
 
         private void reset_all()
         {
+            L_rpid_count = 0;
             init_dgvRpt();
             edtID.Text = "1";
             edtName.Text = "CE_";

@@ -255,6 +255,8 @@ namespace CalvoNorTests
                 ClickCell(rpt, 2); Pick(sel, "2"); Click(f, "btnReplace");      // after its one report, RP_Job appended
                 ClickCell(rpt, 0); Pick(sel, "15792"); Click(f, "btnRpIns");    // and RP_LoadPortClock inserted first
                 Click(f, "btnOK");
+                Click(f, "btnNew"); Set(f, "edtID", "16001"); Set(f, "edtName", "CE_Test2");  // a new CE starts with no reports
+                ClickCell(rpt, 0); Click(f, "btnReplace"); Click(f, "btnOK");
                 Pick(list, "999"); Click(f, "btnDel");
             });
             Reload();
@@ -265,6 +267,7 @@ namespace CalvoNorTests
             Assert.Equal(3, EngAPI.M_CE.get_rp_list(15600, ref list));
             Assert.Equal(new uint[] { 15792, 1, 2 }, list);
             Assert.Equal(1, EngAPI.M_CE.get_ceed(15600));
+            Assert.Equal(1, EngAPI.M_CE.get_rp_list(16001, ref list));
             Assert.Null(EngAPI.M_CE.get_TCE_INFO(999));
         }
 
