@@ -447,6 +447,7 @@ namespace CalvoNor
         {
             int rtn = 0;
             init_dgvNest();
+            L_vid_count = 0;
             grpLV.Enabled = false;
             close_L_V();
             v_info.clear();
@@ -1047,6 +1048,7 @@ namespace CalvoNor
             close_L_V();
             init_dgvDef();
             init_dgvNest();
+            L_vid_count = 0;
 
             grpLV.Enabled = false;
             disable_dgvNest();

@@ -202,6 +202,10 @@ namespace CalvoNorTests
                 ClickCell(nest, 6); Click(f, "btnReplace");                     // appended after the last entry
                 Assert.Equal("1 MDLN 1 MDLN 2 SOFTREV", $"{nest[1, 0].Value} {nest[2, 0].Value} {nest[1, 1].Value} {nest[2, 1].Value} {nest[1, 2].Value} {nest[2, 2].Value}");
                 Click(f, "btnOK");
+                Click(f, "btnNew"); Set(f, "edtID", "302"); Set(f, "edtName", "EC_NewList");   // after the 3-link EC: none linked
+                Click(f, "btnFormat"); Ctl<ListBox>(Top<formFmt>(), "lbFmt").SelectedItem = "L"; Click(Top<formFmt>(), "btnOK"); Click(f, "btnOK");
+                Pick(list, "301"); Click(f, "btnEdit"); Pick(list, "513"); Click(f, "btnEdit");  // a U4 EC made L after the list
+                Click(f, "btnFormat"); Ctl<ListBox>(Top<formFmt>(), "lbFmt").SelectedItem = "L"; Click(Top<formFmt>(), "btnOK"); Click(f, "btnOK");
                 Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
                 Pick(list, "7"); Click(f, "btnDel");
@@ -227,6 +231,8 @@ namespace CalvoNorTests
             Assert.Contains(512u, ecs);
             Assert.Equal(3, EngAPI.M_EC.get_TV_INFO(301).link_v_count);
             Assert.Equal(new uint[] { 1, 1, 2 }, EngAPI.M_EC.get_TV_INFO(301).link_vid_list.Take(3));
+            Assert.Equal(0, EngAPI.M_EC.get_TV_INFO(302).link_v_count);
+            Assert.Equal(0, EngAPI.M_EC.get_TV_INFO(513).link_v_count);
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9000).ce_name_list[0]);
             Assert.Equal("CE_LimitEvent", EngAPI.M_SV.get_TV_INFO(9001).ce_name_list[0]);
         }
