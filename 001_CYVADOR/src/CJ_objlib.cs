@@ -196,7 +196,7 @@ namespace CYVADOR
                 rc |= HSMS.D_GetItem(ref smsg, 44, ref info.objtype_flag, 1);
                 rc |= HSMS.D_GetITEM_A(ref smsg, ref info.objtype);
                 rc |= HSMS.D_GetITEM_A(ref smsg, ref info.cjid);
-                if (rc > eEXIT_CODE.ok)
+                if (rc >= eEXIT_CODE.ok)
                 {
                     rc = class_OBJ_lib.DecodeObject(ref smsg, ref info);
                 }
@@ -567,6 +567,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " CAR CAPACITY  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"CJ_COUNT"
@@ -579,6 +580,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " CJ_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"PRJ_COUNT"
@@ -591,6 +593,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " PRJ_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"TRACE_COUNT"
@@ -603,6 +606,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " TRACE_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"SUBST_COUNT"
@@ -615,6 +619,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " SUBST_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"RTC_COUNT"
@@ -626,6 +631,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " RTC_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"POD_COUNT"
@@ -637,6 +643,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " POD_COUNT  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"POD_CAPACITY"
@@ -648,6 +655,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " pod CAPACITY  cmd error";
+                        rc = eEXIT_CODE.abt;
                     }
                     break;
                 // コマンド　"S1F13_SEND"

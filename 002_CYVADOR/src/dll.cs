@@ -339,9 +339,8 @@ namespace CYVADOR
                     }
                     else
                     {
-                        // On a parse failure this keyword sets the message but leaves ret at 0, so
-                        // reading goes on. CJ_COUNT through POD_CAPACITY behave the same way.
                         err_str = "line=" + line_no + " CAR CAPACITY  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_CJ_COUNT:
@@ -353,6 +352,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " CJ_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_PRJ_COUNT:
@@ -364,6 +364,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " PRJ_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_TRACE_COUNT:
@@ -374,6 +375,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " TRACE_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_SUBST_COUNT:
@@ -385,6 +387,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " SUBST_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_RTC_COUNT:
@@ -395,6 +398,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " RTC_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_POD_COUNT:
@@ -405,6 +409,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " POD_COUNT  cmd error";
+                        ret = (-1);
                     }
                     break;
                 case CMD_POD_CAPACITY:
@@ -415,6 +420,7 @@ namespace CYVADOR
                     else
                     {
                         err_str = "line=" + line_no + " pod CAPACITY  cmd error";
+                        ret = (-1);
                     }
                     break;
                 // These keywords are accepted and ignored.
