@@ -177,7 +177,7 @@ namespace CYVADOR
          {
             for (int n = 0; n < v_count; n++)
             {
-               v_list[n].Dispose();
+               if (v_list[n] != null) v_list[n].Dispose();
             }
             v_count = 0;
             GC.SuppressFinalize(this);
