@@ -27,6 +27,11 @@ namespace CYVADOR
             {
                 reserved_ceid_tab[n] = INVALID_ID;
             }//)for
+
+            for (n = 0; n < MAX_RPX_TAB; n++)
+            {
+                reserved_rpid_tab[n] = INVALID_ID;
+            }//)for
         }
 
         /*
