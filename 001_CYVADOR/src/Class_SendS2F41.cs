@@ -176,9 +176,12 @@ namespace CYVADOR
             }
             rc = 0;
 
-            // This reads info.list[0], so it throws if the list is empty, and the string it
+            // This reads info.list[0] only when the list is not empty, and the string it
             // returns is discarded.
-            Marshal.PtrToStringAnsi(info.list[0].val_data.value);
+            if (info.count > 0)
+            {
+                Marshal.PtrToStringAnsi(info.list[0].val_data.value);
+            }
 
             smsg = new DSHMSG();
             rsmsg = new DSHMSG();

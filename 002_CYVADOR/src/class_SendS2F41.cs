@@ -101,9 +101,9 @@ public class class_SendS2F41
     
                 if (info == null) return -1;
 
-                // This reads list[0], so info must hold at least one entry whose value is an ANSI
+                // This reads list[0] only when info holds an entry; its value must then be an ANSI
                 // string pointer.
-                string command = Marshal.PtrToStringAnsi(info.list[0].val_data.value);
+                string command = info.count > 0 ? Marshal.PtrToStringAnsi(info.list[0].val_data.value) : "";
     
                 /* S2F41 構造体から DSHMSG smsg を作る */
     
