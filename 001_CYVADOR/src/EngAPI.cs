@@ -525,6 +525,7 @@ namespace CYVADOR
             if (ret < 0)
             {
                 err_msg = " !!! setup_driver error : " + errstr;
+                activated = 1;  // let stop() release the started threads and objects
                 failed_start(err_msg);
                 return -1;
             }
@@ -549,8 +550,8 @@ namespace CYVADOR
 
             ret = step_no;
 
-            // activated is set only after every step has succeeded. Until then, stop() does
-            // nothing and a new start is allowed.
+            // activated is set here only after every step has succeeded (a failed driver start sets
+            // it briefly so failed_start can stop). Until then, stop() does nothing and a new start is allowed.
             activated = 1;  // set to busy
             OutLog("---------------------------------------------------------------");
 
@@ -832,7 +833,7 @@ namespace CYVADOR
                     continue;
                 }
 
-                class_DriverIF.get_active_flag();
+                farme_no = class_DriverIF.get_active_flag();
                 if (farme_no != 0)
                 {
                     continue;

@@ -77,11 +77,12 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Blocks until the poll thread sets the flag to 2. If the thread was never started, this
-        /// waits forever.
+        /// Blocks until the poll thread sets the flag to 2. If the thread is not running (a start
+        /// that failed before it), this returns at once.
         /// </summary>
         public static void stop_poll()
         {
+            if (thread == null || !thread.IsAlive) return;
             stop_flag = 1;
             while (true)
             {
