@@ -507,11 +507,10 @@ namespace CYVADOR
         public int allocate_id(string id)
         {
             int x = 0;
-            // A full table returns -1 before the lock is taken. An id that is already stored gets
+            // A full table returns -1. An id that is already stored gets
             // its existing slot back and no counter changes.
-            if (free_count == 0) return -1;
-
             get_mutex();
+            if (free_count == 0) { rls_mutex(); return -1; }
 
             if(hash_tab.get_id_x(id, ref x) == false)
             {        
@@ -555,7 +554,7 @@ namespace CYVADOR
             TSUBST_INFO info = get_TSUBST_INFO(id);
             if (info == null)
             {
-                this.allocate_id(id);
+                if (this.allocate_id(id) == -1) { rls_mutex(); return -1; }
                 info = get_TSUBST_INFO(id);
             }
             else
@@ -665,9 +664,9 @@ namespace CYVADOR
                     this.delete(subst_info_tab[i].substid);
                 }
             }
-            // Leaves a zero-length table, so the instance holds no slots afterwards; Dispose uses
+            // Leaves an empty table with every slot free; Dispose uses
             // this as teardown.
-            subst_info_tab = new TSUBST_INFO[0];
+            subst_info_tab = new TSUBST_INFO[max_count];
             
             id_count = 0;
             v_change = 1;
@@ -680,12 +679,12 @@ namespace CYVADOR
             TSUBST_INFO info;
             int x;
 
-            x = this.get_x(id);
-            if (x == -1) return;
-            info = this.get_TSUBST_INFO(id);
-            if (info == null) return;
-            
             get_mutex();
+            x = this.get_x(id);
+            if (x == -1) { rls_mutex(); return; }
+            info = this.get_TSUBST_INFO(id);
+            if (info == null) { rls_mutex(); return; }
+            
             // This clears the stored object itself, so a reference a caller got from
             // get_TSUBST_INFO is emptied as well.
             info.clear();
@@ -697,6 +696,7 @@ namespace CYVADOR
             // to 0.
             index_id_list[bottom_ptr] = x;
             index_id_list[x] = -1;
+            if (top_ptr == -1) top_ptr = x;
 
             this.substid_list[x] = null;
 
