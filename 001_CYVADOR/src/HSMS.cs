@@ -324,17 +324,16 @@ namespace CYVADOR
         public static extern int D_PutItem_B(ref DSHMSG msg, int icode, ref byte data, int size);
 
         /// <summary>
-        /// The value is passed by value here, unlike the other typed put entries, which pass a
-        /// reference.
+        /// The value is passed by reference, like the other typed put entries.
         /// </summary>
         [DllImport("dshdr2-64.dll", EntryPoint = "D_PutItem", CharSet = CharSet.Ansi)]
-        public static extern int D_PutItem_BOOL(ref DSHMSG msg, int icode, byte data, int size);
+        public static extern int D_PutItem_BOOL(ref DSHMSG msg, int icode, ref byte data, int size);
 
         [DllImport("dshdr2-64.dll", EntryPoint = "D_PutItem", CharSet = CharSet.Ansi)]
         public static extern int D_PutItem_I1(ref DSHMSG msg, int icode, ref byte data, int size);
 
         [DllImport("dshdr2-64.dll", EntryPoint = "D_PutItem", CharSet = CharSet.Ansi)]
-        public static extern int D_PutItem_I2(ref DSHMSG msg, ref int icode, ref short data, int size);
+        public static extern int D_PutItem_I2(ref DSHMSG msg, int icode, ref short data, int size);
 
         [DllImport("dshdr2-64.dll", EntryPoint = "D_PutItem", CharSet = CharSet.Ansi)]
         public static extern int D_PutItem_I4(ref DSHMSG msg, int icode, ref int data, int size);
