@@ -81,7 +81,15 @@ namespace CYVADOR
         public static void stop_proc_req_thread()
         {
             stop_req_flag = 1;
-            Thread.Sleep(10);
+            Thread t = thread_req;
+            if (t != null && t != Thread.CurrentThread)
+            {
+                t.Join();
+            }
+            else
+            {
+                Thread.Sleep(10);
+            }
         }
 		
         public static int get_active_flag()
