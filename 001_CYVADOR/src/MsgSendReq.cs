@@ -169,20 +169,31 @@ namespace CYVADOR
             if (callback == null)
             {
                 pinfo.block_mode = (int)MSG_HSMS_MODE.TAN_BLOCK_MODE;
+                pinfo.mr_event = new ManualResetEvent(false);
             }
 
             // The entry must be stored before its index is queued, because PollReqThread looks it
             // up as soon as it dequeues the index.
             EngAPI.M_TMGR_S.put_mgr_tab(tab_index, pinfo);
 
+            // The event is taken before queuing, since PollRspThread clears the field after it
+            // signals.
+            ManualResetEvent mr_event = pinfo.mr_event;
+
             //tasm queue event
             put_req_queue(tab_index);
 
             if (pinfo.block_mode == (int)MSG_HSMS_MODE.TAN_BLOCK_MODE)
             {
-                pinfo.mr_event = new ManualResetEvent(false);
                 // Waits at most 50000 ms (50 s), then reads whatever reply state is present.
-                pinfo.mr_event.WaitOne(50000);
+                try
+                {
+                    mr_event.WaitOne(50000);
+                }
+                catch (ObjectDisposedException)
+                {
+                    // Already signalled and released by PollRspThread.
+                }
 
                 // A wait-bit message whose reply is still S0F0 got no reply in time, and the
                 // result is -14.
