@@ -128,18 +128,19 @@ namespace CYVADOR
 
         /// <summary>
         /// Takes the slot at the head of the free list. Returns the slot, or -1 when no slot is
-        /// free or put_x_id returns false. The free_count test runs before the lock is taken.
+        /// free or put_x_id returns false. The free_count test runs under the lock.
         /// </summary>
         public int allocate_id(uint id)
         {
             int sl;
 
+            class_CE.get_mutex();
+
             if (this.free_count == 0)
             {
+                class_CE.rls_mutex();
                 return -1;
             }
-
-            class_CE.get_mutex();
 
             sl = this.top_ptr;
 
@@ -234,7 +235,7 @@ namespace CYVADOR
 
             if (dst_info == null)
             {
-                sl = allocate_id(src_info.ceid);
+                sl = allocate_id(id);
 
                 if (sl < 0)
                 {
@@ -1106,9 +1107,9 @@ namespace CYVADOR
                 v_count = dinfo.rp_list[li].v_count = sinfo.rp_list[li].v_count;
                 if (v_count == 0)
                 {
-                    // A report with no variables ends the copy, so later rp_list entries stay
-                    // null.
-                    break;
+                    // A report with no variables is skipped, and later reports are still
+                    // copied.
+                    continue;
                 }
 
                 dinfo.rp_list[li].v_list = new TV_CONTENT[v_count];

@@ -96,9 +96,9 @@ namespace CYVADOR
         }
         public int allocate_id(uint id)
         {
-            // free_count is read before the lock is taken.
-            if (free_count == 0) return -1;
+            // free_count is read under the lock.
             get_mutex();
+            if (free_count == 0) { rls_mutex(); return -1; }
             int x = top_ptr;
             // When put_x_id refuses the mapping, no table index is used up and -1 is returned.
             // Otherwise the index at top_ptr is taken and top_ptr moves along the chain, so
@@ -155,11 +155,10 @@ namespace CYVADOR
         {
             int x;
             TCE_INFO dst_info = get_TCE_INFO(id);
-            // The entry is allocated under src_info.ceid but looked up again by id, so the two are
-            // expected to be equal.
+            // A missing entry is allocated under id.
             if (dst_info == null)
             {
-                x = allocate_id(src_info.ceid);
+                x = allocate_id(id);
                 if (x < 0) return -1;
                 dst_info = get_TCE_INFO(id);
             }
