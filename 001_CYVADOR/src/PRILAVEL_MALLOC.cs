@@ -66,16 +66,22 @@ namespace CYVADOR
                 return;
             }
             get_mutex();
-            dump_memory_leak();
-            for (int i = 0; i < MAX_SLOT; i++)
+            try
             {
-                if (addr_x_list[i].busy != 0)
+                dump_memory_leak();
+                for (int i = 0; i < MAX_SLOT; i++)
                 {
-                    FreeMemory(addr_x_list[i].addr);
+                    if (addr_x_list[i].busy != 0)
+                    {
+                        FreeMemory(addr_x_list[i].addr);
+                    }
                 }
+                init();
             }
-            init();
-            rls_mutex();
+            finally
+            {
+                rls_mutex();
+            }
         }
 
         public static void OutLog(string str)
@@ -87,21 +93,27 @@ namespace CYVADOR
         {
             // Overwrites mleak.log in the working directory on every call; callers hold the lock.
             strmW = new StreamWriter("mleak.log");
-            strmW.WriteLine("***** memory leak list *****");
-
-            strmW.WriteLine(" leak count = " + busy_count.ToString());
-
-            int j = 0;
-            for (int i = 0; i < MAX_SLOT; i++)
+            try
             {
-                if (addr_x_list[i].busy != 0)
+                strmW.WriteLine("***** memory leak list *****");
+
+                strmW.WriteLine(" leak count = " + busy_count.ToString());
+
+                int j = 0;
+                for (int i = 0; i < MAX_SLOT; i++)
                 {
-                    strmW.WriteLine(" " + j + "\taddr = " + addr_x_list[i].addr.ToString("X8") + " tag=" + addr_x_list[i].tag + " size=" + addr_x_list[i].size);
-                    j++;
+                    if (addr_x_list[i].busy != 0)
+                    {
+                        strmW.WriteLine(" " + j + "\taddr = " + addr_x_list[i].addr.ToString("X8") + " tag=" + addr_x_list[i].tag + " size=" + addr_x_list[i].size);
+                        j++;
+                    }
                 }
+                strmW.WriteLine("");
             }
-            strmW.WriteLine("");
-            strmW.Close();
+            finally
+            {
+                strmW.Close();
+            }
         }
 
         /// <summary>
