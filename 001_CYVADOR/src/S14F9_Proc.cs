@@ -34,7 +34,7 @@ namespace CYVADOR
             {
                 ret = EngAPI.M_CJ.set(cj_info.cjid, cj_info);
 
-                if(ret < -1)
+                if(ret < 0)
                 {
                     erS14info.objack = 1;
                     erS14info.err_list.err_count = 1;
