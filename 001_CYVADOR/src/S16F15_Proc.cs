@@ -299,6 +299,7 @@ namespace CYVADOR
             else if (list.prj_count > 0)
             {
                 //acka
+                erinfo.prj_list = new string[list.prj_count];
                 for (int i = 0; i < list.prj_count; i++)
                 {
                     string prjid = list.prj_list[i].prjid;
@@ -330,6 +331,10 @@ namespace CYVADOR
                         ack_ok = false;
                         
                     }//if (rtn < 0)
+                    else
+                    {
+                        erinfo.prj_list[erinfo.prj_count++] = prjid;
+                    }
                 }//for (int i = 0; i < list.prj_count; i++)
 
 

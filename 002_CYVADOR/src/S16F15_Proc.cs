@@ -43,6 +43,7 @@ namespace CYVADOR
             {
                 if(prj.prj_count > 0)
                 {
+                    prj_rsp.prj_list = new string[prj.prj_count];
                     for (int i = 0; i < prj.prj_count; i++)
                     {
                         // delete previous fil 
@@ -73,6 +74,10 @@ namespace CYVADOR
                             // A single failed store marks the whole reply as not acknowledged,
                             // while other jobs stay stored.
                             ack = false;
+                        }
+                        else
+                        {
+                            prj_rsp.prj_list[prj_rsp.prj_count++] = prjid;
                         }
                     }
                 }
