@@ -264,10 +264,11 @@ namespace CYVADOR
             rtn = class_S16F17.DecodeS16F17(ref smsg, ref info);
             if (rtn < 0)
             {
-                rinfo.acka = true;
+                rinfo.acka = false;
             }
             else
             {
+                rinfo.acka = true;
                 for (int i = 0; i < info.prj_count; i++)
                 {
                     EngAPI.M_PRJ.delete(info.prj_list[i]);
