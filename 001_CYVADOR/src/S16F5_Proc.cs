@@ -23,9 +23,10 @@ namespace CYVADOR
             }
             else
             {
-                // 같은 중복된 ID의 PRJID가 등록되어 있는지 찾는다.
+                // 같은 ID의 PRJID가 등록되어 있는지 찾는다.
+                valid = true;
                 prj_info = EngAPI.M_PRJ.get_TPRJ_INFO(info.prjid);
-                if (prj_info != null)
+                if (prj_info == null)
                 {
                     valid = false;
                     err_code = 1;
@@ -33,7 +34,7 @@ namespace CYVADOR
                 }
             }
 
-            // valid is never set true in this method, so the acknowledge flag is always false.
+            // valid is true only when decoding succeeded and a job with that id is registered.
             rsp_info.acka = valid;
             rsp_info.prjid = prj_id;
 
