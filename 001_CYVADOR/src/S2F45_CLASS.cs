@@ -436,6 +436,7 @@ namespace CYVADOR
             if (ret < 0) // Decode S2F45 Message Fail ?
             {
                 vla = 1;
+                lmt_err.vlaack = vla;
             }
             else
             {
@@ -499,10 +500,11 @@ namespace CYVADOR
                 lmt_err.limit_list[0].lvack = lack;
             }
 
-            class_S2F45.EncodeS2F46(ref rsp_smsg, lmt_err);
+            ret = class_S2F45.EncodeS2F46(ref rsp_smsg, lmt_err);
 
             // Send Response Message (S2F46)
-            ret = EngAPI.SendResponse(ref rsp_smsg, (uint)trid);
+            if (ret >= 0)
+                ret = EngAPI.SendResponse(ref rsp_smsg, (uint)trid);
 
             lmt_info.Dispose();
             lmt_err.clear();

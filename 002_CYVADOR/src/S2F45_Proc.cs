@@ -71,9 +71,9 @@ namespace CYVADOR
                 errlist.limit_list[0].lvack = ch;
             }
 
-            class_S2F45.EncodeS2F46 ( ref rsp, errlist );
+            ret = class_S2F45.EncodeS2F46 ( ref rsp, errlist );
 
-            ret = EngAPI.SendResponse ( ref rsp, (uint)trid );
+            if ( ret >= 0 ) ret = EngAPI.SendResponse ( ref rsp, (uint)trid );
 
             tli.Dispose();
             errlist.clear();
