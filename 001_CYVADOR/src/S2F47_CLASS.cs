@@ -52,9 +52,9 @@ namespace CYVADOR
 
                     for (int i = 0; i < vid_list.count; i++)
                     {
-                        // Each VID is read with the ECID format, and EncodeS2F48 writes it back
+                        // Each VID is read with the VID format, and EncodeS2F48 writes it back
                         // with the same format.
-                        ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_ECID_format(), ref vid_list.id_list[i], 1); // VID List
+                        ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_VID_format(), ref vid_list.id_list[i], 1); // VID List
                         if (ret < 0)
                             break;
                     }
@@ -88,8 +88,7 @@ namespace CYVADOR
                 for (int i = 0; i < vid_list.count; i++)
                 {
                     vinfo = class_V.get_TV_INFO(vid_list.id_list[i]);
-                    // An unknown VID stops encoding, but the method still returns 0, so the
-                    // partial message is sent.
+                    // An unknown VID stops encoding and the method returns -1.
                     if (vinfo == null)
                     {
                         ret = -1;
@@ -100,13 +99,15 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_ECID_format(), ref vid_list.id_list[i], 1);  // vid
+                    ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_VID_format(), ref vid_list.id_list[i], 1);  // vid
                     if (ret < 0)
                         break;
 
                     if (vinfo.limit == null || vinfo.limit.limitid_count == 0)// no limit defined
                     {
                         ret = HSMS.D_PutITEM_L(ref smsg, 0);      // <L 0>
+                        if (ret < 0)
+                            break;
                         continue;
                     }
                     ret = HSMS.D_PutITEM_L(ref smsg, 4);      // <L 4>
@@ -163,6 +164,12 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
                 }
+            }
+
+            if (ret < 0)
+            {   // Encoding Fail => Free Malloc Memory
+                DSH_Malloc.FreeMemory(smsg.buffer);
+                return -1;
             }
 
             return 0;
@@ -347,6 +354,11 @@ namespace CYVADOR
 
             // Write MSG To RMSG
             ret = class_S2F47.EncodeS2F48(ref rsp_smsg, vid_list);
+            if (ret < 0) // Encode S2F48 Message fail ?
+            {
+                vid_list.count = 0;
+                ret = class_S2F47.EncodeS2F48(ref rsp_smsg, vid_list);
+            }
 
             // Send Response Message (S2F48)
             ret = EngAPI.SendResponse(ref rsp_smsg, (uint)trid);
