@@ -34,7 +34,7 @@ namespace CYVADOR
                 eri.caack = error;
             }
             //--- create response message ---
-            class_S3F23.EncodeS3F24(ref send_msg, eri);
+            class_S3F25.EncodeS3F26(ref send_msg, eri);
             ret = EngAPI.SendResponse(ref send_msg, (uint)trid);
             info.Dispose();
             eri.Dispose();
