@@ -61,7 +61,7 @@ namespace CYVADOR
         {
             int i;
 
-            if (value == IntPtr.Zero)
+            if (link_case == CASE_1 && value == IntPtr.Zero)
             {
                 return;
             }
@@ -295,9 +295,9 @@ namespace CYVADOR
                     dst_info.size = src_info.size;
                     dst_info.link_size = src_info.link_size;
                     dst_info.link_list = new TDATA_ITEM[0];
-                    // Walks link_size entries, so src must hold that many. The first failing add
+                    // Walks the link_count entries that src holds. The first failing add
                     // stops the copy, and its code is returned.
-                    for (int i = 0; i < src_info.link_size; i++)
+                    for (int i = 0; i < src_info.link_count; i++)
                     {
                         rtcd = dst_info.add_link_data(src_info.link_list[i].format,
                                         src_info.link_list[i].size,
@@ -314,7 +314,7 @@ namespace CYVADOR
                     dst_info.linkx_size = src_info.linkx_size;
                     dst_info.linkx_list = new TOBJ_PARA[0];
 
-                    for (int i = 0; i < src_info.linkx_size; i++)
+                    for (int i = 0; i < src_info.linkx_count; i++)
                     {
                         rtcd = dst_info.add_link_para(src_info.linkx_list[i]);
                         if (rtcd < 0)
@@ -360,7 +360,9 @@ namespace CYVADOR
                     // All children of the innermost list have been read: attach them, then
                     // continue with the enclosing list.
                     remain.Pop();
-                    owners.Pop().link_list = items.Pop().ToArray();
+                    item = owners.Pop();
+                    item.link_list = items.Pop().ToArray();
+                    item.link_count = item.link_list.Length;
                     continue;
                 }
                 else
@@ -392,6 +394,7 @@ namespace CYVADOR
                         break;
                     // A list's children follow it in the stream. Example L[2] A B: push with
                     // remain 2, read A (1 left), read B (0 left), then pop and attach [A, B].
+                    item.link_case = CASE_2;
                     item.link_size = count;
                     owners.Push(item);
                     items.Push(new List<TDATA_ITEM>());
@@ -402,7 +405,9 @@ namespace CYVADOR
             // After an early break, lists still open get the children read so far.
             while (owners.Count > 0)
             {
-                owners.Pop().link_list = items.Pop().ToArray();
+                item = owners.Pop();
+                item.link_list = items.Pop().ToArray();
+                item.link_count = item.link_list.Length;
             }
 
             // A positive count from the last item means success. A zero count is returned as is.

@@ -211,7 +211,7 @@ namespace CYVADOR
                     dst_info.size = src_info.size;
                     dst_info.linkx_list = new TOBJ_PARA[0];
 
-                    for (int i = 0; i < src_info.linkx_size; i++)
+                    for (int i = 0; i < src_info.linkx_count; i++)
                     {
                         ret = dst_info.add_link_para(src_info.linkx_list[i]);
 
@@ -254,7 +254,9 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
+                    list[i].link_case = CASE_2;
                     list[i].link_size = ret;
+                    list[i].link_count = ret;
                     list[i].link_list = new TDATA_ITEM[ret];
 
                     if (ret > 0)
