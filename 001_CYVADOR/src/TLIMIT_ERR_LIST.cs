@@ -44,6 +44,7 @@ namespace CYVADOR
 			}
 			limit_list[err_count] = new TLIMIT_ERR_INFO();
 			TLIMIT_ERR_INFO.copy(ref limit_list[err_count], info);
+			err_count++;
 		
 			return(0);
 		}
