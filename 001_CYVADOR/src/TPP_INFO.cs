@@ -288,7 +288,7 @@ namespace CYVADOR
                 {
                     err_list[i] = new TPP_PVS_INFO();
                     rc = TPP_PVS_INFO.copy(ref err_list[i], e_list[i]);
-                    if (rc < 0) break;
+                    if (rc < 0) { err_count = i; break; }
                 }
             }
             return rc;
