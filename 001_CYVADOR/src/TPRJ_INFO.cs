@@ -135,6 +135,8 @@ namespace CYVADOR
         {
             int rc = 0;
             get_mutex();
+            try
+            {
             // The caller's src_info.prjid is overwritten with id. clear below nulls info.prjid,
             // and the copy restores it from this value.
             src_info.prjid = id;
@@ -144,6 +146,7 @@ namespace CYVADOR
             {
                 this.allocate_id(id);   //  注册内容     
                 info = this.get_TPRJ_INFO(id);  // 在执行get_TPRJ_INFO方法
+                if (info == null) return -1;
             }
             else
                 info.clear(); // info 已经存在时先清空再复制进去
@@ -152,7 +155,11 @@ namespace CYVADOR
             rc = TPRJ_INFO.copy(ref info, src_info);
 
             v_change = 1;
-            rls_mutex();
+            }
+            finally
+            {
+                rls_mutex();
+            }
 
             return rc;
         }
@@ -335,7 +342,7 @@ namespace CYVADOR
             int rc = -1;
             get_mutex();
             TPRJ_INFO info = this.get_TPRJ_INFO(id);   // 通过项目ID 获取 项目数据集合内容 -> info = hash_tab[x]
-            if (info != null) { info.prprocessstart = prprocessstart; v_change = 1; }
+            if (info != null) { info.prprocessstart = prprocessstart; v_change = 1; rc = 0; }
             rls_mutex();
             return rc;
         }
@@ -344,7 +351,7 @@ namespace CYVADOR
             int rc = -1;
             get_mutex();
             TPRJ_INFO info = this.get_TPRJ_INFO(id);   // 通过项目ID 获取 项目数据集合内容 -> info = hash_tab[x]
-            if (info != null) { prprocessstart = info.prprocessstart; }
+            if (info != null) { prprocessstart = info.prprocessstart; rc = 0; }
             rls_mutex();
             return rc;
         }
@@ -468,7 +475,7 @@ namespace CYVADOR
                     this.delete(prj_info_tab[i].prjid);
             }
 
-            prj_info_tab = new TPRJ_INFO[0];
+            prj_info_tab = new TPRJ_INFO[max_count];
             v_change = 1;
             rls_mutex();
             this.id_count = 0;
@@ -490,7 +497,8 @@ namespace CYVADOR
             this.prj_info_tab[x] = null;
 
             this.hash_tab.hash_tab_delete(x, id);
-            this.index_id_list[this.bottom_ptr] = x;
+            if (this.free_count == 0) this.top_ptr = x;
+            else this.index_id_list[this.bottom_ptr] = x;
             this.index_id_list[x] = -1;
             this.prjid_list[x] = null;
             this.bottom_ptr = x;

@@ -1244,6 +1244,7 @@ namespace CYVADOR {
         public int set(string id, TPRJ_INFO src_info) {
             int ts = 0;
             get_mutex();
+            try {
 
             // The caller's src_info.prjid is overwritten with id. An existing record is cleared
             // and then refilled in place by TPRJ_INFO.copy.
@@ -1252,6 +1253,7 @@ namespace CYVADOR {
             if (info == null) {
                 allocate_id(id);
                 info = get_TPRJ_INFO(id);
+                if (info == null) return -1;
             } else {
                 info.clear();
             }
@@ -1259,7 +1261,9 @@ namespace CYVADOR {
             ts = TPRJ_INFO.copy(ref info, src_info);
 
             v_change = 1;
-            rls_mutex();
+            } finally {
+                rls_mutex();
+            }
             return ts;
         }
         //---------------------------------------------------
@@ -1567,7 +1571,8 @@ namespace CYVADOR {
         // [OUT]
         //なし
         // [RTN]
-        // -1     :常に-1
+        // 0      :OK
+        // -1     :NG
         //---------------------------------------------------
         public int set_prprocessstart(string id, int prprocessstart) {
             int ts =-1;
@@ -1576,6 +1581,7 @@ namespace CYVADOR {
             if (info != null) {
                 info.prprocessstart = prprocessstart;
                 v_change = 1;
+                ts = 0;
             }
             rls_mutex();
             return ts;
@@ -1589,7 +1595,8 @@ namespace CYVADOR {
         // [OUT]
         //なし
         // [RTN]
-        // -1     :常に-1
+        // 0      :OK
+        // -1     :NG
         //---------------------------------------------------
         public int get_prprocessstart(string id, ref int prprocessstart) {
             int ts = -1;
@@ -1597,6 +1604,7 @@ namespace CYVADOR {
             TPRJ_INFO info = get_TPRJ_INFO(id);
             if (info != null) {
                 prprocessstart = info.prprocessstart;
+                ts = 0;
             }
             rls_mutex();
             return ts;
@@ -1766,9 +1774,9 @@ namespace CYVADOR {
                 if (prj_info_tab[i] == null) continue;
                 delete(prj_info_tab[i].prjid);
             }
-            // The table is replaced with an empty array. id_count is reset after the lock is
-            // released.
-            prj_info_tab = new TPRJ_INFO[0];
+            // The table is replaced with an empty one of the same size. id_count is reset after
+            // the lock is released.
+            prj_info_tab = new TPRJ_INFO[max_count];
             v_change = 1;
             rls_mutex();
             id_count = 0;
@@ -1799,7 +1807,8 @@ namespace CYVADOR {
             hash_tab.hash_tab_delete(x, id);
             // Puts slot x back at the tail of the free list, as in class_PP.delete. A freed slot
             // is reused only after the slots that were already free.
-            index_id_list[bottom_ptr] = x;
+            if (free_count == 0) top_ptr = x;
+            else index_id_list[bottom_ptr] = x;
             index_id_list[x] = -1;
             prjid_list[x] = null;
             bottom_ptr = x;
