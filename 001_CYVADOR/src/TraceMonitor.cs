@@ -121,7 +121,7 @@ namespace CYVADOR
                     // End commands carry the 0x8000 flag, which is stripped before removal. Begin
                     // commands pass the index unchanged.
                     if ((index & 0x8000) != 0)
-                        rmv_tr_mon_go(index & 0xff);
+                        rmv_tr_mon_go(index & 0x7fff);
                     else
                         reg_tr_mon_go(index);
                 }
@@ -246,6 +246,7 @@ namespace CYVADOR
                         // On a send failure the SV layout is released but the slot stays in the
                         // table.
                         trmon.clear();
+                        trmon.record_count = 0;
                     }
                 }
             }
@@ -505,8 +506,8 @@ namespace CYVADOR
             // Splits totsmp into reports of repgsz samples, with the last one holding the
             // remainder. Example: totsmp 10 and repgsz 4 give 2 full reports plus one of 2, so
             // total_r_count is 3 and last_r_count is 2; totsmp 8 gives 2 reports of 4.
-            minfo.total_r_count = tinfo.totsmp / tinfo.repgsz;
-            minfo.last_r_count = tinfo.totsmp % tinfo.repgsz;
+            minfo.total_r_count = minfo.totsmp / tinfo.repgsz;
+            minfo.last_r_count = minfo.totsmp % tinfo.repgsz;
             if (minfo.last_r_count == 0)
                 minfo.last_r_count = minfo.repgsz;
             else
@@ -673,6 +674,7 @@ namespace CYVADOR
                 }
             }
             next_list = new TTR_SVID_LIST[0];
+            next_count = 0;
         }
     }
     public class TTRACE_DATA_SEND
@@ -826,11 +828,13 @@ namespace CYVADOR
             if (dst == null)
                 dst = new TSPOOL_INFO();
             int f_count;
+            dst.s_count = src.s_count;
             // Only streams below src.s_count are copied.
             for (int s_count = 0; s_count < src.s_count; s_count++)
             {
 
                 f_count = src.stre_list[s_count].f_count;
+                dst.stre_list[s_count].f_count = f_count;
                 if (f_count != 0)
                 {
                     dst.stre_list[s_count].func_list = new int[src.stre_list[s_count].f_count];
@@ -1301,6 +1305,7 @@ namespace CYVADOR
             if (dst == null)
                 dst = new TTRACE_SV();
 
+            dst.svid = src.svid;
             dst.format = src.format;
             dst.asize = src.asize;
             dst.sv = class_data_lib.PtrToFormatData(src.sv, src.format, 1, 5564);

@@ -17,8 +17,7 @@ namespace CYVADOR
         public TTR_SVID_LIST[] next_list;
         /// <summary>
         /// Recursively clears the first next_count children, then replaces next_list with an empty
-        /// array. next_count keeps its value, so callers should not use it to index the emptied
-        /// list.
+        /// array and sets next_count to 0.
         /// </summary>
         public void clear()
         {
@@ -36,6 +35,7 @@ namespace CYVADOR
                 }                
             }
             next_list = new TTR_SVID_LIST[0];            
+            next_count = 0;
         }
     }
 }

@@ -228,6 +228,7 @@ namespace CYVADOR
 					{
 						EngAPI.OutLog(" !!! S6F1 Send Error c= " + x);
 						mon_ptr.clear();
+						mon_ptr.record_count = 0;
 					}
 				}
 			}
