@@ -65,6 +65,7 @@ namespace CYVADOR
                     list[i].cpval_size = 0;
                 }
             }
+            count = 0;
         }
 
 	    public void set(string id, string cmd)
@@ -209,13 +210,14 @@ namespace CYVADOR
 	    public int add_err(int errcode, string errtext)
 	    {
             if(err_list == null) err_list = new TERR_INFO_LIST(); 
-	    	// The count that grows here is err_list.err_count. Array.Resize on a null array
+	    	// The count that grows here is err_list.err_count, mirrored in err_count. Array.Resize on a null array
 	    	// creates a new one, so the first call works on a fresh container.
 	    	Array.Resize(ref err_list.err_list, err_list.err_count+1); 
             err_list.err_list[err_list.err_count] = new TERR_INFO();
             err_list.err_list[err_list.err_count].errcode = errcode;
             err_list.err_list[err_list.err_count].errtext = errtext;
             err_list.err_count++;
+            err_count = err_list.err_count;
 
             return 0;
         }

@@ -431,7 +431,7 @@ namespace CYVADOR {
         public void clear() {
             // Releases each parameter's unmanaged value through DSH_Malloc.FreeMemory. cpval
             // is reset to IntPtr.Zero after each release, so calling clear twice frees nothing
-            // twice. count and list are kept.
+            // twice. list is kept and count drops to 0.
             int i;
 
             prjid = null;
@@ -445,6 +445,7 @@ namespace CYVADOR {
                     list[i].cpval_size = 0;
                 }
             }
+            count = 0;
         }
         //---------------------------------------------------
         //RCMD情報の登録
@@ -621,6 +622,8 @@ namespace CYVADOR {
             err_list.err_list[err_list.err_count] = new TERR_INFO();
             err_list.err_list[err_list.err_count].errcode = errcode;
             err_list.err_list[err_list.err_count].errtext = errtext;
+            err_list.err_count++;
+            err_count = err_list.err_count;
 
             return 0;
         }
