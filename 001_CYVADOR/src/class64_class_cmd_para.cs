@@ -101,9 +101,9 @@ namespace CYVADOR
             if(count <= 0)     return -1;
             size = class_str.get_str_byte_length(val);
             ptr = class_data_lib.set_value_to_ptr(val);
-            add_link_data((int)D_FORMAT.TYPE_ASCII, size, ptr);
+            int ret = add_link_data((int)D_FORMAT.TYPE_ASCII, size, ptr);
             PRILAVEL_Malloc.FreeMemory(ptr);
-            return 0;
+            return ret;
         }
 
 

@@ -1950,7 +1950,7 @@ namespace CYVADOR {
             ts = add_link_data(16, l, pval);
             // pval is released after the item has been stored.
             DSH_Malloc.FreeMemory(pval);
-            return 0;
+            return ts;
         }
         public int add_link_data(int format, int size, IntPtr pval) {
             // Returns -1 when there are no parameters, when the newest one is not format 0, or
