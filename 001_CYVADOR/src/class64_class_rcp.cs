@@ -162,7 +162,11 @@ namespace CYVADOR
             TRCP_INFO dst_info = get_TRCP_INFO(id);
             if(dst_info == null)
             {
-                allocate_id(id);
+                if(allocate_id(id) < 0)
+                {
+                    rls_mutex();
+                    return -1;
+                }
                 dst_info = get_TRCP_INFO(id);
             }
             else
@@ -337,9 +341,9 @@ namespace CYVADOR
                     delete( rcp_info_tab[i].rcpid);
             }
 
-            // After this, rcp_info_tab has length 0. Dispose calls it before shutting the hash
+            // After this, rcp_info_tab holds only empty slots. Dispose calls it before shutting the hash
             // table.
-            rcp_info_tab = new TRCP_INFO[0];
+            rcp_info_tab = new TRCP_INFO[max_count];
             id_count = 0;
 
             rls_mutex();
@@ -363,6 +367,7 @@ namespace CYVADOR
             // The freed slot is appended at the tail. Example with bottom_ptr 3: deleting slot 1
             // sets index_id_list[3]=1 and index_id_list[1]=-1, and bottom_ptr becomes 1, so slot 1
             // is reused after every slot already free.
+            if(top_ptr == -1) top_ptr = index;
             index_id_list[bottom_ptr]   = index;
             index_id_list[index] = -1;
             rcpid_list[index] = null;

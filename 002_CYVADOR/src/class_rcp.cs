@@ -334,8 +334,8 @@ namespace CYVADOR
         }
         
         /// <summary>
-        /// Besides removing every ID, this replaces rcp_info_tab with an empty array, so the object
-        /// holds no recipe slots afterwards.
+        /// Besides removing every ID, this replaces rcp_info_tab with a fresh array of empty slots,
+        /// so new recipes can be stored afterwards.
         /// </summary>
         public void delete_all_id()
         {
@@ -345,7 +345,7 @@ namespace CYVADOR
                 if (this.rcp_info_tab[i] == null) continue;
                 this.delete(this.rcp_info_tab[i].rcpid);
             }
-            this.rcp_info_tab = new TRCP_INFO[0];
+            this.rcp_info_tab = new TRCP_INFO[max_count];
             this.id_count = 0;
 
             rls_mutex();
