@@ -212,6 +212,10 @@ namespace CYVADOR
         id_count++ ;
         al_info_tab[x] = new TAL_INFO( id ) ;
         alid_list[x] = id ;
+        al_info_tab[x].name = src_info.name ;
+        al_info_tab[x].alcd = src_info.alcd ;
+        al_info_tab[x].altx = src_info.altx ;
+        al_info_tab[x].enabled = src_info.enabled ;
         // Also registers the name so get_id_by_name can find this slot.
         hash_tab.put_x_name( x, src_info.name ) ;
         ret = x ;
@@ -239,7 +243,7 @@ namespace CYVADOR
       // 없으면 새로운 ALARM 을 만든다 - ALARM WRITE 일때
       if ( info == null )
       {
-        x = allocate_id( src_info.alid ) ;
+        x = allocate_id( id ) ;
         if ( x < 0 ) { return -1 ; }   // 722
 
         info = get_TAL_INFO( id ) ;
@@ -472,6 +476,8 @@ namespace CYVADOR
         al_info_tab[i] = null ;
       }
       id_count = 0 ;
+      top_ptr = 0 ;
+      free_count = max_count ;
     }
 
     /// <summary>

@@ -128,8 +128,8 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Same as allocate_id, but also registers src_info.name in the name hash. src_info must
-        /// not be null. Only the name is indexed; the new entry's fields keep TAL_INFO defaults.
+        /// Same as allocate_id, but also stores src_info's name, code, text and enabled state and
+        /// registers the name in the name hash. src_info must not be null.
         /// </summary>
         public int alloc_and_set(uint id, TAL_INFO src_info)
         {
@@ -144,6 +144,10 @@ namespace CYVADOR
                 id_count++;
                 al_info_tab[result] = new TAL_INFO(id);
                 alid_list[result] = id;
+                al_info_tab[result].name = src_info.name;
+                al_info_tab[result].alcd = src_info.alcd;
+                al_info_tab[result].altx = src_info.altx;
+                al_info_tab[result].enabled = src_info.enabled;
                 hash_tab.put_x_name(result, src_info.name);
             }
             else
@@ -155,8 +159,8 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Updates an existing alarm, or allocates one using src_info.alid and looks it up again by
-        /// id. Returns -1 only when that allocation fails.
+        /// Updates an existing alarm, or allocates one under id and looks it up again by id.
+        /// Returns -1 only when that allocation fails.
         /// </summary>
         public int set(uint id, TAL_INFO src_info)
         {
@@ -164,7 +168,7 @@ namespace CYVADOR
             TAL_INFO info = get_TAL_INFO(id);
             if (info == null)
             {
-                result = allocate_id(src_info.alid);
+                result = allocate_id(id);
                 if (result < 0)
                     return -1;
                 info = get_TAL_INFO(id);
@@ -396,6 +400,8 @@ namespace CYVADOR
                 al_info_tab[i] = null;
             }
             id_count = 0;
+            top_ptr = 0;
+            free_count = max_count;
         }
 
         /// <summary>
