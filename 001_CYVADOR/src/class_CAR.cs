@@ -181,8 +181,8 @@ namespace CYVADOR
             int x = 0;
 
             get_mutex();
-
-
+            try
+            {
             src_info.carid = id;
             TCAR_INFO srcinfo = get_TCAR_INFO(id);
             if (srcinfo == null)
@@ -198,8 +198,11 @@ namespace CYVADOR
             }
             x = TCAR_INFO.copy(ref srcinfo, src_info);
             v_change = 1;
-
-            rls_mutex();
+            }
+            finally
+            {
+                rls_mutex();
+            }
 
             return x;
 
@@ -721,7 +724,7 @@ namespace CYVADOR
                     delete(car_info_tab[i].carid);
                 }
             }
-            car_info_tab = new TCAR_INFO[0];
+            car_info_tab = new TCAR_INFO[max_count];
             id_count = 0;
             v_change = 1;
             rls_mutex();
@@ -754,7 +757,8 @@ namespace CYVADOR
             // allocate_id take it again.
             hash_tab.hash_tab_delete(x, id);
             // -- link last to new
-            index_id_list[bottom_ptr] = x;
+            if (free_count == 0) top_ptr = x;
+            else index_id_list[bottom_ptr] = x;
             // -- set current end index to -1
             index_id_list[x] = -1;
             
