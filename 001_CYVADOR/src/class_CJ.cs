@@ -294,6 +294,8 @@ namespace CYVADOR
         {
             int ret = 0;
             get_mutex();
+            try
+            {
 
             // TCJ_INFO情報の取得
             src_info.cjid = id;
@@ -305,6 +307,7 @@ namespace CYVADOR
                 // rls_mutex.
                 allocate_id(id);
                 dst_info = get_TCJ_INFO(id);
+                if (dst_info == null) return (-1);
             }
             else
             {
@@ -317,7 +320,11 @@ namespace CYVADOR
 
             v_change = 1;
 
-            rls_mutex();
+            }
+            finally
+            {
+                rls_mutex();
+            }
 
             return ret;
         }
@@ -371,16 +378,16 @@ namespace CYVADOR
          */
         public void delete(string id)
         {
+            get_mutex();
+
             int idx = get_x(id);
             TCJ_INFO info;
 
             // An unknown id returns silently with nothing changed.
-            if (idx == (-1)) return;
+            if (idx == (-1)) { rls_mutex(); return; }
 
             info = get_TCJ_INFO(id);
-            if (info == null) return;
-
-            get_mutex();
+            if (info == null) { rls_mutex(); return; }
 
             info.clear();
 
@@ -396,7 +403,8 @@ namespace CYVADOR
             //------------------------
             // not first instance  
             //------------------------
-            index_id_list[bottom_ptr] = idx;        // last to pointer
+            if (top_ptr == -1) top_ptr = idx;       // free list was empty
+            else index_id_list[bottom_ptr] = idx;        // last to pointer
             index_id_list[idx] = -1;
 
             // Nulling the name removes the slot from get_id_list results.
@@ -1757,7 +1765,7 @@ namespace CYVADOR
             }
 
             // for GC
-            cj_info_tab = new TCJ_INFO[0];
+            cj_info_tab = new TCJ_INFO[max_count];
 
             id_count = 0;
 
