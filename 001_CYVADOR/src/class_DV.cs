@@ -226,6 +226,13 @@ namespace CYVADOR
         {
             int ret;
 
+            int x = get_x(id);
+            if (x >= 0)               //定義済みVIDは情報のみセット
+            {
+                set(id, src_info);
+                return (x);
+            }
+
             if (free_count == 0)      //空きがなければ登録不可能
                 return (-1);
 
@@ -1998,6 +2005,12 @@ namespace CYVADOR
             // id_count is reset only after the loop, because the loop bound reads id_count on
             // every pass.
             id_count = 0;
+            for (int i = 0; i < max_count - 1; i++)
+                index_id_list[i] = i + 1;
+            index_id_list[max_count - 1] = -1;
+            top_ptr = 0;
+            bottom_ptr = max_count - 1;
+            free_count = max_count;
         }
         /// <summary>
         /// ID削除
