@@ -563,7 +563,7 @@ namespace CYVADOR
             get_mutex();
 
             TV_INFO vinfo = get_TV_INFO(id);
-            int ret = (vinfo.set_value((IntPtr)value, (int)pos));
+            int ret = (vinfo.set_value((int)pos, (IntPtr)value));
 
             rls_mutex();
             return ret;

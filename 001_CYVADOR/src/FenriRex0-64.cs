@@ -437,7 +437,7 @@ using System.Windows.Forms;
             // ValueList Arrary에 데이터 쓰기
             public int set_value(int pos, IntPtr value)
             {
-                return class_V_ope.set_value(this, value, pos);
+                return class_V_ope.set_value(this, pos, value);
             }
             public int set_value(bool value, int pos)
             {

@@ -765,8 +765,9 @@ namespace CYVADOR
         public int set_value(uint id, int pos, IntPtr value)
         {
             // Here pos comes before value in the parameter list, while the typed positional
-            // overloads below take value first; all of them pass pos third to class_V.
-            return class_V.set_value(id, value, pos);
+            // overloads below take value first. class_V receives this one as (id, pos, value), as
+            // (id, value, pos) would pick its pointer-and-size overload.
+            return class_V.set_value(id, pos, value);
         }
         /// <summary>
         /// 指定VIDに値を設定する

@@ -507,7 +507,7 @@ namespace CYVADOR
 
 		public int set_value(uint id, int pos, IntPtr value)
 		{
-			int num = class_V.set_value(id, value, pos);
+			int num = class_V.set_value(id, pos, value);
 			return num;
 		}
 
@@ -1232,6 +1232,13 @@ namespace CYVADOR
 				this.v_info_tab[i] = null;
 			}
 			this.id_count = 0;
+			for (int i = 0; i < this.max_count - 1; i++)
+			{
+				this.index_id_list[i] = i + 1;
+			}
+			this.index_id_list[this.max_count - 1] = -1;
+			this.top_ptr = 0;
+			this.free_count = this.max_count;
 		}
 
 		/// <summary>

@@ -591,7 +591,7 @@ namespace CYVADOR
 		/// </summary>
 		public int set_value(uint id, int pos, IntPtr value)
 		{
-			return class_V.set_value(id, value, pos);
+			return class_V.set_value(id, pos, value);
 		}
 
 		public int set_value(uint id, bool value, int pos)

@@ -567,7 +567,7 @@ namespace CYVADOR
         /// </summary>
         public int set_value(int pos, IntPtr value)
         {
-            return class_V_ope.set_value(this, value, pos);
+            return class_V_ope.set_value(this, pos, value);
         }
 
         public int set_value(Boolean value, int pos)

@@ -568,7 +568,7 @@ namespace CYVADOR
 
     public int set_value(UInt32 id, int pos, IntPtr value)
     {
-      return class_V.set_value(id, value, pos);
+      return class_V.set_value(id, pos, value);
     }
 
     public int set_value(UInt32 id, int pos, string value)

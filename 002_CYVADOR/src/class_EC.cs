@@ -418,11 +418,11 @@ namespace CYVADOR
 		}
 		/// <summary>
 		/// pos comes before value so this overload does not clash with set_value(uint, IntPtr, int
-		/// size). class_V receives the arguments as (id, value, pos).
+		/// size). class_V receives the arguments in the same order.
 		/// </summary>
 		public int set_value(uint id, int pos, IntPtr value)
 		{
-			return class_V.set_value(id, value, pos);
+			return class_V.set_value(id, pos, value);
 		}
 		public int set_value(uint id, bool value, int pos)
 		{

@@ -724,7 +724,7 @@ namespace CYVADOR
 
             // pos is an element index into the variable's array. The lookup and the write run
             // under one lock hold.
-            Int32 logic = vinfo.set_value(value, pos);
+            Int32 logic = vinfo.set_value(pos, value);
             //
             rls_mutex();
             //
