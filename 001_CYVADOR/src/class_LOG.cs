@@ -123,6 +123,7 @@ namespace CYVADOR
 		close_file();
 		make_log_file_name(ext);
 		strmW = new StreamWriter(log_file);
+		line_count = 0;
 	}
 
 	/// <summary>
@@ -220,6 +221,7 @@ namespace CYVADOR
 				}
 				strmW.WriteLine(buff);
 				strmW.Flush();
+				line_count++;
 			}
 			Thread.Sleep(5);
 		}
