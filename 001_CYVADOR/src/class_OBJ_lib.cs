@@ -158,7 +158,7 @@ namespace CYVADOR
                                 {
                                     break;
                                 }
-                                DecodeMOStat(ref smsg, ref ainfo, index, buff);
+                                index = DecodeMOStat(ref smsg, ref ainfo, index, buff);
                                 break;
 
                             case 5:
@@ -167,14 +167,14 @@ namespace CYVADOR
                                 {
                                     break;
                                 }
-                                DecodeMOSpec(ref smsg, ref ainfo, index, buff);
+                                index = DecodeMOSpec(ref smsg, ref ainfo, index, buff);
                                 break;
 
                             case 6:
                                 index = HSMS.D_GetITEM_L(ref smsg);
                                 if (index >= 0)
                                 {
-                                    DecodePauseEvent(ref smsg, ref ainfo, index, buff);
+                                    index = DecodePauseEvent(ref smsg, ref ainfo, index, buff);
                                 }
                                 break;
 
@@ -182,7 +182,7 @@ namespace CYVADOR
                                 index = HSMS.D_GetITEM_L(ref smsg);
                                 if (index >= 0)
                                 {
-                                    DecodePrCtrlSpec(ref smsg, ref ainfo, index, buff);
+                                    index = DecodePrCtrlSpec(ref smsg, ref ainfo, index, buff);
                                 }
                                 break;
 
@@ -196,7 +196,7 @@ namespace CYVADOR
                                 {
                                     break;
                                 }
-                                DecodePRJobStatus(ref smsg, ref ainfo, index, buff);
+                                index = DecodePRJobStatus(ref smsg, ref ainfo, index, buff);
                                 break;
 
                             case 10:
