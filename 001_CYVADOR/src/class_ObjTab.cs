@@ -166,9 +166,8 @@ namespace CYVADOR {
         /// <returns>0 未満 : 引数エラー</returns>
         public static int GetObjTypeIndex(string objtype) {
 
-            // The scan ends only at a null slot. It relies on a null entry after the last name,
-            // which Init leaves when the org list is shorter than the table.
-            for (int ii = 0; obj_type_tab[ii] != null; ii++) {
+            // The scan ends at a null slot or at the end of the table, whichever comes first.
+            for (int ii = 0; ii < obj_type_tab.Length && obj_type_tab[ii] != null; ii++) {
                 if (obj_type_tab[ii] == objtype) {
                     return ii;
                 }
@@ -270,7 +269,7 @@ namespace CYVADOR {
 
             // The scan stops at the first null slot. A name stored after a gap left by a null is
             // never found.
-            for (ii = 0; cj_attrid_tab[ii] != null; ii++) {
+            for (ii = 0; ii < cj_attrid_tab.Length && cj_attrid_tab[ii] != null; ii++) {
                 string attridTabUp = cj_attrid_tab[ii].ToUpper();
                 if (attridUp == attridTabUp) {
                     return ii;
@@ -415,9 +414,8 @@ namespace CYVADOR {
 
             cj_cmd_tab = new string[max_cj_cmd_tab];
 
-            // Copying starts at slot 1, so slot 0 stays null and org entry 0 is not copied.
-            // CjPause through CJHOQ land in slots 1 to 7.
-            for (int ii = 1; ii < max_cj_cmd_tab
+            // Copying starts at slot 0, so CjStart through CJHOQ land in slots 0 to 7.
+            for (int ii = 0; ii < max_cj_cmd_tab
                 && cj_cmd_tab_org[ii] != null; ii++) {
                 cj_cmd_tab[ii] = cj_cmd_tab_org[ii];
             }
@@ -507,9 +505,9 @@ namespace CYVADOR {
 
             sbs_cmd_tab = new string[max_sbs_cmd_tab];
 
-            // Copying starts at slot 1 as in InitCjCmdTab. ChangeSubstrateState through
-            // UpdateSubstrateObject land in slots 1 to 3.
-            for (int ii = 1; ii < max_sbs_cmd_tab
+            // Copying starts at slot 0 as in InitCjCmdTab. CancelSubstrate through
+            // UpdateSubstrateObject land in slots 0 to 3.
+            for (int ii = 0; ii < max_sbs_cmd_tab
                 && sbs_cmd_tab_org[ii] != null; ii++) {
                 sbs_cmd_tab[ii] = sbs_cmd_tab_org[ii];
             }
