@@ -38,11 +38,12 @@ namespace CYVADOR
 
         public int allocate_id(string id)
         {
+            get_mutex();
             if (this.free_count == 0)
             {
+                rls_mutex();
                 return -1;
             }
-            get_mutex();
             int src_x = 0;
             int num = 0;
             if (!this.hash_tab.get_id_x(id, ref src_x))
@@ -84,6 +85,7 @@ namespace CYVADOR
 
         public void delete(string id)
         {
+            get_mutex();
             int index = this.get_x(id);
             if (index != -1)
             {
@@ -95,6 +97,10 @@ namespace CYVADOR
                     tpp_info.ppbody = "";
                     this.pp_info_tab[index] = null;
                     this.hash_tab.hash_tab_delete(index, id);
+                    if (this.top_ptr == -1)
+                    {
+                        this.top_ptr = index;
+                    }
                     this.index_id_list[this.bottom_ptr] = index;
                     this.index_id_list[index] = -1;
                     this.ppid_list[index] = null;
@@ -104,6 +110,7 @@ namespace CYVADOR
                     rls_mutex();
                 }
             }
+            rls_mutex();
         }
 
         public void delete_all_id()

@@ -873,9 +873,9 @@ namespace CYVADOR {
         public int allocate_id(string id) {
             int p, x = 0;
 
-            if (free_count == 0) return -1;
-
             get_mutex();
+            if (free_count == 0) { rls_mutex(); return -1; }
+
             if (hash_tab.get_id_x(id, ref x) == false) {
                 // Takes the head of the free list and moves top_ptr on to the next free slot. The
                 // slot index is also the key stored in the hash table, so the record, the
@@ -1077,11 +1077,11 @@ namespace CYVADOR {
             int x;
             TPP_INFO info;
 
-            x = get_x(id);
-            if (x == -1) return;
-            info = get_TPP_INFO(id);
-            if (info == null) return;
             get_mutex();
+            x = get_x(id);
+            if (x == -1) { rls_mutex(); return; }
+            info = get_TPP_INFO(id);
+            if (info == null) { rls_mutex(); return; }
             // The record's ID and body are blanked before it is dropped, so a reference still held
             // elsewhere sees empty fields.
             info.ppid = "";
@@ -1092,6 +1092,7 @@ namespace CYVADOR {
             // becomes the new end (-1). For example, with the free chain 2 → 3 and bottom_ptr 3,
             // deleting slot 0 gives 2 → 3 → 0 with bottom_ptr 0. A freed slot is reused only after
             // every slot already in the chain.
+            if (top_ptr == -1) top_ptr = x;
             index_id_list[bottom_ptr] = x;
             index_id_list[x] = -1;
             ppid_list[x] = null;
