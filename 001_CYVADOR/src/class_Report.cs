@@ -287,6 +287,10 @@ namespace CYVADOR {
 				rp_info_tab[x] = null;
 				class_Report.hash_tab.hash_tab_delete(x, id);
 				index_id_list[bottom_ptr] = x;
+				index_id_list[x] = -1;
+				if(free_count == 0) {
+					top_ptr = x;
+				}
 				bottom_ptr = x;
 				free_count++;
 				id_count--;
