@@ -228,6 +228,11 @@ namespace CYVADOR
                                     {
                                         erS14info.err_list.err_list[i] = new TERR_INFO();
 
+                                        ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+
+                                        if (ret < 0)
+                                            break;
+
                                         ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);
 
                                         if (ret < 0)
