@@ -91,6 +91,11 @@ namespace CYVADOR
                     {
                         for (int i = 0; i < rsp_info.err_count; i++)
                         {
+                            ret = HSMS.D_PutITEM_L(ref smsg, (int)LIST_ITEM.Num_2);     //List(2)
+                            if (ret < 0)
+                            {
+                                break;
+                            }
                             ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_errcode_format(), ref rsp_info.err_list[i].errcode, 1);   //errcode
                             if (ret < 0)
                             {
