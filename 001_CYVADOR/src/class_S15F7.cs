@@ -79,6 +79,11 @@ namespace CYVADOR
                             {
                                 for (int i = 0; i < rsp_info.rcp_rsp.err_count; i++)
                                 {
+                                    ret = HSMS.D_PutITEM_L(ref smsg, (int)LIST_ITEM.Num_2); //List(2)
+                                    if (ret < 0)
+                                    {
+                                        break;
+                                    }
                                     ret = HSMS.D_PutItem(ref smsg, (int)FORMAT_CODE.U1_FORM, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);   //U1 errcode
                                     if (ret < 0)
                                     {
