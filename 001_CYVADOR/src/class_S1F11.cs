@@ -11,7 +11,7 @@ namespace CYVADOR
 		public static void set_S1F11_MSG_size(int buff_size)
 		{
 			// 생성된 VID가 많아 1K사이즈 MSG에서 상위보고이벤트와 상위보고서 정의의 결과가 짤려서 온다.
-			class_report_lib.BUFF_SIZE = buff_size;
+			BUFF_SIZE = buff_size;
 		}
 
 		// MF_LISTSVNAME
