@@ -14,7 +14,7 @@ namespace CYVADOR
 			string softrev = EngAPI.get_softrev();
 			int len2 = EngAPI.get_softrev_size();
 
-            HSMS_LIB.setup_DSHMSG(ref smsg, 1, 13, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 1, 13, 1, BUFF_SIZE + len1 + len2);
 
             // Results are ORed together, so any negative result makes rtn negative and the message
             // is freed.
@@ -37,7 +37,7 @@ namespace CYVADOR
 			string softrev = EngAPI.get_softrev();
 			int len2 = EngAPI.get_softrev_size();
 			
-			HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE);
+			HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE + len1 + len2);
 
             rtn |= HSMS.D_PutITEM_L(ref smsg, 2);
 			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.BIN, ref ack, 1);

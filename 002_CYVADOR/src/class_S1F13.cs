@@ -14,7 +14,7 @@ namespace CYVADOR
 
             while (true)
             {
-                HSMS_LIB.setup_DSHMSG(ref smsg, 1, 13, 1, BUFF_SIZE);	
+                HSMS_LIB.setup_DSHMSG(ref smsg, 1, 13, 1, BUFF_SIZE + mdln_size + softrev_size);	
                 
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
                 rc |= HSMS.D_PutItem(ref smsg, 16, mdln, mdln_size);
@@ -40,7 +40,7 @@ namespace CYVADOR
 
             while (true)
             {
-                HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE);		
+                HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE + mdln_size + softrev_size);		
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
                 rc |= HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
