@@ -105,8 +105,7 @@ namespace CYVADOR
 			HSMS.D_InitItemGet(ref smsg);
 			list.clear();
 
-			// The loop always exits on its first pass, either through break or through the failing
-			// check after the for loop.
+			// The loop always exits on its first pass, through one of its breaks.
 			while (true)
 			{
 				rtn = 0;
@@ -145,10 +144,13 @@ namespace CYVADOR
 							{
 								list.list[i].V_L_list = new TV_VALUE_LIST();
 								list.list[i].V_L_list.list = new TV_VALUE[rtn];
-								// Nested lists are decoded recursively. The continue then skips
-								// the failure check, so a nested error only shows if it is the
-								// last entry.
+								// Nested lists are decoded recursively; a nested error stops the
+								// decode.
 								rtn = decode_v_list_data(ref smsg, ref (list.list[i].V_L_list), rtn);
+								if (rtn < 0)
+								{
+									break;
+								}
 							}
 							continue;
 						}
@@ -173,6 +175,7 @@ namespace CYVADOR
 					}
 					list.list[i].size = rtn;
 				}
+				break;
 			}
 			if (rtn < 0)
 			{
