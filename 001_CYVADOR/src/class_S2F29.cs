@@ -242,7 +242,7 @@ namespace CYVADOR
 					rc = HSMS.D_GetItem(ref smsg, (int)data_format.ASCII,value_ptr,DATA_SIZE);
 					if (rc < 0) break;
 
-					list.name_list[i].nominal = 
+					list.name_list[i].units = 
 						class_data_lib.PtrToFormatData(value_ptr,(int)data_format.ASCII,rc,
 						(int)data_type.NGTV_SXIF_CLEAR_NOMINAL_2);
 				}
