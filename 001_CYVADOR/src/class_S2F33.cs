@@ -111,6 +111,7 @@ namespace CYVADOR {
 								rsp = HSMS.D_PutItem(ref smsg,val_fmt, ref list.rp_list[i].vid_list[j],1);
 								if (rsp < 0)	break;
 							}
+							if (rsp < 0)	break;
 						}
 					}
 				}

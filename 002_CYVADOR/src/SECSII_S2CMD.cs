@@ -765,6 +765,10 @@ namespace CYVADOR
                             break;
                         }
                     }//for (int j = 0; j < list.rp_list[i].count; j++)
+                    if (n < 0)
+                    {
+                        break;
+                    }
                 }//for (int i = 0; i < list.count; i++)          
 
                 break;
