@@ -248,10 +248,10 @@ namespace CYVADOR {
                 rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.hc_ack,1);
 				if (rsp >= 0)
 				{
-					rsp = HSMS.D_GetITEM_LX(ref smsg,rsp_info.err_count);
+					rsp = HSMS.D_GetITEM_L(ref smsg);
 					if (rsp >= 0) 
 					{
-
+						rsp_info.err_count = rsp;
 						rsp_info.err_list = new TCP_ACK_INFO[rsp];
 
 						for (int i = 0; i < rsp_info.err_count; i++)
