@@ -186,11 +186,11 @@ namespace CYVADOR
             if ( retx != 0 )
                 return -1 ;
 
-            // The name is read into a local string and is not stored in pinfo, so only the value
-            // survives.
+            // The name is read into a local string and then stored in pinfo with the value.
             string name = "" ;
             retx = HSMS.D_GetITEM_A(ref smsg, ref name) ;
             if (retx < 0) return -1 ;
+            pinfo.name = name ;
 
             int val_format = pinfo.val_data.format = smsg.next;
             if (val_format != 0)
