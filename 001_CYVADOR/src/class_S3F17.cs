@@ -222,7 +222,8 @@ namespace CYVADOR
             if (info == null)
 	            info = new TCACT_SLOT_INFO();
 
-            // slot_list is sized to count, but this method never sets info.count.
+            // slot_list is sized to count, and info.count is set to match.
+            info.count = count;
             info.slot_list = new int[count];
             for (int i = 0; i < count; i++)
             {
