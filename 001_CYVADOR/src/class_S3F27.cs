@@ -46,7 +46,7 @@ namespace CYVADOR
                                 break;
                         }
                     }   //if (ret > 0) {            
-                    return 0;
+                    return (ret < 0) ? -1 : 0;
                 }       //if (ret >= 0) {
             }           //if ((ret >= 0)) {
             if (ret < 0)
