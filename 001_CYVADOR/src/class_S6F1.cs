@@ -70,7 +70,7 @@ namespace CYVADOR
 
             if (minfo.record_count == 0) //No data to send
             {
-                rv = HSMS.D_PutITEM_L(ref smsg, 0);
+                rv = 0;
             }
             else
             {
@@ -188,6 +188,7 @@ namespace CYVADOR
                                             int n = i % t_info.svid_count;
                                             minfo.sv_list[i].svid = t_info.svid_list[n];
                                             rv = decode_trace_sv(ref smsg, ref minfo.sv_list[i]);
+                                            if (rv < 0) { minfo.count = i + 1; break; }     // only the entries made so far are cleared
                                         }
                                     }
                                 }
