@@ -38,7 +38,7 @@ namespace CYVADOR
         {
             rsda = 0;
             HSMS.D_InitItemGet(ref smsg);
-            int rv = HSMS.D_GetItem(ref smsg, 41, ref rsda, 1);
+            int rv = HSMS.D_GetItem(ref smsg, SECSType.Binary, ref rsda, 1);
             if (rv < 0) return -1;
             return 0;
         }

@@ -121,8 +121,7 @@ namespace CYVADOR
         {
             rsda = 0;
             HSMS.D_InitItemGet(ref smsg);
-            // This reads format 41, while EncodeS6F24 writes the reply with format 8.
-            int ret = HSMS.D_GetItem(ref smsg, 41, ref rsda, 1);
+            int ret = HSMS.D_GetItem(ref smsg, 8, ref rsda, 1);
             if (ret < 0)
             {
                 return -1;
