@@ -56,7 +56,7 @@ namespace CYVADOR
                                             info.ccode_list[i].para_list[j] = new TFPP_PARA();
                                             info.ccode_list[i].para_list[j].para_fmt = smsg.next;
                                             rv = HSMS.D_GetItem(ref smsg, smsg.next, ptr, BUFF_SIZE);
-                                            if (rv <= 0) break;
+                                            if (rv < 0) break;
                                             info.ccode_list[i].para_list[j].para_size = rv;
                                             info.ccode_list[i].para_list[j].para = class_data_lib.PtrToFormatData(ptr, info.ccode_list[i].para_list[j].para_fmt, info.ccode_list[i].para_list[j].para_size, 5551);
                                         }
