@@ -1424,6 +1424,15 @@ namespace CYVADOR
                 v_info_tab[ii] = null;
             }
             this.id_count = 0;
+
+            for (int ii = 0; ii < this.max_count - 1; ii++)
+            {
+                this.index_id_list[ii] = ii + 1;
+            }
+            if (this.max_count > 0) this.index_id_list[this.max_count - 1] = -1;
+            this.top_ptr = 0;
+            this.bottom_ptr = this.max_count - 1;
+            this.free_count = this.max_count;
         }
         //  memory void V information
         public void delete(uint id)
