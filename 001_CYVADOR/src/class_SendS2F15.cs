@@ -117,11 +117,10 @@ namespace CYVADOR
             {
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 HSMS.D_InitItemGet(ref rsmsg);
-                // The result of reading ack is overwritten, so a reply that was received returns 0
-                // whether or not ack could be read.
+                // A reply that was received returns 0 only if ack could be read, else -1.
                 ret = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
-                ret = 0;
+                ret = (ret < 0) ? -1 : 0;
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
