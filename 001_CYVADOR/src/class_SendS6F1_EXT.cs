@@ -31,8 +31,7 @@ namespace CYVADOR
         private static int callback_S6F1(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
             TS6F1_save ts_save = (TS6F1_save) Marshal.PtrToStructure(save_ptr, typeof(TS6F1_save));
-            // On a failed exchange the callback is not called at all, only the save block is
-            // freed.
+            // On a failed exchange the callback is called with the failure status and no item.
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
@@ -44,6 +43,10 @@ namespace CYVADOR
                     end_status = -1;
                 }
                 ts_save.callback(end_status, p, ts_save.upara);
+            }
+            else
+            {
+                ts_save.callback(end_status, 0, ts_save.upara);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
