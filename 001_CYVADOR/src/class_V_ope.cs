@@ -25,6 +25,7 @@ namespace CYVADOR
             // variable keeps exactly one earlier value. Only info.value and last_value are
             // touched; nominal, min and max stay as they are.
             if (info == null || val == IntPtr.Zero) { return (int)CyvaDorConstants.VAR_VALUE.V_PTR_NULL; }
+            class_V.get_mutex();
             if (info.last_value != IntPtr.Zero)
             {
                 DSH_Malloc.FreeMemory(info.last_value);
@@ -35,8 +36,7 @@ namespace CYVADOR
             // info.value is cleared before the copy so CopyPtrToFormatData, which takes it by ref,
             // fills a fresh buffer and never writes into the block now held by last_value.
             info.value = IntPtr.Zero;
-            // Only the copy runs under the mutex. The handoff to last_value above runs outside it.
-            class_V.get_mutex();
+            // The free, the handoff to last_value above and the copy all run under the mutex.
             // The result code from the copy is returned as is. When the copy fails, info.value may
             // stay IntPtr.Zero while the old value remains in last_value.
             int result = class_data_lib.CopyPtrToFormatData(ref info.value, val, info.format, info.asize);
@@ -1477,9 +1477,10 @@ namespace CYVADOR
             if (vinfo == null) { return (int)CyvaDorConstants.VAR_VALUE.V_PTR_NULL; }
             if (value == IntPtr.Zero) { return (int)CyvaDorConstants.VAR_VALUE.V_PTR_NULL; }
 
-            // Only the format is checked here. pos is not compared with asize in this overload.
+            // The format is checked, and pos must lie within 0..asize-1.
             int rc = class_V.check_num_format(vinfo.format);
             if (rc < (int)CyvaDorConstants.VAR_VALUE.Success) { return rc; }
+            if (pos < 0 || pos >= vinfo.asize) { return (int)CyvaDorConstants.VAR_VALUE.V_OUT_OF_RANGE; }
             int fsize = HSMS_LIB.get_data_fmt_size(vinfo.format);
             class_data_lib.copy_memory(value, vinfo.value + fsize * pos, fsize);
             return rc;
@@ -1714,7 +1715,7 @@ namespace CYVADOR
             int rc = class_V.check_num_format(vinfo.format);
             if (rc < (int)CyvaDorConstants.VAR_VALUE.Success) { return rc; }
             // On V_MINIMUM the copy is limited to the elements the variable holds.
-            if (rc == (int)CyvaDorConstants.VAR_VALUE.V_MINIMUM) { size = vinfo.asize; }
+            if (vinfo.asize < size) { rc = (int)CyvaDorConstants.VAR_VALUE.V_MINIMUM; size = vinfo.asize; }
             // The byte count is the element width times size. For example, a 2-byte format with
             // size 4 gives 8 bytes.
             int fsize = HSMS_LIB.get_data_fmt_size(vinfo.format) * size;
