@@ -186,6 +186,7 @@ namespace CYVADOR
     private static Thread thread ;
     private static int abort_flag = 0 ;
     private static int active_flag = 0 ;
+    private static readonly object backup_lock = new object() ;
 
     public static void start_backup_thread()
       {
@@ -222,15 +223,17 @@ namespace CYVADOR
       int time_out = 10 ;
       while ( abort_flag == 0 )
         {
+        lock ( backup_lock )
+        {
         if ( v_index == 0 )
           {
           if ( class_EC.v_change != 0 )
             {
             // v_change is cleared even when the category's backup flag is off, so a change made
             // while disabled is not saved by a later pass.
+            class_EC.v_change = 0 ;
             if ( get_backup_flag( BE_EC ) != 0 )
               class_backup_EC.backup_info() ;
-            class_EC.v_change = 0 ;
             }
           }
         else if ( v_index == 1 )
@@ -332,6 +335,7 @@ namespace CYVADOR
             class_PRJ.v_change = 0 ;
             }
           }
+        } // lock
         // abort_flag is checked right after the sleep, so a stop request takes effect within one
         // pass.
         for ( int i = 0 ; i < 1 ; i++ )
@@ -350,6 +354,8 @@ namespace CYVADOR
     /// Writes every changed category regardless of enable_list.
     /// </summary>
     public static void backup_all()
+      {
+      lock ( backup_lock )
       {
       if ( class_EC.v_change != 0 )
         {
@@ -422,6 +428,7 @@ namespace CYVADOR
         class_backup_PRJ.backup_info() ;
         class_PRJ.v_change = 0 ;
         }
+      } // lock
       }
 
     /// <summary>

@@ -90,6 +90,7 @@ namespace CYVADOR
         private static Thread thread;
         private static int abort_flag = 0;
         private static int active_flag = 0;
+        private static readonly object backup_lock = new object();
 
         //-------------------------------- backup for MEM init ------------------
         private static T_RESTORE_OPTION list;
@@ -256,6 +257,8 @@ namespace CYVADOR
 
             while (abort_flag == 0)
             {
+                lock (backup_lock)
+                {
                 // Only one branch can match per tick because every *_TIME value is different. The
                 // order of the else-if chain does not affect which kind runs.
                 ec_i_time++;
@@ -264,14 +267,14 @@ namespace CYVADOR
                 {
                     if (class_EC.v_change != 0)
                     {                        
-                        if (get_backup_flag(BE_EC) != 0)
-                        {
-                            class_backup_EC.backup_info();
-                        }
                         // The change mark is cleared even when backup of this kind is disabled. A
                         // change made while the flag is off is dropped, not held for later, so it
                         // is written only after the next change.
                         class_EC.v_change = 0;
+                        if (get_backup_flag(BE_EC) != 0)
+                        {
+                            class_backup_EC.backup_info();
+                        }
                     }
                 }
 
@@ -414,6 +417,7 @@ namespace CYVADOR
                         class_PRJ.v_change = 0;
                     }
                 }
+                } // lock
 
                 // The 100 ms wait is cut into ten 10 ms sleeps so a stop request is seen within
                 // about 10 ms, not after the whole wait.
@@ -442,6 +446,8 @@ namespace CYVADOR
         {            
             if (EngAPI.get_edit_mode() != 0) return;
 
+            lock (backup_lock)
+            {
             //---------- EC ------------                
             if (class_EC.v_change != 0)
             {                
@@ -514,6 +520,7 @@ namespace CYVADOR
                 class_backup_PRJ.backup_info();
                 class_PRJ.v_change = 0;
             }
+            } // lock
 
         }
         
