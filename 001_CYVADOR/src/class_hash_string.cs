@@ -93,7 +93,7 @@ namespace CYVADOR {
 			if(hash_x_id_tab.ContainsKey(x)) {
 				hash_x_id_tab.Remove(x);
 			}
-			if(hash_id_x_tab.ContainsKey(id)) {
+			if(id != null && hash_id_x_tab.ContainsKey(id)) {
 				hash_id_x_tab.Remove(id);
 			}
 			rls_mutex();
