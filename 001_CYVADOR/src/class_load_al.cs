@@ -87,6 +87,7 @@ namespace CYVADOR
                         if (err >= 0)
                         {
                             al_info.name = class_data_lib.byte_array_to_string(ch_buf, ref pos, str_size, buf_len);
+                            pos += buf_len;
                         }
                         else
                         {

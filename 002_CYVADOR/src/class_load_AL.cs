@@ -62,6 +62,7 @@ namespace CYVADOR
 						break;
 					}
 					al_info.name = class_data_lib.byte_array_to_string( ch_buf, ref pos, str_size, len );
+					pos += len;
 					break;
 
 				case (int)ENUM_ALSUB1_CMD.eALCMD_code:
