@@ -169,6 +169,10 @@ namespace CYVADOR
                         }
                         break;
                 }
+                if (err < 0)
+                {
+                    break;
+                }
             }
             // Registration runs only when err is 0, and set is called only after alloc_and_set has
             // succeeded.

@@ -83,6 +83,10 @@ namespace CYVADOR
                         }
                         break;
                 }
+                if (err[0] < 0)
+                {
+                    break;
+                }
             }
 
             if (err[0] == 0)
