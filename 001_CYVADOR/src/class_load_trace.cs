@@ -71,7 +71,7 @@ namespace CYVADOR
                         err[0] = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref buf_len);
                         if (err[0] >= 0)
                         {
-                            ret_str = class_str.get_str_from_ch(ch_buf, ref pos, buf_len, 128);
+                            ret_str = class_str.get_str_from_ch(ch_buf, ref pos, buf_len, str_size);
                             if (ret_str == "")
                             {
                                 err[0] = -1;

@@ -68,7 +68,7 @@ namespace CYVADOR
 						{
 							break;
 						}
-						sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, 128);
+						sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
 						if(sstr == "") 
 						{
                             ret = -1;
