@@ -236,6 +236,13 @@ namespace CYVADOR
                         break;
                     case SEARCH_LMTLO:
                         err = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref buf_len);
+                        if (err >= 0 && (v_info.limit == null ||
+                            v_info.limit.limitid_count >= v_info.limit.limitid_list.Length))
+                        {
+                            err = -1;
+                            err_cmt = "command form length error";
+                            data_short = true;
+                        }
                         if (err >= 0)
                         {
                             // The lower bound is converted according to v_info.format into a new
@@ -249,6 +256,13 @@ namespace CYVADOR
                         break;
                     case SEARCH_LMTUP:
                         err = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref buf_len);
+                        if (err >= 0 && (v_info.limit == null ||
+                            v_info.limit.limitid_count >= v_info.limit.limitid_list.Length))
+                        {
+                            err = -1;
+                            err_cmt = "command form length error";
+                            data_short = true;
+                        }
                         if (err >= 0)
                         {
                             err = class_data_lib.set_bytearray_to_ptr_by_fmt(ch_buf, ref pos, str_size, buf_len, v_info.format, ref memptr);
@@ -293,10 +307,16 @@ namespace CYVADOR
                             else if (i == DATAFMT_ARRAY)
                             {
                                 // For ARRAY the text is a decimal element count, and
-                                // Convert.ToInt32 throws FormatException on non-numeric text. A
+                                // non-numeric text ends the parse. A
                                 // count of 3 gives asize 3 and room for 3 LNKVN names; zero or
                                 // less sets asize 0 and allocates no link lists.
-                                i = Convert.ToInt32(str2);
+                                if (!int.TryParse(str2, out i))
+                                {
+                                    err = -1;
+                                    err_cmt = "nominal value format error";
+                                    data_short = true;
+                                    break;
+                                }
                                 v_info.nominal = class_data_lib.set_value_to_ptr(i);
                                 v_info.value = class_data_lib.set_value_to_ptr(i);
                                 if (i > 0)
