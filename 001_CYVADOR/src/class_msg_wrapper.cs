@@ -315,6 +315,11 @@ namespace CYVADOR
 
             // 送信実行
             err = MsgSendReq.send_req(ref smsg, save_ptr, 9, null, IntPtr.Zero);
+            if (err >= 0)
+            {
+                DSHMSG rrmsg = (DSHMSG)Marshal.PtrToStructure(save_ptr, typeof(DSHMSG));
+                HSMS_LIB.free_DSHMSG(ref rrmsg);
+            }
 
             // S7F27送信情報を解放
             HSMS_LIB.free_DSHMSG(ref smsg);
@@ -1138,7 +1143,7 @@ namespace CYVADOR
             }
 
             // 登録されている場合、チェック
-            if (EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count > 0)
+            if (EngAPI.M_SPOOL.spool_tab.stre_list[stream] != null && EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count > 0)
             {
                 for (int k = 0; k < EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count; k++)
                 {
@@ -1212,16 +1217,20 @@ namespace CYVADOR
 
             Int32 bi = get_str_byte_length(str);
 
-            // The byte count decides whether to cut or pad, but Substring and PadRight work in
-            // characters. With ASCII input, "abc" with len 5 becomes "abc\0\0", and "abcdef" with
+            // The byte count decides whether to cut or pad, and both are done in Shift_JIS
+            // bytes. With ASCII input, "abc" with len 5 becomes "abc\0\0", and "abcdef" with
             // len 4 becomes "abcd".
             if (bi > len)
             {
-                str = str.Substring(0, len);  //取り切り
+                Int32 n = Math.Min(str.Length, len);
+                while (get_str_byte_length(str.Substring(0, n)) > len)
+                    n--;
+                str = str.Substring(0, n);  //取り切り
+                bi = get_str_byte_length(str);
             }
-            else if (bi < len)
+            if (bi < len)
             {
-                str = str.PadRight(len, '\0');    // 足りない文はNULL文字で補う
+                str = str.PadRight(str.Length + (len - bi), '\0');    // 足りない文はNULL文字で補う
             }
             return str;
         }

@@ -129,6 +129,11 @@ namespace CYVADOR
 				null,
 				IntPtr.Zero
 			);
+			if ( ret >= 0 )
+			{
+				DSHMSG rmsg = (DSHMSG)Marshal.PtrToStructure( save_ptr, typeof( DSHMSG ) );
+				HSMS_LIB.free_DSHMSG( ref rmsg );
+			}
 
 			// Both the message and the buffer are freed on every path after the send.
 			HSMS_LIB.free_DSHMSG( ref smsg );

@@ -52,10 +52,15 @@ namespace CYVADOR
 			}
 
 			retlen = class_str.get_str_byte_length( str );
-			// Cuts to len chars; with double-byte text, e.g. 3 chars of 2 bytes and len 4, all 3
-			// chars (6 bytes) remain.
-			if ( retlen > len ) str = str.Substring( 0, Math.Min( len, str.Length ) );
-			else if ( retlen < len ) str = str.PadRight( len, '\0');
+			// Cuts and pads in Shift_JIS bytes; with double-byte text, e.g. 3 chars of 2 bytes
+			// and len 4, 2 chars (4 bytes) remain.
+			if ( retlen > len ) {
+				int n = Math.Min( len, str.Length );
+				while ( class_str.get_str_byte_length( str.Substring( 0, n ) ) > len ) n--;
+				str = str.Substring( 0, n );
+				retlen = class_str.get_str_byte_length( str );
+			}
+			if ( retlen < len ) str = str.PadRight( str.Length + ( len - retlen ), '\0');
 			return str;
 		}
 
