@@ -314,6 +314,9 @@ namespace CYVADOR
                 count = r; 
             }
 
+            if(f == 0 && count > rpt_info.v_count)
+                return -1;
+
             t_info.rpid = rpid;
             t_info.v_count = count;
 
@@ -345,6 +348,12 @@ namespace CYVADOR
                     t_info.v_list[i].size = info.asize;
                     if(f > 0)
                     {
+                        if(count > f)
+                        {
+                            r = -1;
+                            break;
+                        }
+
                         l_info.link_v_count = count;
 
                         for(int j=0;j<count;j++)
@@ -445,6 +454,9 @@ namespace CYVADOR
                                 IntPtr.Zero, 0);
 
             if(r < 0)
+                return -1;
+
+            if(r > l_info.link_v_count)
                 return -1;
 
             info.count = r;
