@@ -405,9 +405,9 @@ namespace CYVADOR
         for (i = 0 ; i < SCMD_FUNC ; i++)
              cmd_count [i] = hash_size [i] = 0 ;
 
-        // StreamReader throws on a missing file rather than returning null. In that case the busy
-        // flag set above stays at 1.
-        strmR = new  StreamReader(fname ) ;
+        // A missing file leaves strmR null, so the check below reports it and clears the busy
+        // flag set above.
+        strmR = File.Exists( fname ) ? new  StreamReader(fname ) : null ;
         if (strmR == null )
          {
               err_msg = "装置変数定義ﾌｧｲﾙ " + fname +
@@ -582,6 +582,11 @@ namespace CYVADOR
                           ref err_cmt);
                 }
 
+           }
+           if( ret < 0 )
+           {
+               result = load_data_error ( ref err_msg , count , line , err_cmt );
+               break;
            }
         }
         //--------

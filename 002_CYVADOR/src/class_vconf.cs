@@ -432,6 +432,11 @@ namespace CYVADOR
                         num3 = class_load_TRACE.load_trace(num8, text2, 0u, text3, num, array, ref num7, ref b);
                     }
                 }
+                if (num3 < 0)
+                {
+                    num4 = load_data_error(ref err_msg, num5, text3, b);
+                    break;
+                }
             }
             // Cross-checks run only if the last loader call (or ID parse) returned a non-negative
             // value. They run in a fixed order, and the first failure ends them with a result of
