@@ -135,8 +135,8 @@ namespace CYVADOR {
 					m_secnm[ix].clear();
 				}
 			}
-			r_count = 0;
-			g_secnm = null;
+			m_secnm = null;
+			m_count = 0;
 			for(int ix = 0; ix < err_count; ix++) {
 				if(err_list[ix] != null) {
 					err_list[ix].clear();
@@ -344,6 +344,7 @@ namespace CYVADOR {
 										// smsg.next is passed as the item format. The value is
 										// read into pwbuff, capped at BUFF_SIZE, and its size is
 										// returned.
+										info.attr_list[ix].format = smsg.next;
 										succ = HSMS.D_GetItem(ref smsg, smsg.next, pwbuff, BUFF_SIZE);
 										if(succ < 0) {
 											break;
