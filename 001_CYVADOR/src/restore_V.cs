@@ -341,7 +341,8 @@ namespace CYVADOR
                 for (int n = 0; n < dst_info.link_v_count; n++)
                 {
                     dst_info.link_vid_list[n] = src_info.link_vid_list[n];
-                    dst_info.link_vname_list[n] = src_info.link_vname_list[n];
+                    TV_INFO link_info = class_V.get_TV_INFO(dst_info.link_vid_list[n]);
+                    dst_info.link_vname_list[n] = (link_info != null) ? link_info.name : "";
                 }
             }
 
@@ -384,6 +385,7 @@ namespace CYVADOR
             {
                 dst_info.ceid_list = new uint[src_info.ce_count];
                 dst_info.ce_name_list = new string[src_info.ce_count];
+                dst_info.ce_count = src_info.ce_count;
                 for (int n = 0; n < src_info.ce_count; n++)
                 {
                     dst_info.ceid_list[n] = src_info.ceid_list[n];

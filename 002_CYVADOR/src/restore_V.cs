@@ -392,8 +392,9 @@ namespace CYVADOR
 				for (int i= 0; i< dest_info.link_v_count; i++){
 					dest_info.link_vid_list[i] 
 						= src_info.link_vid_list[i];
+					TV_INFO link_info = class_V.get_TV_INFO(dest_info.link_vid_list[i]);
 					dest_info.link_vname_list[i] 
-						= src_info.link_vname_list[i];
+						= (link_info != null) ? link_info.name : "";
 				}
 			}	//-------------------------------------------------
 				// rev.2.2
