@@ -59,6 +59,9 @@ namespace CYVADOR
                 }
 
                 info.Dispose();
+
+                if(r < 0)
+                    break;
             }//end-of-for
 
         return_here:

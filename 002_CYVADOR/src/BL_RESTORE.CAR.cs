@@ -51,6 +51,7 @@ namespace CYVADOR
                     if (flag!=0)
                        rtn = class_CAR_lib.restore_backup_data(info);
                     info.Dispose();
+                    if (rtn < 0) break;
                 }
                 break;
             }
