@@ -1082,11 +1082,12 @@ namespace CYVADOR
 
             this.err_list.err_list[this.err_list.err_count].errcode = err_code;
             this.err_list.err_list[this.err_list.err_count].errtext = err_text;
+            this.err_list.err_count++;
             this.err_count++;
         }
         /// <summary>
-        /// Both src_info.cj_info and dst_info.cj_info must be non-null, since their fields are
-        /// written without a check. result ends up as the status of the last attribute copy.
+        /// src_info.cj_info must be non-null, since its fields are read without a check. A missing
+        /// dst_info.cj_info is created. result ends up as the status of the last attribute copy.
         /// </summary>
         public static int copy(ref TOBJ_S14_ERR_INFO dst_info, TOBJ_S14_ERR_INFO src_info)
         {
@@ -1094,6 +1095,8 @@ namespace CYVADOR
             if (src_info == null) return PRILAVEL.CONSTANT.MID_ERROR;
             if (dst_info == null)
                 dst_info = new TOBJ_S14_ERR_INFO();
+            if (dst_info.cj_info == null)
+                dst_info.cj_info = new TCJ_INFO();
 
             dst_info.cj_info.objspec = src_info.cj_info.objspec;
             dst_info.objack = src_info.objack;
