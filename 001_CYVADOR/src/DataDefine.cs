@@ -199,6 +199,7 @@ namespace CYVADOR
         {
             this.attr_index = attr_index;
             attrid = class_CACT_TAB.get_cact_attrid_name(attr_index);
+            this.slot_count = slot_count;
             /* 建立 slot 地圖，用來記錄每個 slot 的項料 */
             slot_map = new TCACT_SLOT_INFO();
         }

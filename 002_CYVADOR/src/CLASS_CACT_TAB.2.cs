@@ -40,6 +40,7 @@ namespace CYVADOR
 		{
 			this.attr_index = attr_index;
 			attrid = class_CACT_TAB.get_cact_attrid_name(attr_index);
+			this.slot_count = slot_count;
 			slot_map = new TCACT_SLOT_INFO();
 		}
 
