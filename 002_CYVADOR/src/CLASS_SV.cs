@@ -76,11 +76,11 @@ namespace CYVADOR
 		{
 			if(disposed == false)
 			{
-				// The clock thread is waited for only when edit mode is 0 and no stop has been
-				// requested yet. The wait ends when the thread sets abort_flag to 2, so slots are
-				// not cleared while it may still write the clock value.
+				// The clock thread is waited for only when edit mode is 0, this instance started
+				// it and no stop has been requested yet. The wait ends when the thread sets
+				// abort_flag to 2, so slots are not cleared while it may still write the clock value.
 				if(EngAPI.get_edit_mode() == 0) {
-					if(abort_flag == 0) {
+					if(abort_flag == 0 && thread != null) {
 						stop_clock_thread();
 						while(abort_flag != 2)
 							Thread.Sleep(2);
@@ -1326,8 +1326,16 @@ namespace CYVADOR
 				hash_tab.hash_tab_delete(i, vid_list[i]);
 				v_info_tab[i] = null;
 			}
-			// Only id_count is reset. The arrays keep their length.
+			// id_count and the free chain are reset. The arrays keep their length.
 			id_count = 0;
+			for(int i=0; i<max_count-1; i++)  {
+				index_id_list[i] = i+1;
+			}
+			if(max_count > 0)
+				index_id_list[max_count-1] = -1;
+			top_ptr = 0;
+			bottom_ptr = max_count-1;
+			free_count = max_count;
 		}
 
 		public void delete(uint id)
