@@ -159,7 +159,11 @@ namespace CYVADOR
 
             if(info == null)
 			{
-				allocate_id(id);
+				if(allocate_id(id) == -1)
+				{
+					rls_mutex();
+					return -1;
+				}
 				info	= get_TFPP_INFO(id);
 			}
 			else
@@ -300,7 +304,7 @@ namespace CYVADOR
                     delete(fpp_info_tab[i].fppid);
 			}
 
-			this.fpp_info_tab = new TFPP_INFO[0];	
+			this.fpp_info_tab = new TFPP_INFO[max_count];	
 
 			this.id_count	= 0;
 			v_change = 1;
@@ -314,22 +318,22 @@ namespace CYVADOR
 		/// </summary>
 		public	void delete(string id)
 		{
+			get_mutex();
+
 			int    x  = get_x(id);
 
-            if(x == -1) return;
+            if(x == -1) { rls_mutex(); return; }
 
             TFPP_INFO fpp_info = get_TFPP_INFO(id);
 
-            if(fpp_info == null)
-                return;
-
-			get_mutex();
+            if(fpp_info == null) { rls_mutex(); return; }
 
 			fpp_info.clear();
 
 			fpp_info_tab[x]	= null;
 
 			hash_tab.hash_tab_delete(x, id);
+			if(free_count == 0) top_ptr = x;
 			index_id_list[bottom_ptr] = x;
 			index_id_list[x] = -1;
 			fppid_list[x] = null;

@@ -184,7 +184,11 @@ namespace CYVADOR
             {
                 // Monitor is reentrant, so allocate_id can take the same lock again from inside
                 // this locked section. The same applies to delete when delete_all_id calls it.
-                allocate_id(id);
+                if (allocate_id(id) == -1)
+                {
+                    rls_mutex();
+                    return -1;
+                }
                 dst_info = get_TFPP_INFO(id);
             }
             else
@@ -353,9 +357,9 @@ namespace CYVADOR
                 if (fpp_info_tab[i] == null) continue;  // free id
                 delete(fpp_info_tab[i].fppid);
             }
-            // The record table is replaced by an empty array here. Dispose calls this before
+            // The record table is replaced by a fresh array here. Dispose calls this before
             // terminating the hash table.
-            fpp_info_tab = new TFPP_INFO[0];
+            fpp_info_tab = new TFPP_INFO[max_count];
 
             id_count = 0;
 
@@ -371,13 +375,13 @@ namespace CYVADOR
             TFPP_INFO curr;
             int x;
 
+            get_mutex();
+
             x = get_x(id);
-            if (x == -1) return;
+            if (x == -1) { rls_mutex(); return; }
 
             curr = get_TFPP_INFO(id);
-            if (curr == null) return;
-
-            get_mutex();
+            if (curr == null) { rls_mutex(); return; }
 
             curr.clear();
 
@@ -388,6 +392,7 @@ namespace CYVADOR
             // order they were released. Example with max_count 3: with slot 0 taken (top_ptr 1,
             // bottom_ptr 2), deleting it sets index_id_list[2] to 0, index_id_list[0] to -1 and
             // bottom_ptr to 0, so the free order becomes 1, 2, 0.
+            if (free_count == 0) top_ptr = x;  // list was empty
             index_id_list[bottom_ptr] = x;     // linked with bottom
             index_id_list[x] = -1;             // self
 
@@ -716,7 +721,7 @@ namespace CYVADOR
 
             // The buffer from PtrToFormatData is needed only while add_para makes its copy, and it
             // is freed right after.
-            DSH_Malloc.FreeMemory(info.para);
+            info.clear();
 
             return result;
         }
