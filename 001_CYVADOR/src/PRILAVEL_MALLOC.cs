@@ -226,6 +226,10 @@ namespace CYVADOR
             if (c_flag)
             {
                 bool g_flag = false;
+                addr_x_list[slot].addr = IntPtr.Zero;
+                addr_x_list[slot].tag = 0;
+                addr_x_list[slot].busy = 0;
+                q_list.Enqueue(slot);
                 // The address is already recorded; the earlier tag is looked up by a linear scan
                 // for diagnosis.
                 OutLog("!!!-- MALLOC - addr = " + addr.ToString("X6") + " tag=" + x);
@@ -244,6 +248,9 @@ namespace CYVADOR
                 {
                     OutLog("!!!--  previous tag not found");
                 }
+                int k = (int)hash_addr_x[addr];
+                addr_x_list[k].tag = x;
+                addr_x_list[k].size = size;
             }
             else
             {

@@ -169,6 +169,10 @@ namespace CYVADOR
 				bool err = hash_addr_x.ContainsKey(addr);
 				if (err == true){
 					bool found = false;
+					addr_x_list[i].addr = IntPtr.Zero;
+					addr_x_list[i].tag = 0;
+					addr_x_list[i].busy = 0;
+					q_list.Enqueue(i);
 					OutLog("!!!-- MALLOC - addr = " + addr.ToString("X6")
 						+ " tag=" + x.ToString());
 					// Linear scan used only for the log message: it reports the tag of the first
@@ -184,6 +188,9 @@ namespace CYVADOR
 					if (found==false){
 						OutLog("!!!--  previous tag not found");
 					}
+					int k = (int)hash_addr_x[addr];
+					addr_x_list[k].tag = x;
+					addr_x_list[k].size = size;
 				}
 				else {
 					hash_addr_x.Add(addr, i);
