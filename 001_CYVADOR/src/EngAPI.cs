@@ -538,6 +538,7 @@ namespace CYVADOR
                 if (ret < 0)
                 {
                     err_msg = " !!! Failed in retoring backup file";
+                    activated = 1;  // let stop() release the started threads and objects
                     failed_start(err_msg);
                     return -1;
                 }
@@ -550,7 +551,7 @@ namespace CYVADOR
 
             ret = step_no;
 
-            // activated is set here only after every step has succeeded (a failed driver start sets
+            // activated is set here only after every step has succeeded (a failed driver start or restore sets
             // it briefly so failed_start can stop). Until then, stop() does nothing and a new start is allowed.
             activated = 1;  // set to busy
             OutLog("---------------------------------------------------------------");

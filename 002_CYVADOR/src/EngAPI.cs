@@ -296,6 +296,8 @@ namespace CYVADOR
                     if (result < 0)
                     {
                         err_msg = " !!! Failed in retoring backup file";
+                        activated = 1;
+                        failed_start();
                         return -1;
                     }
                 }
@@ -447,6 +449,12 @@ namespace CYVADOR
                 class_backup.stop_backup_thread();
                 /* どのすれっども終了するのを待つ */
                 wait_all_thread_out();
+            }
+            else
+            {
+                /* backup thread の停止*/
+                class_backup.stop_backup_thread();
+                while (class_backup.get_active_flag() != 0) Thread.Sleep(2);
             }
             /* dispose variables */
             Dispose_Variable();
@@ -601,7 +609,7 @@ namespace CYVADOR
 
         public static void set_rsp_sent_wait_time(uint t)
         {
-            rsp_sent_wait_time = 0;
+            rsp_sent_wait_time = t;
         }
 
         public static uint get_rsp_sent_wait_time()
