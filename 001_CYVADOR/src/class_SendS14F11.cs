@@ -105,6 +105,10 @@ namespace CYVADOR
         /// </summary>
         static int callback_S14F11(ref DSHMSG rsmsg, int end_status, System.IntPtr save_ptr)
         {
+            // A null save_ptr carries no stored callback, so there is nothing to read, notify or
+            // free.
+            if (save_ptr == System.IntPtr.Zero)
+                return 0;
             class_struct.TS14F11_save tsave = (class_struct.TS14F11_save)Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS14F11_save));
 
             TOBJ_S14_ERR_INFO seccode = new TOBJ_S14_ERR_INFO();

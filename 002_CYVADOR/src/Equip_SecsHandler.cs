@@ -150,8 +150,10 @@ namespace CYVADOR
         private static int callback_S14F11(ref DSHMSG rsmsg, int end_status, IntPtr save_ptr)
         {
             int ret;
-            // save_ptr is read without a null check, so every asynchronous send has to pass a
-            // block holding a TS14F11_save.
+            // A null save_ptr carries no stored callback, so there is nothing to read, notify or
+            // free.
+            if (save_ptr == IntPtr.Zero)
+                return 0; // 반드시 0을 사용
             class_struct.TS14F11_save msg = (class_struct.TS14F11_save)Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS14F11_save));
 
             TOBJ_S14_ERR_INFO except = new TOBJ_S14_ERR_INFO();
