@@ -264,6 +264,7 @@ namespace CYVADOR
             HSMS_LIB.setup_DSHMSG(ref smsg, s, f, 0, 4);
 
             // This second allocation replaces the buffer that setup_DSHMSG has just allocated.
+            free_DSHMSG(ref smsg);
             smsg.buffer = DSH_Malloc.AllocMem(4, 0x5b9d);
             HSMS.D_InitItemPut(ref smsg);
 
