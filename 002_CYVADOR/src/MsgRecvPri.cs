@@ -13,13 +13,19 @@ namespace CYVADOR
 
 		public static void put_req_queue(int mgrx)
 		{
-			recv_req_queue.Enqueue(mgrx);
+			lock(recv_req_queue.SyncRoot)
+			{
+				recv_req_queue.Enqueue(mgrx);
+			}
 		}
 
 		public static int get_req_queue()
 		{
-			if( !(recv_req_queue.Count > 0) ) return -1;
-			return (int)recv_req_queue.Dequeue();
+			lock(recv_req_queue.SyncRoot)
+			{
+				if( !(recv_req_queue.Count > 0) ) return -1;
+				return (int)recv_req_queue.Dequeue();
+			}
 		}
 
 		public static int any_recv_req_queue()
@@ -160,13 +166,19 @@ namespace CYVADOR
 		
 		public static void put_rsp_queue(int mgrx)
 		{
-			send_rsp_queue.Enqueue(mgrx);
+			lock(send_rsp_queue.SyncRoot)
+			{
+				send_rsp_queue.Enqueue(mgrx);
+			}
 		}
 
 		public static int get_rsp_queue()
 		{
-			if( !(send_rsp_queue.Count > 0) ) return -1;
-			return (int)send_rsp_queue.Dequeue();
+			lock(send_rsp_queue.SyncRoot)
+			{
+				if( !(send_rsp_queue.Count > 0) ) return -1;
+				return (int)send_rsp_queue.Dequeue();
+			}
 		}
 
 		public static int any_send_rsp_queue()
