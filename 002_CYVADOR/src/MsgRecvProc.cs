@@ -32,7 +32,10 @@ namespace CYVADOR
         {
             // Stores only the manager-table index, not the message. The message itself stays in
             // EngAPI.M_TMGR_S until the worker or the shutdown drain frees it.
-            proc_req_queue.Enqueue(mgrx);
+            lock (proc_req_queue.SyncRoot)
+            {
+                proc_req_queue.Enqueue(mgrx);
+            }
         }
 
         /// <summary>
@@ -42,10 +45,13 @@ namespace CYVADOR
         {
             // Returns -1 when the queue is empty. Callers treat -1 as "nothing to do", so a valid
             // index must never be -1.
-            if (proc_req_queue.Count > 0)
-                return (int)proc_req_queue.Dequeue();
-            else
-                return -1;
+            lock (proc_req_queue.SyncRoot)
+            {
+                if (proc_req_queue.Count > 0)
+                    return (int)proc_req_queue.Dequeue();
+                else
+                    return -1;
+            }
         }
 
         /// <summary>
