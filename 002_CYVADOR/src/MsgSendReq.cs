@@ -10,7 +10,7 @@ namespace CYVADOR
     /// </summary>
     public class MsgSendReq
     {
-        public static System.Collections.Queue send_req_queue = new System.Collections.Queue(128);
+        public static System.Collections.Queue send_req_queue = System.Collections.Queue.Synchronized(new System.Collections.Queue(128));
         private static int stop_flag = 0;
         private static int active_flag = 0;
         private const int BLOCK_LENGTH = 244;
@@ -22,8 +22,11 @@ namespace CYVADOR
 
         public static int get_req_queue()
         {
-            if (send_req_queue.Count <= 0) return -1;
-            return (int)send_req_queue.Dequeue();
+            lock (send_req_queue.SyncRoot)
+            {
+                if (send_req_queue.Count <= 0) return -1;
+                return (int)send_req_queue.Dequeue();
+            }
         }
 
         public static int any_send_req_queue()
@@ -55,15 +58,26 @@ namespace CYVADOR
             if (callback == null)
             {
                 info.block_mode = 1;
+                info.mr_event = new System.Threading.ManualResetEvent(false);
             }
             EngAPI.M_TMGR_S.put_mgr_tab(mgrx, info);
             put_req_queue(mgrx);
             if (info.block_mode == 1)
             {
-                info.mr_event = new System.Threading.ManualResetEvent(false);
                 // rmsg stream and function were cleared above, so a 0/0 pair after the wait means
                 // no reply arrived in time, and -11 is returned.
                 bool ok = info.mr_event.WaitOne(50000);
+                lock (info)
+                {
+                    if (!ok && !info.mr_event.WaitOne(0))
+                    {
+                        // No reply in time: the slot is handed to PollRspThread, which frees it
+                        // when the reply or failure arrives.
+                        info.block_mode = 0;
+                        info.mr_event.Dispose();
+                        return -11;
+                    }
+                }
                 info.mr_event.Dispose();
                 HSMS_LIB.free_DSHMSG(ref info.smsg);
                 if ((info.rmsg.stream == 0) && (info.rmsg.function == 0))
@@ -222,7 +236,14 @@ namespace CYVADOR
                                         class_Spool.init_spool_file(1, 1000, 10, 0);
                                         if ((class_Spool.CheckSpoolMsg(smsg.stream, smsg.function) == 1) && (val != 0))
                                         {
-                                            class_Spool.put_spool_msg_queue(mgrx);
+                                            int spool_mgrx = EngAPI.M_TMGR_S.get_free_tab_index();
+                                            if (spool_mgrx != -1)
+                                            {
+                                                TMSG_MGR_INFO spool_info = new TMSG_MGR_INFO();
+                                                HSMS_LIB.copy_DSHMSG(ref spool_info.smsg, smsg);
+                                                EngAPI.M_TMGR_S.put_mgr_tab(spool_mgrx, spool_info);
+                                                class_Spool.put_spool_msg_queue(spool_mgrx);
+                                            }
                                             recv_rsp(ref info.smsg, mgrx, -1, 1, (int)MGR_STAGE.HSMS_SEND_REQ);
                                         }
                                         else
@@ -312,7 +333,7 @@ namespace CYVADOR
             active_flag = 0;
         }
 
-        public static System.Collections.Queue recv_rsp_queue = new System.Collections.Queue(128);
+        public static System.Collections.Queue recv_rsp_queue = System.Collections.Queue.Synchronized(new System.Collections.Queue(128));
         private static int stop_rsp_flag = 0;
         private static int active_flag2 = 0;
 
@@ -323,8 +344,11 @@ namespace CYVADOR
 
         public static int get_rsp_queue()
         {
-            if (recv_rsp_queue.Count <= 0) return -1;
-            return (int)recv_rsp_queue.Dequeue();
+            lock (recv_rsp_queue.SyncRoot)
+            {
+                if (recv_rsp_queue.Count <= 0) return -1;
+                return (int)recv_rsp_queue.Dequeue();
+            }
         }
 
         public static int any_recv_rsp_queue()
@@ -388,23 +412,26 @@ namespace CYVADOR
                         }
                         // Callback mode: the callback is invoked, then both messages and the slot
                         // are freed, so the callback must not keep rmsg.
-                        if (info.block_mode == 0)
+                        lock (info)
                         {
-                            if (info.callback_rsp != null)
+                            if (info.block_mode == 0)
                             {
-                                info.callback_rsp(ref info.rmsg, info.end_status, info.upara);
+                                if (info.callback_rsp != null)
+                                {
+                                    info.callback_rsp(ref info.rmsg, info.end_status, info.upara);
+                                }
+                                HSMS_LIB.free_DSHMSG(ref info.rmsg);
+                                HSMS_LIB.free_DSHMSG(ref info.smsg);
+                                EngAPI.M_TMGR_S.free_tab(mgrx);
                             }
-                            HSMS_LIB.free_DSHMSG(ref info.rmsg);
-                            HSMS_LIB.free_DSHMSG(ref info.smsg);
-                            EngAPI.M_TMGR_S.free_tab(mgrx);
-                        }
-                        else
-                        {
-                            // Blocking mode: the status is written and the event signalled so
-                            // send_req can continue; send_req frees the slot.
-                            info.mr_event.Reset();
-                            class_data_lib.set_int32_to_ptr(info.status_ptr, info.end_status);
-                            info.mr_event.Set();
+                            else
+                            {
+                                // Blocking mode: the status is written and the event signalled so
+                                // send_req can continue; send_req frees the slot.
+                                info.mr_event.Reset();
+                                class_data_lib.set_int32_to_ptr(info.status_ptr, info.end_status);
+                                info.mr_event.Set();
+                            }
                         }
                     }
                     break;
