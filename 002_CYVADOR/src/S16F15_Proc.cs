@@ -66,11 +66,11 @@ namespace CYVADOR
                             {
                                 Array.Resize(ref prj_rsp.err_list.err_list, prj_rsp.err_count + 1);
                             }
-                            // Writes at index err_count. This relies on the store or the reply
-                            // type advancing err_count, because this loop never increments it.
+                            // Writes at index err_count, then advances err_count.
                             prj_rsp.err_list.err_list[prj_rsp.err_count] = new TERR_INFO();
                             prj_rsp.err_list.err_list[prj_rsp.err_count].errcode = errcode;
                             prj_rsp.err_list.err_list[prj_rsp.err_count].errtext = prjid;
+                            prj_rsp.err_count++;
                             // A single failed store marks the whole reply as not acknowledged,
                             // while other jobs stay stored.
                             ack = false;

@@ -548,6 +548,7 @@ namespace CYVADOR {
         public TERR_INFO_LIST err_list;  //エラー情報リスト
 
         public TMPRJ_ERR_INFO() {
+            err_list = new TERR_INFO_LIST();
         }
 
         public TMPRJ_ERR_INFO(bool ack) {

@@ -60,6 +60,7 @@ namespace PrinoRix
 							err_prj_info.err_list.err_list[err_prj_info.err_count]	= new TERR_INFO();
 							err_prj_info.err_list.err_list[err_prj_info.err_count].errcode	= PRJ_ERR.PJ_DupID;
 							err_prj_info.err_list.err_list[err_prj_info.err_count].errtext	= prjid;
+							err_prj_info.err_count++;
 							acka	= false;
 						} else {
 							err_prj_info.prj_list[err_prj_info.prj_count++] = prjid;

@@ -63,6 +63,7 @@ Friend Class s16f15_proc
                     ' The error text carries the id of the rejected job, so the host can tell
                     ' which entry failed.
                     terr_info.err_list.err_list(terr_info.err_count).errtext = prjid
+                    terr_info.err_count += 1
                     ' One failed job makes the whole reply negative, but the loop continues and
                     ' the remaining jobs are still stored.
                     acka = False
