@@ -22,11 +22,12 @@ namespace CYVADOR
             err = class_S16F17.DecodeS16F17(ref smsg, ref prj_list);
             if (err < 0)
             {
-                // A decode failure sets acka to true, while success leaves it at its default.
-                prj_rsp.acka = true;
+                // A decode failure sets acka to false, while success sets it to true.
+                prj_rsp.acka = false;
             }
             else
             {
+                prj_rsp.acka = true;
                 
                 // Deletes every listed job; the result of each delete is ignored and no per-job
                 // error is reported.
