@@ -11,8 +11,8 @@ namespace CYVADOR
         // ----------------------------------------------------------------------------
         public static int S16F5_r_proc(ref DSHMSG smsg, int trid)
         {
-            // ack starts false and is never set true, so every reply has acka false.
-            bool ack = false;
+            // ack starts true and is set false when the command is rejected.
+            bool ack = true;
             DSHMSG smsg1 = default(DSHMSG);
             TPRJ_CMD_INFO info = new TPRJ_CMD_INFO();
             TPRJ_ERR_INFO err_info = new TPRJ_ERR_INFO();
@@ -33,8 +33,8 @@ namespace CYVADOR
             else
             {
                 prejob = EngAPI.M_PRJ.get_TPRJ_INFO(info.prjid);
-                // A job that is found is reported as an error with code 1.
-                if (prejob != null)
+                // A job that is not found is reported as an error with code 1.
+                if (prejob == null)
                 {
                     ack = false;
                     errcode = 1;
