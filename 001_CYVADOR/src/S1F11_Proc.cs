@@ -19,8 +19,8 @@ namespace CYVADOR
             if (rtn < 0)
             {
                 // If the decode or encode fails, an empty list reply is sent in its place; the
-                // stream and function written into the header are 1 and 4.
-                HSMS_LIB.setup_DSHMSG(ref rsp_msg, 1, 4, 0, 16);
+                // stream and function written into the header are 1 and 12.
+                HSMS_LIB.setup_DSHMSG(ref rsp_msg, 1, 12, 0, 16);
                 rtn = HSMS.D_PutITEM_L(ref rsp_msg, 0);
             }
             rtn = EngAPI.SendResponse(ref rsp_msg, (uint)trid);

@@ -23,8 +23,8 @@ namespace CYVADOR
             if (err < 0)
             {
                 // When decode or encode fails, an empty-list reply is built with stream 1,
-                // function 4 instead.
-                HSMS_LIB.setup_DSHMSG(ref smsg1, 1, 4, 0, 16);
+                // function 12 instead.
+                HSMS_LIB.setup_DSHMSG(ref smsg1, 1, 12, 0, 16);
                 err = HSMS.D_PutITEM_L(ref smsg1, 0);
             }
 
