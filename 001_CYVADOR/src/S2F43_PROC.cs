@@ -26,9 +26,10 @@ namespace CYVADOR
             TSPOOL_INFO spool = new TSPOOL_INFO();
             TSPOOL_ERR_INFO spool_err = new TSPOOL_ERR_INFO();
 
-            // A failed decode skips the table update, so rsack stays 0 and the reply carries an
-            // empty error list.
+            // A failed decode skips the table update; rsack is 1 and the reply carries an empty
+            // error list.
             ret = class_S2F43.DecodeS2F43(ref smsg, ref spool);
+            if (ret != 0) spool_err.rsack = 1;
             if (ret == 0)
             {
                 // The table is cleared before any entry is checked, so a rejected pair leaves only

@@ -17,6 +17,7 @@ namespace CYVADOR
             TSPOOL_ERR_INFO ERlist = new TSPOOL_ERR_INFO();
 
             ret = class_S2F43.DecodeS2F43 ( ref smsg, ref reqlist ) ;
+            if ( ret != 0 ) ERlist.rsack = 1;
 
             if ( ret == 0 )
             {
@@ -47,9 +48,9 @@ namespace CYVADOR
                         }
                     }
                     // An error leaves the inner loop first; this check then ends the outer loop.
-                    if ( j != 0 ) break;
-
                     ERlist.rsack = j;
+
+                    if ( j != 0 ) break;
                 }
             }
 
