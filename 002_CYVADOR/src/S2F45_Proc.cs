@@ -65,6 +65,7 @@ namespace CYVADOR
             // After a decode failure chvid is still uint.MaxValue and ch stays 1.
             if ( j != 0 )
             {
+                errlist.vlaack = j;
                 errlist.err_count = 1;
                 errlist.limit_list = new TLIMIT_ERR_INFO[1];
                 errlist.limit_list[0].vid = chvid;
