@@ -12,7 +12,7 @@ namespace CYVADOR
             list.count = EngAPI.M_PP.get_id_list(list.ppid_list, max);
             if (list.count < 0) list.count = 0;
 
-            class_S7F19.EncodeS7F20(ref rmsg, list);
+            if (class_S7F19.EncodeS7F20(ref rmsg, list) < 0) return -1;
             int rv = EngAPI.SendResponse(ref rmsg, (uint)trid);
             return rv;
         }

@@ -19,7 +19,7 @@ namespace CYVADOR
             // A negative result from get_id_list is sent as an empty list instead of an error.
             if (list.count < 0) list.count = 0;
 
-            class_S7F19.EncodeS7F20(ref ret_smsg, list);
+            if (class_S7F19.EncodeS7F20(ref ret_smsg, list) < 0) return -1;
             int ret = EngAPI.SendResponse(ref ret_smsg, (uint)trid);
 
             return ret;
