@@ -95,9 +95,8 @@ namespace CYVADOR
                         info.ccode_list[i].ccode_fmt = smsg.next;
 
                         ret = HSMS.D_GetItem(ref smsg, smsg.next, temp_ptr, BUFF_SIZE);
-                        // A zero-length item also ends the loop, yet only a negative ret marks the
-                        // message as failed.
-                        if (ret <= 0) break;
+                        // A zero-length item also ends the loop and marks the message as failed.
+                        if (ret <= 0) { ret = -1; break; }
 
                         info.ccode_list[i].ccode_size = ret;
 
@@ -123,9 +122,9 @@ namespace CYVADOR
                                 info.ccode_list[i].para_list[j].para_fmt = smsg.next;
 
                                 ret = HSMS.D_GetItem(ref smsg, smsg.next, temp_ptr, BUFF_SIZE);
-                                // An empty parameter exits only the parameter loop; the outer
-                                // check tests ret < 0 alone.
-                                if (ret <= 0) break;
+                                // An empty parameter is a valid item; only a failed read ends
+                                // the loop, and the outer check then ends the command-code loop too.
+                                if (ret < 0) break;
 
                                 info.ccode_list[i].para_list[j].para_size = ret;
 
