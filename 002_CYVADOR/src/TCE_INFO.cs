@@ -106,7 +106,7 @@ namespace CYVADOR
 
 
         /// <summary>
-        /// Grows only rpid_list; rpname_list keeps its old length and is not filled here.
+        /// Grows both lists; the new rpname_list entry is not filled here.
         /// </summary>
         public int add_rp_link(UInt32 rpid)
         {
@@ -115,6 +115,7 @@ namespace CYVADOR
                 return -1;
 
             Array.Resize(ref rpid_list, rp_count + 1);
+            Array.Resize(ref rpname_list, rp_count + 1);
             rpid_list[rp_count] = rpid;
             rp_count++;
 
