@@ -46,7 +46,7 @@ namespace CYVADOR
 
         public void clear()
         {
-            if (value == IntPtr.Zero) return;
+            if (link_case == CASE_1 && value == IntPtr.Zero) return;
 
             switch (link_case)
             {
@@ -168,6 +168,7 @@ namespace CYVADOR
 
             Array.Resize(ref linkx_list, linkx_count + 1);
 
+            linkx_list[linkx_count] = new TOBJ_PARA();
             linkx_list[linkx_count].name = para.name;
             linkx_list[linkx_count].val_data = new TDATA_ITEM();
 
@@ -195,11 +196,12 @@ namespace CYVADOR
 
                 case CASE_2:
                     dst_info.size = src_info.size;
+                    dst_info.link_size = src_info.link_size;
                     dst_info.link_list = new TDATA_ITEM[0];
 
-                    for (int i = 0; i < src_info.link_size; i++)
+                    for (int i = 0; i < src_info.link_count; i++)
                     {
-                        ret = dst_info.add_link_data(src_info.link_list[i].format, src_info.link_list[i].size, src_info.value);
+                        ret = dst_info.add_link_data(src_info.link_list[i].format, src_info.link_list[i].size, src_info.link_list[i].value);
 
                         if (ret < 0)
                             break;
@@ -209,6 +211,7 @@ namespace CYVADOR
 
                 case CASE_3:
                     dst_info.size = src_info.size;
+                    dst_info.linkx_size = src_info.linkx_size;
                     dst_info.linkx_list = new TOBJ_PARA[0];
 
                     for (int i = 0; i < src_info.linkx_count; i++)
