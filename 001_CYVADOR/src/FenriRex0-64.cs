@@ -1553,13 +1553,13 @@ using System.Windows.Forms;
 			}
 
 			/// <summary>
-			/// Frees each entry's buffers but leaves count and the array unchanged, so later adds
-			/// append after the cleared entries.
+			/// Frees each entry's buffers and resets count, so later adds start from the front.
 			/// </summary>
 			public void clear() {
                 for (int i = 0; i < count; i++) {
                     name_list[i].clear();
                 }
+				count = 0;
 			}
 
 			/// <summary>

@@ -444,6 +444,7 @@ namespace CYVADOR
             {
                 name_list[i].clear();
             }
+            count = 0;
         }
 
         // add new, return list count, fail < 0
