@@ -287,6 +287,7 @@ namespace CYVADOR
             this.ce_name_list = null;
             if (src_info.ce_count > 0)
             {
+                this.ce_count = src_info.ce_count;
                 this.ceid_list = new UInt32[src_info.ce_count];
                 this.ce_name_list = new string[src_info.ce_count];
                 for (int ii = 0; ii < src_info.ce_count; ii++)
@@ -964,6 +965,7 @@ namespace CYVADOR
             dst_info.ce_name_list = null;
             if (src_info.ce_count > 0)
             {
+                dst_info.ce_count = src_info.ce_count;
                 dst_info.ceid_list = new UInt32[src_info.ce_count];
                 dst_info.ce_name_list = new string[src_info.ce_count];
                 for (int ii = 0; ii < src_info.ce_count; ii++)
