@@ -573,7 +573,8 @@ namespace CYVADOR
             ret = class_S6F1.EncodeS6F1(ref mi, trmon_tab.tr_mon_tab[x]);
             class_SendS6F1_EXT bh = new class_SendS6F1_EXT();
 
-            bh.SendS6F1(ref mi, cback, 601);
+            if (ret == 0)
+                bh.SendS6F1(ref mi, cback, 601);
             HSMS_LIB.free_DSHMSG(ref mi);
             return ret;
         }

@@ -13,7 +13,7 @@ namespace CYVADOR
 		/// Holds table indexes to register; values at or above 32768 (bit 0x8000 set) mean removal
 		/// of index &amp; 0x7fff.
 		/// </summary>
-		public static Queue trace_queue = new Queue(128);
+		public static Queue trace_queue = Queue.Synchronized(new Queue(128));
 		
 		static TMTRMON_INFO	a_trmon_tab;
 		static int max_mon_tab;
@@ -507,8 +507,8 @@ namespace CYVADOR
 
 			// Splits samples into report groups, e.g. totsmp 10 with repgsz 4 gives 3 groups, the
 			// last holding 2. A repgsz of 0 would throw here.
-			minfo.total_r_count = tinfo.totsmp / tinfo.repgsz;
-			minfo.last_r_count = tinfo.totsmp % tinfo.repgsz;
+			minfo.total_r_count = minfo.totsmp / tinfo.repgsz;
+			minfo.last_r_count = minfo.totsmp % tinfo.repgsz;
 			
 			if(minfo.last_r_count == 0)
 			{
@@ -579,7 +579,8 @@ namespace CYVADOR
 			class_SendS6F1_EXT aSC = new class_SendS6F1_EXT();
 			// The reply is handled by cback with tag 601. cback is kept in a static field so the
 			// delegate stays referenced.
-			aSC.SendS6F1(ref smsg, cback, 601);
+			if(ret == 0)
+				aSC.SendS6F1(ref smsg, cback, 601);
 
 
 
