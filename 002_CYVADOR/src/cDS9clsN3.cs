@@ -179,7 +179,7 @@ namespace CYVADOR {
             ppid = null;
 
             // Relies on err_list holding at least err_count non-null entries, which set and copy
-            // ensure unless a copy stopped early.
+            // ensure.
             if(err_count > 0)
             {
                 for(int i=0; i<err_count; i++)
@@ -207,12 +207,12 @@ namespace CYVADOR {
                 for(int i=0; i<e_count; i++)
                 {
                     err_list[i] = new TPP_PVS_INFO();
-                    // A null source entry makes copy return -1 and stops the loop, leaving
-                    // err_count at e_count while only the entries before it hold source data.
-                    // Example: e_count 3 with e_list[1] null gives one copied entry, one empty
-                    // entry and one null slot.
+                    // A null source entry makes copy return -1 and stops the loop, setting
+                    // err_count to the number of entries copied before it.
+                    // Example: e_count 3 with e_list[1] null gives err_count 1.
                     ret = TPP_PVS_INFO.copy(ref err_list[i], e_list[i]);
                     if(ret < 0) {
+                        err_count = i;
                         break;
                     }
                 }
