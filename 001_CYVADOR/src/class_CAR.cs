@@ -123,12 +123,13 @@ namespace CYVADOR
         /// </summary>
         public int allocate_id(string id)
         {
+            get_mutex();
             if (free_count == 0)
             {
+                rls_mutex();
                 return -1; // memory full
 
             }
-            get_mutex();
 
             int x = 0;
             int i;

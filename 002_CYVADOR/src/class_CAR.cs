@@ -101,9 +101,12 @@ namespace CYVADOR
         /// </summary>
         public int allocate_id(string id)
         {
-            if (free_count == 0)
-                return -1;
             get_mutex();
+            if (free_count == 0)
+            {
+                rls_mutex();
+                return -1;
+            }
             int dd = 0;
             int result;
             if (hash_tab.get_id_x(id, ref dd) == false)
@@ -139,22 +142,30 @@ namespace CYVADOR
         {
             int result = 0;
             get_mutex();
-            // Writes the key into the caller's object, so the copied entry carries the id it is
-            // stored under.
-            src_info.carid = id;
-            TCAR_INFO info = get_TCAR_INFO(id);
-            if (info == null)
+            try
             {
-                allocate_id(id);
-                info = get_TCAR_INFO(id);
+                // Writes the key into the caller's object, so the copied entry carries the id it is
+                // stored under.
+                src_info.carid = id;
+                TCAR_INFO info = get_TCAR_INFO(id);
+                if (info == null)
+                {
+                    allocate_id(id);
+                    info = get_TCAR_INFO(id);
+                    if (info == null)
+                        return -1;
+                }
+                else
+                {
+                    info.clear();
+                }
+                result = TCAR_INFO.copy(ref info, src_info);
+                v_change = 1;
             }
-            else
+            finally
             {
-                info.clear();
+                rls_mutex();
             }
-            result = TCAR_INFO.copy(ref info, src_info);
-            v_change = 1;
-            rls_mutex();
             return result;
         }
 
@@ -521,7 +532,7 @@ namespace CYVADOR
                     continue;
                 delete(car_info_tab[i].carid);
             }
-            car_info_tab = new TCAR_INFO[0];
+            car_info_tab = new TCAR_INFO[max_count];
             id_count = 0;
             v_change = 1;
             rls_mutex();
@@ -544,7 +555,10 @@ namespace CYVADOR
             info.clear();
             car_info_tab[x] = null;
             hash_tab.hash_tab_delete(x, id);
-            index_id_list[bottom_ptr] = x;
+            if (top_ptr == -1)
+                top_ptr = x;
+            else
+                index_id_list[bottom_ptr] = x;
             index_id_list[x] = -1;
             carid_list[x] = null;
             bottom_ptr = x;
