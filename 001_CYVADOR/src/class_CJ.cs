@@ -229,9 +229,9 @@ namespace CYVADOR
             int ret = (-1);
             int idx = 0;
 
-            if (free_count == 0) return (-1);
-
             get_mutex();
+
+            if (free_count == 0) { rls_mutex(); return (-1); }
 
             // A duplicate id is not an error: the existing slot index is returned and nothing is
             // allocated.

@@ -93,8 +93,8 @@ namespace CYVADOR {
 		/*------------------------*/
 		public int allocate_id(string id) {
 			int x = 0;
-			if (free_count == 0) return -1;
 			get_mutex();
+			if (free_count == 0) { rls_mutex(); return -1; }
 			if (!hash_tab.get_id_x(id, ref x)) {
 				x = top_ptr;
 				if (hash_tab.put_x_id(x, id)) {
@@ -127,7 +127,7 @@ namespace CYVADOR {
 				// survive the copy.
 				info.clear();
 			}
-			ret = TCJ_INFO.copy(ref info, src_info);
+			ret = (info == null) ? -1 : TCJ_INFO.copy(ref info, src_info);
 			v_change = 1;
 			rls_mutex();
 			return ret;
@@ -157,7 +157,8 @@ namespace CYVADOR {
 			hash_tab.hash_tab_delete(x, id);
 			// Tail append. Example: with free list 2 -> 3 (bottom 3), deleting slot 0 sets
 			// index_id_list[3] = 0 and index_id_list[0] = -1, giving 2 -> 3 -> 0 with bottom 0.
-			index_id_list[bottom_ptr] = x;
+			if (top_ptr == -1) top_ptr = x;
+			else index_id_list[bottom_ptr] = x;
 			index_id_list[x] = -1;
 			cjid_list[x] = null;
 			bottom_ptr = x;
@@ -220,7 +221,8 @@ namespace CYVADOR {
 				int i = search_attr_pos(info, x);
 				if (list == null) list = new TMTRL_OUT_STAT_LIST();
 				else list.clear();
-				TMTRL_OUT_STAT_LIST.copy(ref list, info.attr_list[i].mtrl_out_state_list);
+				if (i < 0) ret = -1;
+				else TMTRL_OUT_STAT_LIST.copy(ref list, info.attr_list[i].mtrl_out_state_list);
 			}
 			rls_mutex();
 			return ret;
@@ -452,7 +454,8 @@ namespace CYVADOR {
 				int i = search_attr_pos(info, x);
 				if (list == null) list = new TMTRL_OUT_SPEC_LIST();
 				else list.clear();
-				TMTRL_OUT_SPEC_LIST.copy(ref list, info.attr_list[i].mtrl_out_spec_list);
+				if (i < 0) ret = -1;
+				else TMTRL_OUT_SPEC_LIST.copy(ref list, info.attr_list[i].mtrl_out_spec_list);
 			}
 			rls_mutex();
 			return ret;
@@ -506,7 +509,8 @@ namespace CYVADOR {
 				int i = search_attr_pos(info, x);
 				if (list == null) list = new TPAUSE_EVENT();
 				else list.clear();
-				TPAUSE_EVENT.copy(ref list, info.attr_list[i].pause_event_list);
+				if (i < 0) ret = -1;
+				else TPAUSE_EVENT.copy(ref list, info.attr_list[i].pause_event_list);
 			}
 			rls_mutex();
 			return ret;
@@ -560,7 +564,8 @@ namespace CYVADOR {
 				int i = search_attr_pos(info, x);
 				if (list == null) list = new TCTRL_SPEC_LIST();
 				else list.clear();
-				TCTRL_SPEC_LIST.copy(ref list, info.attr_list[i].ctrl_spec_list);
+				if (i < 0) ret = -1;
+				else TCTRL_SPEC_LIST.copy(ref list, info.attr_list[i].ctrl_spec_list);
 			}
 			rls_mutex();
 			return ret;
@@ -614,7 +619,8 @@ namespace CYVADOR {
 				int i = search_attr_pos(info, x);
 				if (list == null) list = new TPRJ_STATE_LIST();
 				else list.clear();
-				TPRJ_STATE_LIST.copy(ref list, info.attr_list[i].prj_state_list);
+				if (i < 0) ret = -1;
+				else TPRJ_STATE_LIST.copy(ref list, info.attr_list[i].prj_state_list);
 			}
 			rls_mutex();
 			return ret;
@@ -653,7 +659,7 @@ namespace CYVADOR {
 				if (cj_info_tab[i] == null) continue;
 				delete(cj_info_tab[i].cjid);
 			}
-			cj_info_tab = new TCJ_INFO[0];
+			cj_info_tab = new TCJ_INFO[max_count];
 			id_count = 0;
 			v_change = 1;
 			rls_mutex();
