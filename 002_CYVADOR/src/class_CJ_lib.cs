@@ -43,7 +43,7 @@ namespace CYVADOR
                 //state
                 ret = HSMS.D_GetItem(ref smsg, FORMAT_TYPE.U4, ref info.index, 1);
                 // Results are OR-ed, so any negative result makes ret negative; the check below
-                // also stops on zero.
+                // stops on that.
                 ret |= HSMS.D_GetItem(ref smsg, FORMAT_TYPE.U4, ref info.state, 1);
 
                 ret |= HSMS.D_GetItem(ref smsg, FORMAT_TYPE.U4, ref info.objspec_flag, 1);
@@ -53,7 +53,7 @@ namespace CYVADOR
                 ret |= HSMS.D_GetITEM_A(ref smsg, ref info.objtype);
                 ret |= HSMS.D_GetITEM_A(ref smsg, ref info.cjid);
 
-                if (ret <= 0)
+                if (ret < 0)
                     break;
 
                 // Remaining attributes are decoded only after all fixed fields are read.
