@@ -54,7 +54,8 @@ namespace CYVADOR
 
     ~class_DV()
     {
-      Dispose    ();
+      // hash_tab is shared by every class_DV, so the finalizer leaves it alone; each TV_INFO
+      // frees its own memory in its finalizer.
     }
 
     public void Dispose()
@@ -202,12 +203,14 @@ namespace CYVADOR
         id_count++;
 
         v_info_tab[x] = new TV_INFO(id);
+        TV_INFO.copy(ref v_info_tab[x], src_info);
+        v_info_tab[x].vid = id;
         vid_list[x] = id;
 
         // for acceleration.
         class_V.put_v_categ(id, (int)class_V.V_CATEG.VAR);
-	// The name is read from src_info, so src_info must not be null; no other field of it is read
-	// here. Registering the name is what lets get_id_by_name find this id later.
+	// The fields and name are read from src_info, so src_info must not be null. Registering the
+	// name is what lets get_id_by_name find this id later.
 	hash_tab.put_x_name (x, src_info.name);
       }
       else
@@ -1409,6 +1412,17 @@ namespace CYVADOR
       }
 
       id_count = 0;
+
+      // rebuild free link.
+      for (i = 0; i < max_count - 1; i++)
+      {
+        index_id_list[i] = i + 1;
+      }
+      index_id_list[max_count - 1] = -1;
+
+      top_ptr = 0;
+      bottom_ptr = max_count - 1;
+      free_count = max_count;
 
       return;
     }
