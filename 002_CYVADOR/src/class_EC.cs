@@ -163,6 +163,11 @@ namespace CYVADOR
 			// -1 means no free slot is left; this check runs before the mutex is taken.
 			if (this.free_count == 0) return -1;
 			class_V.get_mutex();
+			if (this.free_count == 0)
+			{
+				class_V.rls_mutex();
+				return -1;
+			}
 			index = this.top_ptr;
 
 			// The hash entry is tried first so that, if put_x_id refuses it, the free chain and
@@ -199,6 +204,11 @@ namespace CYVADOR
 
 			if (this.free_count == 0) return -1;
 			class_V.get_mutex();
+			if (this.free_count == 0)
+			{
+				class_V.rls_mutex();
+				return -1;
+			}
 			index = this.top_ptr;
 
 			if (hash_tab.put_x_id(index, id) == true)
