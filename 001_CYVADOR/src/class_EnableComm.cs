@@ -221,8 +221,8 @@ namespace CYVADOR
 		}
 
 		/// <summary>
-		/// callback must not be null. With no enable run active, the state is set to 0 and the
-		/// callback runs on the caller's thread.
+		/// callback must not be null. An enable run still active is cancelled first; then the state
+		/// is set to 0 and the callback runs on the caller's thread.
 		/// </summary>
 		public static void Disable(class_CALLBACK.CallbackDefault callback, uint upara)
 		{
@@ -232,18 +232,14 @@ namespace CYVADOR
 			if (enable_busy == 1)
 			{
 				CancelEnable();
-				start_disable_thread();
 			}
-			else
-			{
-				EngAPI.set_engine_comm_state(0);
-				callback_y(0, upara_y);
-			}
+			EngAPI.set_engine_comm_state(0);
+			callback_y(0, upara_y);
 		}
 
 		/// <summary>
-		/// callback must not be null. With no enable run active, the state is set to 0 and the
-		/// callback runs on the caller's thread.
+		/// callback must not be null. An enable run still active is cancelled first; then the state
+		/// is set to 0 and the callback runs on the caller's thread.
 		/// </summary>
 		public static void DisableCommunication(class_CALLBACK.callback_disable callback, uint upara)
 		{
@@ -253,13 +249,9 @@ namespace CYVADOR
 			if (enable_busy == 1)
 			{
 				CancelEnable();
-				start_disable_thread();
 			}
-			else
-			{
-				EngAPI.set_engine_comm_state(0);
-				dshcallback_y(0, upara_y);
-			}
+			EngAPI.set_engine_comm_state(0);
+			dshcallback_y(0, upara_y);
 		}
 
 		/// <summary>

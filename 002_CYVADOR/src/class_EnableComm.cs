@@ -146,12 +146,13 @@ namespace CYVADOR
                     System.Threading.Thread.Sleep(10);
                 }
             }
+            if (stop_flag != 0) cmd_ret = -1;
             enable_busy = 0;
             stop_flag = 0;
 
-            // Only the dshcallback_x style is notified here; the Enable style is notified from
-            // callback_enable.
-            if (dshcallback_x != null)
+            // Only the dshcallback_x style is notified here, and only on failure; success and the
+            // Enable style are notified from callback_enable.
+            if (callback_style_x == 1 && cmd_ret != 0 && dshcallback_x != null)
             {
                 dshcallback_x(cmd_ret, upara_x);
             }
@@ -186,7 +187,7 @@ namespace CYVADOR
                 if (enable_busy == 0)
                 {
                     /*--- comm is disabled. wait callback ---*/
-                    callback_x(-1, upara_x);
+                    if (callback_style_x == 0) callback_x(-1, upara_x);
                     return 0;
                 }
                 // Only a decoded ack of 0 moves the engine to comm state 5 and reports success.
@@ -238,20 +239,15 @@ namespace CYVADOR
             upara_y = upara;
             callback_style_y = 0;
 
-            // If an enable is still running, it is cancelled first, and the disable is finished on
-            // its own thread.
+            // If an enable is still running, it is cancelled first; the disable is then finished
+            // on the caller's thread.
             if (enable_busy == 1)
             {
                 CancelEnable();
-                start_disable_thread();
             }
-            else
-            {
-                /*--- set disable ---*/
-                EngAPI.set_engine_comm_state(0);
-                callback_y(0, upara_y);
-
-            }
+            /*--- set disable ---*/
+            EngAPI.set_engine_comm_state(0);
+            callback_y(0, upara_y);
 
         }
 
@@ -264,15 +260,10 @@ namespace CYVADOR
             if (enable_busy == 1)
             {
                 CancelEnable();
-                start_disable_thread();
             }
-            else
-            {
-                /*--- set disable ---*/
-                EngAPI.set_engine_comm_state(0);
-                dshcallback_y(0, upara_y);
-
-            }
+            /*--- set disable ---*/
+            EngAPI.set_engine_comm_state(0);
+            dshcallback_y(0, upara_y);
 
         }
 
