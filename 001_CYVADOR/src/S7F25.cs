@@ -80,7 +80,7 @@ namespace CYVADOR
                                         {
                                             ret = HSMS.D_PutItem(ref smsg, info.ccode_list[n].para_list[m].para_fmt,
                                                 info.ccode_list[n].para_list[m].para, info.ccode_list[n].para_list[m].para_size);    //PARA
-                                            if (ret <= 0) break;
+                                            if (ret < 0) break;
                                         }
                                         if (ret < 0) break;
                                     }

@@ -830,7 +830,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 								info.ccode_list[idx].para_list[jdx].para_fmt,
 								info.ccode_list[idx].para_list[jdx].para,
 								info.ccode_list[idx].para_list[jdx].para_size);
-							if(rtn_val <= 0) 
+							if(rtn_val < 0) 
 								break;
 						}
 
@@ -914,7 +914,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 							info.ccode_list[idx].para_count = jdx+1;
 							info.ccode_list[idx].para_list[jdx].para_fmt = smsg.next;
 							rtn_val = HSMS.D_GetItem(ref smsg, smsg.next, buff, BUFF_SIZE);
-							if(rtn_val <= 0)	
+							if(rtn_val < 0)	
 								break;
 
 							info.ccode_list[idx].para_list[jdx].para_size = rtn_val;

@@ -124,7 +124,7 @@ namespace CYVADOR
                                     for (int j = 0; j < info.ccode_list[i].para_count; j++)
                                     {
                                         rv = HSMS.D_PutItem(ref smsg, info.ccode_list[i].para_list[j].para_fmt, info.ccode_list[i].para_list[j].para, info.ccode_list[i].para_list[j].para_size);
-                                        if (rv <= 0) break;
+                                        if (rv < 0) break;
                                     }
                                     if (rv < 0) break;
                                 }

@@ -74,7 +74,7 @@ namespace CYVADOR
                                 info.ccode_list[i].para_list[j].para,
                                 info.ccode_list[i].para_list[j].para_size);
 
-                            if (ret <= 0)
+                            if (ret < 0)
                                 break;
                         }
                         if (ret < 0)
@@ -170,7 +170,7 @@ namespace CYVADOR
                             info.ccode_list[i].para_list[j].para_fmt = smsg.next;
 
                             ret = HSMS.D_GetItem(ref smsg, smsg.next, p_para, BUFF_SIZE);
-                            if (ret <= 0)
+                            if (ret < 0)
                                 break;
 
                             info.ccode_list[i].para_list[j].para_size = ret;

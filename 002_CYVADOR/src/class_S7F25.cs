@@ -97,7 +97,7 @@ namespace CYVADOR
                             for (j = 0; j < info.ccode_list[i].para_count; j++)
                             {
                                 ret = HSMS.D_PutItem(ref smsg, info.ccode_list[i].para_list[j].para_fmt, info.ccode_list[i].para_list[j].para, info.ccode_list[i].para_list[j].para_size);
-                                if (ret <= 0)
+                                if (ret < 0)
                                 {
                                     break;
                                 }
