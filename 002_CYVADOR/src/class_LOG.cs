@@ -95,11 +95,11 @@ namespace CYVADOR
 			// Runs once; break is used to leave as soon as the first field differs.
 			do
 			{
-				if( year != prev_year )
+				if( dt.Year != prev_year )
 					break;
-				if( month != prev_month )
+				if( dt.Month != prev_month )
 					break;
-				if( day != prev_day )
+				if( dt.Day != prev_day )
 					break;
 				ret = 0;
 				break;
@@ -115,6 +115,7 @@ namespace CYVADOR
                 refresh_date();
                 // Called after refresh_date, so the purge compares the new date against prev_*.
                 purge_old_file(1);
+                prev_year = year; prev_month = month; prev_day = day;
 			}
 			return ret;
 		}
@@ -123,6 +124,7 @@ namespace CYVADOR
 		{
 			close_file();
 			make_log_file_name(ext);
+			line_count = 0;
             // A new file is created or overwritten here, while the first file at thread start is
             // opened for append.
             strmW = new StreamWriter(log_file); 
@@ -148,7 +150,7 @@ namespace CYVADOR
         {
             
             active_flag = 1;
-            // Dequeues without syncObject, while put_log enqueues under it.
+            // Dequeues under syncObject, as put_log enqueues under it.
             string pth = Directory.GetCurrentDirectory();
             if (!Directory.Exists(f_dir))
             {
@@ -169,8 +171,11 @@ namespace CYVADOR
 
                 while (stop_flag == 0)
                 {
-                    if (log_queue.Count == 0) break;
-                    buff = (string)log_queue.Dequeue();
+                    lock (syncObject)
+                    {
+                        if (log_queue.Count == 0) break;
+                        buff = (string)log_queue.Dequeue();
+                    }
                     // 다른날인지를 체크.. 같은 날 이라도 파일의 길이를
                     // 체크해서 16000 라인이상이면
                     // 서브파일을 생성한다.
@@ -192,6 +197,7 @@ namespace CYVADOR
                     // Flushes after every line so that the file stays current if the process ends.
                     strmW.WriteLine(buff);
                     strmW.Flush();
+                    line_count++;
                 }
                 System.Threading.Thread.Sleep(5);
             }
@@ -226,7 +232,7 @@ namespace CYVADOR
                     make_prev_m_file(ref fmat, i);
                     for (x = 1; x < 32; x++)
                     {
-                        buff = fmat + "-" + x.ToString("D2");
+                        buff = fmat + "-" + x.ToString("D2") + ".log";
                         remove_file(buff);
                     }
                 }
@@ -242,7 +248,7 @@ namespace CYVADOR
                         make_prev_m_file(ref fmat, i);
                         for (x = 1; x < 32; x++)
                         {
-                            buff = fmat + "-" + x.ToString("D2");
+                            buff = fmat + "-" + x.ToString("D2") + ".log";
                             remove_file(buff);
                         }
                     }
@@ -263,9 +269,9 @@ namespace CYVADOR
                 iyear--;
             }
             if (f_dir != "")
-                buff = f_dir + "\\equip-" + iyear.ToString("D4") + "-" + imonth.ToString("D2");
+                buff = f_dir + "\\gemset-" + iyear.ToString("D4") + "-" + imonth.ToString("D2");
             else
-                buff = "equip-" + iyear.ToString("D4") + "-" + imonth.ToString("D2");
+                buff = "gemset-" + iyear.ToString("D4") + "-" + imonth.ToString("D2");
         }
         private void remove_file(string fname)
         {
