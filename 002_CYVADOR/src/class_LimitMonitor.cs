@@ -9,8 +9,8 @@ namespace CYVADOR
 	public class class_LimitMonitor
 	{
         /// <summary>
-        /// This Queue is not synchronized; producers and the monitor thread both access it without
-        /// a lock.
+        /// This Queue is not synchronized itself; put_req_queue and get_req_queue lock its
+        /// SyncRoot.
         /// </summary>
         public static Queue send_limit_queue = new Queue(128);
         //////////////////////////
@@ -23,12 +23,18 @@ namespace CYVADOR
         /////////////////////////
         public static void put_req_queue(TVLIMIT_EVENT_INFO evinfo)
         {
-            send_limit_queue.Enqueue(evinfo);
+            lock (send_limit_queue.SyncRoot)
+            {
+                send_limit_queue.Enqueue(evinfo);
+            }
         }
         public static TVLIMIT_EVENT_INFO get_req_queue()
         {
-            if (send_limit_queue.Count <= 0) return null;
-            return (TVLIMIT_EVENT_INFO)send_limit_queue.Dequeue();
+            lock (send_limit_queue.SyncRoot)
+            {
+                if (send_limit_queue.Count <= 0) return null;
+                return (TVLIMIT_EVENT_INFO)send_limit_queue.Dequeue();
+            }
         }
         ///////////////////////////////////////////////
         public static int get_event_monitor_state()
