@@ -17,7 +17,7 @@ namespace CYVADOR
             public IntPtr prmsg;
             public CallbackDefault callback;
         }
-        private static Queue pass_app_list = new Queue(128);
+        private static Queue pass_app_list = Queue.Synchronized(new Queue(128));
         private static int stop_req_flag = 0;
         private static int active_flag = 0;
         private static System.Threading.Thread thread_pass;
