@@ -208,6 +208,14 @@ namespace CYVADOR
                                 break;
                         }
                     }
+                    else
+                    {
+                        index = -1;
+                    }
+                }
+                else
+                {
+                    index = -1;
                 }
             }
             DSH_Malloc.FreeMemory(buff);

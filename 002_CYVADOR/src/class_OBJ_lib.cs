@@ -181,8 +181,8 @@ namespace CYVADOR
                 break;
             } while (true);
             DSH_Malloc.FreeMemory(buff);
-            // The result depends on rt, the status of the last item read.
-            if( rt < 0)
+            // The result depends on rt, the status of the last item read, and on ret.
+            if( rt < 0 || ret < 0)
                 return( -1);
             return( 0);
         }
