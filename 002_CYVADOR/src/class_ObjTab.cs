@@ -222,7 +222,7 @@ namespace CYVADOR
     public static int GetSubstObjAttrIdIndex(string attrid)
     {
       int j;
-      for (j = 0; ; j++)
+      for (j = 0; j < max_subst_attrid_tab; j++)
       {
         if (subst_attrid_tab[j] == null) break;
         if (subst_attrid_tab[j] == attrid)
@@ -252,7 +252,7 @@ namespace CYVADOR
       max_cj_cmd_tab = MAX_CJ_CMD_TAB;
 
       cj_cmd_tab = new string[max_cj_cmd_tab];
-      for (int i = 1; i < max_cj_cmd_tab; i++)
+      for (int i = 0; i < max_cj_cmd_tab; i++)
       {
         if (cj_cmd_tab_org[i] == null) break;
         cj_cmd_tab[i] = cj_cmd_tab_org[i];
@@ -307,7 +307,7 @@ namespace CYVADOR
       max_sbs_cmd_tab = MAX_SBS_CMD_TAB;
 
       sbs_cmd_tab = new string[max_sbs_cmd_tab];
-      for (int i = 1; i < max_sbs_cmd_tab; i++)
+      for (int i = 0; i < max_sbs_cmd_tab; i++)
       {
         if (sbs_cmd_tab_org[i] == null) break;
         sbs_cmd_tab[i] = sbs_cmd_tab_org[i];
