@@ -134,14 +134,14 @@ namespace CYVADOR {
 			return x;
 		}
 		/// <summary>
-		/// A missing entry is allocated with src_info.rpid but looked up again by id, so the two
-		/// must be equal. No lock is taken. With v_count 0 the old lists are kept.
+		/// A missing entry is allocated under id. No lock is taken. With v_count 0 the old lists
+		/// are kept.
 		/// </summary>
 		public int set(UInt32 id, TRP_INFO src_info) {
 			int x;
 			TRP_INFO dst_info = get_TRP_INFO(id);
 			if(dst_info == null) {
-				x = allocate_id(src_info.rpid);
+				x = allocate_id(id);
 				if(x < 0) {
 					return -1;
 				}

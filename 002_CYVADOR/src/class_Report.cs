@@ -179,6 +179,8 @@ namespace CYVADOR
 
                 for (int n = 0; n < src_info.v_count; n++)
                 {
+                    if (src_info.vid_list != null)
+                        rp_info_tab[x].vid_list[n] = src_info.vid_list[n];
                     rp_info_tab[x].vname_list[n] = src_info.vname_list[n];
                 }
             }
@@ -200,7 +202,7 @@ namespace CYVADOR
 
             if (p == null)
             {
-                x = allocate_id(src_info.rpid);
+                x = allocate_id(id);
                 if (x < 0)
                     return -1;
 
@@ -218,6 +220,8 @@ namespace CYVADOR
 
                 for (int n = 0; n < p.v_count; n++)
                 {
+                    if (src_info.vid_list != null)
+                        p.vid_list[n] = src_info.vid_list[n];
                     p.vname_list[n] = src_info.vname_list[n];
                 }
             }
@@ -277,12 +281,17 @@ namespace CYVADOR
         {
             int j;
 
-            for (j = 0; j < this.id_count; j++)
+            j = 0;
+            for (int s = 0; s < this.max_count; s++)
             {
                 if (j >= max_buff)
                     break;
 
-                list_buff[j] = rp_info_tab[j].rpid;
+                if (rp_info_tab[s] == null)
+                    continue;
+
+                list_buff[j] = rp_info_tab[s].rpid;
+                j++;
             }
 
             return j;
@@ -292,13 +301,18 @@ namespace CYVADOR
         {
             int j;
 
-            for (j = 0; j < this.id_count; j++)
+            j = 0;
+            for (int s = 0; s < this.max_count; s++)
             {
                 if (j >= max_buff)
                     break;
 
-                list_buff[j] = rp_info_tab[j].rpid;
-                name_buff[j] = rp_info_tab[j].name;
+                if (rp_info_tab[s] == null)
+                    continue;
+
+                list_buff[j] = rp_info_tab[s].rpid;
+                name_buff[j] = rp_info_tab[s].name;
+                j++;
             }
 
             return j;
@@ -377,8 +391,11 @@ namespace CYVADOR
 
         public void delete_all_id()
         {
-            for (int j = 0; j < id_count; j++)
+            for (int j = 0; j < max_count; j++)
             {
+                if (rp_info_tab[j] == null)
+                    continue;
+
                 this.delete(this.rpid_list[j]);
 
                 hash_tab.hash_tab_delete(j, this.rpid_list[j]);
@@ -411,9 +428,14 @@ namespace CYVADOR
 
                 // The freed slot is appended at the tail of the free list, so it is reused only
                 // after every other free slot.
-                index_id_list[bottom_ptr] = x;
+                index_id_list[x] = -1;
+                if (free_count == 0)
+                    top_ptr = x;
+                else
+                    index_id_list[bottom_ptr] = x;
                 bottom_ptr = x;
                 free_count++;
+                id_count--;
             }
 
             rls_mutex();
@@ -453,6 +475,11 @@ namespace CYVADOR
                     vid = rc_info.v_list[j].vid = p.vid_list[j];
 
                     v = class_V.get_TV_INFO(vid);
+                    if (v == null)
+                    {
+                        R = -1;
+                        break;
+                    }
 
                     // get ptr, convert to value(string or u64, ...)
                     format = rc_info.v_list[j].format = v.format;
@@ -527,6 +554,8 @@ namespace CYVADOR
                     vc_info.link_list[j] = new TV_CONTENT();
 
                     R = resolve_v_link(v.link_vid_list[j], ref vc_info.link_list[j]);
+                    if (R < 0)
+                        break;
                 }
             }
 
