@@ -134,6 +134,7 @@ namespace CYVADOR
 
 				for(Int32 i=0;i<rsp_info.err_count;i++)
 				{
+					retc=D_PutITEM_L(ref smsg, 2);		if(retc<0) break;
 					// Error codes use the configured errcode format, while the grant uses format
 					// 41.
 					retc=D_PutItem(ref smsg, HSMS_LIB.get_errcode_format(),
