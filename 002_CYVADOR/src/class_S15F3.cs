@@ -59,6 +59,8 @@ namespace CYVADOR
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
                 for (int i = 0; i < rsp_info.err_count; i++)
                 {
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0) break;
                     rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].errtext);
