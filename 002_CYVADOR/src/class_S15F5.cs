@@ -71,6 +71,8 @@ namespace CYVADOR
                 {
                     // Error codes are written in the configured error code format, so a receiver
                     // decoding with the same setting reads them back.
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0) break;
                     rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_errcode_format(), ref rsp_info.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].errtext);
