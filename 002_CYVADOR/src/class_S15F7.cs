@@ -53,6 +53,8 @@ namespace CYVADOR
                 if (rc < 0) break;
                 for (int i = 0; i < rsp_info.rcp_rsp.err_count; i++)
                 {
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0) break;
                     rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     // A failure on the text item is not tested inside the loop; the next iteration
