@@ -109,6 +109,7 @@ namespace CYVADOR
                             rc = HSMS.D_GetITEM_A(ref smsg, ref info.mid_list[ii]);
                             if (rc < 0) break;
                         }
+                        if (rc < 0) break;
                     }
                 }
                 else
@@ -288,6 +289,7 @@ namespace CYVADOR
                             rc = HSMS.D_PutITEM_A(ref smsg, info.mid_list[i]);
                             if (rc < 0) break;
                         }
+                        if (rc < 0) break;
                     }
                 }
                 else
