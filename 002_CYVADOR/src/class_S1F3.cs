@@ -108,6 +108,7 @@ namespace CYVADOR
                                 list.list[loop].V_L_list.list = new TV_VALUE[rc];
                                 list.list[loop].V_L_list.count = rc;
                                 rc = decode_v_list_data(ref smsg, ref list.list[loop].V_L_list, rc);
+                                if (rc < 0) break;
                             }
                         }
                         else
@@ -126,6 +127,7 @@ namespace CYVADOR
                             list.list[loop].size = rc;
                         }
                     } // for
+                    if (rc < 0) break;
                 }
                 else
                 {

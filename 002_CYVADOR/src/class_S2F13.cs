@@ -171,6 +171,7 @@ namespace CYVADOR
                                 // Nested lists are decoded recursively, with their length taken
                                 // from the list header that was just read.
                                 ret = decode_v_list_data(ref smsg, ref list.list[i].V_L_list, ret);
+                                if (ret < 0) break;
                             }
                         }
                         else
