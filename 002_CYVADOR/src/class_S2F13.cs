@@ -228,8 +228,8 @@ namespace CYVADOR
                 {
                     size = HSMS.D_GetITEM_L(ref smsg);  //LIST
                     if (size < 0) break;
-                    tv.size = size;
-                    if (tv.size > 0)
+                    list.list[i].size = size;
+                    if (list.list[i].size > 0)
                     {
                         list.list[i].V_L_list = new TV_VALUE_LIST();
                         list.list[i].V_L_list.list = new TV_VALUE[size];
