@@ -79,15 +79,26 @@ namespace CYVADOR
                 rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.rsack, 1);
                 if (rc < 0) break;
 
-                if (rsp_info.rsack == 0) break;
+                if (rsp_info.rsack == 0)
+                {
+                    rc = HSMS.D_PutITEM_L(ref smsg, 0);
+                    break;
+                }
 
-                rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
+                int n = 0;
+                for (int k = 0; k < rsp_info.err_count; k++)
+                    if (rsp_info.stre_list[k].flag != 0) n++;
+
+                rc = HSMS.D_PutITEM_L(ref smsg, n);
 
                 for (int i=0;i<rsp_info.err_count;i++)
                 {
                     if (rsp_info.stre_list[i].flag == 0) continue;
 
-                    rc = HSMS.D_PutItem(ref smsg, 41, ref i, 1);
+                    rc = HSMS.D_PutITEM_L(ref smsg, 3);
+                    if (rc < 0) break;
+
+                    rc = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.stre_list[i].stream, 1);
                     if (rc < 0) break;
 
                     rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
@@ -184,8 +195,10 @@ namespace CYVADOR
                 rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.rsack, 1);
                 if (rc < 0) break;
 
-                rc = HSMS.D_GetITEM_LX(ref smsg, rsp_info.err_count);
+                rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
+
+                rsp_info.err_count = rc;
 
                 rsp_info.stre_list = new TSTRE_ERR_INFO[rc];
 
