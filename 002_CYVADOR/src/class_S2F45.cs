@@ -257,12 +257,12 @@ namespace CYVADOR
 						{
 							break;
 						}
-						result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].c_limitid, 1);
+						result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limitid_list[j].limit_id, 1);
 						if (result < 0)
 						{
 							break;
 						}
-						if (list.limit_list[i].limitid_list[0].upperdb == IntPtr.Zero)
+						if (list.limit_list[i].limitid_list[j].upperdb == IntPtr.Zero)
 						{
 							result = HSMS.D_PutITEM_L(ref smsg, 0);
 							continue;
