@@ -16,6 +16,12 @@ namespace CYVADOR
             if ( ret < 0 ) reqlist.count = 0;
 
             ret = class_S2F47.EncodeS2F48 ( ref rsp, reqlist );
+            // A failed encode has freed its buffer, so it is answered as an empty request too.
+            if ( ret < 0 )
+            {
+                reqlist.count = 0;
+                ret = class_S2F47.EncodeS2F48 ( ref rsp, reqlist );
+            }
 
             ret = EngAPI.SendResponse ( ref rsp, (uint)trid );
 

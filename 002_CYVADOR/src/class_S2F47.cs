@@ -34,7 +34,7 @@ namespace CYVADOR
 
                     for (int i = 0; i < vid_list.count; i++)
                     {
-                        rc = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_ECID_format(), ref vid_list.id_list[i], 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_VID_format(), ref vid_list.id_list[i], 1);
                         if (rc < 0) break;
                     }
                     if (rc < 0) break;
@@ -52,13 +52,14 @@ namespace CYVADOR
 
         public static int EncodeS2F48(ref DSHMSG smsg, TVID_LIST vid_list)                       //S H-->E
         {
+            int rc = 0;
 
             while (true)
             {
                 
                 HSMS_LIB.setup_DSHMSG(ref smsg, 2, 48, 0, BUFF_SIZE);
 
-                int rc = HSMS.D_PutITEM_L(ref smsg, vid_list.count);          //List: 
+                rc = HSMS.D_PutITEM_L(ref smsg, vid_list.count);          //List: 
                 if (rc < 0) break;
 
                 TV_INFO vinfo;
@@ -76,7 +77,7 @@ namespace CYVADOR
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_ECID_format(), ref vid_list.id_list[i] , 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_VID_format(), ref vid_list.id_list[i] , 1);
                     if (rc < 0) break;
 
                     if (vinfo.limit.limitid_count == 0)
@@ -156,6 +157,12 @@ namespace CYVADOR
                 }
 
                 break;
+            }
+
+            if (rc < 0)
+            {
+                PRILAVEL_Malloc.FreeMemory(smsg.buffer);
+                return -1;
             }
 
             return 0;
