@@ -82,6 +82,7 @@ namespace CYVADOR
 
                         info.list[i].val_data.link_case = 1;
                         info.list[i].val_data.link_size = rc;
+                        info.list[i].val_data.link_count = rc;
                         info.list[i].val_data.link_list = new TDATA_ITEM[rc];
                         rc = TDATA_ITEM.decode_dataitem(ref smsg, tmp, BUFF_SIZE, info.list[i].val_data.link_list, info.list[i].val_data.link_size);
                         if (rc < 0) break;
@@ -130,8 +131,7 @@ namespace CYVADOR
             rc = HSMS.D_GetITEM_LX(ref smsg, 2);
             if (rc != 0) return -1;
 
-            string tmp = "";
-            rc = HSMS.D_GetITEM_A(ref smsg, ref tmp);
+            rc = HSMS.D_GetITEM_A(ref smsg, ref pinfo.name);
             if (rc < 0) return -1;
 
             int format = pinfo.val_data.format = smsg.next;
@@ -334,6 +334,7 @@ namespace CYVADOR
                 rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
 
+                rsp_info.err_count = rc;
                 rsp_info.err_list = new TCP_ACK_INFO[rc];
 
                 for (int i = 0; i < rsp_info.err_count; i++)
