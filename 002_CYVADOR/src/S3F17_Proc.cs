@@ -24,7 +24,7 @@ namespace CYVADOR
 
             ret = class_S3F17.EncodeS3F18 ( ref rsp, erinfo );
 
-            ret = EngAPI.SendResponse ( ref rsp, (uint)trid );
+            if ( ret == 0 ) ret = EngAPI.SendResponse ( ref rsp, (uint)trid );
 
             reqlist.Dispose();
             erinfo.Dispose();

@@ -25,7 +25,8 @@ namespace CYVADOR
                     break;
                 }
                 int num2 = 0;
-                if (HSMS.D_GetItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1) < 0)
+                num = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
+                if (num < 0)
                 {
                     break;
                 }
@@ -220,10 +221,11 @@ namespace CYVADOR
 
         public static int EncodeS3F18(ref DSHMSG smsg, TCACT_ERR_INFO erinfo)
         {
+            int num;
             while (true)
             {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 3, 0x12, 0, BUFF_SIZE);
-                int num = HSMS.D_PutITEM_L(ref smsg, 2);
+                num = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (num < 0)
                 {
                     break;
@@ -257,6 +259,11 @@ namespace CYVADOR
                     }
                 }
                 break;
+            }
+            if (num < 0)
+            {
+                DSH_Malloc.FreeMemory(smsg.buffer);
+                return -1;
             }
             return 0;
         }
