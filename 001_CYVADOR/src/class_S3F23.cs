@@ -88,7 +88,7 @@ namespace CYVADOR
 
         /// <summary>
         /// This reuses the carrier action error structure. CAACK is written here as format 8, while
-        /// S3F18 uses format 41. This method always returns 0.
+        /// S3F18 uses format 41. A failed write frees the buffer and returns -1.
         /// </summary>
         static public int EncodeS3F24(ref DSHMSG smsg, TCACT_ERR_INFO erinfo)
         {
@@ -117,6 +117,11 @@ namespace CYVADOR
             }
 
             error_r:;
+            if (retx < 0)
+            {
+                DSH_Malloc.FreeMemory(smsg.buffer) ;
+                return -1;
+            }
             return 0 ;
         }
 
@@ -212,7 +217,8 @@ namespace CYVADOR
             }
 
             error_r:;
-            // This always returns 0, even when the read fails.
+            if (retx < 0)
+                return -1 ;
             return 0 ;
         }
     }

@@ -15,7 +15,10 @@ namespace CYVADOR
                 num = 1;
                 info2.caack = num;
             }
-            class_S3F23.EncodeS3F24(ref msg, info2);
+            if (class_S3F23.EncodeS3F24(ref msg, info2) < 0)
+            {
+                return -1;
+            }
             return EngAPI.SendResponse(ref msg, (uint) trid);
         }
     }

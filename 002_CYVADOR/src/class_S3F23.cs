@@ -74,16 +74,18 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Builds S3F24: a list of the caack followed by a list of errcode/errtext pairs; always
-        /// returns 0.
+        /// Builds S3F24: a list of the caack followed by a list of errcode/errtext pairs; returns
+        /// -1 and frees the buffer when a write fails.
         /// </summary>
         public static int EncodeS3F24 ( ref DSHMSG smsg, TCACT_ERR_INFO erinfo )
         {
             HSMS_LIB.setup_DSHMSG ( ref smsg, 3, 24, 0, BUFF_SIZE );
 
+            int ret = 0;
+
             while ( true )
             {
-                int ret = HSMS.D_PutITEM_L ( ref smsg, 2 );
+                ret = HSMS.D_PutITEM_L ( ref smsg, 2 );
                 if ( ret < 0 ) break;
 
                 ret = HSMS.D_PutItem ( ref smsg, (int)DATA_TYPE.BINARY, ref erinfo.caack, 1 );
@@ -105,6 +107,12 @@ namespace CYVADOR
                 }
 
                 break;
+            }
+
+            if ( ret < 0 )
+            {
+                PRILAVEL_Malloc.FreeMemory ( smsg.buffer );
+                return -1;
             }
 
             return 0;
@@ -161,8 +169,8 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Reads caack and the error list from S3F24; returns 0 even when a read fails, so a partly
-        /// filled erinfo can come back.
+        /// Reads caack and the error list from S3F24; returns -1 when a read fails, so a partly
+        /// filled erinfo is not taken as valid.
         /// </summary>
         public static int DecodeS3F24 ( ref DSHMSG smsg, ref TCACT_ERR_INFO erinfo )
         {
@@ -170,9 +178,11 @@ namespace CYVADOR
 
             HSMS.D_InitItemGet ( ref smsg );
 
+            int ret = 0;
+
             while ( true )
             {
-                int ret = HSMS.D_GetITEM_LX ( ref smsg, 2 );
+                ret = HSMS.D_GetITEM_LX ( ref smsg, 2 );
                 if ( ret < 0 ) break;
                 ret = HSMS.D_GetItem ( ref smsg, (int)DATA_TYPE.BINARY, ref erinfo.caack, 1 );
                 if ( ret < 0 ) break;
@@ -202,6 +212,7 @@ namespace CYVADOR
 
                 break;
             }
+            if ( ret < 0 ) return -1;
             return 0;
         }
 
