@@ -194,9 +194,10 @@ namespace CYVADOR
         {
             erinfo.clear();
             HSMS.D_InitItemGet(ref smsg);
+            int num;
             while (true)
             {
-                int num = HSMS.D_GetITEM_LX(ref smsg, 2);
+                num = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (num < 0)
                 {
                     break;
@@ -242,6 +243,10 @@ namespace CYVADOR
                     index++;
                 }
                 break;
+            }
+            if (num < 0)
+            {
+                return -1;
             }
             return 0;
         }
