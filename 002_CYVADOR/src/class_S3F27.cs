@@ -43,7 +43,7 @@ namespace CYVADOR
                         }
                     }
                 }
-                return 0;
+                break;
             }
             if (num < 0)
             {
