@@ -46,7 +46,7 @@ namespace CYVADOR
                     rv = HSMS.D_PutITEM_A(ref smsg, tstr);                                  //A, time string
                     if (rv >= 0)
                     {
-                        rv = HSMS.D_PutITEM_L(ref smsg, minfo.curr_r_size * minfo.svid_count);  //L,N=curr_r_size * svid_count
+                        rv = HSMS.D_PutITEM_L(ref smsg, minfo.record_count * minfo.svid_count); //L,N=record_count * svid_count
                         if (rv >= 0)
                         {
                             rv = setup_S6F1_record(ref smsg, minfo);

@@ -62,8 +62,9 @@ namespace CYVADOR
                     break;
                 }
                 // The SV list holds one item for each svid in each record of the current report,
-                // which is curr_r_size times svid_count items.
-                ret = HSMS.D_PutITEM_L(ref smsg, minfo.curr_r_size * minfo.svid_count);
+                // which is record_count times svid_count items; with no records the empty list is
+                // written by setup_S6F1_record.
+                ret = minfo.record_count == 0 ? 0 : HSMS.D_PutITEM_L(ref smsg, minfo.record_count * minfo.svid_count);
                 if (ret < 0)
                 {
                     break;
