@@ -9,8 +9,8 @@ namespace CYVADOR
     public class class_S7F25
     {
         /// <summary>
-        /// The 256-byte buffer gives an 80-char PPID room to spare, but S7F26 replies share it and
-        /// can overflow it.
+        /// The 256-byte buffer gives an 80-char PPID room to spare; S7F26 replies are sized from
+        /// their content.
         /// </summary>
         const int BUFF_SIZE = 256; //PP_ID[80] 여유있게.
         public static int DecodeS7F25(ref DSHMSG smsg, ref string ppid)
@@ -37,7 +37,7 @@ namespace CYVADOR
         public static int EncodeS7F26(ref DSHMSG smsg, TFPP_INFO info)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)26, 0, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)26, 0, GetS7F26Size(info));
 
             while (true)
             {
@@ -119,6 +119,23 @@ namespace CYVADOR
 
             return 0;
 
+        }
+        // Upper bound of the S7F26 body: 4 header bytes per item, 8 bytes per data element.
+        private static int GetS7F26Size(TFPP_INFO info)
+        {
+            int size = BUFF_SIZE + 4 * 5;
+            size += System.Text.Encoding.UTF8.GetByteCount(info.fppid ?? "");
+            size += System.Text.Encoding.UTF8.GetByteCount(info.mdln ?? "");
+            size += System.Text.Encoding.UTF8.GetByteCount(info.softrev ?? "");
+            for (int i = 0; i < info.ccode_count; i++)
+            {
+                size += 4 * 3 + info.ccode_list[i].ccode_size * 8;
+                for (int j = 0; j < info.ccode_list[i].para_count; j++)
+                {
+                    size += 4 + info.ccode_list[i].para_list[j].para_size * 8;
+                }
+            }
+            return size;
         }
         public static int DecodeS7F26(ref DSHMSG smsg, ref TFPP_INFO info)
         {
