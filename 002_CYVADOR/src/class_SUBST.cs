@@ -103,10 +103,10 @@ namespace CYVADOR
         {
             int ret = 0;
 
-            // Checked before taking the lock. Returns -1 when no slot is free or the hash table
+            // Checked after taking the lock. Returns -1 when no slot is free or the hash table
             // rejects the id.
-            if (free_count == 0) return -1;
             get_mutex();
+            if (free_count == 0) { rls_mutex(); return -1; }
 
             int id_ptr = 0;
             // An id already present is not added twice; its existing slot is returned.
@@ -148,7 +148,7 @@ namespace CYVADOR
             {
                 // Monitor locks are re-entrant, so the nested get_mutex in allocate_id does not
                 // block the thread already holding the lock.
-                allocate_id(id);
+                if (allocate_id(id) == -1) { rls_mutex(); return -1; }
                 dst_info = get_TSUBST_INFO(id);
             }
             else
@@ -225,7 +225,7 @@ namespace CYVADOR
                     delete(subst_info_tab[i].substid);
             }
 
-            subst_info_tab = new TSUBST_INFO[0];
+            subst_info_tab = new TSUBST_INFO[max_count];
             id_count = 0;
             v_change = 1;
             rls_mutex();
@@ -234,19 +234,21 @@ namespace CYVADOR
 
         public void delete(string id)
         {
-            int ptr = get_x(id);
-            if (ptr == -1) return;
-            TSUBST_INFO info = get_TSUBST_INFO(id);
-            if (info == null)
-                return;
             get_mutex();
+            int ptr = get_x(id);
+            if (ptr == -1) { rls_mutex(); return; }
+            TSUBST_INFO info = get_TSUBST_INFO(id);
+            if (info == null) { rls_mutex(); return; }
             info.clear();
             subst_info_tab[ptr] = null;
             hash_tab.hash_tab_delete(ptr, id);
             // A freed slot goes on the tail of the free chain, so it is reused only after every
             // slot already free. With 4 slots after allocating 0 and 1 (top 2, chain 2,3),
             // deleting 0 gives chain 2,3,0 and bottom_ptr 0.
-            index_id_list[bottom_ptr] = ptr;    //NEW POINT RETIRE.
+            if (top_ptr == -1)
+                top_ptr = ptr;                  //FREE CHAIN WAS EMPTY.
+            else
+                index_id_list[bottom_ptr] = ptr;    //NEW POINT RETIRE.
             index_id_list[ptr] = -1;              //LAST TIME POINT.
             substid_list[ptr] = null;
             bottom_ptr = ptr;                   //LAST TIME POINT.
