@@ -85,15 +85,13 @@ namespace CYVADOR
         }
 
         /// <summary>
-        /// Blocks until the reply arrives. Unlike the other senders it sets stream and function
-        /// directly, and it decodes the reply with class_S7F3.DecodeS7F4.
+        /// Blocks until the reply arrives and decodes it with class_S7F3.DecodeS7F4.
         /// </summary>
         public int SendS1F15_wait(ref int ofla)
         {
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            smsg.stream = 1;
-            smsg.function = 15;
+            HSMS_LIB.setup_DSHMSG(ref smsg, 1, 15, 1, 0);
             // The buffer receives the reply message and is freed together with the request
             // message.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258c);

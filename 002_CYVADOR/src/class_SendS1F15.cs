@@ -77,10 +77,9 @@ namespace CYVADOR
 
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            // Only stream and function are set here, unlike the callback form, which calls
+            // The header is set up here the same way as in the callback form, which calls
             // setup_DSHMSG.
-            smsg.stream = 1;
-            smsg.function = 15;
+            HSMS_LIB.setup_DSHMSG(ref smsg, 1, 15, 1, 0);
             IntPtr rsp_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9612);
             int res = MsgSendReq.send_req(ref smsg, rsp_ptr, 9, null, IntPtr.Zero);
             if (res >= 0)
