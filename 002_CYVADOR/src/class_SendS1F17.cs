@@ -77,10 +77,8 @@ namespace CYVADOR
 
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            // Only stream and function are set here, unlike the callback form, which uses
-            // setup_DSHMSG.
-            smsg.stream = 1;
-            smsg.function = 17;
+            // The header is set up with setup_DSHMSG, as in the callback form.
+            HSMS_LIB.setup_DSHMSG(ref smsg, 1, 17, 1, 0);
             IntPtr rsp_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9616);
             int res = MsgSendReq.send_req(ref smsg, rsp_ptr, 9, null, IntPtr.Zero);
             if (res >= 0)
