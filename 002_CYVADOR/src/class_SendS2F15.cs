@@ -98,9 +98,8 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 res = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
-                // The item read result is overwritten, so a successful send returns 0 even when
-                // the acknowledge could not be read.
-                res = 0;
+                // A failed item read is returned as is; otherwise a successful send returns 0.
+                if (res >= 0) res = 0;
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(rsp_ptr);
