@@ -48,9 +48,12 @@ namespace CYVADOR
                 // transaction.
                 if (result < 0) end_status = -1;
 
-                // The application callback is skipped when end_status is negative, but the save
-                // block is still freed.
+                // The save block is freed once the application callback has run.
                 save.callback(end_status, ack, save.upara);
+            }
+            else
+            {
+                save.callback(end_status, 0, save.upara);
             }
 
             DSH_Malloc.FreeMemory(save_ptr);
