@@ -56,7 +56,7 @@ namespace CYVADOR
             if (spool_tab == null) return;
             // Only streams 2 to 127 are kept, and other values are ignored.
             if (s < 2 || s > 127) return;
-            spool_tab.stre_list[s].f_count = 0;
+            if (spool_tab.stre_list[s] != null) spool_tab.stre_list[s].f_count = 0;
         }
 
         /// <summary>
@@ -171,7 +171,7 @@ namespace CYVADOR
             // When get_control_side returns 0, no function is spooled, whatever the table holds.
             if (EngAPI.get_control_side() == 0) return 0;
 
-            if (EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count > 0)
+            if (EngAPI.M_SPOOL.spool_tab.stre_list[stream] != null && EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count > 0)
             {
                 for (int i = 0; i < EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count; i++)
                 {
