@@ -1023,9 +1023,12 @@ namespace CYVADOR
                 rls_mutex();
                 return 1;
             }
-            if (free_count == 0)
-                return -1;
             get_mutex();
+            if (free_count == 0)
+            {
+                rls_mutex();
+                return -1;
+            }
             x = top_ptr;
             if (hash_tab.put_x_id(x, id) == false)
             {
@@ -1131,7 +1134,10 @@ namespace CYVADOR
             index_id_list[x] = -1;
             trid_list[x] = "";
             bottom_ptr = x;
+            if (free_count == 0)
+                top_ptr = x;
             free_count++;
+            id_count--;
             rls_mutex();
         }
         public int enable(String id)

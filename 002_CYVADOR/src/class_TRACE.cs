@@ -126,9 +126,9 @@ namespace CYVADOR
                 return 1;
             }
 
-            if (free_count == 0) return (-1);
-
             get_mutex();
+
+            if (free_count == 0) { rls_mutex(); return (-1); }
 
             Int32 x = top_ptr;
 
@@ -167,6 +167,7 @@ namespace CYVADOR
             {
                 allocate_id(id);
                 pinfo = get_TTRACE_INFO(id);
+                if (pinfo == null) { rls_mutex(); return (-1); }
             }
             else
             {
@@ -249,7 +250,9 @@ namespace CYVADOR
             index_id_list[x] = -1;
             trid_list[x] = "";
             bottom_ptr = x;
+            if (free_count == 0) top_ptr = x;
             ++free_count;
+            --id_count;
 
             rls_mutex();
 
@@ -295,13 +298,15 @@ namespace CYVADOR
         public Int32 get_id_list(string[] list_buff, Int32 max_buff)
         {
             Int32 i = 0;
+            Int32 n = 0;
 
-            for (; i < id_count; ++i)
+            for (; i < max_count; ++i)
             {
-                if (i >= max_buff) break;
-                list_buff[i] = trid_list[i];
+                if (n >= max_buff) break;
+                if (string.IsNullOrEmpty(trid_list[i])) continue;
+                list_buff[n++] = trid_list[i];
             }
-            return (i);
+            return (n);
         }
 
         public Int32 get_id_count()
