@@ -559,10 +559,15 @@ namespace CYVADOR
         //size == 1 , ptr
         public static int set_value(uint id, int pos, IntPtr value)
         {
-            // This variant dereferences vinfo directly, so the id must exist.
+            // An id that does not exist returns -1.
             get_mutex();
 
             TV_INFO vinfo = get_TV_INFO(id);
+            if (vinfo == null)
+            {
+                rls_mutex();
+                return -1;
+            }
             int ret = (vinfo.set_value((int)pos, (IntPtr)value));
 
             rls_mutex();

@@ -722,6 +722,12 @@ namespace CYVADOR
             get_mutex();
             TV_INFO vinfo = get_TV_INFO(id);
 
+            if (vinfo == null)
+            {
+                rls_mutex();
+                return -1;
+            }
+
             // pos is an element index into the variable's array. The lookup and the write run
             // under one lock hold.
             Int32 logic = vinfo.set_value(pos, value);
@@ -2379,7 +2385,7 @@ namespace CYVADOR
 
             rls_mutex();
 
-            return -1;
+            return ret;
         }
 
         public static Int32 set_V_Linklist(UInt32 vid, UInt32 link_id, Int32 pos)
@@ -2408,7 +2414,7 @@ namespace CYVADOR
 
             rls_mutex();
 
-            return -1;
+            return ret;
         }
 
         public static Int32 set_V_Linklist_all(UInt32 vid, UInt32[] link_id_list, Int32 size)
@@ -2437,7 +2443,7 @@ namespace CYVADOR
 
             rls_mutex();
 
-            return -1;
+            return ret;
         }
 
         /// <summary>
