@@ -9,6 +9,7 @@ namespace CYVADOR
         {
             if(info == null || val == IntPtr.Zero) return -1;
 
+            class_V.get_mutex();
             // last_value 삭제
             if (info.last_value != IntPtr.Zero)
             {
@@ -23,9 +24,8 @@ namespace CYVADOR
             info.last_value = info.value;
             info.value = IntPtr.Zero;
 
-            // Only the copy into value runs under the lock. The swap into last_value above happens
-            // outside it, unlike in the string overload, which locks before freeing.
-            class_V.get_mutex();
+            // The free, the swap into last_value and the copy into value all run under the lock,
+            // as in the string overload.
             int rt = class_data_lib.CopyPtrToFormatData(ref info.value, val, info.format, info.asize);
             class_V.rls_mutex();
             return rt;
@@ -835,8 +835,9 @@ namespace CYVADOR
             if (vinfo == null || value == IntPtr.Zero) return -1;
             int rt = class_V.check_num_format(vinfo.format);
             if (rt < 0) return rt;
-            // Here size is an item count, and it is turned into a byte count. This overload does
-            // not compare size with asize; only check_format does that.
+            // Here size is an item count, and it is turned into a byte count. size may not exceed
+            // asize, because the data is written in place into the existing buffer.
+            if (size > vinfo.asize) return -2;
             int asize = HSMS_LIB.get_data_fmt_size(vinfo.format) * size;
             
             // The data is staged through a managed array, because Marshal.Copy has no overload
@@ -980,10 +981,10 @@ namespace CYVADOR
         {
             if (vinfo == null) return -1;
             if (vinfo.format != format) return -1;
-            // pos -1 passes this check as a valid position, and pos must be below asize. A
+            // pos must be at least 0 and below asize. A
             // position out of range returns -3, which sits apart from -2, the size error in
             // check_format.
-            if ((pos < -1) || (pos >= vinfo.asize)) return -3;
+            if ((pos < 0) || (pos >= vinfo.asize)) return -3;
             return 0;
         }
 
@@ -994,6 +995,7 @@ namespace CYVADOR
             if (value == IntPtr.Zero) return -1;
             int rt = class_V.check_num_format(vinfo.format);
             if (rt < 0) return rt;
+            if ((pos < 0) || (pos >= vinfo.asize)) return -3;
             int asize = HSMS_LIB.get_data_fmt_size(vinfo.format);
             class_data_lib.copy_memory(value, vinfo.value + (asize * pos), asize);
             return rt;
@@ -1153,7 +1155,7 @@ namespace CYVADOR
             if (rt == 2) size = vinfo.asize;
             // This is a byte count for the copy, not an item count. For example, an item size of 4
             // and a size of 3 copy 12 bytes.
-            int tsize = HSMS_LIB.get_data_fmt_size(vinfo.format) * size;
+            int tsize = HSMS_LIB.get_data_fmt_size(vinfo.format) * Math.Min(size, vinfo.asize);
             byte[] temp = new byte[tsize];
             System.Runtime.InteropServices.Marshal.Copy(vinfo.value, temp, 0, tsize);
             System.Runtime.InteropServices.Marshal.Copy(temp, 0, value, tsize);			
