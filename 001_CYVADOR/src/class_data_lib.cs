@@ -737,7 +737,6 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, bool value)
         {
-            dst_ptr = DSH_Malloc.AllocMem(1, 1023);
             byte b_value = Convert.ToByte(value);
             int ret = set_value_to_ptr(ref dst_ptr, b_value);
             return ret;
@@ -970,7 +969,6 @@ namespace CYVADOR
                     set_value_to_ptr(ref ptr, long.Parse(data));
                     break;
                 case HSMS_DEFINE.VAR_FLOAT32:
-                    ptr = DSH_Malloc.AllocMem(4, 7201);
                     set_value_to_ptr(ref ptr, float.Parse(data));
                     break;
                 case HSMS_DEFINE.VAR_FLOAT64:

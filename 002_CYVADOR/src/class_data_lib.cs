@@ -758,7 +758,6 @@ namespace CYVADOR
         }
         public static int set_value_to_ptr(ref IntPtr dst_ptr, bool value)
         {
-            dst_ptr = PRILAVEL_Malloc.AllocMem(HmiError.HMI_SIZEOF_INT8, HmiEngTaskTag.DATA_LIB + 23);
 
             byte btmp;
             btmp = System.Convert.ToByte(value);
@@ -1049,7 +1048,6 @@ namespace CYVADOR
                     set_value_to_ptr(ref ptr, Int32.Parse(val_buff));
                     break;
                 case FMT_LIST:
-                    ptr = PRILAVEL_Malloc.AllocMem(HmiError.HMI_SIZEOF_INT32, 7200);
                     set_value_to_ptr(ref ptr, Int32.Parse(val_buff));
                     break;
                 case HmiError.HMI_DATATYPE_INT8:
@@ -1071,7 +1069,6 @@ namespace CYVADOR
                     set_value_to_ptr(ref ptr, Int64.Parse(val_buff));
                     break;
                 case HmiError.HMI_DATATYPE_FLOAT:                 
-                    ptr = PRILAVEL_Malloc.AllocMem(HmiError.HMI_SIZEOF_FLOAT, 7200);
                     set_value_to_ptr(ref ptr, float.Parse(val_buff));
                     break;
                 case HmiError.HMI_DATATYPE_DOUBLE:
