@@ -207,6 +207,7 @@ namespace CYVADOR
 			Monitor.Enter(syncObject);   
 			hash_x_id_tab.Clear();
 			hash_id_x_tab.Clear();
+			hash_x_name_tab.Clear();
 			hash_name_x_tab.Clear();
 
 			Monitor.Exit(syncObject);
