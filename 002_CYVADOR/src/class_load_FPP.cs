@@ -19,8 +19,7 @@ namespace CYVADOR
         /// <summary>
         /// Each record is a 4-character sub-command name followed by an 8-digit hex field, usually
         /// a length and then that many characters. pos advances past everything consumed and is
-        /// left at the failing record on error. 0 is always returned, so callers learn of failure
-        /// only through err_cmt.
+        /// left at the failing record on error, which returns a negative value and sets err_cmt.
         /// </summary>
         public static int load_fpp(int cmd, string vname, uint xid, string cmd_buff, int str_size, byte[] ch_buf, ref int pos, ref string err_cmt)
         {
@@ -76,6 +75,8 @@ namespace CYVADOR
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
+                            err_cmt = "command form length error";
+                            ret = -1;
                             break;
                         }
                         sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
@@ -93,6 +94,8 @@ namespace CYVADOR
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
+                            err_cmt = "command form length error";
+                            ret = -1;
                             break;
                         }
                         sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
@@ -191,7 +194,7 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, 128);
+                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
                         if (sstr == "")
                         {
                             ret = -1;
@@ -219,6 +222,8 @@ namespace CYVADOR
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
+                            err_cmt = "command form length error";
+                            ret = -1;
                             break;
                         }
                         // The array grows one slot per ccode. tmp_vid and ccode_count stay equal
@@ -262,6 +267,8 @@ namespace CYVADOR
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
+                            err_cmt = "command form length error";
+                            ret = -1;
                             break;
                         }
                         para_pos++;
@@ -301,10 +308,14 @@ namespace CYVADOR
             if (ret == 0)
             {
                 ret = EngAPI.M_FPP.set(pp_info.fppid, pp_info);
+                if (ret < 0)
+                {
+                    err_cmt = "fpp registration error";
+                }
             }
 
 
-            return 0;
+            return ret;
         }
 
         public static void OutLine(byte[] buff, int pos, int len)
