@@ -143,10 +143,10 @@ namespace CYVADOR
 
             if (err[0] == 0)
             {
-                // Registration runs only if no field failed, but the method still returns 0.
+                // Registration runs only if no field failed.
                 err [0] = EngAPI.M_PP.set(pp_info.ppid, pp_info);
             }
-            return (0);
+            return (err[0]);
         }
         public static void OutLine(byte[] buff, Int32 pos, Int32 len)
         {

@@ -62,9 +62,8 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        // Names and bodies are read with a 128-character limit instead of
-                        // str_size.
-                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, 128);
+                        // Names and bodies are read with str_size as the limit.
+                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
                         if (sstr == "")
                         {
                             ret = -1;
@@ -121,7 +120,7 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, 128);
+                        sstr = class_str.get_str_from_ch(ch_buf, ref pos, hval, str_size);
                         if (sstr == "")
                         {
                             ret = -1;
@@ -155,8 +154,8 @@ namespace CYVADOR
 
 
 
-            // Always 0, whether parsing or registration failed.
-            return 0;
+            // Returns the parse or registration result.
+            return ret;
         }
 
         public static void OutLine(byte[] buff, int pos, int len)
