@@ -234,7 +234,7 @@ namespace CYVADOR
 
 
 
-            return 0;
+            return ret < 0 ? ret : 0;
         }
 
         public static void OutLine(byte[] buff, int pos, int len)
