@@ -207,7 +207,7 @@ namespace CYVADOR
             {
                 ret = EngAPI.M_TRACE.set(tr_info.trid, tr_info);
             }
-            return 0;
+            return ret;
         }
         public static void OutLine(byte[] buff, int pos, int len)
         {   
