@@ -91,8 +91,8 @@ namespace CYVADOR
             int ce_count = 0;
             int sub_cmd;
             int lmt_idx = 0;
-            // Set when a value would run past the buffer or a list is full. It is the only way a
-            // case ends the loop.
+            // Set when a value would run past the buffer or a list is full. It, or a negative err,
+            // ends the loop.
             bool data_short = false;
 
             for (; ; )
@@ -182,7 +182,7 @@ namespace CYVADOR
                         if (err >= 0)
                         {
                             // A zero length leaves units unchanged. A failure here sets err_cmt
-                            // but not data_short, so parsing continues.
+                            // and ends the parse like any other negative err.
                             if (buf_len > 0)
                             {
                                 v_info.units = class_str.get_str_from_ch(ch_buf, ref pos, buf_len, str_size);
@@ -399,7 +399,7 @@ namespace CYVADOR
                     default:
                         break;
                 }
-                if (data_short)
+                if (data_short || err < 0)
                 {
                     break;
                 }

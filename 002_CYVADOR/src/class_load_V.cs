@@ -215,8 +215,14 @@ namespace CYVADOR
                             else if(k==FMT_L)
                             {
                                 // For a list format the nominal text is an element count, such as
-                                // "3". Convert.ToInt32 throws on text that is not numeric.
-                                int val = Convert.ToInt32(s1);
+                                // "3". Text that is not numeric is rejected.
+                                int val;
+                                if (!int.TryParse(s1, out val))
+                                {
+                                    err_cmt = "command form length error";
+                                    bad = true;
+                                    break;
+                                }
                                 // A count larger than the whole buffer could not be filled by link
                                 // names, so it is rejected.
                                 if (val > str_size)
@@ -388,7 +394,7 @@ namespace CYVADOR
                     break;
                 }
                 // Any check that sets bad stops parsing. The definition is then not stored.
-                if (bad)
+                if (bad || ret < 0)
                 {
                     ret = -1;
                     OutLog(err_cmt);
@@ -417,7 +423,7 @@ namespace CYVADOR
                             ret=-1;
                         }
                         break;
-                    case CATEG_DV:
+                    default:
                         v_info.categ=CATEG_DV;
                         ret=EngAPI.M_DV.alloc_and_set(id,v_info);
                         if(ret>=0){
