@@ -921,7 +921,10 @@ namespace CYVADOR {
             src_info.ppid = id;
             TPP_INFO info = get_TPP_INFO(id);
             if (info == null) {
-                allocate_id(id);
+                if (allocate_id(id) < 0) {
+                    rls_mutex();
+                    return -1;
+                }
                 info = get_TPP_INFO(id);
             } else {
                 // An existing record is cleared and refilled in place, so any reference to it held

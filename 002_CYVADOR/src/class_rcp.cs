@@ -176,7 +176,11 @@ namespace CYVADOR
             TRCP_INFO dst_info = this.get_TRCP_INFO(id);
             if (dst_info == null)
             {
-                this.allocate_id(id);
+                if (this.allocate_id(id) < 0)
+                {
+                    rls_mutex();
+                    return (-1);
+                }
                 dst_info = this.get_TRCP_INFO(id);                
             }
             else
@@ -368,6 +372,7 @@ namespace CYVADOR
             // only after every slot that was already free.
             this.index_id_list[bottom_ptr] = x;
             this.index_id_list[x] = -1;
+            if (this.top_ptr == -1) this.top_ptr = x;
             //.............
             this.rcpid_list[x] = null;
             bottom_ptr = x;
@@ -489,8 +494,9 @@ namespace CYVADOR
             int i;
             if (this.attr_list != null)
             {
-                for (i = 0; i < p_count; i++)
+                for (i = 0; i < this.para_count; i++)
                 {
+                    if (this.attr_list[i] == null) continue;
                     this.attr_list[i].clear();
                 }
             }
