@@ -153,8 +153,12 @@ namespace CYVADOR
                 {
                     r = encode_L_link_vdata(ref smsg, l_info);
                 }else{
+                    int asize=0;
+                    if(l_info.value!=IntPtr.Zero)
+                        asize = l_info.asize;
+
                     r = HSMS.D_PutItem(ref smsg, l_info.format, 
-                                    l_info.value, l_info.asize);
+                                    l_info.value, asize);
                 }
 
                 l_info.Dispose();

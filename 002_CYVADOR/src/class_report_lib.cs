@@ -209,9 +209,13 @@ namespace CYVADOR
                 }
                 else
                 {
-                    // Unlike encode_rp_info, this does not guard a null value pointer, so asize is
-                    // passed as it is.
-                    rc = HSMS.D_PutItem(ref smsg, info_v.format, info_v.value, info_v.asize);
+                    // As in encode_rp_info, a null value pointer is written as a zero-length item.
+                    int size = 0;
+                    if (info_v.value != IntPtr.Zero)
+                    {
+                        size = info_v.asize;
+                    }
+                    rc = HSMS.D_PutItem(ref smsg, info_v.format, info_v.value, size);
 
                     if (rc < 0)
                     {
@@ -447,6 +451,7 @@ namespace CYVADOR
                         break;
                     }
 
+                    info.link_list[i].vid = vid;
                     info.link_list[i].format = info_V1.format;
                     info.link_list[i].size = rc;
                     IntPtr intPtr = class_data_lib.PtrToFormatData(buff, info_V1.format, rc, 334455);
