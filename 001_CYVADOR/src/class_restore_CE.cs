@@ -82,6 +82,8 @@ namespace CYVADOR
                 }
 
                 info.Dispose();
+                if(r < 0)
+                    break;
             }//end-of-for
 
         return_here:
