@@ -62,6 +62,8 @@ namespace CYVADOR
                 }
 
                 info.Dispose();
+                if(r < 0)
+                    break;
             }//end-of-for
 
         return_here:

@@ -68,6 +68,7 @@ namespace CYVADOR
                     if (flag!=0)
                        rtn = class_RP_lib.restore_backup_data(info);
                     info.Dispose();
+                    if (rtn < 0) break;
                 }
                 break;
             }
