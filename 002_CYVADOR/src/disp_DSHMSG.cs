@@ -117,6 +117,7 @@ namespace CYVADOR
 							    {
 								    level ++;
 								    L_n[level]=ret;
+								    ret=0;
 
 							    }
 							    else if(ret==0) ck_level(ref msg_str);
@@ -235,7 +236,7 @@ namespace CYVADOR
         private static void disp_A(ref DSHMSG rmsg,ref string msg_str)
         {
 	        int ret,sz;
-            IntPtr h_buff = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE,9080);
+            IntPtr h_buff = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE + 1,9080);
 
 	        ret=HSMS.D_GetItem(ref rmsg,rmsg.next,h_buff,ITEM_BUFF_SIZE);
             PutLog(make_indent(level, ref msg_str));
@@ -260,7 +261,7 @@ namespace CYVADOR
         private static void disp_J(ref DSHMSG rmsg,ref string msg_str)
         {
 	        int ret,sz;
-            IntPtr h_buff = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE, 9081);
+            IntPtr h_buff = DSH_Malloc.AllocMem(ITEM_BUFF_SIZE + 1, 9081);
 
 	        ret=HSMS.D_GetItem(ref rmsg,rmsg.next,h_buff,ITEM_BUFF_SIZE);
             PutLog(make_indent(level, ref msg_str));
