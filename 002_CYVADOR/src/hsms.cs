@@ -278,11 +278,11 @@ namespace CYVADOR
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_PutItem_B(ref DSHMSG msg, int icode, ref byte data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
-		public static extern int D_PutItem_BOOL(ref DSHMSG msg, int icode, byte data, int size);
+		public static extern int D_PutItem_BOOL(ref DSHMSG msg, int icode, ref byte data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_PutItem_I1(ref DSHMSG msg, int icode, ref byte data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
-		public static extern int D_PutItem_I2(ref DSHMSG msg, ref int icode, ref short data, int size);
+		public static extern int D_PutItem_I2(ref DSHMSG msg, int icode, ref short data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_PutItem_I4(ref DSHMSG msg, int icode, ref int data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_PutItem@16", CharSet = CharSet.Ansi)]
@@ -377,7 +377,7 @@ namespace CYVADOR
 		public static extern int DSH_COMM_GetStatus(int port);				// at 06.01.22
 
 
-		[DllImport("dshdr2.dll", EntryPoint = "_D_D_set_fpt_flag@4", CharSet = CharSet.Ansi)]
+		[DllImport("dshdr2.dll", EntryPoint = "_D_set_fpt_flag@4", CharSet = CharSet.Ansi)]
 		public static extern void D_set_fpt_flag(int flag);					// UPDATE 06.01.23 a+
 
 		/// <summary>
