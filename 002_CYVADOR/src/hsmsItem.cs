@@ -118,9 +118,9 @@ namespace CYVADOR
             else if (size > 0)
             {
 				// The driver may fill all 4096 bytes without adding a terminator. If that happens,
-				// the string read here can run past the item, and the next step trims it back to
+				// only BUFF_A_SIZE bytes are read here, and the next step trims the string to
 				// size bytes.
-				str = Marshal.PtrToStringAnsi(buff);
+				str = (size < BUFF_A_SIZE) ? Marshal.PtrToStringAnsi(buff) : Marshal.PtrToStringAnsi(buff, BUFF_A_SIZE);
 
 				int olen = class_str.get_str_byte_length(str);
 
