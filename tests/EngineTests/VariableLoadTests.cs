@@ -65,6 +65,18 @@ namespace EngineTests
             Assert.Equal("2", ids[0]);
         }
 
+        // a full substrate table refuses a new id, and takes it once an id is deleted
+        [Fact]
+        public void DeletedSubstrateFreesItsSlot()
+        {
+            class_SUBST t = new class_SUBST(2);
+            t.allocate_id("W1");
+            t.allocate_id("W2");
+            Assert.Equal(-1, t.set("W3", new TSUBST_INFO()));
+            t.delete("W1");
+            Assert.Equal(0, t.allocate_id("W3"));
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {
