@@ -77,6 +77,24 @@ namespace EngineTests
             Assert.Equal(0, t.allocate_id("W3"));
         }
 
+        // the engine log goes on in a numbered file once a day's file holds max_line_count lines
+        [Fact]
+        public void LogTurnsToANumberedFileAtItsLineLimit()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            string begin = Path.GetTempFileName();
+            class_LOG log = new class_LOG();
+            log.max_line_count = 2;
+            log.init_log_file(dir, begin);
+            for (int i = 0; i < 500 && log.strmW == null; i++) System.Threading.Thread.Sleep(10);
+            for (int i = 0; i < 3; i++) log.put_log("line " + i);
+            for (int i = 0; i < 500 && class_LOG.log_queue.Count > 0; i++) System.Threading.Thread.Sleep(10);
+            log.stop_log();
+            for (int i = 0; i < 500 && class_LOG.get_active_flag() != 0; i++) System.Threading.Thread.Sleep(10);
+            Assert.Equal(2, Directory.GetFiles(dir).Length);   // the day's file and its ...1.log
+            Directory.Delete(dir, true);
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {
