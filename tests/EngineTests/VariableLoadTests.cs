@@ -63,6 +63,11 @@ namespace EngineTests
             string[] ids = new string[8];
             Assert.Equal(1, EngAPI.M_TRACE.get_id_list(ids, 8));
             Assert.Equal("2", ids[0]);
+            // a slot freed once every slot is taken is handed out again
+            for (int i = 3; i <= EngAPI.max_traceid + 1; i++)
+                EngAPI.M_TRACE.allocate_id(i.ToString());
+            EngAPI.M_TRACE.delete("3");
+            Assert.True(EngAPI.M_TRACE.allocate_id("X") >= 0);
         }
 
         // a full substrate table refuses a new id, and takes it once an id is deleted
