@@ -19,6 +19,12 @@ namespace EngineTests
             got.rsack = 5;
             Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
             Assert.Equal(0, got.rsack);
+            // the reply to a spooled-data request (S6F23) decodes as well
+            DSHMSG r = new DSHMSG();
+            class_S6F23.EncodeS6F24(ref r, 1);
+            int rsda = 0;
+            Assert.Equal(0, class_S6F23.DecodeS6F24(ref r, ref rsda));
+            Assert.Equal(1, rsda);
         }
 
         // J45/J65: the host's spool reset names the streams and functions added to it
