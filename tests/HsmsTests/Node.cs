@@ -208,9 +208,15 @@ namespace HsmsTests
 			new class_SendS16F19().SendS16F19_wait(ref prj);
 			int space = 0x55;
 			new class_SendS16F21().SendS16F21_wait(ref space);
-			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f4={13} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12}",
+			var f6 = new TPRJ_ERR_INFO();	// J69: a command on a stored process job is accepted, and so is its dequeue
+			new class_SendS16F5().SendS16F5_wait(new TPRJ_CMD_INFO("PRJ1", "START"), ref f6);
+			var deq = new TPRJ_DEQ_INFO();
+			deq.add("PRJ1");
+			var f18j = new TMPRJ_ERR_INFO();
+			new class_SendS16F17().SendS16F17_wait(deq, ref f18j);
+			return string.Format(" s7f20={0} s7f18={1} s7f20={2} s7f4={13} s7f26={3} s7f30={4} s15f2={5} s15f8={6} s15f10={7},{8} s15f18={9},{10} s16f20={11} s16f22={12} s16f6={14} s16f18={15}",
 				s1, ack, pp.count, fpp.fppid + "," + fpp.mdln, ack2, ack3, f8.rmspace, f10.rcp_rsp?.rmack, f10.rcp_rsp?.err_count > 0 ? f10.rcp_rsp.err_list[0].errcode : -1,
-				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space, ack4);
+				f18.rmack, f18.rcpbody, prj.count > 0 ? prj.prj_state_list[0].prjid : "", space, ack4, f6.acka, f18j.acka);
 		}
 
 		static string Val(TRP_CONTENT r)
