@@ -195,6 +195,7 @@ namespace HsmsTests
 		{
 			Assert.Equal("s7f23 0 1", e.Host.Ask("s7f23"));
 			Assert.Equal("s1f3 0 1", e.Host.Ask("s1f3 8200"));
+			Assert.Equal("s7f23e 0 0 0 2 X", e.Host.Ask("s7f23e"));	// an empty parameter is stored and sent back with the one after it
 		}
 
 		// J82: the equipment's tables (an EC value, an FPP, a recipe) are written under the configured backup path and read back at the next start

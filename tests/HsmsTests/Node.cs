@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "get" and "limit" set and read tables.
 using System;
@@ -83,6 +83,18 @@ namespace HsmsTests
 				var big = new TFPP_INFO { fppid = "BIG", mdln = "M1", softrev = "1", ccode_count = 1, ccode_list = new[] { new TFPP_CCODE { ccode_fmt = HSMS.ICODE_A, ccode_size = 3, ccode = class_data_lib.set_value_to_ptr("C10"), para_list = new TFPP_PARA[0] } } };
 				big.ccode_list[0].add_para(new string('7', 16000));
 				return "s7f23 " + new class_SendS7F23().SendS7F23_wait(big, ref ack) + " " + ack;
+			}
+			if (c[0] == "s7f23e")	// a formatted program whose command has an empty parameter before another, sent and read back with S7F25
+			{
+				var fp = new TFPP_INFO { fppid = "E1", mdln = "M1", softrev = "1", ccode_count = 1, ccode_list = new[] { new TFPP_CCODE { ccode_fmt = HSMS.ICODE_A, ccode_size = 3, ccode = class_data_lib.set_value_to_ptr("C10"), para_list = new TFPP_PARA[0] } } };
+				fp.ccode_list[0].add_para("");
+				fp.ccode_list[0].add_para("X");
+				rc = new class_SendS7F23().SendS7F23_wait(fp, ref ack);
+				EngAPI.M_FPP.allocate_id("E1");	// the host's sender of S7F25 looks the id up in its own table first
+				var got = new TFPP_INFO();
+				int r26 = new class_SendS7F25().SendS7F25_wait("E1", ref got);
+				var cc = r26 == 0 && got.ccode_count > 0 ? got.ccode_list[0] : new TFPP_CCODE();
+				return "s7f23e " + rc + " " + ack + " " + r26 + " " + cc.para_count + (cc.para_count > 1 ? " " + class_data_lib.ptr_to_string_by_format(cc.para_list[1].para, cc.para_list[1].para_fmt, cc.para_list[1].para_size) : "");
 			}
 			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
 			{
