@@ -208,6 +208,7 @@ namespace HsmsTests
 			{
 				Assert.Equal("start 0", eq.Read("start"));
 				Assert.Equal("data 0", eq.Ask("data"));
+				Assert.Equal("rcp 0", eq.Ask("rcp P1 V1"));
 				Assert.Equal("bk 0", eq.Ask("bk 4321"));
 			}
 			Assert.NotEmpty(Directory.GetFiles(Path.Combine(bk, "backup")));
@@ -215,6 +216,7 @@ namespace HsmsTests
 			{
 				Assert.Equal("start 0", eq.Read("start"));
 				Assert.Equal("get 4321 M1 B1", eq.Ask("get"));
+				Assert.Equal("para P1=V1", eq.Ask("para"));	// a recipe parameter keeps its format through the backup
 			}
 		}
 	}

@@ -2,7 +2,7 @@
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
 // with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
-// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "get" and "limit" set and read tables.
+// "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
 using System.Linq;
 using System.Threading;
@@ -95,6 +95,17 @@ namespace HsmsTests
 				int r26 = new class_SendS7F25().SendS7F25_wait("E1", ref got);
 				var cc = r26 == 0 && got.ccode_count > 0 ? got.ccode_list[0] : new TFPP_CCODE();
 				return "s7f23e " + rc + " " + ack + " " + r26 + " " + cc.para_count + (cc.para_count > 1 ? " " + class_data_lib.ptr_to_string_by_format(cc.para_list[1].para, cc.para_list[1].para_fmt, cc.para_list[1].para_size) : "");
+			}
+			if (c[0] == "rcp")	// a recipe parameter (formRCP's parameter list)
+			{
+				var ri = new TRCP_INFO { rcpbody = "B1" };
+				ri.add_para(c[1], c[2]);
+				return "rcp " + EngAPI.M_RCP.set("RCP1", ri);
+			}
+			if (c[0] == "para")
+			{
+				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
+				return "para " + (ri != null && ri.para_count > 0 ? ri.attr_list[0].attrid + "=" + class_data_lib.ptr_to_string_by_format(ri.attr_list[0].attrdata, ri.attr_list[0].format, ri.attr_list[0].asize) : "-");
 			}
 			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
 			{
