@@ -109,6 +109,12 @@ namespace EngineTests
             string err = "";
             Assert.Equal(-1, Load(f, ref err));     // the link check reports to the log only
             File.Delete(f);
+            // a bad variable line is not passed over by the good line after it
+            f = Path.GetTempFileName();
+            File.WriteAllText(f, "SV: NAME00000003SV1ID  00002000FORM00000029XXXX00000001\r\n"
+                + "SV: NAME00000003SV2ID  00002001FORM00000029SIZE00000001NOMI000000010\r\n");
+            Assert.Equal(-1, Load(f, ref err));
+            File.Delete(f);
         }
 
         [Fact]
