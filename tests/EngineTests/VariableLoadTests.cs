@@ -115,6 +115,11 @@ namespace EngineTests
                 + "SV: NAME00000003SV2ID  00002001FORM00000029SIZE00000001NOMI000000010\r\n");
             Assert.Equal(-1, Load(f, ref err));
             File.Delete(f);
+            // a lower limit with no limit id before it
+            f = Path.GetTempFileName();
+            File.WriteAllText(f, "SV: NAME00000003SV1ID  00002000FORM00000029SIZE00000001LOWE000000010\r\n");
+            Assert.Equal(-1, Load(f, ref err));
+            File.Delete(f);
         }
 
         [Fact]
