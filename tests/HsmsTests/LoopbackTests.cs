@@ -27,6 +27,8 @@ namespace HsmsTests
 
 		public int Id { get { return p.Id; } }
 
+		public bool Exited(int ms) { return p.WaitForExit(ms); }
+
 		// the next line that answers key (the helper programs the engine starts write to the same output)
 		public string Read(string key, int seconds = 60)
 		{
@@ -111,6 +113,11 @@ namespace HsmsTests
 		{
 			using (var plain = new Peer(e.Root, "eq", "plain", false))
 				Assert.Equal("start -1  !!! This is Trial type progrm, period is expired", plain.Read("start"));
+			using (var taken = new Peer(e.Root, "eq", "plain", true))	// the fixture's equipment holds the port: the driver start fails
+			{
+				Assert.Equal("start -1  !!! setup_driver error : dshdr2 : port start errot", taken.Read("start"));
+				Assert.True(taken.Exited(20000));	// the threads started before the driver are stopped
+			}
 		}
 
 		// J03: each side's enable callback arrives once; a Cancel with no peer reports a failure
