@@ -133,6 +133,7 @@ namespace HsmsTests
 			using (var eq = new Peer(lone, "eq restore", "run", true))
 			{
 				Assert.Equal("start 0", eq.Read("start"));
+				Assert.Equal("disable 1 0 comm 0", eq.Ask("disable"));	// a Disable during the run ends it and reports
 				Assert.Equal("enabled -1 comm 0", eq.Ask("enabled cancel"));
 			}
 		}

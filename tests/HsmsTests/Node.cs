@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
@@ -34,7 +34,7 @@ namespace HsmsTests
 			return 0;
 		}
 
-		static string enabled = "";	// end_status of each enable callback
+		static string enabled = "", disabled = "";	// end_status of each enable, disable callback
 
 		static string Do(string[] c)
 		{
@@ -69,6 +69,13 @@ namespace HsmsTests
 				var fi = EngAPI.M_FPP.get_TFPP_INFO("FPP1");
 				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
 				return "get " + class_data_lib.ptr_to_string_by_format(ti.value, ti.format, ti.asize) + " " + fi?.mdln + " " + ri?.rcpbody;
+			}
+			if (c[0] == "disable")	// a Disable while the enable run is busy ends it and reports
+			{
+				int busy = class_EnableComm.get_enable_busy_flag();
+				class_EnableComm.Disable((s, u) => { disabled += " " + s; return 0; }, 0);
+				for (int i = 0; i < 100 && disabled == ""; i++) Thread.Sleep(100);
+				return "disable " + busy + disabled + " comm " + EngAPI.GEM_comm_state;
 			}
 			if (c[0] == "enabled")	// J03: the enable run's callbacks, after a Cancel if asked
 			{
