@@ -197,6 +197,13 @@ namespace HsmsTests
 			Assert.Equal("j80 s7f20=PP1 s7f18=0 s7f20=0 s7f4=0 s7f26=FPP1,M1 s7f30=0 s15f2=0 s15f8=256 s15f10=0,-1 s15f18=0,B1 s16f20=PRJ1 s16f22=255 s16f6=True s16f18=True", e.Host.Ask("j80"));
 		}
 
+		// J66: a port action the equipment's engine answers is answered with S3F26
+		[Fact]
+		public void PortActionIsAnsweredWithS3F26()
+		{
+			Assert.Equal("s3f25 0 S3F26 0 0", e.Host.Ask("s3f25"));
+		}
+
 		// J36/J71: a program parameter too large for the equipment's decode buffer is refused (S7F24 ack 1); both engines go on
 		[Fact]
 		public void OversizedFormattedProgramIsRefusedAndBothGoOn()

@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
@@ -113,6 +113,14 @@ namespace HsmsTests
 			{
 				var ri = EngAPI.M_RCP.get_TRCP_INFO("RCP1");
 				return "para " + (ri != null && ri.para_count > 0 ? ri.attr_list[0].attrid + "=" + class_data_lib.ptr_to_string_by_format(ri.attr_list[0].attrdata, ri.attr_list[0].format, ri.attr_list[0].asize) : "-");
+			}
+			if (c[0] == "s3f25")	// J66: a port action the equipment's engine answers itself; the reply's S/F and caack
+			{
+				DSHMSG m = new DSHMSG(), r = new DSHMSG();
+				class_S3F25.EncodeS3F25(ref m, new TPORT_INFO("A", 1));
+				rc = SendReqSxFy.SendRequest_wait(ref m, ref r);
+				var er = new TCACT_ERR_INFO();
+				return "s3f25 " + rc + " S" + r.stream + "F" + r.function + " " + class_S3F25.DecodeS3F26(ref r, ref er) + " " + er.caack;
 			}
 			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
 			{
