@@ -100,6 +100,19 @@ namespace EngineTests
             Directory.Delete(dir, true);
         }
 
+        // J38: a carrier deleted from a full table, and the table after delete_all_id, take new carriers again
+        [Fact]
+        public void FreedCarrierIndexIsTakenAgain()
+        {
+            class_CAR cars = new class_CAR(2);
+            cars.allocate_id("CAR1");
+            cars.allocate_id("CAR2");
+            cars.delete("CAR1");
+            Assert.Equal(0, cars.allocate_id("CAR3"));
+            cars.delete_all_id();
+            Assert.Equal(0, cars.set("CAR4", new TCAR_INFO()));
+        }
+
         [Fact]
         public void ReportNamingUnknownVariableFails()
         {
