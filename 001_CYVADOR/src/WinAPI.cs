@@ -37,7 +37,7 @@ namespace CYVADOR
     public static extern bool ResetEvent(IntPtr hevent);
 
     [DllImport("kernel32.dll")]
-    public static extern UInt32 WaitForSingleObject(IntPtr h, UInt64 t);
+    public static extern UInt32 WaitForSingleObject(IntPtr h, UInt32 t);
     [DllImport("kernel32.dll")]
     public static extern void ReleaseMutex(IntPtr h);
 

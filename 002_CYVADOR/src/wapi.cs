@@ -95,10 +95,18 @@ namespace CYVADOR
         /// <summary>	
         /// 	Event wait
         /// </summary>
-        [DllImport("kernel32.dll")]
-        public static extern uint WaitForSingleObject(
+        public static uint WaitForSingleObject(
             IntPtr h,				// object handle
             UInt64 t				// time-out interval
+            )
+        {
+            return WaitForSingleObjectNative(h, (uint)Math.Min(t, uint.MaxValue));
+        }
+
+        [DllImport("kernel32.dll", EntryPoint = "WaitForSingleObject")]
+        private static extern uint WaitForSingleObjectNative(
+            IntPtr h,				// object handle
+            uint t					// time-out interval
             );
 
         /// <summary>	
