@@ -84,7 +84,6 @@ namespace CalvoNor {
 				str = "0";
 			}
 			switch (fmt) {
-			case (int)DshFmt.FMT_int:
 			case (int)DshFmt.FMT_int8:
 			case (int)DshFmt.FMT_binary:
 			case (int)DshFmt.FMT_uint8:
@@ -107,6 +106,7 @@ namespace CalvoNor {
 				Marshal.Copy(shorts, 0, ret, 1);
 				break;
 			case (int)DshFmt.FMT_int32:
+			case (int)DshFmt.FMT_int:
 			case (int)DshFmt.FMT_uint32:
 				int[] ints = new int[1];
 				// Parsed as signed Int32, so unsigned values above 2147483647 throw
@@ -158,7 +158,7 @@ namespace CalvoNor {
 				return  0; //文字列、浮動小数点数や64ビット整数
 			}
 			string str = DshPtrToFmtDataString(ptr, (int)fmt, 1);
-			return Convert.ToInt32(str);
+			return unchecked((int)Convert.ToInt64(str));
 		}
 
 		//整数型ならばポインタの型データをsizeの数だけ整数リテラルに変換した文字列にする
@@ -198,19 +198,19 @@ namespace CalvoNor {
 			case (int)DshFmt.FMT_uint16:
 				short[] shorts = new short[size];
 				Marshal.Copy(ptr, shorts, 0, size);
-				ret = shorts[0].ToString();
+				ret = (fmt == (int)DshFmt.FMT_uint16) ? unchecked((ushort)shorts[0]).ToString() : shorts[0].ToString();
 				break;
 			case (int)DshFmt.FMT_int32:
 			case (int)DshFmt.FMT_uint32:
 				int[] ints = new int[size];
 				Marshal.Copy(ptr, ints, 0, size);
-				ret = ints[0].ToString();
+				ret = (fmt == (int)DshFmt.FMT_uint32) ? unchecked((uint)ints[0]).ToString() : ints[0].ToString();
 				break;
 			case (int)DshFmt.FMT_int64:
 			case (int)DshFmt.FMT_uint64:
 				long[] longs = new long[size];
 				Marshal.Copy(ptr, longs, 0, size);
-				ret = longs[0].ToString();
+				ret = (fmt == (int)DshFmt.FMT_uint64) ? unchecked((ulong)longs[0]).ToString() : longs[0].ToString();
 				break;
 			case (int)DshFmt.FMT_float32:
 				float[] floats = new float[size];
