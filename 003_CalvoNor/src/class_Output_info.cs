@@ -30,10 +30,10 @@ namespace CalvoNor
         private static string curr_dir;
 
         /// <summary>
-        /// Holds the string identifiers (PP, FPP, RCP, TRACE), but MAX_SIZE (1024) is passed as its
-        /// capacity though it has only 1000 slots.
+        /// Holds the string identifiers (PP, FPP, RCP, TRACE); it has MAX_SIZE (1024) slots, matching
+        /// the capacity passed to get_id_list.
         /// </summary>
-        private static string[] aid_list = new string[1000];
+        private static string[] aid_list = new string[MAX_SIZE];
 
         /// <summary>
         /// Writes every section to sfile in a fixed order: EC, SV, DV, CE, RP, AL, PP, FPP, RCP,
