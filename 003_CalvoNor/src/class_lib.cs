@@ -47,8 +47,9 @@ namespace CalvoNor {
 			IntPtr ret = IntPtr.Zero;
 			if (str == "") {
 				// An empty string still gets a 2-byte block, so callers always receive a pointer
-				// to free, but its contents are not set.
+				// to free, and its contents are zeroed.
 				ret = Marshal.AllocCoTaskMem(2);  //文字列
+				Marshal.WriteInt16(ret, 0);
 			} else {
 				ret = Marshal.StringToCoTaskMemAnsi(str);
 			}
