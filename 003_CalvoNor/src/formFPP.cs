@@ -20,6 +20,7 @@ namespace CalvoNor
 
 		int id_count;
 		int row_list;
+		bool fpp_set_ok;
 
 		//------------------------------------
 		int ROW_HEIGHT = 16; 
@@ -246,6 +247,11 @@ namespace CalvoNor
 				return;
 			}
 			set_fpp_info(); // 内部登録
+			if (!fpp_set_ok)
+			{
+				class_lib.err_beep();
+				return;
+			}
 
 			//--------------------------
 			class_dgv.put_str_id_list(dgvList, ref row_list, edtID.Text.Trim(), edtName.Text.Trim(), ref id_count, id_list, name_list); // list表二表示
@@ -258,6 +264,7 @@ namespace CalvoNor
 		private void set_fpp_info()
 		{
 			int ret = 0;
+			fpp_set_ok = false;
 			TFPP_INFO fpp_info = new TFPP_INFO();
 
 			//-- setting fppid
@@ -346,6 +353,7 @@ namespace CalvoNor
 				MessageBox.Show("FPP情報の設定に失敗しました。");
 				return;
 			}
+			fpp_set_ok = true;
 		}
 
 		//========================================
