@@ -373,8 +373,9 @@ namespace CalvoNor
 
 
             string str = edtID.Text; ;
+            uint alid;
 
-            if (!class_lib.check_num_string(str))
+            if (!uint.TryParse(str, out alid))
             {
                 System.Windows.Forms.MessageBox.Show("ALIDを設定してください。");
                 return ret_i;
@@ -503,6 +504,7 @@ namespace CalvoNor
 
         private void dgvList_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             this.row_list = e.RowIndex;
             this.btnEdit_Click(sender, e);
         }

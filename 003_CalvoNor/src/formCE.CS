@@ -418,6 +418,7 @@ namespace CalvoNor
         #region event dgvList_CellDoubleClick : 一覧表のダブルクリック
         private void dgvList_CellDoubleClick(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_list = e.RowIndex;
             btnEdit_Click(sender, e);       // 選択した行のｲﾍﾞﾝﾄの編集エリアへの編集
         }

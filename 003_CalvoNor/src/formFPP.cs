@@ -74,6 +74,7 @@ namespace CalvoNor
 		//========================================
 		private void dgvList_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
 		{
+			if (e.RowIndex < 0) return;
 			row_list = e.RowIndex;
 			btnEdit_Click(sender, e);
 		}

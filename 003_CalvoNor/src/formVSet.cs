@@ -353,6 +353,9 @@ namespace CalvoNor
 
         private void dgvList_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) {
+                return;
+            }
             row_dgv_list = e.RowIndex;
             col_dgv_list = e.ColumnIndex;
             btnEdit_Click(sender,e);
@@ -373,9 +376,8 @@ namespace CalvoNor
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_EC.get(vid, ref v_info);
                             if (rtn == 0) {
-                                v_info.flag = 1;
+                                v_info.flag = 0;
                                 rtn = CYVADOR.EngAPI.M_EC.set(vid, v_info);
-                                v_info.Dispose();
                             }
                             if (rtn == 0) {
                                 v_info.flag = 0;
@@ -393,9 +395,8 @@ namespace CalvoNor
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_SV.get(vid, ref v_info);
                             if (rtn == 0) {
-                                v_info.flag = 1;
+                                v_info.flag = 0;
                                 rtn = CYVADOR.EngAPI.M_SV.set(vid, v_info);
-                                v_info.Dispose();
                             }
                             if (rtn == 0) {
                                 v_info.flag = 0;
@@ -413,9 +414,8 @@ namespace CalvoNor
                             UInt32 vid = id_list[i];
                             rtn = CYVADOR.EngAPI.M_DV.get(vid, ref v_info);
                             if (rtn == 0) {
-                                v_info.flag = 1;
+                                v_info.flag = 0;
                                 rtn = CYVADOR.EngAPI.M_DV.set(vid, v_info);
-                                v_info.Dispose();
                             }
                             if (rtn == 0) {
                                 v_info.flag = 0;
@@ -886,7 +886,7 @@ namespace CalvoNor
 
                 if ( vx_info.limit != null ) {
                     i_value = L_vid_count;
-                    vx_info.limit.limitid_count = i_value;
+                    vx_info.limit.limitid_count = 0;
                 }
                 // The link lists are rebuilt from dgvNest rows 0 to L_vid_count-1. Each of those
                 // rows must hold a numeric ID and a name, or the conversion throws.
@@ -910,7 +910,7 @@ namespace CalvoNor
                     //* 限界値圏設定リスト
                     i_value = 0;
                     String s_l, s_lo, s_up;
-                    for ( int i = 0; i < 3; i++ ) {
+                    for ( int i = 0; i < 4; i++ ) {
                         s_l = class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i );
                         s_lo = class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i + 1 );
                         s_up = class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i + 2 );
@@ -921,20 +921,21 @@ namespace CalvoNor
                         }
                     }
                     if ( i_value > 0 ) {
+                        vx_info.limit = new CYVADOR.TLIMIT_INFO( vx_info.vid );
                         vx_info.limit.limitid_count = i_value;
                         vx_info.limit.limitid_list = new CYVADOR.TLIMIT_ID_INFO[i_value];
                         int lValue = 0;
-                        for ( int i = 0; i < i_value; i++ ) {
+                        for ( int i = 0; i < 4; i++ ) {
                             s_l = (class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i ));
                             s_lo = (class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i + 1 ));
                             s_up = (class_dgv.get_dgv_cell_str( dgvDef, 2, 6 + 3 * i + 2 ));
-                            if (!( s_l == "" && s_lo == "" && s_up == "" ) ){
-                                vx_info.limit.limitid_list[i] = new CYVADOR.TLIMIT_ID_INFO();
-                                vx_info.limit.limitid_list[i].limit_id = Convert.ToInt32( dgvDef[2, 6 + 3 * i].Value.ToString() );
+                            if ( s_l != "" && s_lo != "" && s_up != "" ){
+                                vx_info.limit.limitid_list[lValue] = new CYVADOR.TLIMIT_ID_INFO();
+                                vx_info.limit.limitid_list[lValue].limit_id = Convert.ToInt32( dgvDef[2, 6 + 3 * i].Value.ToString() );
                                 s = dgvDef[2, 6 + 3 * i + 1].Value.ToString();
-                                vx_info.limit.limitid_list[i].lowerdb = DshLib.StringToFormatData( s, vx_info.format );
+                                vx_info.limit.limitid_list[lValue].lowerdb = DshLib.StringToFormatData( s, vx_info.format );
                                 s = dgvDef[2, 6 + 3 * i + 2].Value.ToString();
-                                vx_info.limit.limitid_list[i].upperdb = DshLib.StringToFormatData( s, vx_info.format );
+                                vx_info.limit.limitid_list[lValue].upperdb = DshLib.StringToFormatData( s, vx_info.format );
                                 lValue += 1;
                             }
                         }
@@ -1003,8 +1004,8 @@ namespace CalvoNor
 
         private bool check_num_string( String str )
         {
-            double num;
-            return double.TryParse( str, out num );
+            uint num;
+            return uint.TryParse( str, out num );
         }
 
 
@@ -1170,9 +1171,9 @@ namespace CalvoNor
 
 
         /// <summary>
-        /// Insertion goes in front of row_nest. Beyond row 1 the target row must already hold an
-        /// entry, so an insert cannot leave a gap. The cursor then moves to the row after the
-        /// inserted one.
+        /// Insertion goes in front of row_nest. Beyond row 1, or past the last entry, the target
+        /// row must already hold an entry, so an insert cannot leave a gap. The cursor then moves
+        /// to the row after the inserted one.
         /// </summary>
         private void btnVIns_Click(object sender, EventArgs e)
         {
@@ -1182,7 +1183,7 @@ namespace CalvoNor
                 MessageBox.Show( "挿入対象の変数指定が無効です。" );
                 return;
             }
-            if ( row_nest > 1 ) {
+            if ( row_nest > 1 || row_nest > L_vid_count ) {
                 if ( class_dgv.get_dgv_cell_str( dgvNest, 1, row_nest ) == "" ) {
                     MessageBox.Show( "挿入位置が適当でありません。" );
                     return;
