@@ -1077,7 +1077,7 @@ namespace ElriVan
 										data);
 				}
 
-				CYVADOR.EngAPI.M_RCP.set(rcp_info.rcpid, rcp_info);
+				ecode = CYVADOR.EngAPI.M_RCP.set(rcp_info.rcpid, rcp_info);
 				rcp_info.clear();
 			}
 			else
