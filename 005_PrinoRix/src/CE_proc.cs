@@ -489,9 +489,9 @@ namespace PrinoRix {
 			} else {
 				if (vinfo.format == 0) {
 					int n = vinfo.size;
-					// An empty list returns 0, which callers read as found, so the search stops
-					// here without storing anything.
-					if (n == 0) return 0;
+					// An empty list holds no match, so -1 lets the search go on with the next
+					// variable.
+					if (n == 0) return -1;
 					IntPtr[] ptr_list = new IntPtr[n];
 					// Exactly size pointers are copied; link_list must hold at least that many
 					// entries.

@@ -185,9 +185,9 @@ Class CE_proc
         'Set Value is Listtype
         If (vinfo.format = &H0) Then
             s = vinfo.size
-            ' An empty list counts as a match and ends the search in the enclosing report.
+            ' An empty list holds no match, so the search goes on with the next variable.
             If (s = 0) Then
-                Return 0
+                Return -1
             End If
             ReDim pl(s - 1)
             Marshal.Copy(vinfo.value, pl, 0, s)
