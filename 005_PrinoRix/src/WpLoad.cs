@@ -764,8 +764,8 @@ namespace PrinoRix
         }
 
         /// <summary>
-        /// A single-pass loop, used so any failure can break out. A missing recipe ID only logs and
-        /// leaves abort_flag as it was, while any later missing field sets it. The return value is
+        /// A single-pass loop, used so any failure can break out. Any missing field logs and sets
+        /// abort_flag. The return value is
         /// abort_flag, and nonzero means stop.
         /// </summary>
         int setup_job_info(int job_index)
@@ -784,6 +784,7 @@ namespace PrinoRix
                 res = ElriVan.dsh_job_list.JOB_get_rcpid(job_index, ref rcpid);
                 if (res < 0) {
                     OutLog(" !!!! rcpがjob_listに登録されておりません。");
+                    abort_flag = 1;
                     break;
                 }
                 DshWpInfo.v_rcpid = rcpid;

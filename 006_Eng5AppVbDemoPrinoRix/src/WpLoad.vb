@@ -748,8 +748,8 @@ Public Class WpLoad
     '  TJOB_INFO setup
     '------------------------------------------------
     Private Function setup_job_info(job_index As Integer) As Integer
-        ' Returns abort_flag; a missing prjid, cjid, usage or location logs, sets abort_flag
-        ' to 1 and stops the remaining lookups.
+        ' Returns abort_flag; a missing rcpid, prjid, cjid, usage or location logs, sets
+        ' abort_flag to 1 and stops the remaining lookups.
         Dim ei As Integer
         Dim cjid, prjid, rcpid As String
         Dim location, usage As String
@@ -768,6 +768,7 @@ Public Class WpLoad
         ei = dsh_job_list.JOB_get_rcpid(job_index, rcpid)
         If ei < 0 Then
             OutLog(" !!!! rcpがjob_listに登録されておりません。")
+            abort_flag = 1
             Return abort_flag
         End If
         DshWpInfo.v_rcpid = rcpid
