@@ -97,6 +97,7 @@ namespace PrinoRix
         public void stop_unload()
         {
             abort_flag = 1;
+            trigEvent.Set();
         }
 
         // エラー中止
