@@ -31,7 +31,7 @@ namespace PrinoRix
 
             CYVADOR.TV_INFO newinfo = new CYVADOR.TV_INFO();
             string s = CYVADOR.class_V.get_name(L_fmt_id);
-            if (s == null)
+            if (s == null || s == "")
             {
                 error = "指定された　svid = " + L_fmt_id.ToString() + " の変数は登録されていません。";
                 return (-1);
