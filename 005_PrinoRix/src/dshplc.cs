@@ -221,7 +221,7 @@ namespace PrinoRix
         public static extern short QBF_RECV(UInt32 path, UInt16 usIoNo, ref Int16 psControlData, ref UInt16 pusDataBuf, UInt32 ulBufSize, ref Int16 psAddInfo);
 
         [DllImport("dshplcV1.dll", EntryPoint = "_QBF_UnitInfo@8", CharSet = CharSet.Ansi)]
-        public static extern short QBF_UnitInfo(UInt32 path, UInt16 pusUnitInfo);
+        public static extern short QBF_UnitInfo(UInt32 path, ref UInt16 pusUnitInfo);
 
         [DllImport("dshplcV1.dll", EntryPoint = "_QBF_StartWDT@12", CharSet = CharSet.Ansi)]
         public static extern short QBF_StartWDT(UInt32 path, short sType, short sInterval);
@@ -276,11 +276,11 @@ namespace PrinoRix
         public static extern short QBF_SetTime(UInt32 path, ref Int16 psSetData);
 
         /// <summary>
-        /// psGetdata is passed by value, so no time data can come back to the caller through this
+        /// psGetdata is passed by reference, so the time data comes back to the caller through this
         /// declaration.
         /// </summary>
         [DllImport("dshplcV1.dll", EntryPoint = "_QBF_GetTime@8", CharSet = CharSet.Ansi)]
-        public static extern short QBF_GetTime(UInt32 path, Int16 psGetdata);
+        public static extern short QBF_GetTime(UInt32 path, ref Int16 psGetdata);
 
         [DllImport("dshplcV1.dll", EntryPoint = "_QBF_WriteSRAM@24", CharSet = CharSet.Ansi)]
         public static extern short QBF_WriteSRAM(UInt32 path, short sFlg, UInt32 ulOffset, UInt32 ulSize, byte[] pcDataBuf, UInt32 ulBufSize);
