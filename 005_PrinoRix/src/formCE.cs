@@ -700,9 +700,9 @@ namespace PrinoRix
             {
                 s6f11_end_flag = 0;
 
-                // On the last CEID the index always wraps to 0, even when "fixed ID" is chosen;
-                // otherwise it moves forward only in "ID order" mode.
-                if (cbId.SelectedIndex >= (id_count - 1))
+                // In "ID order" mode the index moves forward and wraps to 0 after the last CEID;
+                // in "fixed ID" mode it stays where it is.
+                if (cbFixed.SelectedIndex == 0 && cbId.SelectedIndex >= (id_count - 1))
                 {
                     cbId.SelectedIndex = 0; 
                 }
