@@ -58,8 +58,8 @@ namespace PrinoRix
                 cbId.SelectedIndex = 0;
             }
             // ---------------- 表示 [Lotid]
-            cbId.SelectedIndex = 3;
-            refresh_val();
+            if (id_count > 3) cbId.SelectedIndex = 3;
+            if (id_count > 0) refresh_val();
             // *********************************************************** 
 
         }

@@ -701,7 +701,7 @@ namespace PrinoRix
 			cbSelMsg.SelectedIndex = 0;
 			timer1.Enabled = false;
 
-			refresh_val();
+			if (this.id_count > 0) refresh_val();
 		}
 
 		/// <summary>

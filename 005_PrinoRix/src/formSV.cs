@@ -80,7 +80,7 @@ namespace PrinoRix
             cbSelMsg.SelectedIndex = 0;
             cbInterval.SelectedIndex = 1;
 
-            refresh_val();
+            if (0 < id_count) refresh_val();
         }
 
         private void formSV_FormClosing(object sender, FormClosingEventArgs e)

@@ -80,12 +80,11 @@ Public Partial Class formDV
             Next
             cbId.SelectedIndex = 0
         End If
-        ' This overrides the index set above and needs at least four IDs, otherwise
-        ' ArgumentOutOfRangeException is thrown.
-        cbId.SelectedIndex = 3
+        ' This overrides the index set above when there are at least four IDs.
+        If id_count > 3 Then cbId.SelectedIndex = 3
         ' cbId_SelectedIndexChanged has no Handles clause, so changing SelectedIndex does not
         ' fill txtVal; refresh_val is called directly instead.
-        refresh_val()
+        If id_count > 0 Then refresh_val()
     End Sub
 
     Private Sub formDV_FormClosing(ByVal sender As System.Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing

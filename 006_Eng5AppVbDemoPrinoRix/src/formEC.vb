@@ -67,7 +67,7 @@ Partial Public Class formEC
         End If
         cbSelMsg.SelectedIndex = 0
         timer1.Enabled = False              'false when Load event
-        refresh_val()
+        If id_count > 0 Then refresh_val()
     End Sub
 
     Private Sub formEC_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing

@@ -73,7 +73,7 @@ Public Class formSV
         cbSelMsg.SelectedIndex = 0
         cbInterval.SelectedIndex = 1
 
-        refresh_val()
+        If (0 < id_count) Then refresh_val()
 
     End Sub
 
