@@ -254,11 +254,13 @@ namespace PrinoRix
 				if (!File.Exists(host_cnf_file))
 				{
 					MessageBox.Show(" !! " + host_cnf_file + " not found");
+					start_abort();
 					return;
 				}
 				if (!File.Exists(host_comm_file))
 				{
                     MessageBox.Show(" !! " + host_comm_file + " not found");
+					start_abort();
 					return;
 				}
 
@@ -269,12 +271,14 @@ namespace PrinoRix
                 if ( !File.Exists(eq_cnf_file) )
                 {
                     MessageBox.Show(" !! " + eq_cnf_file + " not found");
+					start_abort();
 					return;
                 }
                 
 				if (!File.Exists(eq_comm_file))
 				{
 					MessageBox.Show(" !! " + eq_comm_file + " not found");
+					start_abort();
 					return;
 				}
 
@@ -286,6 +290,12 @@ namespace PrinoRix
 				// Reserved variables and message IDs must be registered after a successful start;
 				// a negative result here has already stopped the engine.
 				rcnf = setup_rsvd_var_and_rcv_messageID();
+				if (rcnf < 0)
+				{
+					start_abort();
+					OutLog("---- Engine Start Failed --------------------");
+					return;
+				}
 				
 				control_enable_by_H_E();
 
@@ -321,8 +331,8 @@ namespace PrinoRix
 			}
 			else
 			{
-				// Also reached when registration failed and already stopped the engine, so stop
-				// may be called twice.
+				// Reached only when start itself failed; a registration failure returns earlier,
+				// after the engine has already been stopped.
 				eng_class.stop();
 				btnStart.Enabled = true;
 				btnStop.Enabled = false;
@@ -333,6 +343,13 @@ namespace PrinoRix
 				OutLog("---- Engine Started successfully ------------");
 			else
 				OutLog("---- Engine Start Failed --------------------");
+		}
+
+		private void start_abort()
+		{
+			timerGC.Enabled = false;
+			timer_hsms.Enabled = false;
+			btn_control(false);
 		}
 
 		/// <summary>
