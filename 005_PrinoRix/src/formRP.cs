@@ -217,6 +217,11 @@ namespace PrinoRix
         {
             rspinfo = new CYVADOR.TRP_CONTENT();
             CYVADOR.class_SendS6F19 ss = new CYVADOR.class_SendS6F19();
+            if (cbId.SelectedIndex < 0)
+            {
+                OutLog("  !! rpid not exists");
+                return;
+            }
             uint rpid = id_list[cbId.SelectedIndex];
             int ei;
             if (formMain.fm.get_send_mode() == 0)
@@ -471,6 +476,7 @@ namespace PrinoRix
             // An empty list is sent; this button is the one that deletes every report definition
             // on the equipment.
             CYVADOR.TRP_LIST null_rp_list = new CYVADOR.TRP_LIST();
+            rp_list = null_rp_list;
 
             int ei = send_info.SendS2F33(null_rp_list, cback_s2f33, 233);
 

@@ -164,6 +164,10 @@ Public Partial Class formRP
     Private Sub btnS6F19_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnS6F19.Click
         rspinfo = New CYVADOR.TRP_CONTENT()
         Dim ss As CYVADOR.class_SendS6F19 = New CYVADOR.class_SendS6F19()
+        If cbId.SelectedIndex < 0 Then
+            OutLog("  !! rpid not exists")
+            Return
+        End If
         Dim rpid As UInteger = id_list(cbId.SelectedIndex)
         Dim ei As Integer
         If formMain.fm.get_send_mode() = 0 Then
@@ -349,6 +353,7 @@ Public Partial Class formRP
         ' An empty list is sent; this button is the one that deletes every report definition
         ' on the equipment.
         Dim null_rp_list As CYVADOR.TRP_LIST = New CYVADOR.TRP_LIST()
+        rp_list = null_rp_list
         Dim ei As Integer = send_info.SendS2F33(null_rp_list, cback_s2f33, 233)
         OutLog("  send_class.send_S2F33() ei = " & ei)
     End Sub
