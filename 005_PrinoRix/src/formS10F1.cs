@@ -160,7 +160,9 @@ namespace PrinoRix
             // calling this, are not blocked while waiting for S10F4.
             if (formMain.fm.get_send_mode() == 1)
             {	// 同期型送信（ 送信発行スレッド作成で実現.accept完了は待たない ）
-                System.Threading.Thread th = new System.Threading.Thread(s10f3_thread);
+                TTERM_INFO info = new TTERM_INFO();
+                info.set_msg(cbTid.SelectedIndex + 1, txtMsg.Text);
+                System.Threading.Thread th = new System.Threading.Thread(() => s10f3_thread(info));
                 th.Start();
             }
             else
@@ -175,16 +177,16 @@ namespace PrinoRix
         /// <summary>
         /// 同期型による送信と完了待ちスレッド
         /// </summary>
-        private void s10f3_thread()
+        private void s10f3_thread(TTERM_INFO info)
         {
             class_SendS10F3 ssv = new class_SendS10F3();
 
-            int ei = ssv.SendS10F3_wait(t_info.tid, t_info.text, ref ackc10);
+            int ei = ssv.SendS10F3_wait(info.tid, info.text, ref ackc10);
             OutLog("  S10F3 send_wait() ei = " + ei.ToString());
             if (ei == 0)
             {
                 OutLog("    ackc10 = " + ackc10.ToString());
-                OutLog("    [text] = " + txtMsg.Text);
+                OutLog("    [text] = " + info.text);
             }
 
         }

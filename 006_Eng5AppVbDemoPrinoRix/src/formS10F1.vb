@@ -123,8 +123,10 @@ Partial Public Class formS10F1
         ' In wait mode the S10F3 send runs on its own thread, so the UI and the repeat timer are
         ' not blocked while waiting for the reply. The other buttons wait on the UI thread.
         If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND_WAIT Then
+            Dim info As New TTERM_INFO
+            info.set_msg(t_info.tid, t_info.text)
             Dim th As New Thread(AddressOf s10f3_thread)
-            th.Start()
+            th.Start(info)
         Else
             Dim ei As Integer = s10f3_class.SendS10F3(t_info.tid, t_info.text, cback_s10f3, 1003)
             OutLog("  s10f3_class.send_s10f3() ei = " + ei.ToString())
@@ -133,14 +135,14 @@ Partial Public Class formS10F1
         End If
     End Sub
 
-    Private Sub s10f3_thread()
+    Private Sub s10f3_thread(ByVal info As TTERM_INFO)
         Dim ei As Integer
         Dim s10f3_class As New class_SendS10F3()
-        ei = s10f3_class.SendS10F3_wait(t_info.tid, t_info.text, ackc10)
+        ei = s10f3_class.SendS10F3_wait(info.tid, info.text, ackc10)
         OutLog("  S10F3 send_wait() ei = " + ei.ToString())
         If ei = 0 Then
             OutLog("    ackc10 = " + ackc10.ToString())
-            OutLog("    [text] = " + txtMsg.Text)
+            OutLog("    [text] = " + info.text)
         End If
     End Sub
 
