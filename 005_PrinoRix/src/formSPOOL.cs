@@ -73,6 +73,7 @@ namespace PrinoRix {
             // below can parse as a number.
             cbStream.SelectedIndex = 0;
             cbFunction.SelectedIndex = 0;
+            cbRsdc.SelectedIndex = 0;
 
             // req_class and local_sf_list start as the same object, so edits made through the
             // local list also change the engine's spool table until one of them is reassigned.

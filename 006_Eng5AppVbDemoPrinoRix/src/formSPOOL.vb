@@ -30,6 +30,7 @@ Partial Public Class formSPOOL
 
         Me.cbStream.SelectedIndex = 0
         Me.cbFunction.SelectedIndex = 0
+        Me.cbRsdc.SelectedIndex = 0
 
         req_class = CYVADOR.EngAPI.M_SPOOL.spool_tab
         local_sf_list = req_class
@@ -219,8 +220,7 @@ Partial Public Class formSPOOL
     Private Sub btnS6F23_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnS6F23.Click
 
         Dim ei As Integer
-        ' Index 0 is the first item and 1 the second. Load never selects an item here, so with no
-        ' choice made this is -1, and that value is passed on unchanged.
+        ' Index 0 is the first item and 1 the second; Load selects the first.
         Dim rtr As Integer = cbRsdc.SelectedIndex
 
         Dim s6f23_class As New CYVADOR.class_SendS6F23()
