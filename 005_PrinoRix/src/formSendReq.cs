@@ -137,8 +137,13 @@ namespace PrinoRix
         //---------------------------------------------------------------------
         private void btnMsgSend_Click(object sender, EventArgs e)
         {
-            // Assumes cbAlid has a selection; with no alarms loaded SelectedIndex is -1 and the
-            // array index throws.
+            // An empty alarm list leaves SelectedIndex at -1, so the send is refused instead of
+            // indexing alid_list with -1.
+            if (cbAlid.SelectedIndex == -1)
+            {
+                OutLog(" no alid");
+                return;
+            }
             EngAPI.M_AL.get(alid_list[cbAlid.SelectedIndex], ref al_class);
             int onoff = cbOnOff.SelectedIndex;
             // Index 1 of cbOnOff becomes 128, the high bit of the alarm code byte, which marks the
