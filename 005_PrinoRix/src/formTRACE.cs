@@ -98,8 +98,8 @@ namespace PrinoRix
                 else
                 {
                     // ptr is the index from before the reload; if the reloaded list is shorter,
-                    // this assignment throws ArgumentOutOfRangeException.
-                    cbId.SelectedIndex = ptr;
+                    // the last id is selected instead.
+                    cbId.SelectedIndex = Math.Min(ptr, id_count - 1);
                 }
             }
             else
@@ -150,13 +150,14 @@ namespace PrinoRix
 
         /// <summary>
         /// Appends the chosen SV to the pending list used by set_trinfo. Duplicates are allowed,
-        /// and a selection of -1 (empty combo) indexes out of range.
+        /// and a selection of -1 (empty combo) adds nothing.
         /// </summary>
         private void btnAddSvid_Click(object sender, EventArgs e)
         {
             int j;
 
             j = cbSvId.SelectedIndex;
+            if (j < 0) return;
 
             lstSvId.Items.Add(svid_list[j].ToString());
             lstSvIdName.Items.Add(svname_list[j]);
@@ -258,7 +259,8 @@ namespace PrinoRix
             // and the log line is the only feedback.
             if (ei != 0) return;
 
-            // cbId.SelectedIndex is -1 when no ids exist, which makes this index throw.
+            // cbId.SelectedIndex is -1 when no ids exist, and nothing is sent in that case.
+            if (cbId.SelectedIndex < 0) return;
             ei = EngAPI.M_TRACE.set(id_list[cbId.SelectedIndex], trace_class);
             OutLog("  trace_class.set()  ei=" + ei.ToString());
 
@@ -271,6 +273,7 @@ namespace PrinoRix
 
             setup_list(1);
 
+            if (cbId.SelectedIndex < 0) return;
             ei = EngAPI.M_TRACE.get(id_list[cbId.SelectedIndex], ref trace_class);
             OutLog("  trace_class.get() ei = " + ei.ToString());
 
@@ -281,6 +284,7 @@ namespace PrinoRix
 
         private void btnDel_Click(object sender, EventArgs e)
         {
+            if (cbId.SelectedIndex < 0) return;
             EngAPI.M_TRACE.delete(id_list[cbId.SelectedIndex]);
             OutLog("  trace_class.delete()");
         }
@@ -352,7 +356,7 @@ namespace PrinoRix
 
             // The SVID count comes from the operator-built list, not from the SV-COUNT text field,
             // which is checked only for being non-empty.
-            svid_count = n_svid;
+            int svid_count = n_svid;
 
 
             err = false;

@@ -116,7 +116,7 @@ Public Class formTRACE
             If f = 0 Then
                 cbId.SelectedIndex = 0
             Else
-                cbId.SelectedIndex = idx
+                cbId.SelectedIndex = Math.Min(idx, id_count - 1)
             End If
 
         Else
@@ -181,7 +181,7 @@ Public Class formTRACE
     Private Sub btnAddSvid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddSvid.Click
 
         Dim idx As Integer = cbSvId.SelectedIndex
-
+        If idx < 0 Then Exit Sub
 
         lstSvId.Items.Add(svid_list(idx).ToString())
         lstSvIdName.Items.Add(svname_list(idx))
@@ -279,7 +279,7 @@ Public Class formTRACE
             Exit Sub
         End If
 
-        '
+        If cbId.SelectedIndex < 0 Then Exit Sub
         ei = EngAPI.M_TRACE.[set](id_list(cbId.SelectedIndex), trace_class)
         OutLog("  trace_class.set()  ei=" & ei.ToString)
 
@@ -290,7 +290,7 @@ Public Class formTRACE
         Dim ei As Integer
 
         setup_list(1)
-
+        If cbId.SelectedIndex < 0 Then Exit Sub
         ei = EngAPI.M_TRACE.[get](id_list(cbId.SelectedIndex), trace_class)
         OutLog("  trace_class.get() ei = " & ei.ToString)
         ' Negative means failure; the trace is shown only on success.
@@ -300,6 +300,7 @@ Public Class formTRACE
     End Sub
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+        If cbId.SelectedIndex < 0 Then Exit Sub
         EngAPI.M_TRACE.delete(id_list(cbId.SelectedIndex))
         OutLog("  trace_class.delete()")
     End Sub
@@ -371,7 +372,7 @@ Public Class formTRACE
 
 
         ' The SVID count comes from the picked list, not from the SV-COUNT text.
-        svid_count = n_svid
+        Dim svid_count As Integer = n_svid
 
         error_enable = False
 
