@@ -1,6 +1,6 @@
 /*
  * Stands in for the kernel32.dll calls the engine and the demos make (libkernel32.so, mapped by the
- * <Assembly>.config files): CreateEvent, SetEvent, CloseHandle, CopyMemory, GetLocalTime, SetLocalTime.
+ * <Assembly>.config files): CreateEvent, SetEvent, CloseHandle, RtlMoveMemory (CopyMemory), GetLocalTime, SetLocalTime.
  * The local clock is this machine's clock plus an offset in milliseconds that SetLocalTime writes to a
  * small file ($K32_CLOCK_FILE, else "localtime.ofs" in the working directory, i.e. one clock per run
  * folder) and GetLocalTime reads. The machine's own clock is never changed.
@@ -39,7 +39,7 @@ EXPORT int CloseHandle(EVENT *e)
 	return 1;
 }
 
-EXPORT void CopyMemory(void *dst, const void *src, unsigned n) { memmove(dst, src, n); }
+EXPORT void RtlMoveMemory(void *dst, const void *src, unsigned n) { memmove(dst, src, n); }
 
 static const char *clock_file(void)
 {

@@ -57,7 +57,7 @@ namespace CYVADOR
     /// </summary>
     public const UInt32 WAIT_TIMEOUT = 0x00000102;
 
-    [DllImport("Kernel32.Dll")]
+    [DllImport("Kernel32.Dll", EntryPoint = "RtlMoveMemory")]
     public static extern void CopyMemory(IntPtr outDest, IntPtr inSrc, UInt32 inNumOfBytes);
 
     /// <summary>

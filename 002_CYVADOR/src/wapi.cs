@@ -132,7 +132,7 @@ namespace CYVADOR
         /// Both blocks must hold at least inNumOfBytes bytes, because nothing here checks the
         /// sizes.
         /// </summary>
-        [DllImport("Kernel32.Dll")]
+        [DllImport("Kernel32.Dll", EntryPoint = "RtlMoveMemory")]
         public static extern void CopyMemory(IntPtr outDest, IntPtr inSrc,
                                              uint inNumOfBytes);
 

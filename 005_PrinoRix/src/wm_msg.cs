@@ -141,8 +141,13 @@ namespace PrinoRix
         /// <summary>
         /// The timeout is passed as UInt64.
         /// </summary>
+        public static UInt32 WaitForSingleObject(IntPtr h, UInt64 t)
+        {
+            return WaitForSingleObjectNative(h, (UInt32)t);
+        }
+
         [DllImport("kernel32.dll", EntryPoint = "WaitForSingleObject")]
-        public static extern UInt32 WaitForSingleObject(IntPtr h, UInt64 t);
+        private static extern UInt32 WaitForSingleObjectNative(IntPtr h, UInt32 t);
 
         // generic object api's
         [DllImport("kernel32.dll", EntryPoint = "ReleaseMutex")]
@@ -158,7 +163,7 @@ namespace PrinoRix
         /// Copies inNumOfBytes raw bytes between unmanaged pointers; both regions must be at least
         /// that large.
         /// </summary>
-        [DllImport("Kernel32.Dll", EntryPoint = "CopyMemory")]
+        [DllImport("Kernel32.Dll", EntryPoint = "RtlMoveMemory")]
         public static extern void CopyMemory(IntPtr outDest, IntPtr inSrc, UInt32 inNumOfBytes);
 
     }

@@ -84,7 +84,7 @@ Public Class WinAPI
     ''' </summary>
     ''' <param name="h">イベントハンドル</param>
     ''' <param name="t">タイムアウト時間(msec)</param>
-    Public Declare Function WaitForSingleObject Lib "kernel32.dll" (ByVal h As IntPtr, ByVal t As UInt64) As UInt32
+    Public Declare Function WaitForSingleObject Lib "kernel32.dll" (ByVal h As IntPtr, ByVal t As UInt32) As UInt32
 
     ''' <summary>
     ''' windows API ReleaseMutex()
@@ -119,7 +119,7 @@ Public Class WinAPI
     ''' inSrc は byte[array] オブジェクトでなくてはなりません
     ''' inNumOfBytes = Marshal.SizeOf(st) を使用して構造体オブジェクトのoutDest用バッファサイズを取得します
     ''' </remarks>
-    Public Declare Sub CopyMemory Lib "Kernel32.Dll" (ByVal outDest As IntPtr, ByVal inSrc As IntPtr, ByVal inNumOfBytes As UInt32)
+    Public Declare Sub CopyMemory Lib "Kernel32.Dll" Alias "RtlMoveMemory" (ByVal outDest As IntPtr, ByVal inSrc As IntPtr, ByVal inNumOfBytes As UInt32)
 
 End Class
 
