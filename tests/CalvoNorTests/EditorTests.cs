@@ -187,6 +187,8 @@ namespace CalvoNorTests
                 var def = Ctl<DataGridView>(f, "dgvDef");
                 def[2, 1].Value = "1";
                 def[2, 5].Value = "7";
+                foreach (var r in new[] { 9, 15 }) { def[2, r].Value = "" + r; def[2, r + 1].Value = "1"; def[2, r + 2].Value = "9"; }  // the 2nd and 4th limit groups
+                Set(f, "edtID", "1.5"); Click(f, "btnOK"); Set(f, "edtID", "300");  // a decimal ID is refused
                 Click(f, "btnOK");
                 Assert.Equal(1, m.changed);
                 var list = Ctl<DataGridView>(f, "dgvList");
@@ -206,6 +208,8 @@ namespace CalvoNorTests
                 Click(f, "btnFormat"); Ctl<ListBox>(Top<formFmt>(), "lbFmt").SelectedItem = "L"; Click(Top<formFmt>(), "btnOK"); Click(f, "btnOK");
                 Pick(list, "301"); Click(f, "btnEdit"); Pick(list, "513"); Click(f, "btnEdit");  // a U4 EC made L after the list
                 Click(f, "btnFormat"); Ctl<ListBox>(Top<formFmt>(), "lbFmt").SelectedItem = "L"; Click(Top<formFmt>(), "btnOK"); Click(f, "btnOK");
+                Pick(list, "302"); Click(f, "btnEdit"); Ctl<ListBox>(Top<formL_V>(), "lbVar").SelectedIndex = 0;
+                ClickCell(nest, 1); Click(f, "btnVIns"); Click(f, "btnOK");      // 挿入 on row 1 of no links: refused
                 Pick(list, "512"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("LCNOM", list[2, Row(list, "512")].Value);
                 Pick(list, "7"); Click(f, "btnDel");
@@ -224,6 +228,7 @@ namespace CalvoNorTests
             Assert.Equal(0, EngAPI.M_EC.get(300, ref v));
             Assert.Equal("EC_Speed", v.name);
             Assert.Equal("7", class_data_lib.ptr_to_string_by_format(v.nominal, v.format));
+            Assert.Equal(new[] { 9, 15 }, v.limit.limitid_list.Select(l => l.limit_id));
             uint[] ids = new uint[64];
             var ecs = ids.Take(EngAPI.M_EC.get_id_list(ids, 64)).ToList();
             Assert.Single(ecs, x => x == 4);
