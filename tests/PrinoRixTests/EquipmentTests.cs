@@ -244,6 +244,13 @@ namespace PrinoRixTests
 			ui.Click("formCE", "btnContS6F11");
 			Assert.True(Ui.Wait(() => ui.Text("formCE", "btnContS6F11") == "連続送信開始", 30), "S6F11 limit");
 			Assert.Equal("2", ui.Text("formCE", "txtS6F11Count"));
+			var ce = (ComboBox)ui.Find("formCE", "cbId");    // ID固定 on the last CEID keeps sending that CE
+			int last = ui.On(() => ce.Items.Count - 1);
+			ui.Pick("formCE", "cbId", last);
+			ui.Pick("formCE", "cbFixed", 1);
+			ui.Click("formCE", "btnContS6F11");
+			Assert.True(Ui.Wait(() => ui.Text("formCE", "btnContS6F11") == "連続送信開始", 30), "S6F11 fixed");
+			Assert.Equal(last, ui.On(() => ce.SelectedIndex));
 			Quit("btnCe", "formCE");
 			Open("btnAl", "formAL");
 			ui.Pick("formAL", "cbAlFlag", 0);           // J29: a clear reaches the host as one
