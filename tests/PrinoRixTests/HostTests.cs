@@ -188,6 +188,12 @@ namespace PrinoRixTests
 			ui.Click("formTRACE", "btnS2F23");
 			Assert.True(ui.WaitLog(@"send_S2F23 Callback\(\) end_status = 0(.|\n)*S6F1 : Trace Data", m, 60));
 			Assert.True(d.Remote.WaitLog("S2F23 : Trace Condition Received", r));
+			foreach (var b in new[] { "btn_AllSet", "btnAddSvid", "btnSet", "btn_AllSet" }) ui.Click("formTRACE", b);   // a Set of one SV: All Set still lists every SV
+			Assert.Matches(@"# of SVID = (\d+)\n(.|\n)*trace_class.set\(\)  ei=0(.|\n)*# of SVID = \1\n", ui.Log().Substring(m));
+			var ids = (System.Windows.Forms.ComboBox)ui.Find("formTRACE", "cbId");     // the last id deleted, Get takes the one now last
+			ui.Pick("formTRACE", "cbId", ui.On(() => ids.Items.Count) - 1);
+			foreach (var b in new[] { "btnDel", "btnGet" }) ui.Click("formTRACE", b);
+			Assert.Matches(@"trace_class.delete\(\)\n(.|\n)*trace_class.get\(\) ei = 0", ui.Log().Substring(m));
 			ui.Click("formTRACE", "btnQuit");
 			ui.Click("formMain", "btnRp");
 			var t = DateTime.Now;
