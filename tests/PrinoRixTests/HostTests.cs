@@ -299,6 +299,8 @@ namespace PrinoRixTests
 			m = ui.Mark();
 			ui.Click("formSPOOL", "btnS2F43");
 			Assert.True(ui.WaitLog(@"rsack   = 1\s+\S+ \S+\s+count   = 1\s+\S+ \S+\s+stream  = S5\s+\S+ \S+\s+strack  = 1[\s\S]+?  S5F1", m));
+			ui.Click("formSPOOL", "btnS6F23");           // the request type Load selects (転送要求) is accepted
+			Assert.True(ui.WaitLog(@"send_S6F23 Callback\(\) end_status = 0[\s\S]+rsda  = 0", m));
 			ui.Click("formSPOOL", "btnQuit");
 		}
 	}
