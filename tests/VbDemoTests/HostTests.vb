@@ -142,6 +142,13 @@ Public Class HostTests
             ui.Click("formTRACE", b)
         Next
         Logged(mark, "tiaack = 0", "S6F1 : Trace Data[\s\S]+smpln     = 4")
+        ' a Set of one SV: All Set still lists every SV; the id allocated last deleted, Get takes the one now last
+        mark = Use("btnTrace", "formTRACE", "btn_AllSet", "btnAddSvid", "btnSet", "btn_AllSet", "btnAlloc")
+        ui.Answer("5B")
+        For Each b As String In {"btnDel", "btnGet", "btnQuit"}
+            ui.Click("formTRACE", b)
+        Next
+        Logged(mark, "# of SVID = (\d+)\n[\s\S]*trace_class.set\(\)  ei=0[\s\S]*# of SVID = \1\n", "trace_class.delete\(\)\n[\s\S]*trace_class.get\(\) ei = 0")
     End Sub
 
     <Fact>
