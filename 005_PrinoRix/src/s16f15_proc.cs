@@ -74,9 +74,7 @@ namespace PrinoRix
 			CYVADOR.class_S16F15.EncodeS16F16(ref mmsg, err_prj_info);
 			rc = CYVADOR.EngAPI.SendResponse(ref mmsg, trid);
 
-			prj_list.clear();
-
-			if(acka) {
+			if(acka && prj_list.prj_count > 0) {
 				if(DshWpInfo.wp_proc != null) {
 					int	proc_state = DshWpInfo.get_proc_state();
 					if(proc_state == (int) PROC_STATE.STATE_CJRECEIVED) {

@@ -79,11 +79,10 @@ Friend Class s16f15_proc
         ' the start is requested.
         CYVADOR.class_S16F15.EncodeS16F16(ackmsg, terr_info)
         ret = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
-        prj_list.clear()
         ' A start happens only after a fully positive reply, when the process wait procedure
         ' exists and is in the ready state. In any other state the jobs stay stored and nothing
         ' starts.
-        If acka AndAlso DshWpInfo.wp_proc IsNot Nothing Then
+        If acka AndAlso prj_list.prj_count > 0 AndAlso DshWpInfo.wp_proc IsNot Nothing Then
             Dim wkst As Integer = DshWpInfo.get_proc_state
             If wkst = DshWpInfo.WPST_PROC_RDY Then
                 ' Only the first job in the request drives the start. Its id is published as the
