@@ -144,6 +144,17 @@ namespace PrinoRixTests
 			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
 				d.Remote.Do(c);
 			ui.Click("formMain", "btnWpStop");
+			foreach (var c in new[] { "click formMain btnAck", "pick formAckSet cbS16F11 0", "click formAckSet btnSet", "click formAckSet btnQuit", "click formMain btnWpStart" })
+				d.Remote.Do(c);                         // a refused S16F11 leaves the equipment waiting for its job: an S16F15 then brings it
+			m = ui.Mark(); r = d.Remote.Mark();
+			ui.Click("formMain", "btnWpStart");
+			Assert.True(ui.WaitLog("!! S16F11 acka error", m, 60));
+			Alloc("btnPrj", "formPRJ", "PRJ_H5");
+			Send("btnPrj", "formPRJ", new[] { "btnS16F15" }, "S16F15");
+			Assert.True(d.Remote.WaitLog(@"S16F15 : Multi PRJob Create(.|\n)*s6f11 ceid=15801", r));
+			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
+				d.Remote.Do(c);
+			ui.Click("formMain", "btnWpStop");
 		}
 	
 		[Fact]
