@@ -157,7 +157,7 @@ namespace CalvoNor {
 			case (int)DshFmt.FMT_float64:
 				return  0; //文字列、浮動小数点数や64ビット整数
 			}
-			string str = DshPtrToFmtDataString(ptr, (int)fmt, 1);
+			string str = DshPtrToFmtDataString(ptr, fmt, 1);
 			return unchecked((int)Convert.ToInt64(str));
 		}
 
