@@ -483,7 +483,7 @@ namespace ElriVan
 			int slotpos = 0;
 
 			// Fixed at 25 slots. Slots that never get a slot line stay null.
-			info.slot_info = new class_struct.TTSLOT_INFO[25];
+			info.slot_info = new class_struct.TTSLOT_INFO[class_struct.K_MAX_SLOT];
 
 			while (endf == 0 && errf == 0)
 			{
@@ -571,7 +571,7 @@ namespace ElriVan
 									// 25 passes this check, but put_slot_info then rejects it,
 									// because valid indexes are 0 to 24.
 									if (slotpos < 0 ||
-											slotpos > 25)
+											slotpos > class_struct.K_MAX_SLOT)
 										errf = -1;
 									break;
 
@@ -623,7 +623,7 @@ namespace ElriVan
 						 string substid,
 						 string location)
 		{
-			if (slotpos < 0 || slotpos >= 25) return -1;
+			if (slotpos < 0 || slotpos >= class_struct.K_MAX_SLOT) return -1;
 
 			info.slot_info[slotpos] = new class_struct.TTSLOT_INFO();
 
@@ -990,20 +990,20 @@ namespace ElriVan
 
 			CYVADOR.TCAR_INFO car_info;
 			int ecode;
-			int ccap = 25;
+			int ccap = class_struct.K_CAPACITY;
 
 			fs = new StreamWriter(@"setup_car_info.log");
 
 			car_info = new CYVADOR.TCAR_INFO();
 			car_info.carid = job_info.carid;
-			car_info.capacity = 25;
+			car_info.capacity = class_struct.K_CAPACITY;
 			car_info.usage = job_info.usage;
 			car_info.map_status = 0;
 			car_info.id_status = 0;
 			car_info.acc_status = 0;
 			car_info.location = job_info.location;
 
-			car_info.slot_count = 25;
+			car_info.slot_count = class_struct.K_MAX_SLOT;
 			car_info.slot_list = new CYVADOR.TSLOT_INFO[car_info.slot_count];
 			for (int i = 0; i < car_info.slot_count; i++) {
 				car_info.slot_list[i] = new CYVADOR.TSLOT_INFO();
