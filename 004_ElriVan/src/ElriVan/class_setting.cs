@@ -1053,7 +1053,7 @@ namespace ElriVan
 			IntPtr data;
 			int rcp_mode = prilavel_job_list.rcp_mode;
 
-			if (rcp_mode == 2) {
+			if (rcp_mode == class_struct.rcp_msg_mode_RCP) {
 				rcp_info = new CYVADOR.TRCP_INFO();
 				rcp_info.rcpid = job_info.rcpid;
 				rcp_info.rcpbody = job_info.RecipeBody;
