@@ -1268,7 +1268,7 @@ namespace ElriVan
 				obj_attr.pause_event_list = new CYVADOR.TPAUSE_EVENT();
 				obj_attr.pause_event_list.ce_count = 1;
 				obj_attr.pause_event_list.ceid_list = new uint[1];
-				obj_attr.pause_event_list.ceid_list[0] = 15827u;
+				obj_attr.pause_event_list.ceid_list[0] = class_struct.CE_CJobDeleted;
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
