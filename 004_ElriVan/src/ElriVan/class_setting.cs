@@ -1186,9 +1186,9 @@ namespace ElriVan
 				fs.Flush();
 
 				string temp_objid = "equipment";
-				string temp_obji39 = "ControlJob";
+				string temp_objtype = "ControlJob";
 				int ningko = 0;
-				cj_info.init_set(job_info.ControlJobId, temp_objid, temp_obji39);
+				cj_info.init_set(job_info.ControlJobId, temp_objid, temp_objtype);
 
 
 				cj_info.attr_count = ningko;
