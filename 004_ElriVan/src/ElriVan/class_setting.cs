@@ -1187,11 +1187,10 @@ namespace ElriVan
 
 				string temp_objid = "equipment";
 				string temp_objtype = "ControlJob";
-				int ningko = 0;
 				cj_info.init_set(job_info.ControlJobId, temp_objid, temp_objtype);
 
 
-				cj_info.attr_count = ningko;
+				cj_info.attr_count = 0;
 
 				/* first attribute - CJ_OBJID */
 				obj_attr.attr_index = 0;
@@ -1307,8 +1306,7 @@ namespace ElriVan
 				obj_attr.clear();
 
 				obj_attr.attr_index = 8;
-				int temp = 1;
-				obj_attr.processing_order_mgmt = temp;
+				obj_attr.processing_order_mgmt = 1;
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
@@ -1330,8 +1328,7 @@ namespace ElriVan
 				obj_attr.clear();
 
 				obj_attr.attr_index = 11;
-				int value = 0;
-				obj_attr.state = value;
+				obj_attr.state = 0;
 				cj_info.add_attr(obj_attr);
 
 				obj_attr.clear();
