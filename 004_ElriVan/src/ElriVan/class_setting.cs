@@ -62,7 +62,7 @@ namespace ElriVan
 		const int SUBCMD_para = 11;
 		const int SUBCMD_carid = 12;
 		const int SUBCMD_ppid = 13;
-		const int SUBCND_prjid = 14;
+		const int SUBCMD_prjid = 14;
 		const int SUBCMD_cjid = 15;
 		const int SUBCMD_end = 16;
 
