@@ -195,7 +195,7 @@ namespace CalvoNor
 
 	        // Formats 16 and 17 are given as a size range min..max; every other format is given
 	        // one fixed asize, for example "[1]".
-	        if( vinfo.format == 16 || vinfo.format == 17)
+	        if( vinfo.format == HSMS.ICODE_A || vinfo.format == HSMS.ICODE_J)
 	        {
 		        line = "        format:   " + HSMS.get_ic_name( vinfo.format) + "[" + vinfo.min_asize.ToString()
                         + ".." + vinfo.max_asize.ToString() + "]";

@@ -314,7 +314,7 @@ namespace CalvoNor
 
 				// Every command code and parameter is stored with format 16 and its byte length
 				// taken from the text.
-				fpp_info.ccode_list[n].ccode_fmt = 16;
+				fpp_info.ccode_list[n].ccode_fmt = HSMS.ICODE_A;
 				fpp_info.ccode_list[n].ccode_size = class_str.get_str_byte_length(ccode2);
 				// StringToCoTaskMemAnsi allocates unmanaged memory that the garbage collector does
 				// not free.
@@ -336,7 +336,7 @@ namespace CalvoNor
 					}
 					Array.Resize(ref fpp_info.ccode_list[n].para_list, (m + 1));
 					fpp_info.ccode_list[n].para_list[m] = new TFPP_PARA();
-					fpp_info.ccode_list[n].para_list[m].para_fmt = 16;
+					fpp_info.ccode_list[n].para_list[m].para_fmt = HSMS.ICODE_A;
 					fpp_info.ccode_list[n].para_list[m].para_size = class_str.get_str_byte_length(para);
 					fpp_info.ccode_list[n].para_list[m].para = Marshal.StringToCoTaskMemAnsi(para);
 					fpp_info.ccode_list[n].para_count++;
