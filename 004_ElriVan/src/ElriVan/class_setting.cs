@@ -1072,7 +1072,7 @@ namespace ElriVan
 
 
 					rcp_info.add_para(job_info.rcp_para[i].name,
-							16,
+							CYVADOR.HSMS.ICODE_A,
 							get_str_byte_length(job_info.rcp_para[i].value),
 										data);
 				}
@@ -1289,7 +1289,7 @@ namespace ElriVan
 				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list = new CYVADOR.TCTRL_RULE[1];
 				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0] = new CYVADOR.TCTRL_RULE();
 				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0].name = in_rule_name;
-				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0].fmt = 16;
+				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0].fmt = CYVADOR.HSMS.ICODE_A;
 				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0].value = Marshal.StringToCoTaskMemAnsi(in_value);
 				obj_attr.ctrl_spec_list.cslist[0].ctrl_rule_list[0].asize = get_str_byte_length(in_value);
 
@@ -1297,7 +1297,7 @@ namespace ElriVan
 				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0] = new CYVADOR.TOUT_RULE();
 				obj_attr.ctrl_spec_list.cslist[0].out_rule_count = out_count;
 				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0].status = out_status;
-				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0].fmt = 16;
+				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0].fmt = CYVADOR.HSMS.ICODE_A;
 				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0].value = Marshal.StringToCoTaskMemAnsi(out_value);
 				obj_attr.ctrl_spec_list.cslist[0].out_rule_list[0].asize = get_str_byte_length(out_value);
 
