@@ -85,7 +85,7 @@ namespace PrinoRix
         {
             // Clears the shared reference and re-enables the main form's button so the form can be
             // opened again.
-            class_formid.fCAR = (formCAR) null;
+            class_formid.fCAR = null;
             this.fm.btnCar.Enabled = true;
             class_form_info.reset_form_info(12);
         }
@@ -105,7 +105,7 @@ namespace PrinoRix
             if (this.id_count <= 0)
                 return;
             for (int index = 0; index < this.id_count; ++index)
-                this.cbId.Items.Add((object)this.id_list[index]);
+                this.cbId.Items.Add(this.id_list[index]);
             this.cbId.SelectedIndex = 0;
         }
 
@@ -341,7 +341,7 @@ namespace PrinoRix
             for (int index = 0; index < 25; ++index)
             {
                 this.slot_text_blk[index] = new TextBox();
-                Controls.Add((Control)this.slot_text_blk[index]);
+                Controls.Add(this.slot_text_blk[index]);
                 // Box names and initial texts are 1-based; the array index is 0-based.
                 this.slot_text_blk[index].Name = "txtSlot_" + (index + 1).ToString();
                 this.slot_text_blk[index].Text = (index + 1).ToString();
@@ -594,22 +594,22 @@ namespace PrinoRix
             this.label1.Size = new Size(64, 16);
             this.label1.TabIndex = 303;
             this.label1.Text = "CarID選択";
-            this.groupBox1.Controls.Add((Control)this.txtSubstid);
-            this.groupBox1.Controls.Add((Control)this.txtMid);
-            this.groupBox1.Controls.Add((Control)this.txtSlotCount);
-            this.groupBox1.Controls.Add((Control)this.txtUsage);
-            this.groupBox1.Controls.Add((Control)this.txtLocation);
-            this.groupBox1.Controls.Add((Control)this.txtAccStatus);
-            this.groupBox1.Controls.Add((Control)this.txtMapStatus);
-            this.groupBox1.Controls.Add((Control)this.txtIdStatus);
-            this.groupBox1.Controls.Add((Control)this.label8);
-            this.groupBox1.Controls.Add((Control)this.label9);
-            this.groupBox1.Controls.Add((Control)this.label10);
-            this.groupBox1.Controls.Add((Control)this.label7);
-            this.groupBox1.Controls.Add((Control)this.label6);
-            this.groupBox1.Controls.Add((Control)this.label5);
-            this.groupBox1.Controls.Add((Control)this.label4);
-            this.groupBox1.Controls.Add((Control)this.label2);
+            this.groupBox1.Controls.Add(this.txtSubstid);
+            this.groupBox1.Controls.Add(this.txtMid);
+            this.groupBox1.Controls.Add(this.txtSlotCount);
+            this.groupBox1.Controls.Add(this.txtUsage);
+            this.groupBox1.Controls.Add(this.txtLocation);
+            this.groupBox1.Controls.Add(this.txtAccStatus);
+            this.groupBox1.Controls.Add(this.txtMapStatus);
+            this.groupBox1.Controls.Add(this.txtIdStatus);
+            this.groupBox1.Controls.Add(this.label8);
+            this.groupBox1.Controls.Add(this.label9);
+            this.groupBox1.Controls.Add(this.label10);
+            this.groupBox1.Controls.Add(this.label7);
+            this.groupBox1.Controls.Add(this.label6);
+            this.groupBox1.Controls.Add(this.label5);
+            this.groupBox1.Controls.Add(this.label4);
+            this.groupBox1.Controls.Add(this.label2);
             this.groupBox1.Location = new Point(9, 29);
             this.groupBox1.Name = "groupBox1";
             this.groupBox1.Size = new Size(347, 139);
@@ -703,30 +703,30 @@ namespace PrinoRix
             this.AutoScaleDimensions = new SizeF(6f, 12f);
             this.AutoScaleMode = AutoScaleMode.Font;
             this.ClientSize = new Size(368, 509);
-            this.Controls.Add((Control)this.groupBox1);
-            this.Controls.Add((Control)this.txtSlotPos);
-            this.Controls.Add((Control)this.label12);
-            this.Controls.Add((Control)this.label11);
-            this.Controls.Add((Control)this.btnQuit);
-            this.Controls.Add((Control)this.btnGetAccStatus);
-            this.Controls.Add((Control)this.btnSetAccStatus);
-            this.Controls.Add((Control)this.btnGetSlotMap);
-            this.Controls.Add((Control)this.btnSetSlotMap);
-            this.Controls.Add((Control)this.btnGetUsage);
-            this.Controls.Add((Control)this.btnSetUsage);
-            this.Controls.Add((Control)this.btnGetLocation);
-            this.Controls.Add((Control)this.btnSetLocation);
-            this.Controls.Add((Control)this.btnGetMapStatus);
-            this.Controls.Add((Control)this.btnSetMapStatus);
-            this.Controls.Add((Control)this.btnGetState);
-            this.Controls.Add((Control)this.btnSetIdState);
-            this.Controls.Add((Control)this.btnDelIno);
-            this.Controls.Add((Control)this.btnGetInfo);
-            this.Controls.Add((Control)this.btnSetInfo);
-            this.Controls.Add((Control)this.btnAlloc);
-            this.Controls.Add((Control)this.btnGetList);
-            this.Controls.Add((Control)this.cbId);
-            this.Controls.Add((Control)this.label1);
+            this.Controls.Add(this.groupBox1);
+            this.Controls.Add(this.txtSlotPos);
+            this.Controls.Add(this.label12);
+            this.Controls.Add(this.label11);
+            this.Controls.Add(this.btnQuit);
+            this.Controls.Add(this.btnGetAccStatus);
+            this.Controls.Add(this.btnSetAccStatus);
+            this.Controls.Add(this.btnGetSlotMap);
+            this.Controls.Add(this.btnSetSlotMap);
+            this.Controls.Add(this.btnGetUsage);
+            this.Controls.Add(this.btnSetUsage);
+            this.Controls.Add(this.btnGetLocation);
+            this.Controls.Add(this.btnSetLocation);
+            this.Controls.Add(this.btnGetMapStatus);
+            this.Controls.Add(this.btnSetMapStatus);
+            this.Controls.Add(this.btnGetState);
+            this.Controls.Add(this.btnSetIdState);
+            this.Controls.Add(this.btnDelIno);
+            this.Controls.Add(this.btnGetInfo);
+            this.Controls.Add(this.btnSetInfo);
+            this.Controls.Add(this.btnAlloc);
+            this.Controls.Add(this.btnGetList);
+            this.Controls.Add(this.cbId);
+            this.Controls.Add(this.label1);
             this.Name = nameof(formCAR);
             this.Text = nameof(formCAR);
             this.Load += new EventHandler(this.formCAR_Load);
