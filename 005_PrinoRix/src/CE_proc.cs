@@ -554,7 +554,7 @@ namespace PrinoRix {
 			if (ei == 0) {
 				EngAPI.M_SV.get(vid , ref v_ttt);
 				ival = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
-				DshWpInfo.set_port((int)ival);
+				DshWpInfo.set_port(ival);
 				v_ttt.clear();
 
 			} else {

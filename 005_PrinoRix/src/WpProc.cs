@@ -572,7 +572,7 @@ namespace PrinoRix
         void send_monitor_msg(int wm, string wPar)
         {
             IntPtr lpString = Marshal.StringToCoTaskMemAnsi(wPar);
-            WinAPI.SendMessage(h_monitor, wm, (IntPtr)lpString, IntPtr.Zero);
+            WinAPI.SendMessage(h_monitor, wm, lpString, IntPtr.Zero);
             Marshal.FreeCoTaskMem(lpString);
         }
 

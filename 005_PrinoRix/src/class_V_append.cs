@@ -160,7 +160,7 @@ namespace PrinoRix
             UInt32 []vids = new UInt32[count];        
             for (i = 0 ; i < count; i++)
             {
-                vids[i] = (UInt32)list[i].vid;
+                vids[i] = list[i].vid;
             }
 
             CYVADOR.EngAPI.M_SV.set_V_Linklist_all( L_vid, vids, count );

@@ -184,19 +184,19 @@ namespace PrinoRix
             uint id = get_idx();
             // Passing asize as the element count makes array variables print every element, not
             // just the first.
-            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.nominal, dv_class.format, (int)dv_class.asize);
+            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.nominal, dv_class.format, dv_class.asize);
             OutLog("    nominal = " + str);
         }
         private void btnGetMin_Click(object sender, EventArgs e)
         {
             uint id = get_idx();
-            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.min, dv_class.format, (int)dv_class.asize);
+            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.min, dv_class.format, dv_class.asize);
             OutLog("    min     = " + str);
         }
         private void btnGetMax_Click(object sender, EventArgs e)
         {
             uint id = get_idx();
-            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.max, dv_class.format, (int)dv_class.asize);
+            string str = class_dsh_lib.ptr_to_string_by_format(dv_class.max, dv_class.format, dv_class.asize);
             OutLog("    max     = " + str);
         }
         private void btnGetFormat_Click(object sender, EventArgs e)
@@ -452,7 +452,7 @@ namespace PrinoRix
             // list entries show meaningful data.
             setup_vid_list();
             // These calls use dv_class.vid from the last selection and do not call get_idx first.
-            int rev = EngAPI.M_DV.resize_V_Linklist(dv_class.vid, (int)max_list_size);
+            int rev = EngAPI.M_DV.resize_V_Linklist(dv_class.vid, max_list_size);
             if (rev < 0)
             {
                 OutLog("resize_L_VidList() error");
@@ -469,7 +469,7 @@ namespace PrinoRix
         {
             max_list_size = 0;
 
-            int rev = EngAPI.M_DV.resize_V_Linklist(dv_class.vid, (int)max_list_size);
+            int rev = EngAPI.M_DV.resize_V_Linklist(dv_class.vid, max_list_size);
             if (rev < 0)
             {
                 OutLog("resize_L_VidListZero() error");

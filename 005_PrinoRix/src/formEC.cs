@@ -1120,7 +1120,7 @@ namespace PrinoRix
 			go_flag = 0;
 
 			
-			WinAPI.SendMessage(h_this, WM_btn, (int)BTN_S2F29, 1);
+			WinAPI.SendMessage(h_this, WM_btn, BTN_S2F29, 1);
 			return 0;
 		}
 
