@@ -40,7 +40,7 @@ namespace PrinoRix
                 fm.set_form_prop(f_monitor);
 
                 f_monitor.Show(fm);
-                class_form_info.set_form_info(19, f_monitor);
+                class_form_info.set_form_info(class_form_info.FX_WP, f_monitor);
             }
             // Uses f_monitor's handle, so it has to follow the creation above.
             init_control_access();

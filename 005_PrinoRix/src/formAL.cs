@@ -129,7 +129,7 @@ namespace PrinoRix
             class_formid.fAL = null;
             fm.btnAl.Enabled = true;
             post_closing();
-            class_form_info.reset_form_info(8);
+            class_form_info.reset_form_info(class_form_info.FX_AL);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

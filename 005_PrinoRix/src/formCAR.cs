@@ -87,7 +87,7 @@ namespace PrinoRix
             // opened again.
             class_formid.fCAR = null;
             this.fm.btnCar.Enabled = true;
-            class_form_info.reset_form_info(12);
+            class_form_info.reset_form_info(class_form_info.FX_CAR);
         }
 
         private void btnQuit_Click(object sender, EventArgs e) => this.Close();

@@ -165,7 +165,7 @@ namespace PrinoRix
 			class_formid.fCJ = null;
 			fm.btnCj.Enabled = true;
 			
-			class_form_info.reset_form_info(15);
+			class_form_info.reset_form_info(class_form_info.FX_CJ);
 		}
 
 		private void btnQuit_Click(object sender, System.EventArgs e)

@@ -72,7 +72,7 @@ namespace PrinoRix
             class_formid.fDV = null;
             fm.btnDv.Enabled = true;            // formMain disp
             post_closing();
-            class_form_info.reset_form_info(2);
+            class_form_info.reset_form_info(class_form_info.FX_DV);
         }
         // --------------------------------------------------------------------
         private void btnQuit_Click(object sender, EventArgs e)

@@ -716,7 +716,7 @@ namespace PrinoRix
 			class_formid.fEC = null;
 			fm.btnEc.Enabled = true;
 			post_closing();
-			PrinoRix.class_form_info.reset_form_info(0);
+			PrinoRix.class_form_info.reset_form_info(class_form_info.FX_EC);
 		}
 
 		private void btnQuit_Click(object sender, System.EventArgs e)

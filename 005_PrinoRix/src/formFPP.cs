@@ -42,7 +42,7 @@ namespace PrinoRix
           // form's slot is reset.
           fpp_class.Dispose();
           fm.btnFpp.Enabled = true;
-          class_form_info.reset_form_info(10);
+          class_form_info.reset_form_info(class_form_info.FX_FPP);
         }
 
 

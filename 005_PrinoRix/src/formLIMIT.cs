@@ -88,7 +88,7 @@ namespace PrinoRix
             class_formid.fLIMIT = null;
             fm.btnLimit.Enabled = true;
             if (obj_info != null) obj_info.clear();
-            class_form_info.reset_form_info(5);
+            class_form_info.reset_form_info(class_form_info.FX_LIMIT);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

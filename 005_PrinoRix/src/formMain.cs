@@ -504,7 +504,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fAL);
 			class_formid.fAL.Show();
 			btnAl.Enabled = false;
-            class_form_info.set_form_info(8, class_formid.fAL);
+            class_form_info.set_form_info(class_form_info.FX_AL, class_formid.fAL);
 
 		}
 
@@ -517,7 +517,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fCAR);
 			class_formid.fCAR.Show();
 			btnCar.Enabled = false;
-            class_form_info.set_form_info(12, class_formid.fCAR);
+            class_form_info.set_form_info(class_form_info.FX_CAR, class_formid.fCAR);
 		}
 
 		/// <summary>
@@ -530,7 +530,7 @@ namespace PrinoRix
 			class_formid.fCE = new formCE();
 			class_formid.fCE.Show();
 			btnCe.Enabled = false;
-            class_form_info.set_form_info(6, class_formid.fCE);
+            class_form_info.set_form_info(class_form_info.FX_CE, class_formid.fCE);
 		}
 
 		/// <summary>
@@ -542,7 +542,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fCJ);
 			class_formid.fCJ.Show();
 			btnCj.Enabled = false;
-            class_form_info.set_form_info(15, class_formid.fCJ);
+            class_form_info.set_form_info(class_form_info.FX_CJ, class_formid.fCJ);
 
 		}
 
@@ -555,7 +555,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fDV);
 			class_formid.fDV.Show();
 			btnDv.Enabled = false;
-            class_form_info.set_form_info(2, class_formid.fDV);
+            class_form_info.set_form_info(class_form_info.FX_DV, class_formid.fDV);
 		}
 
 		/// <summary>
@@ -567,7 +567,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fEC);
 			class_formid.fEC.Show();
 			btnEc.Enabled = false;
-            class_form_info.set_form_info(0, class_formid.fEC);
+            class_form_info.set_form_info(class_form_info.FX_EC, class_formid.fEC);
 		}
 
 		/// <summary>
@@ -579,7 +579,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fLIMIT);
 			class_formid.fLIMIT.Show();
 			btnLimit.Enabled = false;
-            class_form_info.set_form_info(5, class_formid.fLIMIT);
+            class_form_info.set_form_info(class_form_info.FX_LIMIT, class_formid.fLIMIT);
 		}
 
 		/// <summary>
@@ -591,7 +591,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fPP);
 			class_formid.fPP.Show();
 			btnPp.Enabled = false;
-            class_form_info.set_form_info(9, class_formid.fPP);
+            class_form_info.set_form_info(class_form_info.FX_PP, class_formid.fPP);
 		}
 
 		/// <summary>
@@ -603,7 +603,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fFPP);
 			class_formid.fFPP.Show();
 			btnFpp.Enabled = false;
-            class_form_info.set_form_info(10, class_formid.fFPP);
+            class_form_info.set_form_info(class_form_info.FX_FPP, class_formid.fFPP);
 		}
 
 		/// <summary>
@@ -615,7 +615,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fPRJ);
 			class_formid.fPRJ.Show();
 			btnPrj.Enabled = false;
-            class_form_info.set_form_info(16, class_formid.fPRJ);
+            class_form_info.set_form_info(class_form_info.FX_PRJ, class_formid.fPRJ);
 		}
 
 		/// <summary>
@@ -627,7 +627,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fRCP);
 			class_formid.fRCP.Show();
 			btnRcp.Enabled = false;
-            class_form_info.set_form_info(11, class_formid.fRCP);
+            class_form_info.set_form_info(class_form_info.FX_RCP, class_formid.fRCP);
 		}
 
 		/// <summary>
@@ -639,7 +639,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fRP);
 			class_formid.fRP.Show();
 			btnRp.Enabled = false;
-            class_form_info.set_form_info(7, class_formid.fRP);
+            class_form_info.set_form_info(class_form_info.FX_RP, class_formid.fRP);
 		}
 
 		/// <summary>
@@ -651,7 +651,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fSPOOL);
 			class_formid.fSPOOL.Show();
 			btnSpool.Enabled = false;
-            class_form_info.set_form_info(17, class_formid.fSPOOL);
+            class_form_info.set_form_info(class_form_info.FX_SPOOL, class_formid.fSPOOL);
 		}
 
 		/// <summary>
@@ -663,7 +663,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fSUBST);
 			class_formid.fSUBST.Show();
 			btnSubst.Enabled = false;
-            class_form_info.set_form_info(13, class_formid.fSUBST);
+            class_form_info.set_form_info(class_form_info.FX_SUBST, class_formid.fSUBST);
 		}
 
 		/// <summary>
@@ -675,7 +675,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fSV);
 			class_formid.fSV.Show();
 			btnSv.Enabled = false;
-            class_form_info.set_form_info(1, class_formid.fSV);
+            class_form_info.set_form_info(class_form_info.FX_SV, class_formid.fSV);
 
 		}
 
@@ -687,7 +687,7 @@ namespace PrinoRix
 			class_formid.fV = new formV();
 			class_formid.fV.Show();
 			btnV.Enabled = false;
-            class_form_info.set_form_info(3, class_formid.fV);
+            class_form_info.set_form_info(class_form_info.FX_V, class_formid.fV);
 		}
 
 		/// <summary>
@@ -699,7 +699,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fTRACE);
 			class_formid.fTRACE.Show();
 			btnTrace.Enabled = false;
-            class_form_info.set_form_info(4, class_formid.fTRACE);
+            class_form_info.set_form_info(class_form_info.FX_TRACE, class_formid.fTRACE);
 		}
 
 		/// <summary>
@@ -711,7 +711,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fS10F1);
 			btnTermMsg.Enabled = false;
 			class_formid.fS10F1.Show();
-            class_form_info.set_form_info(14, class_formid.fS10F1);
+            class_form_info.set_form_info(class_form_info.FX_TERM_MSG, class_formid.fS10F1);
 		}
 
 		/// <summary>
@@ -724,7 +724,7 @@ namespace PrinoRix
 
 			set_form_prop(class_formid.fSendReq);
 			class_formid.fSendReq.Show();
-            class_form_info.set_form_info(18, class_formid.fSendReq);
+            class_form_info.set_form_info(class_form_info.FX_SEND_REQ, class_formid.fSendReq);
 		}
 
 		#endregion
@@ -842,7 +842,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fAckSet);
 			btnAck.Enabled = false;
 			class_formid.fAckSet.Show();
-            class_form_info.set_form_info(26, class_formid.fAckSet);
+            class_form_info.set_form_info(class_form_info.FX_ACKSET, class_formid.fAckSet);
 		}
 		
         private void txtCommState_Click(object sender, EventArgs e)     // クリックしたらEQの通信状態表示ON
@@ -868,7 +868,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fS2F41);
 			class_formid.fS2F41.Show();
 			btnS2F41.Enabled = false;
-            class_form_info.set_form_info(23, class_formid.fS2F41);
+            class_form_info.set_form_info(class_form_info.FX_S2F41, class_formid.fS2F41);
 		}
 
 		private void btnS2F49_Click(object sender, EventArgs e)
@@ -877,7 +877,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fS2F49);
 			class_formid.fS2F49.Show();
 			btnS2F49.Enabled = false;
-            class_form_info.set_form_info(24, class_formid.fS2F49);
+            class_form_info.set_form_info(class_form_info.FX_S2F49, class_formid.fS2F49);
 		}
 		
 		private void btnS3F17_Click(object sender, EventArgs e)
@@ -886,7 +886,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fS3F17);
 			class_formid.fS3F17.Show();
 			btnS3F17.Enabled = false;
-            class_form_info.set_form_info(25, class_formid.fS3F17);
+            class_form_info.set_form_info(class_form_info.FX_S3F17, class_formid.fS3F17);
 		}
 
 		private void btnPort_Click(object sender, EventArgs e)
@@ -895,7 +895,7 @@ namespace PrinoRix
 			set_form_prop(class_formid.fPORT);
 			class_formid.fPORT.Show();
 			btnPort.Enabled = false;
-            class_form_info.set_form_info(22, class_formid.fPORT);
+            class_form_info.set_form_info(class_form_info.FX_PORT, class_formid.fPORT);
 		}
 
 		/// <summary>
@@ -1569,7 +1569,7 @@ namespace PrinoRix
 				class_wp_ope.h_monitor = class_wp_ope.f_monitor.Handle;
 				set_form_prop(class_wp_ope.f_monitor);
 				class_wp_ope.f_monitor.Show(this);
-				class_form_info.set_form_info(19, class_wp_ope.f_monitor);
+				class_form_info.set_form_info(class_form_info.FX_WP, class_wp_ope.f_monitor);
 			}
 			btnMonitor.Enabled = false;
 		}
@@ -1653,7 +1653,7 @@ namespace PrinoRix
 			class_formid.fRestore = new formRestore();
             class_formid.fRestore.fm = this;
 			class_formid.fRestore.Show();
-            class_form_info.set_form_info(27, class_formid.fRestore);
+            class_form_info.set_form_info(class_form_info.FX_RESTORE, class_formid.fRestore);
 			btnRestore.Enabled = false;
 		}
 
@@ -1669,7 +1669,7 @@ namespace PrinoRix
             btnS9FxBtn.Enabled = false;
             set_form_prop(class_formid.f_s9fx);
             class_formid.f_s9fx.Show();
-            class_form_info.set_form_info(28, class_formid.f_s9fx);
+            class_form_info.set_form_info(class_form_info.FX_S9Fx, class_formid.f_s9fx);
         }
 
         private void btnToPtr64_Click(object sender, EventArgs e)

@@ -128,7 +128,7 @@ namespace PrinoRix
 
 			DshWpInfo.wp_monitor=null;
 			class_wp_ope.f_monitor=null;
-			class_form_info.reset_form_info(19);
+			class_form_info.reset_form_info(class_form_info.FX_WP);
 
 		}
 		private void btnQuit_Click(object sender, System.EventArgs e)

@@ -56,7 +56,7 @@ namespace PrinoRix
             // pp_class is disposed here and is used by almost every handler, so no handler may run
             // after closing.
             pp_class.Dispose();
-            class_form_info.reset_form_info(9);
+            class_form_info.reset_form_info(class_form_info.FX_PP);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

@@ -803,7 +803,7 @@ namespace PrinoRix
 			// button.
 			class_formid.fPRJ = null;
 			formMain.fm.btnPrj.Enabled = true;
-			class_form_info.reset_form_info(16);
+			class_form_info.reset_form_info(class_form_info.FX_PRJ);
 		}
 
 		private void btnQuit_Click(object sender, System.EventArgs e)

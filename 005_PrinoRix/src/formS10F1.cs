@@ -92,7 +92,7 @@ namespace PrinoRix
             formMain.fm.btnTermMsg.Enabled = true;
             // Releases the slot this form holds in the shared form table; the index must match the
             // one used when it was opened.
-            class_form_info.reset_form_info(14);
+            class_form_info.reset_form_info(class_form_info.FX_TERM_MSG);
         }
 
         private static void OutLog(string str)

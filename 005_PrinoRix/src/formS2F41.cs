@@ -74,7 +74,7 @@ namespace PrinoRix
         {
             class_formid.fS2F41 = null;
             formMain.fm.btnS2F41.Enabled = true;
-            class_form_info.reset_form_info(23);
+            class_form_info.reset_form_info(class_form_info.FX_S2F41);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

@@ -133,7 +133,7 @@ namespace PrinoRix
             cmd_info.Dispose();
             class_formid.fS2F49 = null;
             formMain.fm.btnS2F49.Enabled = true;
-            class_form_info.reset_form_info(24);
+            class_form_info.reset_form_info(class_form_info.FX_S2F49);
         }
         private void btnQuit_Click(object sender, EventArgs e)
         {

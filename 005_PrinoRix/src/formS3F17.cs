@@ -81,7 +81,7 @@ namespace PrinoRix
             obj_info.Dispose();
             class_formid.fS3F17 = null;
             formMain.fm.btnS3F17.Enabled = true;
-            class_form_info.reset_form_info(25);
+            class_form_info.reset_form_info(class_form_info.FX_S3F17);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

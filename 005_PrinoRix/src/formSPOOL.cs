@@ -86,7 +86,7 @@ namespace PrinoRix {
             this.fm.btnSpool.Enabled = true;
             // Clears the bookkeeping entry with index 17, and the cleared fSPOOL reference lets
             // the main form open this form again.
-            class_form_info.reset_form_info(17);
+            class_form_info.reset_form_info(class_form_info.FX_SPOOL);
         }
 
         private void btnQuit_Click(Object sender, EventArgs e) {

@@ -156,7 +156,7 @@ namespace PrinoRix
 			class_formid.fSUBST = null;
 			fm.btnSubst.Enabled = true;
 
-			class_form_info.reset_form_info(13);
+			class_form_info.reset_form_info(class_form_info.FX_SUBST);
 		}
 
 		private void btnQuit_Click(object sender, System.EventArgs e)

@@ -90,7 +90,7 @@ namespace PrinoRix
             class_formid.fSV = null;
             fm.btnSv.Enabled = true;
             post_closing();
-            class_form_info.reset_form_info(1);
+            class_form_info.reset_form_info(class_form_info.FX_SV);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

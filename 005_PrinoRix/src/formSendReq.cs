@@ -83,7 +83,7 @@ namespace PrinoRix
         {
             class_formid.fSendReq = null;
             fm.btnMsgSend.Enabled = true;
-            class_form_info.reset_form_info(18);
+            class_form_info.reset_form_info(class_form_info.FX_SEND_REQ);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

@@ -63,7 +63,7 @@ namespace PrinoRix
         {
 			class_formid.fTRACE = null ;
 			fm.btnTrace.Enabled = true ;
-			class_form_info.reset_form_info(4);
+			class_form_info.reset_form_info(class_form_info.FX_TRACE);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)

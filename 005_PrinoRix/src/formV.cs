@@ -87,7 +87,7 @@ namespace PrinoRix
             // Tells an open grid window to close along with this one.
             post_closing();
 
-            class_form_info.reset_form_info(3);
+            class_form_info.reset_form_info(class_form_info.FX_V);
         }
         
 

@@ -59,7 +59,7 @@ namespace PrinoRix
             System.Threading.Thread.Sleep(20);
             class_formid.f_s9fx = null;
             fm.btnS9FxBtn.Enabled = true;
-            class_form_info.reset_form_info(28);
+            class_form_info.reset_form_info(class_form_info.FX_S9Fx);
         }
         #region Method Buttons
         private void btnEnable_Click(object sender, System.EventArgs e)
