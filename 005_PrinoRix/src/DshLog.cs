@@ -31,7 +31,7 @@ namespace PrinoRix {
 				IntPtr ptr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str);
 				// Message number 3001 is the private message the log window listens for, with the
 				// text pointer as wParam.
-				WinAPI.SendMessage(h, 3001, ptr, 0);
+				WinAPI.SendMessage(h, wm_msg.WM_log, ptr, 0);
 				System.Runtime.InteropServices.Marshal.FreeCoTaskMem(ptr);
 			}
 			finally

@@ -228,7 +228,7 @@ namespace PrinoRix
                             init_monitor_display();
                             System.Threading.Thread.Sleep(1000);
 
-                            WinAPI.SendMessage(h_main, 3020, 1, 0);
+                            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
 
                             // Ports alternate 1, 2, 1, 2 across successive loads, because
                             // next_port flips after each pick.
@@ -420,7 +420,7 @@ namespace PrinoRix
                             // other port.
                             set_state(100);
 
-                            WinAPI.SendMessage(h_main, 3020, 0, 0);
+                            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
 
                             disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
 
@@ -496,7 +496,7 @@ namespace PrinoRix
                         {
                             if (qmsg.code != 1547)
                                 break;
-                            WinAPI.SendMessage(h_main, 3020, 1, 0);
+                            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
 
                             port = DshWpInfo.get_port();
                             send_monitor_msg(3020, port);
@@ -618,12 +618,12 @@ namespace PrinoRix
                             // finished.
                             set_state(0);
 
-                            WinAPI.SendMessage(h_main, 3020, 0, 0);
+                            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
                             WinAPI.SendMessage(h_monitor, 3001, 0, port);
 
                             disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
 
-                            WinAPI.SendMessage(h_main, 3020, 0, 0);
+                            WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
                             DshWpInfo.send_wp_msg(2, 32769, 0, 0, IntPtr.Zero, IntPtr.Zero);
                             break;
                         }

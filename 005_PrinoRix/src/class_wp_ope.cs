@@ -26,9 +26,9 @@ namespace PrinoRix
         {
             IntPtr handle = fm.Handle;
             DshWpInfo.init_WP_state();
-            WinAPI.SendMessage(handle, 3020, 0, 0);
-            WinAPI.SendMessage(handle, 3021, 0, 0);
-            WinAPI.SendMessage(handle, 3022, 0, 0);
+            WinAPI.SendMessage(handle, wm_msg.WM_load_lamp, 0, 0);
+            WinAPI.SendMessage(handle, wm_msg.WM_proc_lamp, 0, 0);
+            WinAPI.SendMessage(handle, wm_msg.WM_unload_lamp, 0, 0);
             DshWpInfo.reset_end_reservation();
 
             DshWpInfo.set_monitor_state(100);

@@ -124,13 +124,13 @@ namespace PrinoRix
             string str;
 
             switch(m.Msg){
-            case 3001:                                      // ログメッセージ
+            case wm_msg.WM_log:                                      // ログメッセージ
                 handle=m.WParam;
                 // WParam is read as a pointer to an ANSI string owned by the sender.
                 str = Marshal.PtrToStringAnsi(handle);
 
                 // ログを表示します
-                if(m.Msg==3001){
+                if(m.Msg==wm_msg.WM_log){
                     if(DshLog.dbg==1)
                         display_log(str);
                 }

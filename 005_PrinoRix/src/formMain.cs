@@ -236,7 +236,7 @@ namespace PrinoRix
 
 			// 3001 is the message number the engine uses for log text; WndProc's case 3001 reads
 			// WParam as an ANSI string.
-			CYVADOR.EngAPI.set_log_handle(this.Handle, 3001);
+			CYVADOR.EngAPI.set_log_handle(this.Handle, wm_msg.WM_log);
 
 			SIDE = cbSide.SelectedIndex;
 
@@ -1386,7 +1386,7 @@ namespace PrinoRix
 
 			switch (m.Msg)
 			{
-				case 3001:		// ｱﾌﾟﾘﾛｸﾞ出力
+				case wm_msg.WM_log:		// ｱﾌﾟﾘﾛｸﾞ出力
 					// WParam points to an ANSI string supplied by the sender; it is only read
 					// here.
 					msg = Marshal.PtrToStringAnsi(m.WParam);
@@ -1427,7 +1427,7 @@ namespace PrinoRix
 					
 				// 3020 to 3022 drive the load, process and unload lamps: WParam zero turns a lamp
 				// off, anything else turns it green.
-				case 3020:		// Load busy
+				case wm_msg.WM_load_lamp:		// Load busy
 					if (m.WParam == IntPtr.Zero)
 					{
 						lampLoad.BackColor = Color.Black;
@@ -1436,7 +1436,7 @@ namespace PrinoRix
 						lampLoad.BackColor = Color.Lime;
 					break;
 					
-				case 3021:		// Process busy
+				case wm_msg.WM_proc_lamp:		// Process busy
 					if (m.WParam == IntPtr.Zero)
 					{
 						lampProc.BackColor = Color.Black;
@@ -1445,7 +1445,7 @@ namespace PrinoRix
 						lampProc.BackColor = Color.Lime;
 					break;
 					
-				case 3022:		// Unload busy
+				case wm_msg.WM_unload_lamp:		// Unload busy
 					if (m.WParam == IntPtr.Zero)
 					{
 						lampUnload.BackColor = Color.Black;
@@ -1456,7 +1456,7 @@ namespace PrinoRix
 
 				// Received when the end reservation made by btnLoadStop has finished, so the
 				// scenario is stopped and the buttons reset here.
-				case 3013:		// WP終了予約完了
+				case wm_msg.WM_wp_end:		// WP終了予約完了
 					class_wp_ope.stop_WP( this );
                btnWpStart.Enabled = true;
 					btnWpStop.Enabled = false;
