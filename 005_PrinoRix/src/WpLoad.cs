@@ -236,8 +236,8 @@ namespace PrinoRix
                             if (next_port == 1) next_port = 2;
                             else next_port = 1;
 
-                            send_monitor_msg(3029, 0);
-                            send_monitor_msg(3020, port);
+                            send_monitor_msg(wm_msg.WM_btnResetAll, 0);
+                            send_monitor_msg(wm_msg.WM_btnLoad, port);
                             DshWpInfo.set_port(port);
 
                             // SV 8200 must hold the port before the event is sent, so the report
@@ -274,9 +274,9 @@ namespace PrinoRix
                     // yet.
                     case 2:
                         {
-                            send_monitor_msg(3021, 0);
+                            send_monitor_msg(wm_msg.WM_btnLoadEnd, 0);
 
-                            WinAPI.SendMessage(h_monitor, 3001, 1, port);
+                            WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port);
                             send_monitor_pt_dock(port, "???", " ", " ");
 
                             error_code = send_s6f11_wait(15793);
@@ -301,13 +301,13 @@ namespace PrinoRix
                             carid = get_next_carid(ref index);
                             DshWpInfo.set_carid(carid);
 
-                            send_monitor_msg(3022, 0);
+                            send_monitor_msg(wm_msg.WM_btnVerifyId, 0);
 
                             send_monitor_pt_dock(port, carid, "", "");
 
                             CYVADOR.EngAPI.M_SV.set_value(8201, carid);
 
-                            send_monitor_msg(3007, index);
+                            send_monitor_msg(wm_msg.WM_carid, index);
 
                             error_code = send_s6f11_wait(15794);
                             if (error_code != 0) {
@@ -331,8 +331,8 @@ namespace PrinoRix
                             car_class = new TCAR_INFO(carid);
 
                             EngAPI.M_CAR.set(carid, car_class);
-                            send_monitor_msg(3012, car_class.location);
-                            send_monitor_msg(3011, car_class.usage);
+                            send_monitor_msg(wm_msg.WM_location, car_class.location);
+                            send_monitor_msg(wm_msg.WM_usage, car_class.usage);
 
                             // Association status must be 1 before set_SV_value, which publishes it
                             // to SV 8204.
@@ -377,7 +377,7 @@ namespace PrinoRix
                         }
                     case 6:
                         {
-                            send_monitor_msg(3023, 0);
+                            send_monitor_msg(wm_msg.WM_btnOpenFoup, 0);
 
                             error_code = send_s6f11_wait(15797);
                             if (error_code != 0) {
@@ -392,7 +392,7 @@ namespace PrinoRix
                         }
                     case 7:
                         {
-                            send_monitor_msg(3024, 0);
+                            send_monitor_msg(wm_msg.WM_btnSlotMap, 0);
 
                             error_code = send_s6f11_wait(15794);
                             if (error_code != 0) {
@@ -499,7 +499,7 @@ namespace PrinoRix
                             WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
 
                             port = DshWpInfo.get_port();
-                            send_monitor_msg(3020, port);
+                            send_monitor_msg(wm_msg.WM_btnLoad, port);
 
                             disp_state(" Load 開始, ﾛｰﾄﾞ終了待ち");
                             break;
@@ -509,8 +509,8 @@ namespace PrinoRix
                             if (qmsg.code != 1547)
                                 break;
 
-                            send_monitor_msg(3021, 0);
-                            WinAPI.SendMessage(h_monitor, 3001, 1, port);
+                            send_monitor_msg(wm_msg.WM_btnLoadEnd, 0);
+                            WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port);
                             send_monitor_pt_dock(port, "???", " ", " ");
 
                             disp_state(" CardID照合開始, ﾎｽﾄ S3F17 ContentMap待ち");
@@ -543,11 +543,11 @@ namespace PrinoRix
                                 break;
                             }
 
-                            send_monitor_msg(3022, 0);
+                            send_monitor_msg(wm_msg.WM_btnVerifyId, 0);
                             send_monitor_pt_dock(port, carid, "", "");
 
                             CYVADOR.EngAPI.M_SV.set_value(8201, carid);
-                            send_monitor_msg(3007, DshWpInfo.job_index);
+                            send_monitor_msg(wm_msg.WM_carid, DshWpInfo.job_index);
 
                             Thread.Sleep(K_INTERVAL);
 
@@ -561,8 +561,8 @@ namespace PrinoRix
                                 break;
                             }
 
-                            send_monitor_msg(3011, DshWpInfo.get_usage());
-                            send_monitor_msg(3012, DshWpInfo.get_location());
+                            send_monitor_msg(wm_msg.WM_usage, DshWpInfo.get_usage());
+                            send_monitor_msg(wm_msg.WM_location, DshWpInfo.get_location());
 
                             set_state(4);
                             disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち");
@@ -590,7 +590,7 @@ namespace PrinoRix
                             if (qmsg.code != 1547)
                                 break;
 
-                            send_monitor_msg(3023, 0);
+                            send_monitor_msg(wm_msg.WM_btnOpenFoup, 0);
 
                             disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち");
                             break;
@@ -600,7 +600,7 @@ namespace PrinoRix
                             if (qmsg.code != 1547)
                                 break;
 
-                            send_monitor_msg(3024, 0);
+                            send_monitor_msg(wm_msg.WM_btnSlotMap, 0);
                             disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち");
 
                             Thread.Sleep(K_INTERVAL);
@@ -619,7 +619,7 @@ namespace PrinoRix
                             set_state(0);
 
                             WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
-                            WinAPI.SendMessage(h_monitor, 3001, 0, port);
+                            WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port);
 
                             disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
 
@@ -639,17 +639,17 @@ namespace PrinoRix
         /// </summary>
         void init_monitor_display()
         {
-            send_monitor_msg(3007, -1);
-            send_monitor_msg(3008, "");
-            send_monitor_msg(3009, "");
-            send_monitor_msg(3010, "");
-            send_monitor_msg(3011, "");
-            send_monitor_msg(3012, "");
+            send_monitor_msg(wm_msg.WM_carid, -1);
+            send_monitor_msg(wm_msg.WM_rcpid, "");
+            send_monitor_msg(wm_msg.WM_prjid, "");
+            send_monitor_msg(wm_msg.WM_cjid, "");
+            send_monitor_msg(wm_msg.WM_usage, "");
+            send_monitor_msg(wm_msg.WM_location, "");
 
-            send_monitor_msg(3029, 0);
-            send_monitor_msg(3020, 0);
+            send_monitor_msg(wm_msg.WM_btnResetAll, 0);
+            send_monitor_msg(wm_msg.WM_btnLoad, 0);
             send_monitor_pt_dock(0, " ", " ", " ");
-            WinAPI.SendMessage(h_monitor, 3001, 1, 0);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, 0);
         }
         /// <summary>
         /// A result of 0 means the send succeeded and the reply value was also 0. Otherwise it
@@ -702,22 +702,22 @@ namespace PrinoRix
         {
 
             IntPtr lpVUS = Marshal.StringToCoTaskMemAnsi(pt_txt);
-            WinAPI.SendMessage(h_monitor, 3030, lpVUS, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, lpVUS, port);
             Marshal.FreeCoTaskMem(lpVUS);
 
             lpVUS = Marshal.StringToCoTaskMemAnsi(dock_txt);
-            WinAPI.SendMessage(h_monitor, 3031, lpVUS, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, lpVUS, port);
             Marshal.FreeCoTaskMem(lpVUS);
 
             lpVUS = Marshal.StringToCoTaskMemAnsi(work_txt);
-            WinAPI.SendMessage(h_monitor, 3032, lpVUS, port);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, lpVUS, port);
             Marshal.FreeCoTaskMem(lpVUS);
         }
         void disp_state(String str)
         {
             if (DshWpInfo.get_monitor_state() == -1) return;
             IntPtr lpVUS = Marshal.StringToCoTaskMemAnsi(str);
-            WinAPI.SendMessage(h_monitor, 3003, lpVUS, 0);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_state, lpVUS, 0);
             Marshal.FreeCoTaskMem(lpVUS);
         }
         /// <summary>

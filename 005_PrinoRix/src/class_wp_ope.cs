@@ -65,7 +65,7 @@ namespace PrinoRix
 
             DshWpInfo.set_control_mode(on_off);
             EngAPI.M_SV.set_value(8235u, on_off);
-            WinAPI.SendMessage(f_monitor.Handle, 3013, on_off, 0);
+            WinAPI.SendMessage(f_monitor.Handle, wm_msg.WM_control, on_off, 0);
 
             on_off = 1;
             DshWpInfo.set_access_mode(on_off);
@@ -73,7 +73,7 @@ namespace PrinoRix
             DshWpInfo.set_access_mode(on_off);
             EngAPI.M_SV.set_value(8222u, on_off);
 
-            WinAPI.SendMessage(f_monitor.Handle, 3014, on_off, 0);
+            WinAPI.SendMessage(f_monitor.Handle, wm_msg.WM_access, on_off, 0);
         }
 
 

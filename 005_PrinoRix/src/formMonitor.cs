@@ -228,74 +228,74 @@ namespace PrinoRix
 			switch(m.Msg)
 			{
 				// Resets the display: operation buttons off and port 1 arrows cleared.
-				case 3000:
+				case wm_msg.WM_init:
 					btn_control(false);
 					disp_car_direction(0,1);
 					break;
-				case 3001:
+				case wm_msg.WM_dir:
 					k=(int)m.WParam; 
 					disp_car_direction(k, (int)m.LParam);
 					break;
-				case 3002:
+				case wm_msg.WM_proc_info:
 					break;
-				case 3007:
+				case wm_msg.WM_carid:
 					i =(int)m.WParam; 
 					cbCarId.SelectedIndex=i;	
 					break;
-				case 3008:
+				case wm_msg.WM_rcpid:
 					// WParam carries a pointer to an ANSI string owned by the sender; it is copied
 					// into a managed string here, so the pointer only has to stay valid until the
 					// handler returns.
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtPPID.Text=ss;
 					break;
-				case 3009:
+				case wm_msg.WM_prjid:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtPrjId.Text=ss;
 					break;
-				case 3010:
+				case wm_msg.WM_cjid:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtCjId.Text=ss;
 					break;
-				case 3011:
+				case wm_msg.WM_usage:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtUsage.Text=ss;
 					break;
-				case 3012:
+				case wm_msg.WM_location:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtLocation.Text=ss;
 					break;
-				case 3013:
+				case wm_msg.WM_control:
 					i =(int)m.WParam; 
 					set_control_mode(i);	
 					break;
-				case 3014:
+				case wm_msg.WM_access:
 					i =(int)m.WParam; 
 					set_access_mode(i);	
 					break;
-				case 3015:
+				case wm_msg.WM_term_msg:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtTMsg.Text=ss;
 					break;
-				case 3016:
+				case wm_msg.WM_alarm:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtAlarm.Text=ss;
 					break;
-				case 3003:
+				case wm_msg.WM_state:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);	// 05-7-14
 					txtNote.Text=ss;
 					// A status note also beeps so the operator notices it.
 					Console.Beep();
 					break;
-				case 3006:
+				case wm_msg.WM_cycle_time:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);	// 05-7-14
 					txtCTime.Text=ss;
 					break;
-				case 3004:
+				case wm_msg.WM_wp_count:
 					i =(int)m.WParam; 
 					txtCount.Text=i.ToString();
 					break;
-				case 3020:
+				case wm_msg.WM_btnLoad:
 					i =(int)m.WParam; 
 					// Enabling one load button leaves the other as it was. Any value other than 1
 					// or 2 disables both.
@@ -306,34 +306,34 @@ namespace PrinoRix
 						btnLoad2.Enabled=false;
 					}
 					break;
-				case 3021:
+				case wm_msg.WM_btnLoadEnd:
 					btnLoadEnd.Enabled=true;
 					break;
-				case 3022:
+				case wm_msg.WM_btnVerifyId:
 					btnVerifyId.Enabled=true;
 					break;
-				case 3023:
+				case wm_msg.WM_btnOpenFoup:
 					btnOpenFoup.Enabled=true;
 					break;
-				case 3024:
+				case wm_msg.WM_btnSlotMap:
 					btnSlotMap.Enabled=true;
 					break;
-				case 3025:
+				case wm_msg.WM_btnProcStart:
 					btnProcStart.Enabled=true;
 					break;
-				case 3026:
+				case wm_msg.WM_btnProcEnd:
 					btnProcEnd.Enabled=true;
 					break;
-				case 3027:
+				case wm_msg.WM_btnCloseFoup:
 					btnCloseFoup.Enabled=true;
 					break;
-				case 3028:
+				case wm_msg.WM_btnUnload:
 					btnUnload.Enabled=true;
 					break;
-				case 3029:
+				case wm_msg.WM_btnResetAll:
 					disable_all_btn();
 					break;
-		        case 3030:
+		        case wm_msg.WM_txtPt:
 					i =(int)m.LParam; 
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					// Both port labels are cleared first, so only one port shows a value at a
@@ -342,7 +342,7 @@ namespace PrinoRix
 		            if      (i==1) txtPt1.Text=ss;
 					else if (i==2) txtPt2.Text=ss;
 					break;
-		        case 3031:
+		        case wm_msg.WM_txtDock:
 					i =(int)m.LParam; 
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					// Same rule as the port labels: both are cleared, then only dock 1 or 2 is
@@ -351,7 +351,7 @@ namespace PrinoRix
 		            if      (i==1) txtDock1.Text=ss;
 					else if (i==2) txtDock2.Text=ss;
 					break;
-		        case 3032:
+		        case wm_msg.WM_txtWork:
 					ss = System.Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam);
 					txtWork.Text=ss;
 					break;
@@ -442,7 +442,7 @@ namespace PrinoRix
 
 			EngAPI.M_SV.set_value(8194u, d);
 
-			WinAPI.SendMessage(this.Handle, 3013, d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_control, d, 0);
 
 			// S1F17 reqOnLine ---
 			class_SendS1F17 so = new class_SendS1F17();
@@ -483,7 +483,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_ControlState change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, 3013, mode, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_control, mode, 0);
 		}
 
 		// SECS offline
@@ -499,7 +499,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_ControlState change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, 3013, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_control, (int)d, 0);
 
 			// S1F15 reqOffLine ---
 			class_SendS1F15 so = new class_SendS1F15();
@@ -534,7 +534,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_Access2Mode change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, 3014, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, (int)d, 0);
 
 			// S3F27
 			send_s3f27();
@@ -558,7 +558,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_Access2Mode change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, 3014, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, (int)d, 0);
 
 			// S3F27
 			send_s3f27();

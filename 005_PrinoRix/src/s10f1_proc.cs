@@ -38,7 +38,7 @@ namespace PrinoRix
 					// The ANSI copy must stay valid until SendMessage returns; SendMessage is
 					// synchronous, so freeing it right after is fine.
 					IntPtr p_text = Marshal.StringToCoTaskMemAnsi(term_info.text);
-					WinAPI.SendMessage(h_monitor, 3015, p_text, 0);
+					WinAPI.SendMessage(h_monitor, wm_msg.WM_term_msg, p_text, 0);
 					Marshal.FreeCoTaskMem(p_text);
 				}
 			} else {

@@ -31,7 +31,7 @@ namespace PrinoRix
 				if(DshWpInfo.wp_monitor != null) {
 					IntPtr h_monitor = class_wp_ope.h_monitor;
 					IntPtr p_text = Marshal.StringToCoTaskMemAnsi(term_info.text);
-					WinAPI.SendMessage(h_monitor, 3015, p_text, 0);
+					WinAPI.SendMessage(h_monitor, wm_msg.WM_term_msg, p_text, 0);
 					Marshal.FreeCoTaskMem(p_text);
 				}
 
