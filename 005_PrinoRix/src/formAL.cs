@@ -433,7 +433,7 @@ namespace PrinoRix
                     // Message 3007 makes the UI thread refresh txtS5F1Count. SendMessage blocks
                     // this worker until WndProc has handled it, so the shown count is current when
                     // the send finishes.
-                    WinAPI.SendMessage(h_alarm, 3007, 0, 0);
+                    WinAPI.SendMessage(h_alarm, wm_msg.WM_s5f1_count, 0, 0);
                 }
                 obj_info.Dispose();
             }
@@ -449,7 +449,7 @@ namespace PrinoRix
                 s5f1_count++;
                 // This is the same completion path as the waiting thread. Setting s5f1_end_flag
                 // lets the next timer tick send the next report.
-                WinAPI.SendMessage(h_alarm, 3007, 0, 0);
+                WinAPI.SendMessage(h_alarm, wm_msg.WM_s5f1_count, 0, 0);
             } else
             {
             }
@@ -519,7 +519,7 @@ namespace PrinoRix
                     btnShowDgv.Enabled = true;
                     f_dgv = null;
                     break;
-                case 3007:
+                case wm_msg.WM_s5f1_count:
                     txtS5F1Count.Text = s5f1_count.ToString();
                     break;
             }
