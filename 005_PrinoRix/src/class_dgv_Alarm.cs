@@ -95,19 +95,19 @@ namespace PrinoRix {
 					al_class = new TAL_INFO(id_list[i]);
 
 					data[0] = (i + 1).ToString();
-                    data[1] = al_class.name;
-					data[2] = al_class.alid.ToString();
+                    data[CLM_NAME] = al_class.name;
+					data[CLM_ID] = al_class.alid.ToString();
 					if (al_class.enabled == 1)
 					{
-						data[3] = "o";
+						data[CLM_ALED] = "o";
 					} 
 					else
 					{
-						data[3] = "x";
+						data[CLM_ALED] = "x";
 					}
 
-					data[4] = al_class.alcd.ToString();
-					data[5] = al_class.altx;
+					data[CLM_ALCD] = al_class.alcd.ToString();
+					data[CLM_ALTX] = al_class.altx;
                     class_dgv.PutRowData(N, data);
 					N++;	// dgv line No
 

@@ -103,17 +103,17 @@ namespace PrinoRix {
                 for (int i = 0; i < id_count; i++) {
                     ce_class = new TCE_INFO(id_list[i]);
                     data[0] = (i + 1).ToString();
-                    data[1] = ce_class.name;
-                    data[2] = ce_class.ceid.ToString();
+                    data[CLM_NAME] = ce_class.name;
+                    data[CLM_ID] = ce_class.ceid.ToString();
                     if (ce_class.enabled)
-                        data[3] = "o";
+                        data[CLM_CEED] = "o";
                     else
-                        data[3] = "x";
+                        data[CLM_CEED] = "x";
                     int rpn = ce_class.rp_count;
                     int x1;
                     if (ce_class.rp_count == 0) {
-                        data[4] = "";
-                        data[5] = "";
+                        data[CLM_ORDER] = "";
+                        data[CLM_REPORT] = "";
                         class_dgv.PutRowData(N, data);
                         N++;    // dgv line No
                     } else {
@@ -122,12 +122,12 @@ namespace PrinoRix {
                             // Only the first report's row is written as a whole row; later reports
                             // fill only the order and name cells, leaving the event columns blank.
                             if (x1 == 0) {
-                                data[4] = x1.ToString();
-                                data[5] = ce_class.rpname_list[x1];
+                                data[CLM_ORDER] = x1.ToString();
+                                data[CLM_REPORT] = ce_class.rpname_list[x1];
                                 class_dgv.PutRowData(N, data);
                             } else {
-                                class_dgv.PutCellData(4, N, x1.ToString());
-                                class_dgv.PutCellData(5, N, ce_class.rpname_list[x1]);
+                                class_dgv.PutCellData(CLM_ORDER, N, x1.ToString());
+                                class_dgv.PutCellData(CLM_REPORT, N, ce_class.rpname_list[x1]);
                             }
                             
                             // N advances once per report, and once for an event with no reports,

@@ -101,14 +101,14 @@ namespace PrinoRix {
                 for (int i = 0; i < id_count; i++) {
                     rp_class = new TRP_INFO(id_list[i]);
                     data[0] = (i + 1).ToString();
-                    data[1] = rp_class.name;
-                    data[2] = rp_class.rpid.ToString();
+                    data[CLM_NAME] = rp_class.name;
+                    data[CLM_ID] = rp_class.rpid.ToString();
                     int rpn = rp_class.v_count;
                     int x1;
                     if (rp_class.v_count == 0) {
-                        data[3] = "";
-                        data[4] = "";
-                        data[5] = "";
+                        data[CLM_ORDER] = "";
+                        data[CLM_VNAME] = "";
+                        data[CLM_VID] = "";
                         class_dgv.PutRowData(N, data);
                         N++;    // dgv line No
                     } else {
@@ -117,14 +117,14 @@ namespace PrinoRix {
                             // The first variable goes into a whole row; later ones fill only the
                             // order, name and VID cells.
                             if (x1 == 0) {
-                                data[3] = x1.ToString();
-                                data[4] = rp_class.vname_list[x1];
-                                data[5] = rp_class.vid_list[x1].ToString();
+                                data[CLM_ORDER] = x1.ToString();
+                                data[CLM_VNAME] = rp_class.vname_list[x1];
+                                data[CLM_VID] = rp_class.vid_list[x1].ToString();
                                 class_dgv.PutRowData(N, data);
                             } else {
-                                class_dgv.PutCellData(3, N, x1.ToString());
-                                class_dgv.PutCellData(4, N, rp_class.vname_list[x1]);
-                                class_dgv.PutCellData(5, N, rp_class.vid_list[x1].ToString());
+                                class_dgv.PutCellData(CLM_ORDER, N, x1.ToString());
+                                class_dgv.PutCellData(CLM_VNAME, N, rp_class.vname_list[x1]);
+                                class_dgv.PutCellData(CLM_VID, N, rp_class.vid_list[x1].ToString());
                             }
                             
                             // The row index counts variables, not reports, so it can run past i.

@@ -104,11 +104,11 @@ namespace PrinoRix {
                 {
                     ttt = new TV_INFO(id_list[i]);
                     data[0] = (i + 1).ToString();
-                    data[1] = ttt.name;
-                    data[2] = ttt.vid.ToString();
+                    data[CLM_NAME] = ttt.name;
+                    data[CLM_ID] = ttt.vid.ToString();
                     //--------------
-                    data[3] = HSMS.get_ic_name(ttt.format);
-                    data[4] = class_dsh_lib.ptr_to_string_by_format(ttt.value, ttt.format);
+                    data[CLM_FMT] = HSMS.get_ic_name(ttt.format);
+                    data[CLM_VAL] = class_dsh_lib.ptr_to_string_by_format(ttt.value, ttt.format);
                     // The row index equals the list index, since each variable takes exactly one
                     // row.
                     class_dgv.PutRowData(i , data);
