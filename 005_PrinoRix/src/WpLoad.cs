@@ -260,7 +260,7 @@ namespace PrinoRix
                     case 1:
                         {
                             CYVADOR.EngAPI.M_SV.set_value(8200, port);
-                            error_code = send_s6f11_wait(15792);
+                            error_code = send_s6f11_wait(CEID.CE_LoadTransferBlocked);
                             if (error_code != 0) {
                                 error_abort("S6F11 send error CEID = CE_LoadTransferBlocked");
                                 break;
