@@ -209,7 +209,7 @@ namespace PrinoRix
 
                     error_code = wp_func.wait_msg(ref abort_flag, ref msg_queue, ref qmsg);
                     // Code 65534 ends the thread the same way an external abort does.
-                    if (qmsg.code == 65534) abort_flag = 1;
+                    if (qmsg.code == DshWpInfo.REQ_STOP) abort_flag = 1;
 
                     if (abort_flag != 0) {
                         break;
@@ -223,7 +223,7 @@ namespace PrinoRix
                 switch (state) {
                     case 100:
                         {
-                            if (qmsg.code != 32768)
+                            if (qmsg.code != DshWpInfo.REQ_LOAD)
                                 break;
                             init_monitor_display();
                             System.Threading.Thread.Sleep(1000);
@@ -322,7 +322,7 @@ namespace PrinoRix
                         }
                     case 4:
                         {
-                            if (qmsg.code != 785)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S3F17)
                                 break;
 
                             // A fresh TCAR_INFO is built for the read ID and stored in M_CAR.
@@ -407,7 +407,7 @@ namespace PrinoRix
                         }
                     case 8:
                         {
-                            if (qmsg.code != 785)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S3F17)
                                 break;
 
                             error_code = send_s6f11_wait(15798);
@@ -464,7 +464,7 @@ namespace PrinoRix
                     trigEvent.WaitOne();
 
                     res = wp_func.wait_msg(ref abort_flag, ref msg_queue, ref qmsg);
-                    if (qmsg.code == 65534) abort_flag = 1;
+                    if (qmsg.code == DshWpInfo.REQ_STOP) abort_flag = 1;
 
                     if (abort_flag != 0) {
                         break;
@@ -478,7 +478,7 @@ namespace PrinoRix
                 switch (state) {
                     case 0:
                         {
-                            if (qmsg.code != 32768)
+                            if (qmsg.code != DshWpInfo.REQ_LOAD)
                                 break;
 
                             set_state(K_INTERVAL);
@@ -494,7 +494,7 @@ namespace PrinoRix
                         }
                     case 1:    /* Load Begin 1 */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
                             WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0);
 
@@ -506,7 +506,7 @@ namespace PrinoRix
                         }
                     case 2: /* Load Begin 2 */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             send_monitor_msg(wm_msg.WM_btnLoadEnd, 0);
@@ -520,7 +520,7 @@ namespace PrinoRix
                         }
                     case 3: /* ReadCarid */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             local_SV_class = new TV_INFO(8201);
@@ -570,7 +570,7 @@ namespace PrinoRix
                         }
                     case 4: /* CarID_VERIFY_OK */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             DshWpInfo.set_load_state(5);
@@ -578,7 +578,7 @@ namespace PrinoRix
                         }
                     case 5:     // load waiting foup op
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち");
@@ -587,7 +587,7 @@ namespace PrinoRix
                         }
                     case 6: /* wait foup op */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             send_monitor_msg(wm_msg.WM_btnOpenFoup, 0);
@@ -597,7 +597,7 @@ namespace PrinoRix
                         }
                     case 7:     /* open foup */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             send_monitor_msg(wm_msg.WM_btnSlotMap, 0);
@@ -610,7 +610,7 @@ namespace PrinoRix
                         }
                     case 8: /* Load wait for map verify */
                         {
-                            if (qmsg.code != 1547)
+                            if (qmsg.code != DshWpInfo.REQ_MSG_S6F11)
                                 break;
 
                             // Back to state 0. After that, only a new 32768 message restarts the
@@ -624,7 +624,7 @@ namespace PrinoRix
                             disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち");
 
                             WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0);
-                            DshWpInfo.send_wp_msg(2, 32769, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero);
                             break;
                         }
                     default:

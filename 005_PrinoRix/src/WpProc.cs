@@ -148,7 +148,7 @@ namespace PrinoRix
                     case WP_SUB.EQ_PROC_READY:
                         // Any other message code is ignored in this step, and the state does not
                         // change.
-                        if (qmsg.code != 3853) break;
+                        if (qmsg.code != DshWpInfo.REQ_MSG_S15F13) break;
                         {
                             WinAPI.SendMessage(h_main, formMain.WM_SET_PROC_NG, (IntPtr)1, 0);// Process NG 表示
                             port = DshWpInfo.get_port();
@@ -163,7 +163,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_PROC_READY_RECEIVED:
-                        if (qmsg.code != 4107) break;
+                        if (qmsg.code != DshWpInfo.REQ_MSG_S16F11) break;
                         {
                             prjid = DshWpInfo.get_prjid();
                             EngAPI.M_SV.set_value(8227, prjid);
@@ -184,7 +184,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_PROC_Ready_Check_Pressed_Start:
-                        if (qmsg.code != 3593) break;
+                        if (qmsg.code != DshWpInfo.REQ_MSG_S14F9) break;
                         {
                             cjid = DshWpInfo.get_cjid();
                             // The control job is set to state 0 before it is reported as selected.
@@ -324,7 +324,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_CJ_DELETE:
-                        if (qmsg.code != 3595) break;
+                        if (qmsg.code != DshWpInfo.REQ_MSG_S14F11) break;
                         {
                             // The job is deleted first and then given state NOT_EXIST, and only
                             // after that is the deletion reported.
@@ -378,7 +378,7 @@ namespace PrinoRix
                 {
                     case WP_SUB.EQ_PROC_READY:
 
-                        if (qmsg.code == 32769)
+                        if (qmsg.code == DshWpInfo.REQ_PROC)
                         {
                             WinAPI.SendMessage(h_main, formMain.WM_SET_PROC_NG, (IntPtr)1, 0);// Process NG 表示
                             port = DshWpInfo.get_port();
@@ -424,7 +424,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_PROC_Ready_Check_Pressed_Start:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             cjid = DshWpInfo.get_cjid();
                             TCJ_INFO cj = EngAPI.M_CJ.get_TCJ_INFO(cjid);
@@ -456,14 +456,14 @@ namespace PrinoRix
                     // Only refreshes the display. Leaving this step depends on something outside
                     // this thread changing the process state.
                     case WP_SUB.EQ_PROC_Ready_Check_Pressed_Starting:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             disp_state(" Control Job Ready, 処理開始待ち");
                         }
                         break;
 
                     case WP_SUB.EQ_PROC_Controljob_Ready_Start_Go:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             // 処理プロセス開始、CJ開始
                             send_monitor_msg(WP_SUB.DSHWP_PRJ_IN_PROCESS, 0);
@@ -481,7 +481,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_PROC_EXEC_FINISH:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             disp_state(" 処理終了");
                             send_monitor_msg(WP_SUB.DSHWP_PRJ_FINISH, 1);
@@ -498,14 +498,14 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.PRJ_COMPLETE:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             disp_state(" PRJ COMPLETE");
                         }
                         break;
 
                     case WP_SUB.CJ_COMPLETE:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             cj_state = EQP_State.CJOB_COMPLETED;
                             EngAPI.M_CJ.set_state(cjid, cj_state);
@@ -523,7 +523,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_CJ_DELETE:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             cj_state = EQP_State.NOT_EXIST;
                             EngAPI.M_SV.set_value(8230, cj_state);

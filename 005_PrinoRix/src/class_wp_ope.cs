@@ -56,7 +56,7 @@ namespace PrinoRix
 
             // Short pause after starting the three workers, before the first message.
             Thread.Sleep(10);
-            DshWpInfo.send_wp_msg(1, 32768, 0, 0, IntPtr.Zero, IntPtr.Zero);
+            DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, IntPtr.Zero, IntPtr.Zero);
         }
 
         private static void init_control_access()
@@ -89,9 +89,9 @@ namespace PrinoRix
                 f_WpProc.stop_proc();
                 f_WpUnload.stop_unload();
                 // The same code goes to workers 1, 2 and 3 after they are stopped.
-                DshWpInfo.send_wp_msg(1, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero);
-                DshWpInfo.send_wp_msg(2, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero);
-                DshWpInfo.send_wp_msg(3, 65534, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
             }
         }
     }
