@@ -497,9 +497,9 @@ namespace PrinoRix {
 					// entries.
 					Marshal.Copy(vinfo.value , ptr_list , 0 , n);
 					for (int i = 0; i < n; i++) {
-						TV_CONTENT ttt = vinfo.link_list[i];
-						Marshal.PtrToStructure(ptr_list[i] , ttt);
-						ret = scan_set_v(ttt , vid);
+						TV_CONTENT cv = vinfo.link_list[i];
+						Marshal.PtrToStructure(ptr_list[i] , cv);
+						ret = scan_set_v(cv , vid);
 						if (ret == 0) return 0;
 					}
 				}
@@ -523,7 +523,7 @@ namespace PrinoRix {
 			 -----------------------------------*/
 			int ret_value = 0;
 
-			TV_INFO v_ttt = new TV_INFO();
+			TV_INFO vinfo = new TV_INFO();
 
 
 			/*-----------------------*
@@ -538,10 +538,10 @@ namespace PrinoRix {
 			if (ei == 0) {
 				// The value is read back from the engine rather than the report, so it comes in
 				// the engine's stored format.
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				DshWpInfo.v_transfer_status = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
+				EngAPI.M_SV.get(vid , ref vinfo);
+				DshWpInfo.v_transfer_status = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
 				// The holder is reused for the next VID, so it is cleared after every read.
-				v_ttt.clear();
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
@@ -552,10 +552,10 @@ namespace PrinoRix {
 			vid = 8200;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				ival = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
+				EngAPI.M_SV.get(vid , ref vinfo);
+				ival = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
 				DshWpInfo.set_port(ival);
-				v_ttt.clear();
+				vinfo.clear();
 
 			} else {
 				ret_value = -1;
@@ -569,11 +569,11 @@ namespace PrinoRix {
 			vid = 8201;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
+				EngAPI.M_SV.get(vid , ref vinfo);
 				// The carrier ID is read as an ANSI string from the stored value.
-				OutLog("  S6F11 SV_LoadCarId = " + Marshal.PtrToStringAnsi(v_ttt.value));
-				DshWpInfo.v_carid = Marshal.PtrToStringAnsi(v_ttt.value);
-				v_ttt.clear();
+				OutLog("  S6F11 SV_LoadCarId = " + Marshal.PtrToStringAnsi(vinfo.value));
+				DshWpInfo.v_carid = Marshal.PtrToStringAnsi(vinfo.value);
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
@@ -586,9 +586,9 @@ namespace PrinoRix {
 			vid = 8202;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				DshWpInfo.v_load_carid_status = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
-				v_ttt.clear();
+				EngAPI.M_SV.get(vid , ref vinfo);
+				DshWpInfo.v_load_carid_status = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
@@ -601,9 +601,9 @@ namespace PrinoRix {
 			vid = 8203;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				DshWpInfo.v_slotmap_status = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
-				v_ttt.clear();
+				EngAPI.M_SV.get(vid , ref vinfo);
+				DshWpInfo.v_slotmap_status = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
@@ -616,9 +616,9 @@ namespace PrinoRix {
 			vid = 8204;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				DshWpInfo.v_association_status = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
-				v_ttt.clear();
+				EngAPI.M_SV.get(vid , ref vinfo);
+				DshWpInfo.v_association_status = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
@@ -631,16 +631,16 @@ namespace PrinoRix {
 			vid = 8205;
 			ei = scan_ce_link(ref info , vid);
 			if (ei == 0) {
-				EngAPI.M_SV.get(vid , ref v_ttt);
-				DshWpInfo.v_access_status = class_dsh_lib.IntPtr_to_int_by_format(v_ttt.value , v_ttt.format);
-				v_ttt.clear();
+				EngAPI.M_SV.get(vid , ref vinfo);
+				DshWpInfo.v_access_status = class_dsh_lib.IntPtr_to_int_by_format(vinfo.value , vinfo.format);
+				vinfo.clear();
 			} else {
 				ret_value = -1;
 			}
 
 
 			// Frees the holder once after all six reads.
-			v_ttt.Dispose();
+			vinfo.Dispose();
 			return ret_value;
 
 		}

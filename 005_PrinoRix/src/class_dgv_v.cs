@@ -97,22 +97,22 @@ namespace PrinoRix {
             }
             else
             {
-                TV_INFO ttt = null;
+                TV_INFO tv_info = null;
                 String[] data = new string[N_CLM];
 
                 for (int i = 0 ; i < v_count ; i++)
                 {
-                    ttt = new TV_INFO(id_list[i]);
+                    tv_info = new TV_INFO(id_list[i]);
                     data[0] = (i + 1).ToString();
-                    data[CLM_NAME] = ttt.name;
-                    data[CLM_ID] = ttt.vid.ToString();
+                    data[CLM_NAME] = tv_info.name;
+                    data[CLM_ID] = tv_info.vid.ToString();
                     //--------------
-                    data[CLM_FMT] = HSMS.get_ic_name(ttt.format);
-                    data[CLM_VAL] = class_dsh_lib.ptr_to_string_by_format(ttt.value, ttt.format);
+                    data[CLM_FMT] = HSMS.get_ic_name(tv_info.format);
+                    data[CLM_VAL] = class_dsh_lib.ptr_to_string_by_format(tv_info.value, tv_info.format);
                     // The row index equals the list index, since each variable takes exactly one
                     // row.
                     class_dgv.PutRowData(i , data);
-                    ttt.Dispose();
+                    tv_info.Dispose();
                 }
             }
 		}
