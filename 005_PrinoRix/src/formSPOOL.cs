@@ -139,7 +139,7 @@ namespace PrinoRix {
 
             spool_st = Convert.ToInt32(cbStream.Text, 10);
 
-            this.local_sf_list.stre_list[spool_st].f_count = (byte)0;
+            this.local_sf_list.stre_list[spool_st].f_count = 0;
 
             // While both fields share one object, this clears the same table whose count was just
             // zeroed.
@@ -249,7 +249,7 @@ namespace PrinoRix {
 
             // Zeroes only the local count for the selected stream. req_class changes too only
             // while the two fields share one object.
-            this.local_sf_list.stre_list[spool_st].f_count = (byte)0;
+            this.local_sf_list.stre_list[spool_st].f_count = 0;
 
             btnRefresh_Click(sender, e);
         }

@@ -493,9 +493,9 @@ namespace PrinoRix
 
             str = "00000100";
 
-            svid = (uint)0x2000;
-            System.UInt32 sv2 = (uint)0x2002;
-            System.UInt32 sv99 = (uint)0x2011 ;
+            svid = 0x2000;
+            System.UInt32 sv2 = 0x2002;
+            System.UInt32 sv99 = 0x2011 ;
 
             trace_class.clear();
             trace_class.trid = "TRACE1";

@@ -566,7 +566,7 @@ namespace PrinoRix
 			//		<MID>
 			//		<MDLN>
 			//
-			byte[] ack8	= {(byte)0x17};
+			byte[] ack8	= {0x17};
 			
 			// S1F66 send
 			CYVADOR.DSHMSG  omsg = new CYVADOR.DSHMSG();

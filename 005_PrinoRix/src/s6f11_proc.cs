@@ -105,7 +105,7 @@ namespace PrinoRix
 
             // Set the TOD (date and time)
             CYVADOR.class_SendS2F31 t = new CYVADOR.class_SendS2F31();
-            t.SendS2F31(strtoday, cback_s2f31, (uint)231);
+            t.SendS2F31(strtoday, cback_s2f31, 231);
         }
 
         /// <summary>
