@@ -209,7 +209,7 @@ Friend Class s3f27_proc
         Else
             ' The reported port is always the first id after DSHID_PORTG_TOP, whatever ports were
             ' requested. After a decode failure it stays 0.
-            portid = CInt(DSHCONST.DSHID_PORTG_TOP) + 1
+            portid = DSHCONST.DSHID_PORTG_TOP + 1
             ack = formAckSet.get_ack_data(10)
             errtext = "Intentional error"
         End If

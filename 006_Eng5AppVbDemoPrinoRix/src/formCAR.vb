@@ -36,7 +36,7 @@ Public Partial Class formCAR
     Private Sub formCAR_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Clears the shared reference and re-enables the main form's button so the form can be
         ' opened again.
-        class_formid.fCAR = DirectCast(Nothing, formCAR)
+        class_formid.fCAR = Nothing
         Me.fm.btnCar.Enabled = True
         class_form_info.reset_form_info(12)
     End Sub
@@ -270,7 +270,7 @@ Public Partial Class formCAR
         ' (277, 238).
         For index As Integer = 0 To 24
             Me.slot_text_blk(index) = New TextBox()
-            Controls.Add(DirectCast(Me.slot_text_blk(index), Control))
+            Controls.Add(Me.slot_text_blk(index))
             ' Box names and initial texts are 1-based; the array index is 0-based.
             Me.slot_text_blk(index).Name = "txtSlot_" & (index + 1).ToString()
             Me.slot_text_blk(index).Text = (index + 1).ToString()

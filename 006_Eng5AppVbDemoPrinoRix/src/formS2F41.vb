@@ -159,7 +159,7 @@ Partial Public Class formS2F41
 
         ' コマンド名の設定
         cmd_info = New CYVADOR.TRCMD_INFO(cbCmd.Text)
-        sstr = CStr(cbCarid.Text)
+        sstr = cbCarid.Text
         ' パラメータの設定
         ' パラメータ 1: CarrierID(ASCII)
         cmd_info.add_para("CARRIERID", sstr)
