@@ -256,11 +256,11 @@ Public Partial Class formCJ
         ' Assumes a selection exists whenever id_count is above 0. A SelectedIndex of -1 would
         ' throw here.
         Dim kcjid As String = id_list(cbId.SelectedIndex)
-        Dim kobjdubj As String = txtObjspec.Text
+        Dim kobjspec As String = txtObjspec.Text
         ''' objspec
         Dim kobjtype As String = txtObjtype.Text
         ''' objtype
-        obj_info.init_set(kcjid, kobjdubj, kobjtype)
+        obj_info.init_set(kcjid, kobjspec, kobjtype)
         ' init_set keeps the attributes of the job set before; this job's own are added below.
         obj_info.attr_count = 0
         ''' attr_index 0 : ObjID
