@@ -38,7 +38,7 @@ Class s6f11_proc
     Public Shared Sub s6f11(ByVal trid As UInteger, ByRef smsg As CYVADOR.DSHMSG)
         Dim acka As Integer = 0
         Dim ce_info As CYVADOR.TCE_INFO
-        Dim reconon As Integer = 0
+        Dim sts As Integer = 0
         Dim ws As Integer
         fm = formMain.fm
 
@@ -49,8 +49,8 @@ Class s6f11_proc
         ce_info = New CYVADOR.TCE_INFO
 
         '----- decode -----
-        reconon = CYVADOR.class_S6F11.DecodeS6F11(smsg, ce_param)
-        If reconon = 0 Then
+        sts = CYVADOR.class_S6F11.DecodeS6F11(smsg, ce_param)
+        If sts = 0 Then
             ' In display mode 1 the content is shown without looking up the event id, so an
             ' unknown id is not rejected.
             If formMain.fm.get_ce_disp_mode = 1 Then
@@ -59,8 +59,8 @@ Class s6f11_proc
 
             Else
                 '----- ce search -----
-                reconon = CYVADOR.EngAPI.M_CE.get(ce_param.ceid, ce_info)
-                If reconon < 0 Then
+                sts = CYVADOR.EngAPI.M_CE.get(ce_param.ceid, ce_info)
+                If sts < 0 Then
                     acka = 1  'error
                 Else
                     OutLog("S6F11 received ceid=" + ce_param.ceid.ToString + " name = " + ce_info.name)
@@ -68,7 +68,7 @@ Class s6f11_proc
             End If
         End If
 
-        If reconon <> 0 Then
+        If sts <> 0 Then
             OutLog("  !! S6F11 decode error")
             acka = 1 'error
         End If
@@ -80,10 +80,10 @@ Class s6f11_proc
         End If
 
         ' The reply is sent before CE_proc runs, so slow event handling does not delay S6F12.
-        reconon = CYVADOR.class_S6F11.EncodeS6F12(ackmsg, acka)
+        sts = CYVADOR.class_S6F11.EncodeS6F12(ackmsg, acka)
 
         '----- response message send -----
-        reconon = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
+        sts = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
 
         'ceid
         ws = CE_proc.S6F11_Process(ce_param)
