@@ -160,7 +160,7 @@ Public Class WpLoad
                 trigEvent.WaitOne()
                 wait_status = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
                 ' Code 65534 is treated as a stop request, the same as abort_flag.
-                If (qmsg.code = 65534) Then
+                If (qmsg.code = DshWpInfo.REQ_STOP) Then
                     abort_flag = 1
                 End If
                 If (abort_flag <> 0) Then
@@ -185,7 +185,7 @@ Public Class WpLoad
                 Case 100
                     ' Only message code 32768 starts a load; other messages in IDLE are
                     ' dropped.
-                    If (qmsg.code = 32768) Then
+                    If (qmsg.code = DshWpInfo.REQ_LOAD) Then
                         init_monitor_display()
                         Sleep(1000)
                         WinAPI.SendMessage(h_main, 3020, 1, 0)
@@ -287,7 +287,7 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 4
                     ' -------  wait S3F17 request ---------
-                    If (qmsg.code = 785) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S3F17) Then
 
                         '------ setup car info ------
                         car_class = New CYVADOR.TCAR_INFO(carid)
@@ -380,7 +380,7 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 8
                     ' ----------- wait S3F17 request -------------
-                    If (qmsg.code = 785) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S3F17) Then
                         ' On code 785 in state 8 the sequence ends back in IDLE state 100,
                         ' ready for the next 32768 request.
                         wait_status = send_s6f11_wait(15798)
@@ -428,7 +428,7 @@ Public Class WpLoad
             If run_flag = 0 Then
                 trigEvent.WaitOne()
                 wait_status = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
-                If (qmsg.code = 65534) Then
+                If (qmsg.code = DshWpInfo.REQ_STOP) Then
                     abort_flag = 1
                 End If
                 If (abort_flag <> 0) Then
@@ -448,7 +448,7 @@ Public Class WpLoad
                 Case 0
                     ' run_flag makes Case 100 run on the next pass without waiting for a
                     ' message.
-                    If (qmsg.code = 32768) Then
+                    If (qmsg.code = DshWpInfo.REQ_LOAD) Then
                         set_state(100)
                         run_flag = 1
                     End If
@@ -466,7 +466,7 @@ Public Class WpLoad
                 '------------------------------------------------------
                 '   LOAD_UNLOAD START, {@CEID[15600] = CE_ReadyToLoad}
                 '------------------------------------------------------
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
                         WinAPI.SendMessage(h_main, 3020, 1, 0)
                         ' On the host side the port comes from DshWpInfo, not from the
                         ' alternating next_port.
@@ -478,7 +478,7 @@ Public Class WpLoad
                     '        LOAD_UNLOAD END state
                     ' -------------------------------------------
                 Case 2
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
                         send_monitor_msg(3021, 0)
                         WinAPI.SendMessage(h_monitor, 3001, 1, port)
                         send_monitor_pt_dock(port, "???", " ", " ")
@@ -491,7 +491,7 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 3
 
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
 
                         ' ----- setp global carID ----
                         tv_carid = New CYVADOR.TV_INFO(8201)
@@ -538,7 +538,7 @@ Public Class WpLoad
                     '        CE_CARID_PROCCESS_END state
                     ' -------------------------------------------
                 Case 4
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
                         ' Set through DshWpInfo directly; the field picks it up on the next
                         ' read.
                         DshWpInfo.set_load_state(5)
@@ -548,7 +548,7 @@ Public Class WpLoad
                     '        CE_CAR_INFO_END state
                     ' -------------------------------------------
                 Case 5
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
                         disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち")
                         send_monitor_pt_dock(port, "", carid, "")
                     End If
@@ -557,7 +557,7 @@ Public Class WpLoad
                     '            open FOUP request
                     ' -------------------------------------------
                 Case 6
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
 
                         send_monitor_msg(3023, 0)
                         disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち")
@@ -566,7 +566,7 @@ Public Class WpLoad
                     '        CE_OPEN_FOUP_END state
                     ' -------------------------------------------
                 Case 7
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
 
                         send_monitor_msg(3024, 0)
                         disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち")
@@ -581,7 +581,7 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 8
                     ' ----------- wait S3F17 request -------------
-                    If (qmsg.code = 1547) Then
+                    If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
                         ' The host side returns to state 0, not to 100 as the equipment side
                         ' does.
                         set_state(0)
@@ -591,7 +591,7 @@ Public Class WpLoad
                         disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
                         WinAPI.SendMessage(h_main, 3020, 0, 0)
                         ' ----- delete on_load_trace_data -----
-                        DshWpInfo.send_wp_msg(2, 32769, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                        DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero)
                     End If
 
             End Select

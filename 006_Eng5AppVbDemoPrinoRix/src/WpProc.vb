@@ -131,7 +131,7 @@ Public Class WpProc
 
                 '-------------------------------------------- prj wait
                 Case 101
-                    If qmsg.code = 3853 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S15F13 Then
                         Call WinAPI.SendMessage(h_main, 3021, 1, 0)  'run load
                         port = DshWpInfo.get_port
                         carid = DshWpInfo.get_carid
@@ -143,7 +143,7 @@ Public Class WpProc
                     End If
                 '-------------------------------------------- prj ready
                 Case 9
-                    If qmsg.code = 4107 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S16F11 Then
                         prjid = DshWpInfo.get_prjid
                         Call CYVADOR.EngAPI.M_SV.set_value(8227UI, prjid)
                         Call Me.send_monitor_msg(3009, prjid)
@@ -168,7 +168,7 @@ Public Class WpProc
                     End If
                 '-------------------------------------------- wait cj seup
                 Case 10
-                    If qmsg.code = 3593 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S14F9 Then
                         cjid = DshWpInfo.get_cjid
                         ' cj_state is 0 here on every carrier: that is its initial value, and case
                         ' 16 resets it to 0 before returning to 101.
@@ -289,7 +289,7 @@ Public Class WpProc
                 '----------------------------------------------------------- id=16
                 Case 16
                     Select Case qmsg.code
-                        Case 3595
+                        Case DshWpInfo.REQ_MSG_S14F11
                             Call CYVADOR.EngAPI.M_CJ.delete(cjid)
                             cj_state = 0    'DEFINED
                             Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
@@ -303,7 +303,7 @@ Public Class WpProc
 
                             ' Code 32770 is what WpUnload state 102 waits for, so this hands the
                             ' carrier over to the unload flow.
-                            Call DshWpInfo.send_wp_msg(3, 32770, 0, 0, Nothing, Nothing)
+                            Call DshWpInfo.send_wp_msg(3, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                             Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                             ' The loop does not exit after a carrier; it goes back to 101 and
                             ' serves the next load.
@@ -344,7 +344,7 @@ Public Class WpProc
             Select Case state
                 '-------------------------------------------- prj wait
                 Case 101
-                    If qmsg.code = 32769 Then   '----- S16F5
+                    If qmsg.code = DshWpInfo.REQ_PROC Then   '----- S16F5
                         Call WinAPI.SendMessage(h_main, 3021, 1, 0)  'run load
                         port = DshWpInfo.get_port
                         carid = DshWpInfo.get_carid
@@ -388,7 +388,7 @@ Public Class WpProc
 
                 '-------------------------------------------- wait cj seup
                 Case 10
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cjid = DshWpInfo.get_cjid
                         Dim ci As CYVADOR.TCJ_INFO = CYVADOR.EngAPI.M_CJ.get_TCJ_INFO(cjid)
                         ' An unknown cjid ends the thread before any control job state is written.
@@ -416,12 +416,12 @@ Public Class WpProc
                     ' State 11 does not change here. Because the loop re-reads
                     ' DshWpInfo.get_proc_state, moving on to 12 depends on a state set through
                     ' DshWpInfo.
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" Control Job Ready, ﾎｽﾄ処理開始待ち")
                     End If
                 '------------------------------------------- finish prj
                 Case 12
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.send_monitor_msg(3025, 0)
                         cj_state = 3    'PROCESSING
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
@@ -436,7 +436,7 @@ Public Class WpProc
                     End If
                 '----------------------------------------------------------- id=13
                 Case 13
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" 処理終了")
                         Call Me.send_monitor_msg(3026, 1)
                         Call WinAPI.SendMessage(h_monitor, 3001, 2, port)
@@ -453,12 +453,12 @@ Public Class WpProc
                 '-------------------------------------------- finis prj
                 Case 14
                     ' Display only: the move to 15 comes through DshWpInfo, as with state 11.
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" PRJ COMPLETE")
                     End If
                 '-------------------------------------------- 
                 Case 15
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cj_state = 5    'COMPLITED
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         System.Threading.Thread.Sleep(20)   'event check
@@ -472,12 +472,12 @@ Public Class WpProc
                     End If
                 '----------------------------------------------------------- id=16
                 Case 16
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cj_state = 0    'DEFINED
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
 
                         Call WinAPI.SendMessage(h_main, 3021, 0, 0)  'N down
-                        Call DshWpInfo.send_wp_msg(3, 32770, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(3, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                         Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                         Call Me.set_state(101)
                     End If

@@ -94,7 +94,7 @@ Public Class WpUnload
                 ret = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
                 ' Code 65534 ends the thread the same way abort_flag does, even when no flag was
                 ' set.
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
                 If abort_flag <> 0 Then
@@ -111,7 +111,7 @@ Public Class WpUnload
             Select Case state
                 '-------------------------------------------- id=102
                 Case 102
-                    If qmsg.code = 32770 Then
+                    If qmsg.code = DshWpInfo.REQ_UNLOAD Then
                         port = DshWpInfo.v_portid
                         Call WinAPI.SendMessage(h_main, 3022, 1, 0)
                         carid = DshWpInfo.get_carid
@@ -199,7 +199,7 @@ Public Class WpUnload
                     ' finish message is sent and the thread ends, so no further carrier is
                     ' requested.
                     If DshWpInfo.get_end_reservation = 0 Then
-                        Call DshWpInfo.send_wp_msg(1, 32768, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
                     Else
                         Call WinAPI.SendMessage(h_main, 3013, 0, 0)  'finish
                         abort_flag = 1
@@ -225,7 +225,7 @@ Public Class WpUnload
             If immed = 0 Then
                 trigEvent.WaitOne()
                 ret = wp_func.wait_msg(abort_flag, msg_queue, qmsg)
-                If qmsg.code = 65534 Then
+                If qmsg.code = DshWpInfo.REQ_STOP Then
                     abort_flag = 1
                 End If
                 If abort_flag <> 0 Then
@@ -242,7 +242,7 @@ Public Class WpUnload
                 Case 102
                     ' Host side: the state stays 102 here, and moving to 17, 18 and 19 depends on
                     ' states set through DshWpInfo.
-                    If qmsg.code = 32770 Then
+                    If qmsg.code = DshWpInfo.REQ_UNLOAD Then
                         Call WinAPI.SendMessage(h_main, 3022, 1, 0)
                         carid = DshWpInfo.get_carid
                         port = DshWpInfo.get_port
@@ -251,7 +251,7 @@ Public Class WpUnload
                     End If
 
                 Case 17
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" FOUPｸﾛｰｽﾞ完了, 搬出待ち")
                         Call Me.send_monitor_msg(3027, 0)
                         Dim tr_state As Integer = 3
@@ -259,7 +259,7 @@ Public Class WpUnload
                     End If
 
                 Case 18
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" 搬出開始")
                         Call Me.send_monitor_msg(3028, 0)
                         Call Me.send_monitor_pt_dock(carid, "", "")
@@ -268,7 +268,7 @@ Public Class WpUnload
                     End If
 
                 Case 19
-                    If qmsg.code = 1547 Then
+                    If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         '************** S6F11  CE_LoadNotAssociate  ***************************
                         load_port_association_status = 0
                         Call CYVADOR.EngAPI.M_SV.set_value(8204UI, load_port_association_status)
@@ -279,7 +279,7 @@ Public Class WpUnload
                         Call Me.disp_state(" 搬出完了, Ready to load")
                         Call Me.set_state(102)
                         ' Queues code 32768 so the load flow starts the next carrier.
-                        Call DshWpInfo.send_wp_msg(1, 32768, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
                         Call WinAPI.SendMessage(h_main, 3022, 0, 0)
                     End If
 

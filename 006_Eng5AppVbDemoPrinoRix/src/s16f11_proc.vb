@@ -68,7 +68,7 @@ Friend Class s16f11_proc
             If proc_state = 9 Then
                 CYVADOR.EngAPI.M_SV.set_value(8227UI, tPRJ.prjid)
                 DshWpInfo.set_prjid(tPRJ.prjid)
-                DshWpInfo.send_wp_msg(2, 4107, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If
 

@@ -90,7 +90,7 @@ Class s6f11_proc
         ' A nonzero result selects the wait procedure that receives message 1547.
         If ws Then
             ' call wait procedure
-            DshWpInfo.send_wp_msg(ws, 1547, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(ws, DshWpInfo.REQ_MSG_S6F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
         End If
 
 
