@@ -145,7 +145,7 @@ Public Class WpProc
                 Case 9
                     If qmsg.code = DshWpInfo.REQ_MSG_S16F11 Then
                         prjid = DshWpInfo.get_prjid
-                        Call CYVADOR.EngAPI.M_SV.set_value(8227UI, prjid)
+                        Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
                         Call Me.send_monitor_msg(3009, prjid)
                         prj_state = "PRJOBPOOLED"
 
@@ -370,7 +370,7 @@ Public Class WpProc
                 '-------------------------------------------- prj ready
                 Case 9
                     prjid = DshWpInfo.get_prjid
-                    Call CYVADOR.EngAPI.M_SV.set_value(8227UI, prjid)
+                    Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
                     Call Me.send_monitor_msg(3009, prjid)
                     ' The state is 10 before S16F11 is sent; if the send fails, the thread still
                     ' ends through abort_flag.

@@ -66,7 +66,7 @@ Friend Class s16f11_proc
             ' Only on success and in state 9: the prjid goes to SV 8227 and the process is
             ' notified.
             If proc_state = 9 Then
-                CYVADOR.EngAPI.M_SV.set_value(8227UI, tPRJ.prjid)
+                CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, tPRJ.prjid)
                 DshWpInfo.set_prjid(tPRJ.prjid)
                 DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
