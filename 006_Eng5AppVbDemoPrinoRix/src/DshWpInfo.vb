@@ -290,13 +290,13 @@ Public Class DshWpInfo
     ' Enqueue comes before Set, so a worker woken by the event already finds the message in its
     ' queue. attr must be 1, 2 or 3 to reach a worker.
     Select Case attr
-      Case 1
+      Case ATTR_LOAD
         wp_load.msg_queue.Enqueue(msg_ptr)
         wp_load.trigEvent.Set()
-      Case 2
+      Case ATTR_PROC
         wp_proc.msg_queue.Enqueue(msg_ptr)
         wp_proc.trigEvent.Set()
-      Case 3
+      Case ATTR_UNLOAD
         wp_unload.msg_queue.Enqueue(msg_ptr)
         wp_unload.trigEvent.Set()
     End Select

@@ -591,7 +591,7 @@ Public Class WpLoad
                         disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
                         WinAPI.SendMessage(h_main, 3020, 0, 0)
                         ' ----- delete on_load_trace_data -----
-                        DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero)
                     End If
 
             End Select

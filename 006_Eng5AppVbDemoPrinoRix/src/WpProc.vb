@@ -303,7 +303,7 @@ Public Class WpProc
 
                             ' Code 32770 is what WpUnload state 102 waits for, so this hands the
                             ' carrier over to the unload flow.
-                            Call DshWpInfo.send_wp_msg(3, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
+                            Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                             Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                             ' The loop does not exit after a carrier; it goes back to 101 and
                             ' serves the next load.
@@ -477,7 +477,7 @@ Public Class WpProc
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
 
                         Call WinAPI.SendMessage(h_main, 3021, 0, 0)  'N down
-                        Call DshWpInfo.send_wp_msg(3, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                         Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                         Call Me.set_state(101)
                     End If

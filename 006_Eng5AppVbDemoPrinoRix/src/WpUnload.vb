@@ -199,7 +199,7 @@ Public Class WpUnload
                     ' finish message is sent and the thread ends, so no further carrier is
                     ' requested.
                     If DshWpInfo.get_end_reservation = 0 Then
-                        Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
                     Else
                         Call WinAPI.SendMessage(h_main, 3013, 0, 0)  'finish
                         abort_flag = 1
@@ -279,7 +279,7 @@ Public Class WpUnload
                         Call Me.disp_state(" 搬出完了, Ready to load")
                         Call Me.set_state(102)
                         ' Queues code 32768 so the load flow starts the next carrier.
-                        Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
+                        Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
                         Call WinAPI.SendMessage(h_main, 3022, 0, 0)
                     End If
 

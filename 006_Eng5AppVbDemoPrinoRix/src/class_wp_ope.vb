@@ -60,7 +60,7 @@ Class class_wp_ope
         ' load trigger is set.
         System.Threading.Thread.Sleep(10)
 
-        Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_LOAD, 0, 0, IntPtr.Zero, IntPtr.Zero)
+        Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, IntPtr.Zero, IntPtr.Zero)
         f_WpLoad.trigEvent.Set()
 
     End sub
@@ -97,9 +97,9 @@ Class class_wp_ope
             Call f_WpProc.stop_proc()
             Call f_WpUnload.stop_unload()
 
-            Call DshWpInfo.send_wp_msg(1, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
-            Call DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
-            Call DshWpInfo.send_wp_msg(3, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero)
         End if
     End Sub
 

@@ -50,7 +50,7 @@ Friend Class s14f11_proc
             ' The work-process notice goes out only after a successful delete and only in state
             ' 16.
             If proc_state = 16 Then
-                DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S14F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If
 

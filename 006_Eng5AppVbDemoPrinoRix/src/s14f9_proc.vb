@@ -70,7 +70,7 @@ Friend Class s14f9_proc
                 If proc_state = 10 Then
                     CYVADOR.EngAPI.M_SV.set_value(8229UI, cj.cjid)
                     DshWpInfo.set_cjid(cj.cjid)
-                    DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S14F9, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                    DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F9, 0, 0, IntPtr.Zero, IntPtr.Zero)
                 End If
             Else
                 disp_cj_info.disp_class_CJ(cj)

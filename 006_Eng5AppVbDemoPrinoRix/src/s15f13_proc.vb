@@ -60,7 +60,7 @@ Friend Class s15f13_proc
             If proc_state = 101 Then
                 CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpinfo.rcpid)
                 DshWpInfo.set_rcpid(rcpinfo.rcpid)
-                DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S15F13, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S15F13, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If
 

@@ -68,7 +68,7 @@ Friend Class s16f11_proc
             If proc_state = 9 Then
                 CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, tPRJ.prjid)
                 DshWpInfo.set_prjid(tPRJ.prjid)
-                DshWpInfo.send_wp_msg(2, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
+                DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If
 
