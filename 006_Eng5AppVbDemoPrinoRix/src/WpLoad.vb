@@ -194,8 +194,8 @@ Public Class WpLoad
                         port = next_port
                         ' Ports alternate 1, 2, 1 across loads; the first load uses port 1.
                         If next_port = 1 Then next_port = 2 Else next_port = 1
-                        send_monitor_msg(3029, 0)
-                        send_monitor_msg(3020, port)
+                        send_monitor_msg(wm_msg.WM_btnResetAll, 0)
+                        send_monitor_msg(wm_msg.WM_btnLoad, port)
                         DshWpInfo.set_port(port)
                         ' SV 8200 carries the port and is set before each report so the report
                         ' includes it.
@@ -234,8 +234,8 @@ Public Class WpLoad
                 Case 2
 
                 '------ Icon DOCKING Start -------
-                    send_monitor_msg(3021, 0)
-                    WinAPI.SendMessage(h_monitor, 3001, 1, port)
+                    send_monitor_msg(wm_msg.WM_btnLoadEnd, 0)
+                    WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port)
 
                     ' "???" is shown until the carrier ID is set in state 3.
                     send_monitor_pt_dock(port, "???", " ", " ")
@@ -262,13 +262,13 @@ Public Class WpLoad
                     ' message 3007.
                     carid = get_next_carid(carid_idx)
                     DshWpInfo.set_carid(carid)
-                    send_monitor_msg(3022, 0)
+                    send_monitor_msg(wm_msg.WM_btnVerifyId, 0)
 
                     send_monitor_pt_dock(port, carid, "", "")
 
                     ' ----- SV update -----
                     CYVADOR.EngAPI.M_SV.set_value(8201, carid)
-                    send_monitor_msg(3007, carid_idx)
+                    send_monitor_msg(wm_msg.WM_carid, carid_idx)
 
                     ' ----- S6F11 CEID = CE_LoadWaitingForHost {@Port[1]} send ------
                     wait_status = send_s6f11_wait(15794)
@@ -295,8 +295,8 @@ Public Class WpLoad
                         ' is sent.
                         CYVADOR.EngAPI.M_CAR.[set](carid, car_class)
 
-                        send_monitor_msg(3012, car_class.location)
-                        send_monitor_msg(3011, car_class.usage)
+                        send_monitor_msg(wm_msg.WM_location, car_class.location)
+                        send_monitor_msg(wm_msg.WM_usage, car_class.usage)
 
                         '-------- set port assocition ---------
                         load_port_association_status = 1
@@ -348,7 +348,7 @@ Public Class WpLoad
                     '            open FOUP request
                     ' -------------------------------------------
                 Case 6
-                    send_monitor_msg(3023, 0)
+                    send_monitor_msg(wm_msg.WM_btnOpenFoup, 0)
 
                     ' ------ S6F11 CEID = OpenFoup} ------
                     wait_status = send_s6f11_wait(15797)
@@ -364,7 +364,7 @@ Public Class WpLoad
                     '        CE_OPEN_FOUP_END state
                     ' -------------------------------------------
                 Case 7
-                    send_monitor_msg(3024, 0)
+                    send_monitor_msg(wm_msg.WM_btnSlotMap, 0)
                     '   ---------  CE_LoadWaitingForHost send -------------
                     wait_status = send_s6f11_wait(15794)
                     If (wait_status <> 0) Then
@@ -471,7 +471,7 @@ Public Class WpLoad
                         ' On the host side the port comes from DshWpInfo, not from the
                         ' alternating next_port.
                         port = DshWpInfo.get_port()
-                        send_monitor_msg(3020, port)
+                        send_monitor_msg(wm_msg.WM_btnLoad, port)
                         disp_state(" Load 開始, ﾛｰﾄﾞ終了待ち")
                     End If
                     ' -------------------------------------------
@@ -479,8 +479,8 @@ Public Class WpLoad
                     ' -------------------------------------------
                 Case 2
                     If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
-                        send_monitor_msg(3021, 0)
-                        WinAPI.SendMessage(h_monitor, 3001, 1, port)
+                        send_monitor_msg(wm_msg.WM_btnLoadEnd, 0)
+                        WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, port)
                         send_monitor_pt_dock(port, "???", " ", " ")
                         disp_state(" CardID照合開始, ﾎｽﾄ S3F17 ContentMap待ち")
                         Sleep(100)
@@ -511,11 +511,11 @@ Public Class WpLoad
                         If ret <> 0 Then
                             abort_flag = 1
                         Else
-                            send_monitor_msg(3022, 0)
+                            send_monitor_msg(wm_msg.WM_btnVerifyId, 0)
 
                             send_monitor_pt_dock(port, carid, "", "")
                             CYVADOR.EngAPI.M_SV.set_value(8201, carid)
-                            send_monitor_msg(3007, DshWpInfo.job_index)
+                            send_monitor_msg(wm_msg.WM_carid, DshWpInfo.job_index)
                             Sleep(100)
                             ret = send_S3F17_info_content(carid)
 
@@ -524,8 +524,8 @@ Public Class WpLoad
                             If (ret < 0) Then
                                 abort_flag = 1
                             Else
-                                send_monitor_msg(3011, DshWpInfo.get_usage())
-                                send_monitor_msg(3012, DshWpInfo.get_location())
+                                send_monitor_msg(wm_msg.WM_usage, DshWpInfo.get_usage())
+                                send_monitor_msg(wm_msg.WM_location, DshWpInfo.get_location())
 
                                 set_state(4)
                                 disp_state("ID照合完了, FOUP ｵｰﾌﾟﾝ待ち")
@@ -559,7 +559,7 @@ Public Class WpLoad
                 Case 6
                     If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
 
-                        send_monitor_msg(3023, 0)
+                        send_monitor_msg(wm_msg.WM_btnOpenFoup, 0)
                         disp_state(" FOUPｵｰﾌﾟﾝ完了, SlotMap照合待ち")
                     End If
                     ' -------------------------------------------
@@ -568,7 +568,7 @@ Public Class WpLoad
                 Case 7
                     If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
 
-                        send_monitor_msg(3024, 0)
+                        send_monitor_msg(wm_msg.WM_btnSlotMap, 0)
                         disp_state(" SlotMap照合開始, ﾎｽﾄ S3F17 Proceed待ち")
 
                         Sleep(100)
@@ -586,7 +586,7 @@ Public Class WpLoad
                         ' does.
                         set_state(0)
                         WinAPI.SendMessage(h_main, 3020, 0, 0)
-                        WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                        WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
 
                         disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
                         WinAPI.SendMessage(h_main, 3020, 0, 0)
@@ -604,21 +604,21 @@ Public Class WpLoad
     Private Sub init_monitor_display()
 
         ' -1 goes where message 3007 otherwise gets a carrier or job index.
-        send_monitor_msg(3007, -1)
+        send_monitor_msg(wm_msg.WM_carid, -1)
 
-        send_monitor_msg(3008, "")
-        send_monitor_msg(3009, "")
-        send_monitor_msg(3010, "")
-        send_monitor_msg(3011, "")
-        send_monitor_msg(3012, "")
+        send_monitor_msg(wm_msg.WM_rcpid, "")
+        send_monitor_msg(wm_msg.WM_prjid, "")
+        send_monitor_msg(wm_msg.WM_cjid, "")
+        send_monitor_msg(wm_msg.WM_usage, "")
+        send_monitor_msg(wm_msg.WM_location, "")
 
-        send_monitor_msg(3029, 0)
+        send_monitor_msg(wm_msg.WM_btnResetAll, 0)
 
-        send_monitor_msg(3020, 0)
+        send_monitor_msg(wm_msg.WM_btnLoad, 0)
         send_monitor_pt_dock(0, " ", " ", " ")
 
         ' ---- loader spin up start ----
-        WinAPI.SendMessage(h_monitor, 3001, 1, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 1, 0)
     End Sub
 
 
@@ -684,13 +684,13 @@ Public Class WpLoad
         ' does not check the monitor state.
         Dim ptr As IntPtr
         ptr = Marshal.StringToCoTaskMemAnsi(pt_txt)
-        WinAPI.SendMessage(h_monitor, 3030, ptr, Me.port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, ptr, Me.port)
         Marshal.FreeCoTaskMem(ptr)
         ptr = Marshal.StringToCoTaskMemAnsi(dock_txt)
-        WinAPI.SendMessage(h_monitor, 3031, ptr, Me.port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, ptr, Me.port)
         Marshal.FreeCoTaskMem(ptr)
         ptr = Marshal.StringToCoTaskMemAnsi(work_txt)
-        WinAPI.SendMessage(h_monitor, 3032, ptr, Me.port)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, ptr, Me.port)
         Marshal.FreeCoTaskMem(ptr)
 
     End Sub
@@ -703,7 +703,7 @@ Public Class WpLoad
             Exit Sub
         End If
         ptr = Marshal.StringToCoTaskMemAnsi(str)
-        WinAPI.SendMessage(h_monitor, 3003, ptr, 0)
+        WinAPI.SendMessage(h_monitor, wm_msg.WM_state, ptr, 0)
         Marshal.FreeCoTaskMem(ptr)
     End Sub
 

@@ -138,7 +138,7 @@ Public Class WpProc
                         Call Me.send_monitor_pt_dock("", "", carid)
                         rcpid = DshWpInfo.get_rcpid
                         Call CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpid)
-                        Call Me.send_monitor_msg(3008, rcpid)
+                        Call Me.send_monitor_msg(wm_msg.WM_rcpid, rcpid)
                         Call Me.set_state(9)
                     End If
                 '-------------------------------------------- prj ready
@@ -146,7 +146,7 @@ Public Class WpProc
                     If qmsg.code = DshWpInfo.REQ_MSG_S16F11 Then
                         prjid = DshWpInfo.get_prjid
                         Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
-                        Call Me.send_monitor_msg(3009, prjid)
+                        Call Me.send_monitor_msg(wm_msg.WM_prjid, prjid)
                         prj_state = "PRJOBPOOLED"
 
                         ' Each status variable is written before the event that announces the
@@ -174,7 +174,7 @@ Public Class WpProc
                         ' 16 resets it to 0 before returning to 101.
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, 0)
                         Call CYVADOR.EngAPI.M_SV.set_value(8229UI, cjid)
-                        Call Me.send_monitor_msg(3010, cjid)
+                        Call Me.send_monitor_msg(wm_msg.WM_cjid, cjid)
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                         '============== CE_CJobSelected
                         ret = Me.send_s6f11_wait(15809UI)
@@ -196,7 +196,7 @@ Public Class WpProc
 
                 '------------------------------------------- finish cj
                 Case 12
-                    Call Me.send_monitor_msg(3025, 0)
+                    Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
                     cj_state = 3    'PROCESSING
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                     Call Me.disp_state(" 処理中, 処理終了待ち")
@@ -239,8 +239,8 @@ Public Class WpProc
                     immed = 1
 
                 Case 13
-                    Call Me.send_monitor_msg(3026, 0)
-                    Call WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                    Call Me.send_monitor_msg(wm_msg.WM_btnProcEnd, 0)
+                    Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                     load_car_access_status = 2
                     Call CYVADOR.EngAPI.M_SV.set_value(8221UI, load_car_access_status)
 
@@ -352,7 +352,7 @@ Public Class WpProc
                         Call OutLog("Proc carid=" & carid)
                         rcpid = DshWpInfo.get_rcpid
                         Call CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpid)
-                        Call Me.send_monitor_msg(3008, rcpid)
+                        Call Me.send_monitor_msg(wm_msg.WM_rcpid, rcpid)
                         '-------------------------------- S15F13
                         ret = Me.send_rcp_info()
                         ' abort_flag is set on this thread itself, so the While test ends the loop
@@ -371,7 +371,7 @@ Public Class WpProc
                 Case 9
                     prjid = DshWpInfo.get_prjid
                     Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
-                    Call Me.send_monitor_msg(3009, prjid)
+                    Call Me.send_monitor_msg(wm_msg.WM_prjid, prjid)
                     ' The state is 10 before S16F11 is sent; if the send fails, the thread still
                     ' ends through abort_flag.
                     Call Me.set_state(10)
@@ -399,7 +399,7 @@ Public Class WpProc
                         cj_state = 0    'DEFINED
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         Call CYVADOR.EngAPI.M_SV.set_value(8229UI, cjid)
-                        Call Me.send_monitor_msg(3010, cjid)
+                        Call Me.send_monitor_msg(wm_msg.WM_cjid, cjid)
                         '------------------------------- S14F9
                         ret = Me.send_cj_info()
                         If ret < 0 Then
@@ -422,7 +422,7 @@ Public Class WpProc
                 '------------------------------------------- finish prj
                 Case 12
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
-                        Call Me.send_monitor_msg(3025, 0)
+                        Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
                         cj_state = 3    'PROCESSING
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         Call Me.disp_state(" 処理中, 処理終了待ち")
@@ -438,8 +438,8 @@ Public Class WpProc
                 Case 13
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" 処理終了")
-                        Call Me.send_monitor_msg(3026, 1)
-                        Call WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                        Call Me.send_monitor_msg(wm_msg.WM_btnProcEnd, 1)
+                        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                         load_car_access_status = 2
                         Call CYVADOR.EngAPI.M_SV.set_value(8221UI, load_car_access_status)
 
@@ -535,15 +535,15 @@ Public Class WpProc
     Private Sub send_monitor_pt_dock(ByVal pt_txt As String, ByVal dock_txt As String, ByVal work_txt As String)
         Dim p_addr As IntPtr
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(pt_txt)
-        Call WinAPI.SendMessage(h_monitor, 3030, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
 
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(dock_txt)
-        Call WinAPI.SendMessage(h_monitor, 3031, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
 
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(work_txt)
-        Call WinAPI.SendMessage(h_monitor, 3032, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
     End Sub
     Private Sub disp_state(ByVal str As String)
@@ -553,7 +553,7 @@ Public Class WpProc
         End If
         Dim p_addr As IntPtr
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str)   'step info
-        Call WinAPI.SendMessage(h_monitor, 3003, p_addr, 0)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_state, p_addr, 0)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
     End Sub
 #End Region

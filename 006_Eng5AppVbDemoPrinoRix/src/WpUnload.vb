@@ -125,7 +125,7 @@ Public Class WpUnload
                     End If
                     '----------------------------------------------------------- id=17
                 Case 17
-                    Call Me.send_monitor_msg(3027, 0)
+                    Call Me.send_monitor_msg(wm_msg.WM_btnCloseFoup, 0)
                     ' The three events go out in this order. A failure leaves the state at 17 and
                     ' ends the thread.
                     ret = Me.send_s6f11_wait(15828UI)  '============== CE_CloseFoup
@@ -156,7 +156,7 @@ Public Class WpUnload
                     immed = 1
 
                 Case 18
-                    Call Me.send_monitor_msg(3028, 0)
+                    Call Me.send_monitor_msg(wm_msg.WM_btnUnload, 0)
                     Call Me.send_monitor_pt_dock(carid, "", "")
 
                     load_transfer_status = 1
@@ -187,7 +187,7 @@ Public Class WpUnload
                     End If
 
                     '---- cycle time disp
-                    Call WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                    Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
                     Call Me.send_monitor_pt_dock("", "", "")
                     Call Me.disp_cycle_time()
                     Call Me.disp_state(" 搬出完了, Ready to load")
@@ -247,13 +247,13 @@ Public Class WpUnload
                         carid = DshWpInfo.get_carid
                         port = DshWpInfo.get_port
                         Call Me.send_monitor_pt_dock("", carid, "")
-                        Call WinAPI.SendMessage(h_monitor, 3001, 2, port)
+                        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                     End If
 
                 Case 17
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" FOUPｸﾛｰｽﾞ完了, 搬出待ち")
-                        Call Me.send_monitor_msg(3027, 0)
+                        Call Me.send_monitor_msg(wm_msg.WM_btnCloseFoup, 0)
                         Dim tr_state As Integer = 3
                         Call CYVADOR.EngAPI.M_SV.set_value(8206UI, tr_state)
                     End If
@@ -261,7 +261,7 @@ Public Class WpUnload
                 Case 18
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" 搬出開始")
-                        Call Me.send_monitor_msg(3028, 0)
+                        Call Me.send_monitor_msg(wm_msg.WM_btnUnload, 0)
                         Call Me.send_monitor_pt_dock(carid, "", "")
                         load_transfer_status = 1
                         Call CYVADOR.EngAPI.M_SV.set_value(8199UI, load_transfer_status)
@@ -273,7 +273,7 @@ Public Class WpUnload
                         load_port_association_status = 0
                         Call CYVADOR.EngAPI.M_SV.set_value(8204UI, load_port_association_status)
                         '---- cycle time disp
-                        Call WinAPI.SendMessage(h_monitor, 3001, 0, port)
+                        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
                         Call Me.send_monitor_pt_dock("", "", "")
                         Call Me.disp_cycle_time()
                         Call Me.disp_state(" 搬出完了, Ready to load")
@@ -319,13 +319,13 @@ Public Class WpUnload
         Dim p_addr As IntPtr
         i_port = DshWpInfo.get_port
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(pt_txt)
-        Call WinAPI.SendMessage(h_monitor, 3030, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(dock_txt)
-        Call WinAPI.SendMessage(h_monitor, 3031, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(work_txt)
-        Call WinAPI.SendMessage(h_monitor, 3032, p_addr, port)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, p_addr, port)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
     End Sub
     Private Sub disp_state(ByVal str As String)
@@ -334,7 +334,7 @@ Public Class WpUnload
         End If
         Dim p_addr As IntPtr
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str)   'step info
-        Call WinAPI.SendMessage(h_monitor, 3003, p_addr, 0)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_state, p_addr, 0)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
     End Sub
     Private Sub disp_cycle_time()
@@ -343,12 +343,12 @@ Public Class WpUnload
         Dim str As String = "0"
         ' The time text is always "0". The buffer is freed after SendMessage returns.
         p_addr = Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(str)   'time info
-        Call WinAPI.SendMessage(h_monitor, 3006, p_addr, 0)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_cycle_time, p_addr, 0)
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
         ' The count is bumped before it is read, so the display includes this carrier. Example: a
         ' count of 4 before the unload shows 5.
         Call [DshWpInfo].bump_wp_count()
-        Call WinAPI.SendMessage(h_monitor, 3004, [DshWpInfo].get_wp_count, 0)
+        Call WinAPI.SendMessage(h_monitor, wm_msg.WM_wp_count, [DshWpInfo].get_wp_count, 0)
 
     End Sub
 #End Region

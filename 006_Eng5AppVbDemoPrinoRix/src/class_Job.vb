@@ -284,7 +284,7 @@ Friend Class s5f1_proc
                 Dim alspt As IntPtr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(al_info.altx)
                 Dim wpara As IntPtr = alspt
                 Dim lpara As IntPtr = IntPtr.Zero
-                uret = WinAPI.SendMessage(uret, 3016, wpara, lpara)
+                uret = WinAPI.SendMessage(uret, wm_msg.WM_alarm, wpara, lpara)
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(alspt)
             End If
         End If

@@ -75,14 +75,14 @@ Class class_wp_ope
         access_id = 1
         Call DshWpInfo.set_control_mode(access_id)
         Call CYVADOR.EngAPI.M_SV.set_value(8235UI, access_id)
-        Call WinAPI.SendMessage(f_monitor.Handle, 3013, access_id, 0)
+        Call WinAPI.SendMessage(f_monitor.Handle, DshWpInfo.WM_SET_CTLMODE, access_id, 0)
 
         access_id = 1
         Call DshWpInfo.set_access_mode(access_id)
         Call CYVADOR.EngAPI.M_SV.set_value(8221UI, access_id)
         Call DshWpInfo.set_access_mode(access_id)
         Call CYVADOR.EngAPI.M_SV.set_value(8222UI, access_id)
-        Call WinAPI.SendMessage(f_monitor.Handle, 3014, access_id, 0)
+        Call WinAPI.SendMessage(f_monitor.Handle, DshWpInfo.WM_SET_ACCESSMODE, access_id, 0)
     End Sub
 
 

@@ -162,38 +162,38 @@ Public Class formMonitor
         Dim s As String
 
         Select Case m.Msg
-            Case 3000
+            Case wm_msg.WM_init
                 btn_control(False)
                 disp_car_direction(0, 1)
 
-            Case 3001
+            Case wm_msg.WM_dir
                 disp_car_direction(sts, CType(m.LParam, Int32))
 
-            Case 3002
+            Case wm_msg.WM_proc_info
 
-            Case 3007
+            Case wm_msg.WM_carid
                 ptn = CType(m.WParam, Int32)
                 ' WParam is used directly as the ComboBox index, so it must be 0 to 2 (the three
                 ' items added in init_set) or the assignment throws ArgumentOutOfRangeException.
                 cbCarId.SelectedIndex = ptn
 
-            Case 3008
+            Case wm_msg.WM_rcpid
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtPPID.Text = s
 
-            Case 3009
+            Case wm_msg.WM_prjid
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtPrjId.Text = s
 
-            Case 3010
+            Case wm_msg.WM_cjid
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtCjId.Text = s
 
-            Case 3011
+            Case wm_msg.WM_usage
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtUsage.Text = s
 
-            Case 3012
+            Case wm_msg.WM_location
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtLocation.Text = s
 
@@ -203,29 +203,29 @@ Public Class formMonitor
             Case DshWpInfo.WM_SET_ACCESSMODE
                 set_access_mode(CType(m.WParam, Int32))
 
-            Case 3015
+            Case wm_msg.WM_term_msg
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtTMsg.Text = s
 
-            Case 3016
+            Case wm_msg.WM_alarm
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtAlarm.Text = s
 
-            Case 3003
+            Case wm_msg.WM_state
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtNote.Text = s
                 ' A note set by message also beeps. A note set through disp_state does not.
                 Console.Beep()
 
-            Case 3006
+            Case wm_msg.WM_cycle_time
                 s = Marshal.PtrToStringAnsi(m.WParam)
                 txtCTime.Text = s
-            Case 3004
+            Case wm_msg.WM_wp_count
                 ptn = CType(m.WParam, Int32)
                 ' The processed count comes as an integer in WParam, not as a string pointer.
                 txtCount.Text = ptn.ToString
 
-            Case 3020
+            Case wm_msg.WM_btnLoad
                 If sts = 1 Then
                     btnLoad1.Enabled = True
                 ElseIf sts = 2 Then
@@ -235,26 +235,26 @@ Public Class formMonitor
                     btnLoad2.Enabled = False
                 End If
 
-            Case 3021
+            Case wm_msg.WM_btnLoadEnd
                 btnLoadEnd.Enabled = True
-            Case 3022
+            Case wm_msg.WM_btnVerifyId
                 btnVerifyId.Enabled = True
-            Case 3023
+            Case wm_msg.WM_btnOpenFoup
                 btnOpenFoup.Enabled = True
-            Case 3024
+            Case wm_msg.WM_btnSlotMap
                 btnSlotMap.Enabled = True
-            Case 3025
+            Case wm_msg.WM_btnProcStart
                 btnProcStart.Enabled = True
-            Case 3026
+            Case wm_msg.WM_btnProcEnd
                 btnProcEnd.Enabled = True
-            Case 3027
+            Case wm_msg.WM_btnCloseFoup
                 btnCloseFoup.Enabled = True
-            Case 3028
+            Case wm_msg.WM_btnUnload
                 btnUnload.Enabled = True
-            Case 3029
+            Case wm_msg.WM_btnResetAll
                 disable_all_btn()
 
-            Case 3030
+            Case wm_msg.WM_txtPt
                 sts = CType(m.LParam, Int32)  ' port id
                 s = Marshal.PtrToStringAnsi(m.WParam) ' port state
                 ' Both port labels are cleared first, so only the port named in LParam shows text.
@@ -267,7 +267,7 @@ Public Class formMonitor
                     txtPt2.Text = s
                 End If
 
-            Case 3031
+            Case wm_msg.WM_txtDock
                 sts = CType(m.LParam, Int32)  ' port id
                 s = Marshal.PtrToStringAnsi(m.WParam) ' port state
                 txtDock1.Text = ""
@@ -278,7 +278,7 @@ Public Class formMonitor
                     txtDock2.Text = s
                 End If
 
-            Case 3032
+            Case wm_msg.WM_txtWork
                 s = Marshal.PtrToStringAnsi(m.WParam) ' docker/port state
                 txtWork.Text = s
 

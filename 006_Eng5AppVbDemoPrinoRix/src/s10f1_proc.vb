@@ -33,7 +33,7 @@ Friend Class s10f1_proc
                 ptr = Marshal.StringToCoTaskMemAnsi(tinfo.text)
                 ' SendMessage returns only after the monitor window has handled 3015, so the
                 ' string can be freed on the next line.
-                Call WinAPI.SendMessage(class_wp_ope.h_monitor, 3015, ptr, 0)
+                Call WinAPI.SendMessage(class_wp_ope.h_monitor, wm_msg.WM_term_msg, ptr, 0)
                 Marshal.FreeCoTaskMem(ptr)
             End If
             '----------------------------------

@@ -30,7 +30,7 @@ Friend Class s10f3_proc
             '----------------------------------
             If DshWpInfo.wp_monitor IsNot Nothing Then
                 ptr = Marshal.StringToCoTaskMemAnsi(tinfo.text)
-                Call WinAPI.SendMessage(class_wp_ope.h_monitor, 3015, ptr, 0)
+                Call WinAPI.SendMessage(class_wp_ope.h_monitor, wm_msg.WM_term_msg, ptr, 0)
                 ' Safe to free here because SendMessage has already returned from the monitor.
                 Marshal.FreeCoTaskMem(ptr)
             End If
