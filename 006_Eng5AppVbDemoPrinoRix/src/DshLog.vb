@@ -23,7 +23,7 @@ Public Class DshLog
         If h = IntPtr.Zero Then Return
         Try
             Dim ptr As IntPtr = Marshal.StringToCoTaskMemAnsi(str)
-            WinAPI.SendMessage(h, 3001, ptr, 0)
+            WinAPI.SendMessage(h, wm_msg.WM_log, ptr, 0)
             ' The text buffer is freed as soon as SendMessage returns, so the receiving window
             ' must copy the text during message 3001.
             Marshal.FreeCoTaskMem(ptr)

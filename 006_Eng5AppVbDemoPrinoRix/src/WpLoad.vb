@@ -188,7 +188,7 @@ Public Class WpLoad
                     If (qmsg.code = DshWpInfo.REQ_LOAD) Then
                         init_monitor_display()
                         Sleep(1000)
-                        WinAPI.SendMessage(h_main, 3020, 1, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0)
 
                         '   -----  work port number get ----
                         port = next_port
@@ -390,7 +390,7 @@ Public Class WpLoad
                         End If
                         set_state(100)
                         ' wParam 1 on message 3020 marks load start and 0 marks its end.
-                        WinAPI.SendMessage(h_main, 3020, 0, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
                         disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
                     End If
 
@@ -467,7 +467,7 @@ Public Class WpLoad
                 '   LOAD_UNLOAD START, {@CEID[15600] = CE_ReadyToLoad}
                 '------------------------------------------------------
                     If (qmsg.code = DshWpInfo.REQ_MSG_S6F11) Then
-                        WinAPI.SendMessage(h_main, 3020, 1, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 1, 0)
                         ' On the host side the port comes from DshWpInfo, not from the
                         ' alternating next_port.
                         port = DshWpInfo.get_port()
@@ -585,11 +585,11 @@ Public Class WpLoad
                         ' The host side returns to state 0, not to 100 as the equipment side
                         ' does.
                         set_state(0)
-                        WinAPI.SendMessage(h_main, 3020, 0, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
                         WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 0, port)
 
                         disp_state(" SlotMap照合完了, ﾎｽﾄ Process Program待ち")
-                        WinAPI.SendMessage(h_main, 3020, 0, 0)
+                        WinAPI.SendMessage(h_main, wm_msg.WM_load_lamp, 0, 0)
                         ' ----- delete on_load_trace_data -----
                         DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_PROC, 0, 0, IntPtr.Zero, IntPtr.Zero)
                     End If

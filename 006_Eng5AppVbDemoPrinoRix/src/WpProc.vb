@@ -132,7 +132,7 @@ Public Class WpProc
                 '-------------------------------------------- prj wait
                 Case 101
                     If qmsg.code = DshWpInfo.REQ_MSG_S15F13 Then
-                        Call WinAPI.SendMessage(h_main, 3021, 1, 0)  'run load
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)  'run load
                         port = DshWpInfo.get_port
                         carid = DshWpInfo.get_carid
                         Call Me.send_monitor_pt_dock("", "", carid)
@@ -299,7 +299,7 @@ Public Class WpProc
                                 Exit Select
                             End If
 
-                            Call WinAPI.SendMessage(h_main, 3021, 0, 0)  'N down
+                            Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)  'N down
 
                             ' Code 32770 is what WpUnload state 102 waits for, so this hands the
                             ' carrier over to the unload flow.
@@ -345,7 +345,7 @@ Public Class WpProc
                 '-------------------------------------------- prj wait
                 Case 101
                     If qmsg.code = DshWpInfo.REQ_PROC Then   '----- S16F5
-                        Call WinAPI.SendMessage(h_main, 3021, 1, 0)  'run load
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)  'run load
                         port = DshWpInfo.get_port
                         carid = DshWpInfo.get_carid
                         Call Me.send_monitor_pt_dock("", "", carid)
@@ -476,7 +476,7 @@ Public Class WpProc
                         cj_state = 0    'DEFINED
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
 
-                        Call WinAPI.SendMessage(h_main, 3021, 0, 0)  'N down
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)  'N down
                         Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                         Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                         Call Me.set_state(101)

@@ -113,7 +113,7 @@ Public Class WpUnload
                 Case 102
                     If qmsg.code = DshWpInfo.REQ_UNLOAD Then
                         port = DshWpInfo.v_portid
-                        Call WinAPI.SendMessage(h_main, 3022, 1, 0)
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 1, 0)
                         carid = DshWpInfo.get_carid
                         port = DshWpInfo.get_port
                         Call Me.send_monitor_pt_dock("", carid, "")
@@ -194,14 +194,14 @@ Public Class WpUnload
                     ' Back to the idle state before the next load is requested, so the next 32770
                     ' is handled.
                     Call Me.set_state(102)
-                    Call WinAPI.SendMessage(h_main, 3022, 0, 0)
+                    Call WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 0, 0)
                     ' Without an end reservation, code 32768 starts the next load. With one, the
                     ' finish message is sent and the thread ends, so no further carrier is
                     ' requested.
                     If DshWpInfo.get_end_reservation = 0 Then
                         Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
                     Else
-                        Call WinAPI.SendMessage(h_main, 3013, 0, 0)  'finish
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_wp_end, 0, 0)  'finish
                         abort_flag = 1
                         Exit Select
                     End If
@@ -243,7 +243,7 @@ Public Class WpUnload
                     ' Host side: the state stays 102 here, and moving to 17, 18 and 19 depends on
                     ' states set through DshWpInfo.
                     If qmsg.code = DshWpInfo.REQ_UNLOAD Then
-                        Call WinAPI.SendMessage(h_main, 3022, 1, 0)
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 1, 0)
                         carid = DshWpInfo.get_carid
                         port = DshWpInfo.get_port
                         Call Me.send_monitor_pt_dock("", carid, "")
@@ -280,7 +280,7 @@ Public Class WpUnload
                         Call Me.set_state(102)
                         ' Queues code 32768 so the load flow starts the next carrier.
                         Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_LOAD, 0, 0, Nothing, Nothing)
-                        Call WinAPI.SendMessage(h_main, 3022, 0, 0)
+                        Call WinAPI.SendMessage(h_main, wm_msg.WM_unload_lamp, 0, 0)
                     End If
 
             End Select

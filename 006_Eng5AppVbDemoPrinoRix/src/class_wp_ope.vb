@@ -25,9 +25,9 @@ Class class_wp_ope
         ' The worker state and the end reservation are reset before any worker is created, so
         ' a restart begins from the initial state.
         Call DshWpInfo.init_WP_state()
-        Call WinAPI.SendMessage(h, 3020, 0, 0)
-        Call WinAPI.SendMessage(h, 3021, 0, 0)
-        Call WinAPI.SendMessage(h, 3022, 0, 0)
+        Call WinAPI.SendMessage(h, wm_msg.WM_load_lamp, 0, 0)
+        Call WinAPI.SendMessage(h, wm_msg.WM_proc_lamp, 0, 0)
+        Call WinAPI.SendMessage(h, wm_msg.WM_unload_lamp, 0, 0)
 
         Call DshWpInfo.reset_end_reservation()
         Call DshWpInfo.set_monitor_state(100)

@@ -78,12 +78,12 @@ Public Class formLog    ' Log Form
 
         Select Case m.Msg
 
-            Case 3001                  ' Log Message
+            Case wm_msg.WM_log                  ' Log Message
                 str = m.WParam
                 ' WParam carries a pointer to a null-terminated ANSI string, which is read in
                 ' place, so the sender's buffer must stay valid until this message is handled.
                 rec_str = Marshal.PtrToStringAnsi(str)
-                If (m.Msg = 3001) Then
+                If (m.Msg = wm_msg.WM_log) Then
                     If (DshLog.dbg = 1) Then
                         display_log(rec_str)
                     End If

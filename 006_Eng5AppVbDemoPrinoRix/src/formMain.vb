@@ -179,7 +179,7 @@ Public Partial Class formMain
 
         ' Eng本体からのメッセージはこのアプリの formMain.wndProc で受信する。
         ' そのためウインドのハンドルを渡しておく
-        EngAPI.set_log_handle(Me.Handle, 3001)
+        EngAPI.set_log_handle(Me.Handle, wm_msg.WM_log)
 
         SIDE = cbSide.SelectedIndex
         EngAPI.control_side = Me.SIDE
@@ -1026,13 +1026,13 @@ close_file:
                     Me.lampGEMconnection.BackColor = Color.Lime
                 End If
 
-            Case 3013
+            Case wm_msg.WM_wp_end
 
                 class_wp_ope.stop_WP(Me) ' WPを停止する。
                 Me.btnWpStart.Enabled = True
                 Me.btnWpStop.Enabled = False
 
-            Case 3020
+            Case wm_msg.WM_load_lamp
 
                 If m.WParam = IntPtr.Zero Then
                     lampLoad.BackColor = Color.Black
@@ -1040,7 +1040,7 @@ close_file:
                     lampLoad.BackColor = Color.Lime
                 End If
 
-            Case 3021
+            Case wm_msg.WM_proc_lamp
 
                 If m.WParam = IntPtr.Zero Then
                     lampProc.BackColor = Color.Black
@@ -1048,14 +1048,14 @@ close_file:
                     lampProc.BackColor = Color.Lime
                 End If
 
-            Case 3022
+            Case wm_msg.WM_unload_lamp
 
                 If m.WParam = IntPtr.Zero Then
                     lampUnload.BackColor = Color.Black
                 Else
                     lampUnload.BackColor = Color.Lime
                 End If
-            Case 3001
+            Case wm_msg.WM_log
                 ' 3001 is the id registered with set_log_handle in btnStart_Click. WParam points
                 ' to an ANSI string, which is copied into a managed string before logging.
                 log_str = Runtime.InteropServices.Marshal.PtrToStringAnsi(m.WParam)
