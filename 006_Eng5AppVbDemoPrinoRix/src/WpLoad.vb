@@ -150,7 +150,7 @@ Public Class WpLoad
         disp_state("IDLE状態")
         Do While (abort_flag = 0)
             ' ------ wait HSMS selected state ------
-            If (CYVADOR.class_EngStatus.HSMS_comm_state <> 0) OrElse (CYVADOR.class_EngStatus.comm_state <> 5) Then
+            If (CYVADOR.class_EngStatus.HSMS_comm_state <> 0) OrElse (CYVADOR.class_EngStatus.comm_state <> sim_const.ST_COMMUNICATING) Then
                 Sleep(10)
                 Continue Do
             End If

@@ -619,7 +619,7 @@ Public Partial Class formMain
         Me.OutLog("  EQ comm state = " & st.ToString & vbCrLf)
 
         Select Case st
-            Case 5
+            Case sim_const.ST_COMMUNICATING
         End Select
     End Sub
 
