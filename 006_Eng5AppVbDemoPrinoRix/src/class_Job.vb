@@ -282,9 +282,8 @@ Friend Class s5f1_proc
                 ' SendMessage returns only after the window has handled it, so the buffer is freed
                 ' right afterwards.
                 Dim alspt As IntPtr = System.Runtime.InteropServices.Marshal.StringToCoTaskMemAnsi(al_info.altx)
-                Dim wpara As IntPtr = alspt
                 Dim lpara As IntPtr = IntPtr.Zero
-                uret = WinAPI.SendMessage(uret, wm_msg.WM_alarm, wpara, lpara)
+                uret = WinAPI.SendMessage(uret, wm_msg.WM_alarm, alspt, lpara)
                 System.Runtime.InteropServices.Marshal.FreeCoTaskMem(alspt)
             End If
         End If

@@ -29,9 +29,8 @@ Class s6f11_proc
     ''' </summary>
     Private Shared cback_s2f31 As New CYVADOR.class_CALLBACK.callback_S2F32(AddressOf callback_s2f31)
     Private Shared Function callback_s2f31(ByVal end_status As Integer, ByVal tiack As Integer, ByVal upara As UInteger) As Integer
-        Dim ack As Integer = tiack
         DshLog.log("  ! SendS2F31Callback() end_status = " + end_status.ToString + vbCrLf)
-        DshLog.log("    tiack = " + ack.ToString + vbCrLf)
+        DshLog.log("    tiack = " + tiack.ToString + vbCrLf)
 
         Return 0
     End Function
