@@ -68,7 +68,7 @@ namespace CYVADOR
 
         public static int EncodeS10F2(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, 10, 2, HSMS.FALSE_, (int)SEND_ID.ACK_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 10, 2, HSMS.FALSE_, SEND_ID.ACK_SIZE);
             int ret = HSMS.D_PutItem(ref smsg, HsmsFmt.FMT_BINARY, ref ack, 1);
             if (ret < 0)
             {

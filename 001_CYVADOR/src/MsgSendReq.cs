@@ -140,7 +140,7 @@ namespace CYVADOR
         {
             // With a callback this returns as soon as the request is queued. With a null callback
             // it blocks until PollRspThread signals or 50 s pass.
-            int rtcd = (int)RETURN_CODE.ECG_PRILAVEL_NORMAL;
+            int rtcd = RETURN_CODE.ECG_PRILAVEL_NORMAL;
             int tab_index;
             TMSG_MGR_INFO pinfo;
 
@@ -168,7 +168,7 @@ namespace CYVADOR
             // calling back.
             if (callback == null)
             {
-                pinfo.block_mode = (int)MSG_HSMS_MODE.TAN_BLOCK_MODE;
+                pinfo.block_mode = MSG_HSMS_MODE.TAN_BLOCK_MODE;
                 pinfo.mr_event = new ManualResetEvent(false);
             }
 
@@ -183,7 +183,7 @@ namespace CYVADOR
             //tasm queue event
             put_req_queue(tab_index);
 
-            if (pinfo.block_mode == (int)MSG_HSMS_MODE.TAN_BLOCK_MODE)
+            if (pinfo.block_mode == MSG_HSMS_MODE.TAN_BLOCK_MODE)
             {
                 // Waits at most 50000 ms (50 s), then reads whatever reply state is present.
                 try
@@ -596,7 +596,7 @@ namespace CYVADOR
             // Queued last, so PollRspThread sees fields that are already filled in.
             put_rsp_queue(mgrx);
 
-            return (int)RETURN_CODE.ECG_PRILAVEL_NORMAL;
+            return RETURN_CODE.ECG_PRILAVEL_NORMAL;
         }
 
         // ==============================================================================
@@ -663,7 +663,7 @@ namespace CYVADOR
                         + " ei=0 trid=" + pinfo.trid.ToString());
                         }
 
-                        if (block_mode == (int)MSG_HSMS_MODE.TAN_NON_BLOCK_MODE)
+                        if (block_mode == MSG_HSMS_MODE.TAN_NON_BLOCK_MODE)
                         {
                             if (callback_rsp != null)
                             {

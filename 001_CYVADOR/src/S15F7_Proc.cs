@@ -10,7 +10,7 @@ namespace CYVADOR
         {
 
             DSHMSG snd_smsg = new DSHMSG();
-            int ret = (int)RETURN_VALUE.NG;
+            int ret = RETURN_VALUE.NG;
             string objspec = "";
             TRCP_S15F8_INFO rsp_info = new TRCP_S15F8_INFO();
 

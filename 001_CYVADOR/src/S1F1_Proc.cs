@@ -30,8 +30,8 @@ namespace CYVADOR
 			// The three put results are ORed, so any failure gives a negative rtn; the message is
 			// not freed here.
 			rtn |= HSMS.D_PutITEM_L(ref smsg, 2);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, mdln, len1);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, softrev, len2);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, mdln, len1);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, softrev, len2);
 			return rtn;
 		}
 	}

@@ -597,7 +597,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
        
         public int set_ccode(string c_code)
         {
-			ccode_fmt = (int)MDLN.LIB.ITEM_TYPE.ASCII;
+			ccode_fmt = MDLN.LIB.ITEM_TYPE.ASCII;
 			ccode_size = class_str.get_str_byte_length(c_code);
 			ccode = DSH_Malloc.StrToTasmMem(c_code, 1075);
 			return 0;
@@ -763,7 +763,7 @@ TFPP_CCODE.copy(ref ccode_list[ccode_count], info);
 		{
 			this.clear();
 
-			para_fmt = (int)MDLN.LIB.ITEM_TYPE.ASCII;
+			para_fmt = MDLN.LIB.ITEM_TYPE.ASCII;
 			para_size = class_str.get_str_byte_length(para);
 			this.para = DSH_Malloc.StrToTasmMem(para, 1076);
 

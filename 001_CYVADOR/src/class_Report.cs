@@ -330,9 +330,9 @@ namespace CYVADOR {
 					rc_info.v_list[ix].format = form = v_info.format;
 					int size;
 					rc_info.v_list[ix].size = size = v_info.asize;
-					rc_info.v_list[ix].value = class_data_lib.PtrToFormatData(v_info.value, form, size, (int)HW_EXCEPTION.R_REPORT_GET1);
+					rc_info.v_list[ix].value = class_data_lib.PtrToFormatData(v_info.value, form, size, HW_EXCEPTION.R_REPORT_GET1);
 					// Only VAR_VARIABLE values carry linked variables, so the others stop here.
-					if(form != (int)VAR_FMT_DEF.VAR_VARIABLE) {
+					if(form != VAR_FMT_DEF.VAR_VARIABLE) {
 						v_info.Dispose();
 						continue;
 					}
@@ -374,8 +374,8 @@ namespace CYVADOR {
 			vc_info.vid = vid;
 			vc_info.format = vi.format;
 			vc_info.size = vi.asize;
-			vc_info.value = class_data_lib.PtrToFormatData(vi.value, vi.format, vi.asize, (int)HW_EXCEPTION.R_REPORT_RESOLVE1);
-			if(vi.format != (int)VAR_FMT_DEF.VAR_VARIABLE) {
+			vc_info.value = class_data_lib.PtrToFormatData(vi.value, vi.format, vi.asize, HW_EXCEPTION.R_REPORT_RESOLVE1);
+			if(vi.format != VAR_FMT_DEF.VAR_VARIABLE) {
 				return ts;
 			}
 			int vn = vc_info.count = vi.link_v_count;

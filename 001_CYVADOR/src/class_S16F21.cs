@@ -14,7 +14,7 @@ namespace CYVADOR
 			HSMS_LIB.setup_DSHMSG(ref smsg, 16, 22, 0, BUFF_SIZE);
 
 			// Sent as a single U2 value.
-			HSMS.D_PutItem(ref smsg, (int)Data_format.U2, ref prj_space, 1);
+			HSMS.D_PutItem(ref smsg, Data_format.U2, ref prj_space, 1);
 
 			return 0;
 		}
@@ -37,7 +37,7 @@ namespace CYVADOR
 			prj_space = 0;
 			HSMS.D_InitItemGet(ref smsg);
 
-			int rtn = HSMS.D_GetItem(ref smsg, (int)Data_format.U2, ref prj_space, 1);
+			int rtn = HSMS.D_GetItem(ref smsg, Data_format.U2, ref prj_space, 1);
 			if (rtn < 0)
 			{
 				return -1;

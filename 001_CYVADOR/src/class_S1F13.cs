@@ -19,8 +19,8 @@ namespace CYVADOR
             // Results are ORed together, so any negative result makes rtn negative and the message
             // is freed.
             rtn |= HSMS.D_PutITEM_L(ref smsg, 2);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, mdln, len1);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, softrev, len2);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, mdln, len1);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, softrev, len2);
 			if (rtn < 0)
 			{
 				HSMS_LIB.free_DSHMSG(ref smsg);
@@ -40,10 +40,10 @@ namespace CYVADOR
 			HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE + len1 + len2);
 
             rtn |= HSMS.D_PutITEM_L(ref smsg, 2);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.BIN, ref ack, 1);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.BIN, ref ack, 1);
 			rtn |= HSMS.D_PutITEM_L(ref smsg, 2);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, mdln, len1);
-			rtn |= HSMS.D_PutItem(ref smsg, (int)Data_format.STR, softrev, len2);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, mdln, len1);
+			rtn |= HSMS.D_PutItem(ref smsg, Data_format.STR, softrev, len2);
 			if (rtn < 0)
 			{
 				HSMS_LIB.free_DSHMSG(ref smsg);
@@ -84,7 +84,7 @@ namespace CYVADOR
 			rtn = HSMS.D_GetITEM_LX(ref smsg, 2);
 			if (rtn >= 0)
 			{
-				rtn = HSMS.D_GetItem_B(ref smsg, (int)Data_format.BIN, ref ack, 1);
+				rtn = HSMS.D_GetItem_B(ref smsg, Data_format.BIN, ref ack, 1);
 				if (rtn >= 0)
 				{
 					rtn = HSMS.D_GetITEM_L(ref smsg);

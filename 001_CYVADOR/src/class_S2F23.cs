@@ -22,7 +22,7 @@ namespace CYVADOR
 				info.clear();
 
 			IntPtr dp = DSH_Malloc.AllocMem(BUFF_SIZE,
-				(int)data_type.NGTV_SXIF_CLEAR_S2F23_DATA);
+				data_type.NGTV_SXIF_CLEAR_S2F23_DATA);
 
 
 			HSMS.D_InitItemGet(ref smsg);
@@ -34,7 +34,7 @@ namespace CYVADOR
 			{
 				int format = info.format = smsg.next;
 
-				if (format == (int)data_format.ASCII)
+				if (format == data_format.ASCII)
 				{
 					rc = HSMS.D_GetITEM_A(ref smsg, ref info.trid);
 				}
@@ -62,7 +62,7 @@ namespace CYVADOR
 						bool stop = false;
 
 						format = smsg.next;
-						if (format == (int)data_format.ASCII)
+						if (format == data_format.ASCII)
 						{
 							string no;
 							no = ("");
@@ -79,7 +79,7 @@ namespace CYVADOR
 						{
 							format = smsg.next;
 				
-							if (format == (int)data_format.ASCII)
+							if (format == data_format.ASCII)
 							{
 								string no = ("");
 								rc = HSMS.D_GetITEM_A(ref smsg,ref no);
@@ -166,7 +166,7 @@ namespace CYVADOR
 		public static int EncodeS2F24(ref DSHMSG smsg, int ack)
 		{
 			HSMS_LIB.setup_DSHMSG(ref smsg,2,24,0,BUFF_SIZE);
-			int rc = HSMS.D_PutItem(ref smsg,(int)data_format.BINARY,ref ack,1);
+			int rc = HSMS.D_PutItem(ref smsg,data_format.BINARY,ref ack,1);
 			return rc;
 		}
 
@@ -192,7 +192,7 @@ namespace CYVADOR
 					if (rc >= 0)
 					{
 
-						if (totsmp_f == (int)data_format.ASCII)
+						if (totsmp_f == data_format.ASCII)
 						{
 							//새로...
 							    info.totsmp.ToString();
@@ -205,7 +205,7 @@ namespace CYVADOR
 
 						if (rc >= 0)
 						{
-							if (repgsz_f == (int)data_format.ASCII)
+							if (repgsz_f == data_format.ASCII)
 							{
 								//새로...
 									info.repgsz.ToString();
@@ -248,7 +248,7 @@ namespace CYVADOR
 		{
 			HSMS.D_InitItemGet(ref smsg);
 
-			int rc = HSMS.D_GetItem(ref smsg,(int)data_format.BINARY,ref ack,1);
+			int rc = HSMS.D_GetItem(ref smsg,data_format.BINARY,ref ack,1);
 		
 			if (rc < 0) return -1;
  
