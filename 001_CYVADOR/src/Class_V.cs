@@ -568,7 +568,7 @@ namespace CYVADOR
                 rls_mutex();
                 return -1;
             }
-            int ret = (vinfo.set_value((int)pos, (IntPtr)value));
+            int ret = (vinfo.set_value(pos, value));
 
             rls_mutex();
             return ret;
@@ -937,7 +937,7 @@ namespace CYVADOR
 
             // Marshal.Copy throws if the managed array is shorter than size or if size is
             // negative; the exception propagates to the caller.
-            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, (byte[])value, 0, size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -950,7 +950,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            System.Runtime.InteropServices.Marshal.Copy((IntPtr)vinfo.value, (Int16[])value, 0, (Int32)size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -975,7 +975,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            System.Runtime.InteropServices.Marshal.Copy((IntPtr)vinfo.value, (Int32[])value, 0, size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -1000,7 +1000,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            System.Runtime.InteropServices.Marshal.Copy((IntPtr)vinfo.value, (Int64[])value, 0, (Int32)size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -1026,7 +1026,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            System.Runtime.InteropServices.Marshal.Copy((IntPtr)vinfo.value, (Single[])value, 0, size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -1039,7 +1039,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            System.Runtime.InteropServices.Marshal.Copy((IntPtr)vinfo.value, (Double[])value, 0, size);
+            System.Runtime.InteropServices.Marshal.Copy(vinfo.value, value, 0, size);
             rls_mutex();
             return 0;
         }
@@ -1337,7 +1337,7 @@ namespace CYVADOR
             else
             {
                 //put the value
-                vinfo.nominal = (IntPtr)class_data_lib.PtrToFormatData(value, vinfo.format, 1, 5565);
+                vinfo.nominal = class_data_lib.PtrToFormatData(value, vinfo.format, 1, 5565);
             }
             rls_mutex();
 
@@ -1936,7 +1936,7 @@ namespace CYVADOR
             {
                 if (id == check_list[i]) return;
             }
-            check_list[check_count++] = (int)id;
+            check_list[check_count++] = id;
         }
 
         /// <summary>
