@@ -28,7 +28,7 @@ namespace CYVADOR
                 return -1;
             }
             // A disabled event is not an error: 1 tells the caller the report was skipped.
-            if (!((TCE_INFO) tce_info).enabled)
+            if (!tce_info.enabled)
             {
                 return 1;
             }
@@ -49,7 +49,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            if (!((TCE_INFO) tce_info).enabled)
+            if (!tce_info.enabled)
             {
                 return 1;
             }
@@ -83,7 +83,7 @@ namespace CYVADOR
         /// </summary>
         public int SendS6F11_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 8, cback_S6F11, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 8, cback_S6F11, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }
@@ -96,7 +96,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref rsmsg);
             int num = 0;
             int p = 0;
-            num = HSMS.D_GetItem(ref rsmsg, (int) 8, ref p, (int) 1);
+            num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
             if (num < 0)
             {
                 end_status = -1;
@@ -124,7 +124,7 @@ namespace CYVADOR
             {
                 return -1;
             }
-            if (!((TCE_INFO) tce_info).enabled)
+            if (!tce_info.enabled)
             {
                 return 1;
             }

@@ -49,7 +49,7 @@ namespace CYVADOR
 
         public int SendS6F19_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 9, cback_S6F19, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F19, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }

@@ -18,7 +18,7 @@ namespace CYVADOR
             ts_save.upara = upara;
             nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts_save), 0x247B);
             Marshal.StructureToPtr(ts_save, p, false);
-            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 1, cback_S6F1, p);
+            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 1, cback_S6F1, p);
             // The caller's message is freed here whether or not the send succeeded.
             HSMS_LIB.free_DSHMSG(ref smsg);
             if (num < 0)
@@ -37,7 +37,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 int num = 0;
                 int p = 0;
-                num = HSMS.D_GetItem(ref rsmsg, (int) 8, ref p, (int) 1);
+                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;

@@ -39,7 +39,7 @@ namespace CYVADOR
 
         public int SendS6F23_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) IntPtr.Zero, (int) 9, cback_S6F23, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F23, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }
@@ -55,7 +55,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                status = HSMS.D_GetItem(ref rsmsg, (int) 8, ref num2, (int) 1);
+                status = HSMS.D_GetItem(ref rsmsg, 8, ref num2, 1);
                 if (status < 0)
                 {
                     end_status = -1;

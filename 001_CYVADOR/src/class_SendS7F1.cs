@@ -64,7 +64,7 @@ namespace CYVADOR
 
         public int SendS7F1_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, (int) 9, cback_S7F1, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F1, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }
@@ -80,7 +80,7 @@ namespace CYVADOR
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
-                num = HSMS.D_GetItem(ref rsmsg, (int) 8, ref p, (int) 1);
+                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;

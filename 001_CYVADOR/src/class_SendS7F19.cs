@@ -38,7 +38,7 @@ namespace CYVADOR
 
         public int SendS7F19_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, (int) 9, cback_S7F19, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F19, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }

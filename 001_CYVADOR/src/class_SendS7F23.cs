@@ -69,7 +69,7 @@ namespace CYVADOR
 
         public int SendS7F23_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, (int) 9, cback_S7F23, save_ptr);
+            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F23, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
             return num;
         }
@@ -84,7 +84,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                num = HSMS.D_GetItem(ref rsmsg, (int) 8, ref p, (int) 1);
+                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;
