@@ -929,7 +929,7 @@ namespace CYVADOR
                 return -1;
             }
 
-            return HSMS.D_CheckReady((int)config.comm_device);
+            return HSMS.D_CheckReady(config.comm_device);
         } }
 
         //

@@ -72,7 +72,7 @@ namespace CYVADOR
 			int	err = 0;
 
 			for(int i=0; i<list.vid_count; ++i) {
-				uint vid = (uint)list.limit_list[i].vid;
+				uint vid = list.limit_list[i].vid;
 				TV_INFO info = class_V.get_TV_INFO(vid);
 				if(info == null) {
 					err = -1;

@@ -75,7 +75,7 @@ namespace CYVADOR
             if (trace_queue.Count <= 0)
                 wk = -1;
             else
-                wk = (int)trace_queue.Dequeue();
+                wk = trace_queue.Dequeue();
             rls_mutex();
             return wk;
         }

@@ -1919,7 +1919,7 @@ namespace CYVADOR
         /// <returns>0成功で元の情報を保護、-1で要求されたIDが存在しない、-2でサイズ変更がゼロサイズ以下、-3で新サイズのメモリが確保できない</returns>
         public int resize_V_array(uint id, int new_asize)
         {
-            TV_INFO v_info = (TV_INFO)get_TV_INFO(id); //20190710 Null参照修正
+            TV_INFO v_info = get_TV_INFO(id); //20190710 Null参照修正
             // -1 is returned here before class_V_ope is called. The -2 and -3 codes in the summary
             // come only from class_V_ope.
             if (v_info == null)

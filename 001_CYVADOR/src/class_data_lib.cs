@@ -548,7 +548,7 @@ namespace CYVADOR
         {
             byte[] ch_data = new byte[1];
             Marshal.Copy(p, ch_data, 0, 1);
-            return (byte)(ch_data[0]);
+            return ch_data[0];
         }
 
         public static short IntPtr_to_i16(IntPtr p)
@@ -915,7 +915,7 @@ namespace CYVADOR
                 return -1;
             float[] ch_buf = new float[1];
             Marshal.Copy(src_ptr, ch_buf, 0, 1);
-            value = (float)ch_buf[0];
+            value = ch_buf[0];
             return 0;
         }
         public static int get_ptr_to_value(IntPtr src_ptr, ref double value)
@@ -924,7 +924,7 @@ namespace CYVADOR
                 return -1;
             double[] ch_buf = new double[1];
             Marshal.Copy(src_ptr, ch_buf, 0, 1);
-            value = (double)ch_buf[0];
+            value = ch_buf[0];
             return 0;
         }
         // ひとつのByte配列内の文字列から、定義タイプに解析して、IntPtrへ書き込む

@@ -63,7 +63,7 @@ namespace CYVADOR {
 				if(hash_x_id_tab.ContainsKey(x)) {
 					hash_x_id_tab.Remove(x);
 				}	
-				hash_x_id_tab.Add(x, (uint)id);
+				hash_x_id_tab.Add(x, id);
 			}
 
 			// The id-to-x side keeps the first x stored for an id.
