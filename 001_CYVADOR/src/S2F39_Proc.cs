@@ -11,7 +11,7 @@ namespace CYVADOR {
 
 
 			HSMS_LIB.setup_DSHMSG(ref rmsg, 2,40, 0, BUFF_SIZE);
-			HSMS.D_PutItem(ref rmsg, 8, ref rsp,1);
+			HSMS.D_PutItem(ref rmsg, HSMS.ICODE_B, ref rsp,1);
 
             rsp = EngAPI.SendResponse(ref rmsg, (uint)trid);
 			return rsp;

@@ -112,7 +112,7 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    ret = HSMS.D_GetItem(ref smsg, 8, ref lmt_list.limit_list[i].limitid_list[j].limit_id, 1); // limitid
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref lmt_list.limit_list[i].limitid_list[j].limit_id, 1); // limitid
                     if (ret < 0)
                         break;
 
@@ -177,7 +177,7 @@ namespace CYVADOR
                 if (ret < 0)
                     break;
 
-                ret = HSMS.D_PutItem(ref smsg, 8, ref list.vlaack, 1);  // vlaack
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.vlaack, 1);  // vlaack
                 if (ret < 0)
                     break;
 
@@ -197,7 +197,7 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    ret = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].lvack, 1);  // lvack
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].lvack, 1);  // lvack
                     if (ret < 0)
                         break;
 
@@ -215,11 +215,11 @@ namespace CYVADOR
                         if (ret < 0)
                             break;
 
-                        ret = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limit_id[j], 1);  // limitid
+                        ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[j], 1);  // limitid
                         if (ret < 0)
                             break;
 
-                        ret = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limitack[j], 1);  // limitack
+                        ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitack[j], 1);  // limitack
                         if (ret < 0)
                             break;
                     }
@@ -294,7 +294,7 @@ namespace CYVADOR
                         if (ret < 0)
                             break;
 
-                        ret = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limitid_list[k].limit_id, 1);  // limitid
+                        ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitid_list[k].limit_id, 1);  // limitid
                         if (ret < 0)
                             break;
 
@@ -348,7 +348,7 @@ namespace CYVADOR
                 if (ret < 0)
                     break;
 
-                ret = HSMS.D_GetItem(ref smsg, 8, ref list.vlaack, 1);  // vlaack
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.vlaack, 1);  // vlaack
                 if (ret < 0)
                     break;
 
@@ -370,7 +370,7 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    ret = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].lvack, 1);  // lvack
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].lvack, 1);  // lvack
                     if (ret < 0)
                         break;
 
@@ -385,11 +385,11 @@ namespace CYVADOR
                         list.limit_list[i].limit_id = new int[1];
                         list.limit_list[i].limitack = new int[1];
 
-                        ret = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].limit_id[0], 1);  // limit_id
+                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[0], 1);  // limit_id
                         if (ret < 0)
                             break;
 
-                        ret = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].limitack[0], 1);  // limitack
+                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitack[0], 1);  // limitack
                         if (ret < 0)
                             break;
                     }

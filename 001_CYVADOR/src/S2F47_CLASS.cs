@@ -143,7 +143,7 @@ namespace CYVADOR
                         if (ret < 0)
                             break;
 
-                        ret = HSMS.D_PutItem(ref smsg, 8, ref vinfo.limit.limitid_list[k].limit_id, 1);  // limitid
+                        ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref vinfo.limit.limitid_list[k].limit_id, 1);  // limitid
                         if (ret < 0)
                             break;
 
@@ -290,7 +290,7 @@ namespace CYVADOR
                                 if (ret < 0)
                                     break;
 
-                                ret = HSMS.D_GetItem(ref smsg, 8, ref rsp_list.limit_list[i].limitid_list[k].limit_id, 1);  // limit_id
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_list.limit_list[i].limitid_list[k].limit_id, 1);  // limit_id
                                 if (ret < 0)
                                     break;
 

@@ -31,10 +31,10 @@ namespace CYVADOR
                                 ret = HSMS.D_GetITEM_LX(ref smsg, 3);    //	<L>
                                 if (ret < 0)
                                     break;
-                                ret = HSMS.D_GetItem(ref smsg, 41, ref list.err_list[n].ackc7a, 1);    //	ACKC7A
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref list.err_list[n].ackc7a, 1);    //	ACKC7A
                                 if (ret < 0)
                                     break;
-                                ret = HSMS.D_GetItem(ref smsg, 44, ref list.err_list[n].seqnum, 1);    //	SEQNUM
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref list.err_list[n].seqnum, 1);    //	SEQNUM
                                 if (ret < 0)
                                     break;
                                 ret = HSMS.D_GetITEM_A(ref smsg, ref list.err_list[n].errw7);    //	ERRW7
@@ -54,7 +54,7 @@ namespace CYVADOR
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 28, 0, 16);
 
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
 
             return 0;
         }
@@ -79,10 +79,10 @@ namespace CYVADOR
                             ret = HSMS.D_PutITEM_L(ref smsg, 3);    //	<L>
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref list.err_list[n].ackc7a, 1);    //	ACKC7A
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref list.err_list[n].ackc7a, 1);    //	ACKC7A
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_PutItem(ref smsg, 44, ref list.err_list[n].seqnum, 1);    //	SEQNUM
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref list.err_list[n].seqnum, 1);    //	SEQNUM
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_PutITEM_A(ref smsg, list.err_list[n].errw7);    //	ERRW7
@@ -106,7 +106,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
 
             //S7F28 format 1 : ACKC7
-            HSMS.D_GetItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
 
             return 0;
         }

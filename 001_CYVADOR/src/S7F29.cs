@@ -9,7 +9,7 @@ namespace CYVADOR
 
             //S7F29: PPLENGTH
 
-            ret = HSMS.D_GetItem(ref smsg, 44, ref length, 1);    //	PPLENGTH 	not include the length of this message
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref length, 1);    //	PPLENGTH 	not include the length of this message
             if (ret < 0) return -1;
 
             return 0;
@@ -24,7 +24,7 @@ namespace CYVADOR
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 30, 0, 16);    //Size means number of bytes of the buff
 
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
 
             return 0;
         }
@@ -37,7 +37,7 @@ namespace CYVADOR
             int ret = 0;
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 29, 1, 32);    //Size means number of bytes of the buff
 
-            ret = HSMS.D_PutItem(ref smsg, 44, ref length, 1);    //	PPLENGTH 	not include the length of this message
+            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref length, 1);    //	PPLENGTH 	not include the length of this message
             if (ret < 0) return -1;
 
             return 0;
@@ -57,7 +57,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
 
             //S7F30 format 1 : ACKC7
-            HSMS.D_GetItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
 
             return 0;
         }

@@ -56,7 +56,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
 
             //S7F4 format 1 : ACKC7
-            ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
             if (ret < 0) return -1;
 
             return 0;
@@ -66,7 +66,7 @@ namespace CYVADOR
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 4, 0, 16);    //Size means number of bytes of the buff
 
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);	//	ACKC7
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);	//	ACKC7
 
             return 0;
         }

@@ -17,27 +17,27 @@ namespace CYVADOR
 
             // This 9 must match the number of items put below and the count that DecodeTCAR_INFO
             // requires.
-            rc = HSMS.D_PutItem(ref smsg, 0, IntPtr.Zero, 9);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.index, 1);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.state, 1);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.capacity, 1);
+            rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 9);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.index, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.capacity, 1);
             rc |= HSMS.D_PutITEM_A(ref smsg, info.usage);
             rc |= HSMS.D_PutITEM_A(ref smsg, info.carid);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.map_status, 1);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.id_status, 1);
-            rc |= HSMS.D_PutItem(ref smsg, 44, ref info.acc_status, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.map_status, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.id_status, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.acc_status, 1);
             rc |= HSMS.D_PutITEM_A(ref smsg, info.location);
 
             // The slot list length comes from slot_count, not from slot_list.Length, so slot_list
             // must hold at least slot_count entries.
-            rc |= HSMS.D_PutItem(ref smsg, 0, IntPtr.Zero, info.slot_count);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, info.slot_count);
             for(i = 0; i < info.slot_count; i ++)
             {
                 // Each slot is a 5-element list of state, slotid, mid, substid and location, in
                 // that order.
-                rc |= HSMS.D_PutItem(ref smsg, 0, IntPtr.Zero, 5);
-                rc |= HSMS.D_PutItem(ref smsg, 44, ref info.slot_list[i].state, 1);
-                rc |= HSMS.D_PutItem(ref smsg, 41, ref info.slot_list[i].slotid, 1);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 5);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.slot_list[i].state, 1);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.slot_list[i].slotid, 1);
                 rc |= HSMS.D_PutITEM_A(ref smsg, info.slot_list[i].mid);
                 rc |= HSMS.D_PutITEM_A(ref smsg, info.slot_list[i].substid);
                 rc |= HSMS.D_PutITEM_A(ref smsg, info.slot_list[i].location);
@@ -72,17 +72,17 @@ namespace CYVADOR
                 return -1;
             }
 
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.index, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.index, 1);
             if (rc < 0)
             {
                 return -1;
             }
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.state, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
             if (rc < 0)
             {
                 return -1;
             }
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.capacity, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.capacity, 1);
             if (rc < 0)
             {
                 return -1;
@@ -97,17 +97,17 @@ namespace CYVADOR
             {
                 return -1;
             }
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.map_status, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.map_status, 1);
             if (rc < 0)
             {
                 return -1;
             }
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.id_status, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.id_status, 1);
             if (rc < 0)
             {
                 return -1;
             }
-            rc = HSMS.D_GetItem(ref smsg, 44, ref info.acc_status, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.acc_status, 1);
             if (rc < 0)
             {
                 return -1;
@@ -120,7 +120,7 @@ namespace CYVADOR
 
             // The result here is taken as the slot count from the list header. With zero,
             // slot_list is left as clear() set it.
-            rc = HSMS.D_GetItem(ref smsg, 0, IntPtr.Zero, 1);
+            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 1);
             if (rc < 0)
             {
                 return -1;
@@ -137,15 +137,15 @@ namespace CYVADOR
                         info.slot_list[i] = new TSLOT_INFO();
 
                         // >L[5]
-                        rc = HSMS.D_GetItem(ref smsg, 0, IntPtr.Zero, 5);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 5);
                         // A break leaves the remaining slots default-constructed; rc stays
                         // negative and the method returns -1.
                         if (rc < 0)
                             break;
-                        rc = HSMS.D_GetItem(ref smsg, 44, ref info.slot_list[i].state, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.slot_list[i].state, 1);
                         if (rc < 0)
                             break;
-                        rc = HSMS.D_GetItem(ref smsg, 41, ref info.slot_list[i].slotid, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.slot_list[i].slotid, 1);
                         if (rc < 0)
                             break;
                         rc = HSMS.D_GetITEM_A(ref smsg, ref info.slot_list[i].mid);

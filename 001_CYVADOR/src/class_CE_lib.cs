@@ -18,7 +18,7 @@ namespace CYVADOR
             rc = HSMS.D_PutITEM_L(ref smsg, 3);
             if (rc >= 0)
             {
-                rc = HSMS.D_PutItem(ref smsg, 44, ref info.ceid, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.ceid, 1);
                 if (rc >= 0)
                 {
                     rc = HSMS.D_PutITEM_A(ref smsg, info.name);
@@ -35,7 +35,7 @@ namespace CYVADOR
                                 rc = HSMS.D_PutITEM_A(ref smsg, info.rpname_list[i]);
                                 if (rc < 0)
                                     break;
-                                rc = HSMS.D_PutItem(ref smsg, 44, ref info.rpid_list[i], 1);
+                                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.rpid_list[i], 1);
                                 if (rc < 0)
                                     break;
                             }
@@ -73,7 +73,7 @@ namespace CYVADOR
             }
             else
             {
-                rc = HSMS.D_GetItem(ref smsg, 44, ref info.ceid, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.ceid, 1);
                 if(rc >= 0)
                 {
                     rc = HSMS.D_GetITEM_A(ref smsg, ref info.name);
@@ -96,7 +96,7 @@ namespace CYVADOR
                                     rc = HSMS.D_GetITEM_A(ref smsg, ref info.rpname_list[i]);
                                     if (rc < 0)
                                         break;
-                                    rc = HSMS.D_GetItem(ref smsg, 44, ref info.rpid_list[i], 1);
+                                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.rpid_list[i], 1);
                                     if (rc < 0)
                                         break;
                                 }

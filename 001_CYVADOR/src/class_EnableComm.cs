@@ -186,7 +186,7 @@ namespace CYVADOR
 				HSMS.D_InitItemGet(ref smsg);
 				if ((num2 = HSMS.D_GetITEM_LX(ref smsg, 2)) >= 0)
 				{
-					num2 = HSMS.D_GetItem(ref smsg, 8, ref i, 1);
+					num2 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref i, 1);
 				}
 				// If the run was cancelled meanwhile (the thread has reported), this returns
 				// without setting rsp_flag.

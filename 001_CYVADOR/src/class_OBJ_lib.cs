@@ -79,7 +79,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, 0x29, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
+                num = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
             }
             if (num < 0)
             {
@@ -187,7 +187,7 @@ namespace CYVADOR
                                 break;
 
                             case 8:
-                                index = HSMS.D_GetItem(ref smsg, 0x29, ref ainfo.processing_order_mgmt, 1);
+                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
                                 break;
 
                             case 9:
@@ -200,11 +200,11 @@ namespace CYVADOR
                                 break;
 
                             case 10:
-                                index = HSMS.D_GetItem(ref smsg, 9, ref ainfo.start_method, 1);
+                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
                                 break;
 
                             case 11:
-                                index = HSMS.D_GetItem(ref smsg, 0x29, ref ainfo.state, 1);
+                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
                                 break;
                         }
                     }
@@ -263,7 +263,7 @@ namespace CYVADOR
                         tmtrl_out_spec_list.mtrs_list[i].src_slotid_list = new int[num3];
                         for (int j = 0; j < tmtrl_out_spec_list.mtrs_list[i].src_slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, 0x29, ref tmtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
+                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
                             if (num3 < 0)
                             {
                                 break;
@@ -295,7 +295,7 @@ namespace CYVADOR
                         tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list = new int[num3];
                         for (int j = 0; j < tmtrl_out_spec_list.mtrs_list[i].dst_slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, 0x29, ref tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
+                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
                             if (num3 < 0)
                             {
                                 break;
@@ -335,7 +335,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetItem(ref smsg, 0x29, ref tmtrl_out_stat_list.mtr_list[i].mtrl_status, 1);
+                    num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].mtrl_status, 1);
                     if (num3 < 0)
                     {
                         break;
@@ -361,7 +361,7 @@ namespace CYVADOR
                         tmtrl_out_stat_list.mtr_list[i].slotid_list = new int[num3];
                         for (int j = 0; j < tmtrl_out_stat_list.mtr_list[i].slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, 0x29, ref tmtrl_out_stat_list.mtr_list[i].slotid_list[j], 1);
+                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].slotid_list[j], 1);
                             if (num3 < 0)
                             {
                                 break;
@@ -455,7 +455,7 @@ namespace CYVADOR
                             {
                                 break;
                             }
-                            num3 = HSMS.D_GetItem(ref smsg, 0x29, ref tctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
+                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
                             if (num3 < 0)
                             {
                                 break;
@@ -516,7 +516,7 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < mtrl_out_spec_list.mtrs_list[i].src_slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, 0x29, ref mtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
+                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
                             if (num < 0)
                             {
                                 break;
@@ -546,7 +546,7 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < mtrl_out_spec_list.mtrs_list[i].dst_slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, 0x29, ref mtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
+                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
                             if (num < 0)
                             {
                                 break;
@@ -584,7 +584,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    num = HSMS.D_PutItem(ref smsg, 0x29, ref mtrl_out_state_list.mtr_list[i].mtrl_status, 1);
+                    num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].mtrl_status, 1);
                     if (num < 0)
                     {
                         break;
@@ -608,7 +608,7 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < mtrl_out_state_list.mtr_list[i].slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, 0x29, ref mtrl_out_state_list.mtr_list[i].slotid_list[j], 1);
+                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].slotid_list[j], 1);
                             if (num < 0)
                             {
                                 break;
@@ -709,7 +709,7 @@ namespace CYVADOR
                         break;
 
                     case 8:
-                        num = HSMS.D_PutItem(ref smsg, 0x29, ref toba.processing_order_mgmt, 1);
+                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref toba.processing_order_mgmt, 1);
                         break;
 
                     case 9:
@@ -717,11 +717,11 @@ namespace CYVADOR
                         break;
 
                     case 10:
-                        num = HSMS.D_PutItem(ref smsg, 9, ref toba.start_method, 1);
+                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref toba.start_method, 1);
                         break;
 
                     case 11:
-                        num = HSMS.D_PutItem(ref smsg, 0x29, ref toba.state, 1);
+                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref toba.state, 1);
                         break;
                 }
                 if (num < 0)
@@ -821,7 +821,7 @@ namespace CYVADOR
                                 num = -1;
                                 break;
                             }
-                            num = HSMS.D_PutItem(ref smsg, 0x29, ref ctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
+                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
                             if (num < 0)
                             {
                                 break;
@@ -862,7 +862,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, 0x29, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
+                num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
             }
             if (num < 0)
             {

@@ -17,7 +17,7 @@ namespace CYVADOR
             if (rc >= 0) rc = HSMS.D_PutITEM_A(ref smsg, info.ppbody);  // SecsCode: A  ; ppbody => config file name(conf_name、文件名)              
             // state is sent as one element with item code 44, and the decoder reads it with the
             // same code and count.
-            if (rc >= 0) rc = HSMS.D_PutItem(ref smsg, 44, ref info.state, 1); // ppstate => config state (配方状态1状态－－1配方不可用，0配方可用)
+            if (rc >= 0) rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1); // ppstate => config state (配方状态1状态－－1配方不可用，0配方可用)
 
             // Any failing step skips the remaining items, and the result is -1.
             if (rc < 0) return -1;
@@ -40,7 +40,7 @@ namespace CYVADOR
                 if (rc >= 0)
                 {
                     rc = HSMS.D_GetITEM_A(ref smsg, ref info.ppbody);  // SecsCode: A  ; ppbody => config file name(conf_name、文件名)              
-                    if (rc >= 0) rc = HSMS.D_GetItem(ref smsg, 44, ref info.state, 1); // ppstate => config state (配方状态1状态－－1配方不可用，0配方可用)
+                    if (rc >= 0) rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1); // ppstate => config state (配方状态1状态－－1配方不可用，0配方可用)
                 }
             }
 

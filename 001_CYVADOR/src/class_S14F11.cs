@@ -77,7 +77,7 @@ namespace CYVADOR
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, 2);
 
-                ret = HSMS.D_PutItem(ref smsg, 41, ref erS14info.objack, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);
 
                 if (ret >= 0)
                 {
@@ -85,7 +85,7 @@ namespace CYVADOR
 
                     for (int i = 0; i < erS14info.err_list.err_count; i++)
                     {
-                        ret = HSMS.D_PutItem(ref smsg, 41, ref err_list.err_list[i].errcode, 1);
+                        ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref err_list.err_list[i].errcode, 1);
 
                         if (ret < 0)
                         {
@@ -162,7 +162,7 @@ namespace CYVADOR
 
                     if (ret >= 0)
                     {
-                        ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.objack, 1);
+                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);
 
 
                         if (ret >= 0)
@@ -184,7 +184,7 @@ namespace CYVADOR
                                 {
                                     erS14info.err_list.err_list[i] = new TERR_INFO();
 
-                                    ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);
+                                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.err_list.err_list[i].errcode, 1);
 
                                     if (ret < 0)
                                         break;

@@ -97,7 +97,7 @@ namespace CYVADOR
                 if (ret >= 0)
                 {
                     ret = HSMS.D_PutITEM_L(ref smsg, 2);
-                    ret = HSMS.D_PutItem(ref smsg, 41, ref erS14info.objack, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);
 
                     if (ret >= 0)
                     {
@@ -120,7 +120,7 @@ namespace CYVADOR
                             if (ret < 0)
                                 break;
 
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref err_list.err_list[i].errcode, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref err_list.err_list[i].errcode, 1);
 
                             if (ret < 0)
                             {
@@ -205,7 +205,7 @@ namespace CYVADOR
 
                         if (ret >= 0)
                         {
-                            ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.objack, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);
 
 
                             if (ret >= 0)
@@ -233,7 +233,7 @@ namespace CYVADOR
                                         if (ret < 0)
                                             break;
 
-                                        ret = HSMS.D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);
+                                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.err_list.err_list[i].errcode, 1);
 
                                         if (ret < 0)
                                             break;

@@ -13,7 +13,7 @@ namespace CYVADOR
         public static int EncodeS15F2(ref DSHMSG smsg, int rmgrnt)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 15, 2, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref rmgrnt, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rmgrnt, 1);
 
             return 0;
         }
@@ -30,7 +30,7 @@ namespace CYVADOR
 
             int ret = 0;
 
-            ret = HSMS.D_GetItem(ref smsg, 8, ref rmgrnt, 1);
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rmgrnt, 1);
 
             if(ret < 0)
             {

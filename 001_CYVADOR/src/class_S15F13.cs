@@ -24,7 +24,7 @@ namespace CYVADOR
             ret |= HSMS.D_PutITEM_L(ref smsg, 5);
                         
             ret |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
-            ret |= HSMS.D_PutItem(ref smsg, 9, ref updt_flag, 1);
+            ret |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref updt_flag, 1);
 
             ret |= HSMS.D_PutITEM_A(ref smsg, info.rcpid);
             ret |= HSMS.D_PutITEM_L(ref smsg, info.para_count);
@@ -73,7 +73,7 @@ namespace CYVADOR
 
 
             if (ret >= 0)
-                ret = HSMS.D_GetItem(ref smsg, 9, ref updt_flag, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref updt_flag, 1);
 
             if(ret >= 0)
                 ret = HSMS.D_GetITEM_A(ref smsg, ref info.rcpid);
@@ -156,7 +156,7 @@ namespace CYVADOR
             ret = HSMS.D_PutITEM_L(ref smsg, 2);
 
             if (ret >= 0)
-                ret = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.rmack, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.rmack, 1);
 
 
             if(ret >= 0)
@@ -213,7 +213,7 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                ret = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.rmack, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.rmack, 1);
                 if(ret >= 0)
                 {
                     ret = HSMS.D_GetITEM_L(ref smsg);

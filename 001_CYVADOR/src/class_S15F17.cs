@@ -23,7 +23,7 @@ namespace CYVADOR
 
                 if(ret >= 0)
                 {
-                    ret = HSMS.D_GetItem_B(ref smsg, 8, ref sectcode, 1);
+                    ret = HSMS.D_GetItem_B(ref smsg, HSMS.ICODE_B, ref sectcode, 1);
                     sect = sectcode;
                 }
             }
@@ -90,7 +90,7 @@ namespace CYVADOR
                         ret = HSMS.D_PutITEM_L(ref smsg, 2);
                         if(ret >= 0)
                         {
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref info.rmack, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.rmack, 1);
                             if(ret >= 0)
                             {
                                 ret = HSMS.D_PutITEM_L(ref smsg, info.err_count);
@@ -99,7 +99,7 @@ namespace CYVADOR
                                     ret = HSMS.D_PutITEM_L(ref smsg, 2);
                                     if (ret < 0) break;
 
-                                    ret = HSMS.D_PutItem(ref smsg, 41, ref info.err_list[i].errcode, 1);
+                                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.err_list[i].errcode, 1);
                                     if (ret < 0) break;
 
                                     ret = HSMS.D_PutITEM_A(ref smsg, info.err_list[i].errtext);
@@ -193,7 +193,7 @@ namespace CYVADOR
 
                 if (ret >= 0)
                 {
-                    ret = HSMS.D_PutItem_B(ref smsg, 8, ref seccode, 1);
+                    ret = HSMS.D_PutItem_B(ref smsg, HSMS.ICODE_B, ref seccode, 1);
                 }
             }
             
@@ -285,7 +285,7 @@ namespace CYVADOR
                             ret = HSMS.D_GetITEM_LX(ref smsg, 2);
                             if (ret >= 0)
                             {
-                                ret = HSMS.D_GetItem(ref smsg, 41, ref info.rmack, 1);
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.rmack, 1);
                                 if (ret >= 0)
                                 {
                                     ret = HSMS.D_GetITEM_L(ref smsg);
@@ -302,7 +302,7 @@ namespace CYVADOR
 
                                                 ret = HSMS.D_GetITEM_LX(ref smsg, 2);
 
-                                                ret = HSMS.D_GetItem(ref smsg, 41, ref info.err_list[i].errcode, 1);
+                                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.err_list[i].errcode, 1);
                                                 if (ret < 0)
                                                     break;
 

@@ -35,7 +35,7 @@ namespace CYVADOR {
 						rsp = -1;
 						break;
 					}
-					rsp = HSMS.D_GetItem(ref smsg, 41, ref stream_no,1);
+					rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref stream_no,1);
 					if (rsp < 0)	break;
 					info.stre_list[i].stream = stream_no;
 					stream_count = rsp = HSMS.D_GetITEM_L(ref smsg);
@@ -46,7 +46,7 @@ namespace CYVADOR {
 
 						for (int j = 0; j < stream_count; j++)
 						{
-							rsp = HSMS.D_GetItem(ref smsg, 41, ref func_no,1);
+							rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref func_no,1);
 							if (rsp < 0)	break;
 							rsp = info.add_spool_SF(i, func_no);
 							info.stre_list[i].stream = stream_no;
@@ -69,7 +69,7 @@ namespace CYVADOR {
 			rsp = HSMS.D_PutITEM_L(ref smsg, 2);
 			if (rsp >= 0)
 			{
-				rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.rsack, 1);
+				rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.rsack, 1);
 				if (rsp >= 0)
                 {
 					rsp = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
@@ -78,15 +78,15 @@ namespace CYVADOR {
                         if (rsp_info.stre_list[i] != null && rsp_info.stre_list[i].flag != 0)
                         {                            
 					        rsp = HSMS.D_PutITEM_L(ref smsg, 3);
-					        if (rsp >= 0) rsp = HSMS.D_PutItem(ref smsg, 41, ref i, 1);
+					        if (rsp >= 0) rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref i, 1);
 							if (rsp < 0)	break;
-					        rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
+					        rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.stre_list[i].strack, 1);
 							if (rsp < 0)	break;
 					        rsp = HSMS.D_PutITEM_L(ref smsg, rsp_info.stre_list[i].f_count);
 							if (rsp < 0)	break;
 							for (int j = 0; j < rsp_info.stre_list[i].f_count; j++)
 							{
-					        	rsp = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.stre_list[i].func_list[j], 1);
+					        	rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].func_list[j], 1);
 								if (rsp < 0)	break;
 							}
 							if (rsp < 0)	break;
@@ -128,7 +128,7 @@ namespace CYVADOR {
 						if (rsp < 0) break;
 
 						//PutTiem의 stream은 UInt16이라서 U4로 하면 데이터 밀림 
-                        rsp = HSMS.D_PutItem(ref smsg, 41, ref info.stre_list[i].stream, 1); //// stream 
+                        rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.stre_list[i].stream, 1); //// stream 
 						if (rsp < 0) break;
 
 						rsp = HSMS.D_PutITEM_L(ref smsg, info.stre_list[i].f_count);
@@ -136,7 +136,7 @@ namespace CYVADOR {
 						
 					    for (int j = 0; j < info.stre_list[i].f_count; j++)
 					    {
-					    	rsp = HSMS.D_PutItem(ref smsg, 41, ref info.stre_list[i].func_list[j], 1);
+					    	rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.stre_list[i].func_list[j], 1);
 							if (rsp < 0)
 						    	break;
                     	}
@@ -161,7 +161,7 @@ namespace CYVADOR {
 			rsp = HSMS.D_GetITEM_LX(ref smsg, 2);
 			if (rsp >= 0)
 			{
-				rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.rsack,1);
+				rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.rsack,1);
 				if (rsp >= 0)
 				{
 					rsp = rsp_info.err_count = HSMS.D_GetITEM_L(ref smsg);
@@ -174,9 +174,9 @@ namespace CYVADOR {
 
 							rsp = HSMS.D_GetITEM_LX(ref smsg, 3);
 							if (rsp < 0)	break;
-							rsp = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.stre_list[i].stream,1);
+							rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].stream,1);
 							if (rsp < 0)	break;
-							rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
+							rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.stre_list[i].strack, 1);
 							if (rsp < 0)	break;
 							rsp = HSMS.D_GetITEM_L(ref smsg);
 							if (rsp < 0)	break;
@@ -185,7 +185,7 @@ namespace CYVADOR {
 							rsp_info.stre_list[i].func_list = new int[rsp];
 							for (int j = 0; j < rsp_info.stre_list[i].f_count; j++)
 							{
-								rsp = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.stre_list[i].func_list[j],1);
+								rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].func_list[j],1);
 								if (rsp < 0)	break;
 							}
 							if (rsp < 0)	break;

@@ -98,7 +98,7 @@ namespace CYVADOR
             int retx = HSMS.D_PutITEM_L(ref smsg, 2) ;
             if (retx < 0) goto error_r;
 
-            retx = HSMS.D_PutItem(ref smsg, 8, ref erinfo.caack, 1);
+            retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref erinfo.caack, 1);
             if (retx < 0) goto error_r;
 
             retx = HSMS.D_PutITEM_L(ref smsg, erinfo.err_count);
@@ -109,7 +109,7 @@ namespace CYVADOR
                 retx = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (retx < 0) break;
 
-                retx = HSMS.D_PutItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);
+                retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                 if (retx < 0) break;
 
                 retx = HSMS.D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);
@@ -193,7 +193,7 @@ namespace CYVADOR
             int retx = HSMS.D_GetITEM_LX(ref smsg, 2) ;
             if (retx < 0) goto error_r;
 
-            retx = HSMS.D_GetItem(ref smsg, 8, ref erinfo.caack, 1);
+            retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref erinfo.caack, 1);
             if (retx < 0) goto error_r;
 
             retx = HSMS.D_GetITEM_L(ref smsg);
@@ -209,7 +209,7 @@ namespace CYVADOR
                 retx = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (retx < 0) break;
 
-                retx = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);
+                retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                 if (retx < 0) break;
 
                 retx = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[i].errtext);

@@ -10,7 +10,7 @@ namespace CYVADOR
         public static int DecodeS6F23(ref DSHMSG smsg, ref int rsdc)
         {
             HSMS.D_InitItemGet(ref smsg);
-            int rv = HSMS.D_GetItem(ref smsg, 41, ref rsdc, 1);
+            int rv = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsdc, 1);
             if (rv < 0) return -1;
             return 0;
         }
@@ -25,7 +25,7 @@ namespace CYVADOR
         public static int EncodeS6F23(ref DSHMSG smsg, int rsdc)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 6, 23, 1, BUFF_SIZE);
-            int rv = HSMS.D_PutItem(ref smsg, 41, ref rsdc, 1);
+            int rv = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsdc, 1);
             if (rv < 0)
             {
                 DSH_Malloc.FreeMemory(smsg.buffer);

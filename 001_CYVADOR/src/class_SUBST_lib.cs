@@ -23,16 +23,16 @@ namespace CYVADOR
             // have exactly 18 items: index, state, eight strings from substid to pos_in_batch,
             // seven single values from id_status to type, and the history list (2 + 8 + 7 + 1 =
             // 18). Any other count fails before anything beyond the cleared pinfo is written.
-            dn = HSMS.D_GetItem(ref smsg, 0, System.IntPtr.Zero, 1);
+            dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, 1);
             if (dn != 18) dn = -1;
             else
             {
                 // Each single-value read takes one value. The order of these reads is the wire
                 // order and must match EncodeSubst.
-                dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.index, 1);
+                dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.index, 1);
                 if (dn >= 0)
                 {
-                    dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.state, 1);
+                    dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.state, 1);
                     if (dn >= 0)
                     {
                         dn = HSMS.D_GetITEM_A(ref smsg, ref pinfo.substid);
@@ -63,32 +63,32 @@ namespace CYVADOR
                                                     dn = HSMS.D_GetITEM_A(ref smsg, ref pinfo.pos_in_batch);
                                                     if (dn >= 0)
                                                     {
-                                                        dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.id_status, 1);
+                                                        dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.id_status, 1);
                                                         if (dn >= 0)
                                                         {
-                                                            dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.material_status, 1);
+                                                            dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.material_status, 1);
                                                             if (dn >= 0)
                                                             {
-                                                                dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.subst_state, 1);
+                                                                dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.subst_state, 1);
                                                                 if (dn >= 0)
                                                                 {
-                                                                    dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.proc_state, 1);
+                                                                    dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.proc_state, 1);
                                                                     if (dn >= 0)
                                                                     {
-                                                                        dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.loc_state, 1);
+                                                                        dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.loc_state, 1);
                                                                         if (dn >= 0)
                                                                         {
-                                                                            dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.usage, 1);
+                                                                            dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.usage, 1);
                                                                             if (dn >= 0)
                                                                             {
-                                                                                dn = HSMS.D_GetItem(ref smsg, 44, ref pinfo.type, 1);
+                                                                                dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref pinfo.type, 1);
                                                                                 if (dn >= 0)
                                                                                 {
                                                                                     // The history list header returns the number of
                                                                                     // entries. That count becomes hist_count and sizes
                                                                                     // hist_list, so an empty history gives a zero-length
                                                                                     // array and the loop body never runs.
-                                                                                    dn = HSMS.D_GetItem(ref smsg, 0, System.IntPtr.Zero, 1);
+                                                                                    dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, 1);
                                                                                     if (dn >= 0)
                                                                                     {
                                                                                         int ii = 0;
@@ -100,7 +100,7 @@ namespace CYVADOR
                                                                                             pinfo.hist_list[ii] = new TSUBST_LOC_HIST();
                                                                                             // Each history entry is itself a three-item list:
                                                                                             // location, time in, time out.
-                                                                                            dn = HSMS.D_GetItem(ref smsg, 0, System.IntPtr.Zero, 1);
+                                                                                            dn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, 1);
                                                                                             if (dn != 3)
                                                                                             {
                                                                                                 break;
@@ -149,14 +149,14 @@ namespace CYVADOR
             int dn = 0;
 
             // The header count is fixed at 18, whether or not the later fields get written.
-            dn = HSMS.D_PutItem(ref smsg, 0, System.IntPtr.Zero, 18);
+            dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, 18);
             if (dn < 0) dn = -1;
             else
             {
-                dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.index, 1);
+                dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.index, 1);
                 if (dn >= 0)
                 {
-                    dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.state, 1);
+                    dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.state, 1);
                     if (dn >= 0)
                     {
                         dn = HSMS.D_PutITEM_A(ref smsg, pinfo.substid);
@@ -186,25 +186,25 @@ namespace CYVADOR
                                                     dn = HSMS.D_PutITEM_A(ref smsg, pinfo.pos_in_batch);
                                                     if (dn >= 0)
                                                     {
-                                                        dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.id_status, 1);
+                                                        dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.id_status, 1);
                                                         if (dn >= 0)
                                                         {
-                                                            dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.material_status, 1);
+                                                            dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.material_status, 1);
                                                             if (dn >= 0)
                                                             {
-                                                                dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.subst_state, 1);
+                                                                dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.subst_state, 1);
                                                                 if (dn >= 0)
                                                                 {
-                                                                    dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.proc_state, 1);
+                                                                    dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.proc_state, 1);
                                                                     if (dn >= 0)
                                                                     {
-                                                                        dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.loc_state, 1);
+                                                                        dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.loc_state, 1);
                                                                         if (dn >= 0)
                                                                         {
-                                                                            dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.usage, 1);
+                                                                            dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.usage, 1);
                                                                             if (dn >= 0)
                                                                             {
-                                                                                dn = HSMS.D_PutItem(ref smsg, 44, ref pinfo.type, 1);
+                                                                                dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref pinfo.type, 1);
                                                                                 if (dn >= 0)
                                                                                 {
                                                                                     // The history header carries hist_count, and the
@@ -212,7 +212,7 @@ namespace CYVADOR
                                                                                     // hist_list must hold at least hist_count entries.
                                                                                     // With hist_count 2 and a one-element list, the
                                                                                     // second pass throws IndexOutOfRangeException.
-                                                                                    dn = HSMS.D_PutItem(ref smsg, 0, System.IntPtr.Zero, pinfo.hist_count);
+                                                                                    dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, pinfo.hist_count);
                                                                                     if (dn >= 0)
                                                                                     {         // location histrory
                                                                                         int ii = 0;
@@ -220,7 +220,7 @@ namespace CYVADOR
                                                                                         {
                                                                                             // Each entry is written as a three-item list,
                                                                                             // matching what DecodeSubst expects per entry.
-                                                                                            dn = HSMS.D_PutItem(ref smsg, 0, System.IntPtr.Zero, 3);
+                                                                                            dn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_L, System.IntPtr.Zero, 3);
                                                                                             if (dn != 3)
                                                                                             {
                                                                                                 break;

@@ -94,7 +94,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
 
-                ret = HSMS.D_GetItem(ref rsmsg, 8, ref ack10, 1);	//	ACKC10
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack10, 1);	//	ACKC10
                 if (ret < 0) end_status = -1;
             }
             if (save_data.callback_class == null)

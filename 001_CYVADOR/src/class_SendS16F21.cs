@@ -65,7 +65,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads a single item of format code 42 into prj_space; a failed read becomes
                 // end_status -1.
-                if (HSMS.D_GetItem(ref rsmsg, 42, ref prj_space, 1) < 0)
+                if (HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_U2, ref prj_space, 1) < 0)
                 {
                     end_status = -1;
                 }
@@ -104,7 +104,7 @@ namespace CYVADOR
                 structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The item cursor is reset before reading, just as the callback does.
                 HSMS.D_InitItemGet(ref structure);
-                num = HSMS.D_GetItem(ref structure, 42, ref prj_space, 1);
+                num = HSMS.D_GetItem(ref structure, HSMS.ICODE_U2, ref prj_space, 1);
                 HSMS_LIB.free_DSHMSG(ref structure);
             }
             // Both buffers are freed before the status is turned into 0 or -1.

@@ -26,7 +26,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one item of format 8 into ofla.
-                ret = HSMS.D_GetItem(ref rsmsg, 8, ref ofla, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ofla, 1);
                 if (ret < 0)
                 {
                     end_status = -1;

@@ -26,7 +26,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one item of format 8 into ack.
-                ret = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
                 if (ret < 0)
                 {
                     end_status = -1;
@@ -118,7 +118,7 @@ namespace CYVADOR
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 HSMS.D_InitItemGet(ref rsmsg);
                 // A reply that was received returns 0 only if ack could be read, else -1.
-                ret = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
                 ret = (ret < 0) ? -1 : 0;
             }

@@ -27,7 +27,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one item of format 8 into tiaack.
-                ret = HSMS.D_GetItem(ref rsmsg, 8, ref tiaack, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref tiaack, 1);
                 if (ret < 0)
                 {
                     end_status = -1;

@@ -37,7 +37,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 int num = 0;
                 int p = 0;
-                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
+                num = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;

@@ -55,7 +55,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                status = HSMS.D_GetItem(ref rsmsg, 8, ref num2, 1);
+                status = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref num2, 1);
                 if (status < 0)
                 {
                     end_status = -1;

@@ -80,7 +80,7 @@ namespace CYVADOR
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
-                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
+                num = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;

@@ -84,7 +84,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                num = HSMS.D_GetItem(ref rsmsg, 8, ref p, 1);
+                num = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref p, 1);
                 if (num < 0)
                 {
                     end_status = -1;

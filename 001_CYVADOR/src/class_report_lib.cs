@@ -291,7 +291,7 @@ namespace CYVADOR
                 return -1;
 
             count = rpt_info.v_count;
-            r = HSMS.D_GetItem(ref smsg, 0, IntPtr.Zero, 0);
+            r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 0);
 
             if(r < 0)
                 return -1;
@@ -454,7 +454,7 @@ namespace CYVADOR
             format = l_info.format;
 
             info.size = l_info.asize;
-            r = HSMS.D_GetItem(ref smsg, 0,
+            r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L,
                                 IntPtr.Zero, 0);
 
             if(r < 0)

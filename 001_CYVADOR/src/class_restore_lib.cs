@@ -73,7 +73,7 @@ namespace CYVADOR
                 return -1;
             }
 
-            r = HSMS.D_GetItem(ref smsg, 0, IntPtr.Zero, 1);
+            r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_L, IntPtr.Zero, 1);
 
             if(r < 0)
                 return -1;

@@ -293,7 +293,7 @@ namespace CYVADOR
 	        // A 4-byte buffer holding one item of format 8 with count 1.
 	        setup_DSHMSG(ref smsg, s,f,0,4);
 
-	        int	err = HSMS.D_PutItem(ref smsg,8,ref ack,1);
+	        int	err = HSMS.D_PutItem(ref smsg,HSMS.ICODE_B,ref ack,1);
 
 	        return(err);
         }
@@ -301,7 +301,7 @@ namespace CYVADOR
         {
 	        // The read position is reset so decoding starts from the first item.
 	        HSMS.D_InitItemGet(ref smsg);
-	        int err = HSMS.D_GetItem(ref smsg,8, ref ack, 1);
+	        int err = HSMS.D_GetItem(ref smsg,HSMS.ICODE_B, ref ack, 1);
 	        return(err);
         }
     }
