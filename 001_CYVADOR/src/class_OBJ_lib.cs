@@ -644,8 +644,7 @@ namespace CYVADOR
                 num = HSMS.D_PutITEM_L(ref smsg, 2);
                 string src = class_ObjTab.GetCjObjAttrIdByIndex(index);
                 HSMS.D_PutITEM_A(ref smsg, src);
-                int num5 = index;
-                switch (num5)
+                switch (index)
                 {
                     case 0:
                         toba.cjid = info.cjid;

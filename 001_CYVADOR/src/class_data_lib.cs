@@ -1331,8 +1331,7 @@ namespace CYVADOR
                 case HSMS_DEFINE.VAR_CHAR:
                 case HSMS_DEFINE.VAR_WCHAR:
                     {
-                        string val = str;
-                        ret = DSH_Malloc.StrToTasmMem(val, 1036);
+                        ret = DSH_Malloc.StrToTasmMem(str, 1036);
                         break;
                     }
                 default:
