@@ -178,15 +178,15 @@ namespace CYVADOR
 
 		private static int callback_enable(ref DSHMSG smsg, int end_status, IntPtr upara)
 		{
-			int num2 = 0;
-			int i = 0;
+			int rc = 0;
+			int commack = 0;
 			if (end_status == 0)
 			{
 				EngAPI.setup_mdln_softrev_S1F14(ref smsg);
 				HSMS.D_InitItemGet(ref smsg);
-				if ((num2 = HSMS.D_GetITEM_LX(ref smsg, 2)) >= 0)
+				if ((rc = HSMS.D_GetITEM_LX(ref smsg, 2)) >= 0)
 				{
-					num2 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref i, 1);
+					rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref commack, 1);
 				}
 				// If the run was cancelled meanwhile (the thread has reported), this returns
 				// without setting rsp_flag.
@@ -197,7 +197,7 @@ namespace CYVADOR
 				}
 				// The reply counts as accepted only when parsing succeeded and the item read is 0;
 				// the thread then reports it.
-				if (num2 >= 0 && i == 0)
+				if (rc >= 0 && commack == 0)
 				{
 					EngAPI.set_engine_comm_state(5);
 				}

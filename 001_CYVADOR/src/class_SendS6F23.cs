@@ -49,13 +49,13 @@ namespace CYVADOR
             int status = 0;
             // The acknowledge starts at 1, so a failed exchange reports 1 rather than 0 to the
             // callback.
-            int num2 = 1;
+            int ack = 1;
             class_struct.TS6F23_save ts = (class_struct.TS6F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F23_save));
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                status = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref num2, 1);
+                status = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
                 if (status < 0)
                 {
                     end_status = -1;
@@ -63,11 +63,11 @@ namespace CYVADOR
             }
             if (ts.callback_class == null)
             {
-                ts.callback_app(end_status, num2, ts.upara);
+                ts.callback_app(end_status, ack, ts.upara);
             }
             else
             {
-                ts.callback_class(end_status, num2, save_ptr);
+                ts.callback_class(end_status, ack, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
