@@ -99,13 +99,13 @@ namespace CYVADOR
         }
         public static int EncodeS6F24(ref DSHMSG smsg, int rsda)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)6, (int)24, 0, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 6, 24, 0, BUFF_SIZE);
             HSMS.D_PutItem(ref smsg, 8, ref rsda, 1);
             return 0;
         }
         public static int EncodeS6F23(ref DSHMSG smsg, int rsdc)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)6, (int)23, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 6, 23, 1, BUFF_SIZE);
             int ret = HSMS.D_PutItem(ref smsg, 41, ref rsdc, 1);
             if (ret < 0)
             {

@@ -82,14 +82,14 @@ namespace CYVADOR
         }
         public static int EncodeS7F18(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)18, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 18, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
         }
         public static int EncodeS7F17(ref DSHMSG smsg, TPPID_LIST list)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)17, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 17, 1, BUFF_SIZE);
             while (true)
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, list.count);

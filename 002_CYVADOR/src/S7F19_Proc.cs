@@ -35,7 +35,7 @@ namespace CYVADOR
         public static int EncodeS7F20(ref DSHMSG smsg, TPPID_LIST list)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)20, 0, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 20, 0, BUFF_SIZE);
             // A failure here is overwritten by the loop unless the list is empty.
             ret = HSMS.D_PutITEM_L(ref smsg, list.count);
 
@@ -54,7 +54,7 @@ namespace CYVADOR
 
         public static int EncodeS7F19(ref DSHMSG smsg)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)19, 1, 0);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 19, 1, 0);
             return 0;
         }
         public static int DecodeS7F20(ref DSHMSG smsg, ref TPPID_LIST list)

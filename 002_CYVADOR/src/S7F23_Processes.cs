@@ -161,7 +161,7 @@ namespace CYVADOR
         }
         public static int EncodeS7F24(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)24, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 24, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
 
@@ -169,7 +169,7 @@ namespace CYVADOR
         public static int EncodeS7F23(ref DSHMSG smsg, TFPP_INFO info)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)23, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 23, 1, BUFF_SIZE);
             while (true)
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, 4);

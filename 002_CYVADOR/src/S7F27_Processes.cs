@@ -107,7 +107,7 @@ namespace CYVADOR
         }
         public static int EncodeS7F28(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)28, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 28, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
 
@@ -115,7 +115,7 @@ namespace CYVADOR
         public static int EncodeS7F27(ref DSHMSG smsg, TPP_PVS_LIST list)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)27, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 27, 1, BUFF_SIZE);
             while (true)
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, 2);

@@ -49,7 +49,7 @@ namespace CYVADOR
         }
         public static int EncodeS7F30(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)30, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 30, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
 
@@ -57,7 +57,7 @@ namespace CYVADOR
         public static int EncodeS7F29(ref DSHMSG smsg, ref uint length)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)29, 1, 32);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 29, 1, 32);
             ret = HSMS.D_PutItem(ref smsg, 44, ref length, 1);
             if (ret < 0) return -1;
             return 0;

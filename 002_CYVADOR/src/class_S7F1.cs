@@ -40,7 +40,7 @@ namespace CYVADOR
         public static int EncodeS7F1(ref DSHMSG smsg, TPPINQ_INFO info)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)1, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 1, 1, BUFF_SIZE);
             while (true)
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, 2);
@@ -70,7 +70,7 @@ namespace CYVADOR
         }
         public static int EncodeS7F2(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)2, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 2, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
 

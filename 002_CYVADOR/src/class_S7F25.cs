@@ -27,7 +27,7 @@ namespace CYVADOR
         public static int EncodeS7F25(ref DSHMSG smsg, string ppid)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)25, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 25, 1, BUFF_SIZE);
             ret = HSMS.D_PutITEM_A(ref smsg, ppid);
             if (ret < 0) return -1;
 
@@ -37,7 +37,7 @@ namespace CYVADOR
         public static int EncodeS7F26(ref DSHMSG smsg, TFPP_INFO info)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)26, 0, GetS7F26Size(info));
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 26, 0, GetS7F26Size(info));
 
             while (true)
             {

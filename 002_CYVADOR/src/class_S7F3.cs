@@ -40,7 +40,7 @@ namespace CYVADOR
         public static int EncodeS7F3(ref DSHMSG smsg, TPP_INFO info)
         {
             int ret = 0;
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)3, 1, BUFF_SIZE);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 3, 1, BUFF_SIZE);
             while (true)
             {
                 ret = HSMS.D_PutITEM_L(ref smsg, 2);
@@ -70,7 +70,7 @@ namespace CYVADOR
         }
         public static int EncodeS7F4(ref DSHMSG smsg, int ack)
         {
-            HSMS_LIB.setup_DSHMSG(ref smsg, (int)7, (int)4, 0, 16);
+            HSMS_LIB.setup_DSHMSG(ref smsg, 7, 4, 0, 16);
             HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
             return 0;
 
