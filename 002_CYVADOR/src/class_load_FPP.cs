@@ -87,7 +87,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            pp_info.name = (string)sstr.Trim();
+                            pp_info.name = sstr.Trim();
                         }
                         break;
                     case 1:
@@ -106,7 +106,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            pp_info.fppid = (string)sstr.Trim();
+                            pp_info.fppid = sstr.Trim();
                             pp_info.name = pp_info.fppid;
                         }
                         break;
@@ -126,10 +126,10 @@ namespace CYVADOR
                             case 1:
                                 break;
                             case 38:
-                                pp_info.ccode_list[tmp_vid].ccode_fmt = (int)hval;
+                                pp_info.ccode_list[tmp_vid].ccode_fmt = hval;
                                 break;
                             case 39:
-                                pp_info.ccode_list[tmp_vid].para_list[(int)para_pos].para_fmt = (int)hval;
+                                pp_info.ccode_list[tmp_vid].para_list[para_pos].para_fmt = hval;
                                 break;
                         }
                         break;
@@ -149,7 +149,7 @@ namespace CYVADOR
                                 pp_info.ccode_list[tmp_vid].ccode_size = hval;
                                 break;
                             case 39:
-                                pp_info.ccode_list[tmp_vid].para_list[(int)para_pos].para_size = hval;
+                                pp_info.ccode_list[tmp_vid].para_list[para_pos].para_size = hval;
                                 break;
                         }
                         break;
@@ -185,7 +185,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            pp_info.mdln = (string)sstr.Trim();
+                            pp_info.mdln = sstr.Trim();
                         }
                         break;
                     case 37:
@@ -202,7 +202,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            pp_info.softrev = (string)sstr.Trim();
+                            pp_info.softrev = sstr.Trim();
                         }
                         break;
                     case 6://体構造

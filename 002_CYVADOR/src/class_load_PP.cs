@@ -71,7 +71,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            pp_info.ppid = (string)sstr.Trim();
+                            pp_info.ppid = sstr.Trim();
                             pp_info.name = pp_info.ppid;
                         }
                         break;
@@ -131,7 +131,7 @@ namespace CYVADOR
                         {
                             // The body is stored as a string. asize is recomputed from its byte
                             // length, so a body record overrides any earlier size record.
-                            pp_info.ppbody = (string)sstr.Trim();
+                            pp_info.ppbody = sstr.Trim();
                             //文字列として登録する場合使用
                             pp_info.asize = class_str.get_str_byte_length(pp_info.ppbody);
                         }

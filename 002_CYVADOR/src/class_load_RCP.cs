@@ -76,7 +76,7 @@ namespace CYVADOR
 						}
 						else
 						{
-							rcp_info.name = (string)sstr.Trim();
+							rcp_info.name = sstr.Trim();
 						}
 						break;
                     case 1:
@@ -93,7 +93,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            rcp_info.rcpid = (string)sstr.Trim();
+                            rcp_info.rcpid = sstr.Trim();
                             rcp_info.name = rcp_info.rcpid;
                         }
 						break;
@@ -109,7 +109,7 @@ namespace CYVADOR
                             // Format and size apply only after a parameter-data record has set
                             // current_cmd to 42. They go to the most recent attribute, tmp_vid.
                             if (current_cmd == 42)
-                                rcp_info.attr_list[tmp_vid].format = (Int32)hval;
+                                rcp_info.attr_list[tmp_vid].format = hval;
                         }
 						break;
                     case 3://size
@@ -122,7 +122,7 @@ namespace CYVADOR
                         else
                         {
                             if (current_cmd == 42) { 
-                                rcp_info.attr_list[tmp_vid].asize = (Int32)hval;
+                                rcp_info.attr_list[tmp_vid].asize = hval;
                                 // The attribute data is converted using the format stored so far,
                                 // so a format record must come before the size record. Otherwise
                                 // the earlier or default format is used.
@@ -149,7 +149,7 @@ namespace CYVADOR
                             }
                             else
                             {
-                                rcp_info.rcpbody = (string)sstr.Trim();
+                                rcp_info.rcpbody = sstr.Trim();
                             }
                         }
                         break;
@@ -161,7 +161,7 @@ namespace CYVADOR
 						{
 							break;
                         }
-						tmp_size = (int)hval;
+						tmp_size = hval;
                         // Starting a parameter block resets the slot index. Each following 41
                         // record then adds one attribute, from slot 0.
                         tmp_vid = -1;

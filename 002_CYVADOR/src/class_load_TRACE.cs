@@ -76,7 +76,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            tr_info.trid = (string)sstr.Trim();
+                            tr_info.trid = sstr.Trim();
                         }
 
 						break;
@@ -126,8 +126,8 @@ namespace CYVADOR
                             break;
                         }
                         tr_info.dsper_time = hval;
-                        tr_info.dsper =  (string)hval.ToString();
-                        tr_info.dsper = (string)tr_info.dsper.PadLeft(8, '0');
+                        tr_info.dsper =  hval.ToString();
+                        tr_info.dsper = tr_info.dsper.PadLeft(8, '0');
                         break;
                     case 31:
                         ret = class_str.get_decimanldata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
@@ -143,7 +143,7 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        tr_info.repgsz = (int)hval;
+                        tr_info.repgsz = hval;
                         break;
 
 
