@@ -119,7 +119,7 @@ namespace CYVADOR
             if (value == null) value = "";
 
             IntPtr temp = DSH_Malloc.StrToTasmMem(value, 1351);
-            set_data(16, value.Length, (IntPtr)temp);
+            set_data(16, value.Length, temp);
             DSH_Malloc.FreeMemory(temp);
         }
 
@@ -148,7 +148,7 @@ namespace CYVADOR
             if (value == null) value = "";
 
             IntPtr temp = DSH_Malloc.StrToTasmMem(value, 1351);
-            int ret = add_link_data(16, value.Length, (IntPtr)temp);
+            int ret = add_link_data(16, value.Length, temp);
             DSH_Malloc.FreeMemory(temp);
 
             return ret;
@@ -248,7 +248,7 @@ namespace CYVADOR
                     list[i].size = ret;
 
                     if (ret > 0)
-                        list[i].value = (IntPtr)class_data_lib.PtrToFormatData(buff, temp, ret, 5528);
+                        list[i].value = class_data_lib.PtrToFormatData(buff, temp, ret, 5528);
                 }
                 else
                 {

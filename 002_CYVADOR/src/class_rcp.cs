@@ -471,7 +471,7 @@ namespace CYVADOR
             this.attr_list[this.para_count].attrid = para_name;
             this.attr_list[this.para_count].format = format;
             this.attr_list[this.para_count].asize = size;
-            this.attr_list[this.para_count].attrdata = (IntPtr)class_data_lib.PtrToFormatData(para_val, format, size, 0x159D);
+            this.attr_list[this.para_count].attrdata = class_data_lib.PtrToFormatData(para_val, format, size, 0x159D);
             this.para_count++;
         }//....
 
@@ -988,7 +988,7 @@ namespace CYVADOR
             // With size 0 or less, attrdata is left as it was.
             if (size > 0)
             {
-                this.attrdata = (IntPtr)class_data_lib.PtrToFormatData(attrdata, fmt, size, 0x15A0);
+                this.attrdata = class_data_lib.PtrToFormatData(attrdata, fmt, size, 0x15A0);
             }
         }
         public void set(string attrid, string attrstr)
@@ -1010,7 +1010,7 @@ namespace CYVADOR
             // With asize 0, attrdata of dst is not assigned and stays zero on a new object.
             if (src.asize > 0)
             {
-                dst.attrdata = (IntPtr)class_data_lib.PtrToFormatData(src.attrdata, src.format, src.asize, 0x15A1);
+                dst.attrdata = class_data_lib.PtrToFormatData(src.attrdata, src.format, src.asize, 0x15A1);
             }
 
             return (0);
