@@ -83,11 +83,11 @@ namespace CYVADOR
             // instead of upara; it must not keep that pointer, because it is freed next.
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, erinfo, save_mem.upara);
+                save_mem.callback_app(end_status, erinfo, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, erinfo, save_ptr);
+                save_mem.callback_class(end_status, erinfo, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -208,11 +208,11 @@ namespace CYVADOR
             // returns.
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, erinfo, save_mem.upara);
+                save_mem.callback_app(end_status, erinfo, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, erinfo, save_ptr);
+                save_mem.callback_class(end_status, erinfo, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -326,11 +326,11 @@ namespace CYVADOR
             // Exactly one of the two callbacks runs, and the save record is freed right after.
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, erinfo, save_mem.upara);
+                save_mem.callback_app(end_status, erinfo, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, erinfo, save_ptr);
+                save_mem.callback_class(end_status, erinfo, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -443,11 +443,11 @@ namespace CYVADOR
             // returns.
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, erinfo, save_mem.upara);
+                save_mem.callback_app(end_status, erinfo, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, erinfo, save_ptr);
+                save_mem.callback_class(end_status, erinfo, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;

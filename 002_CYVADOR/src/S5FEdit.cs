@@ -74,12 +74,12 @@ namespace CYVADOR
 
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, ack, save_mem.upara);
+                save_mem.callback_app(end_status, ack, save_mem.upara);
             }
             else
             {
                 // Gets save_ptr, which is freed right after this call returns.
-                save_mem.callback_class((int)end_status, ack, save_ptr);
+                save_mem.callback_class(end_status, ack, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -191,11 +191,11 @@ namespace CYVADOR
 
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, list, save_mem.upara);
+                save_mem.callback_app(end_status, list, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, list, save_ptr);
+                save_mem.callback_class(end_status, list, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;

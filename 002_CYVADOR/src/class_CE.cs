@@ -295,7 +295,7 @@ namespace CYVADOR
         }
         public int get_rp_name_list(uint id, ref UInt32[] rpid_list, ref string[] name_list)
         {
-            TCE_INFO info = get_TCE_INFO((uint)id);
+            TCE_INFO info = get_TCE_INFO(id);
             if (info == null) return 0;
             class_data_lib.copy_uint_list(ref rpid_list, info.rpid_list, info.rp_count);
             class_data_lib.copy_string_list(ref name_list, info.rpname_list, info.rp_count);

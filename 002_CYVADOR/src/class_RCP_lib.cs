@@ -77,8 +77,8 @@ namespace CYVADOR
                         if (rtn < 0) break;
                         // The value is read in whatever format comes next in the message. Its byte
                         // count becomes asize.
-                        info.attr_list[i].format = (int)smsg.next;
-                        rtn = HSMS.D_GetItem(ref smsg, (int)smsg.next, buff_ptr, BUFF_SIZE);
+                        info.attr_list[i].format = smsg.next;
+                        rtn = HSMS.D_GetItem(ref smsg, smsg.next, buff_ptr, BUFF_SIZE);
                         if (rtn < 0) break;
                         info.attr_list[i].asize = rtn;
                         if (class_data_lib.CopyPtrToFormatData(ref info.attr_list[i].attrdata, buff_ptr, info.attr_list[i].format, rtn) < 0)

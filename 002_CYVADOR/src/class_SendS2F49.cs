@@ -90,11 +90,11 @@ namespace CYVADOR
             // upara; that pointer is freed as soon as it returns.
             if (save_mem.callback_class == null)
             {
-                save_mem.callback_app((int)end_status, erinfo, save_mem.upara);
+                save_mem.callback_app(end_status, erinfo, save_mem.upara);
             }
             else
             {
-                save_mem.callback_class((int)end_status, erinfo, save_ptr);
+                save_mem.callback_class(end_status, erinfo, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;

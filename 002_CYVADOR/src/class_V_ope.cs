@@ -843,8 +843,8 @@ namespace CYVADOR
             // The data is staged through a managed array, because Marshal.Copy has no overload
             // that copies straight from one pointer to another.
             byte[] temp = new byte[asize];
-            System.Runtime.InteropServices.Marshal.Copy(value, temp, 0, (int)asize);
-            System.Runtime.InteropServices.Marshal.Copy(temp, 0, vinfo.value, (int)asize);			
+            System.Runtime.InteropServices.Marshal.Copy(value, temp, 0, asize);
+            System.Runtime.InteropServices.Marshal.Copy(temp, 0, vinfo.value, asize);			
             return rt;
         }
 
