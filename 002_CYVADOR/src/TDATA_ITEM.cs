@@ -119,7 +119,7 @@ namespace CYVADOR
             if (value == null) value = "";
 
             IntPtr temp = DSH_Malloc.StrToTasmMem(value, 1351);
-            set_data(16, value.Length, temp);
+            set_data(HSMS.ICODE_A, value.Length, temp);
             DSH_Malloc.FreeMemory(temp);
         }
 
@@ -148,7 +148,7 @@ namespace CYVADOR
             if (value == null) value = "";
 
             IntPtr temp = DSH_Malloc.StrToTasmMem(value, 1351);
-            int ret = add_link_data(16, value.Length, temp);
+            int ret = add_link_data(HSMS.ICODE_A, value.Length, temp);
             DSH_Malloc.FreeMemory(temp);
 
             return ret;

@@ -499,7 +499,7 @@ namespace CYVADOR {
         public void add_para(string pname, string val) {
             IntPtr x1;
             x1 = DSH_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
-            add_para(pname, 16, class_str.get_str_byte_length(val), x1);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(val), x1);
         }
         //---------------------------------------------------
         //RCMD情報のコピー
@@ -1909,7 +1909,7 @@ namespace CYVADOR {
             // 文字列の実体へのポインタ
             x1 = DSH_Malloc.StrToTasmMem(value, (int)MEMTYPE.MEM_SET_PARA_TAG);
             // 文字列情報登録
-            add_para(pname, 16, class_str.get_str_byte_length(value), x1);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), x1);
             // The temporary buffer from StrToTasmMem is freed right after registration. It only
             // needs to live for the add_para call.
             DSH_Malloc.FreeMemory(x1);
