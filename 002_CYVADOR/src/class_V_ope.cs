@@ -1304,8 +1304,7 @@ namespace CYVADOR
             if (rt < 0) return rt;
             byte[] buff = new byte[1];
             System.Runtime.InteropServices.Marshal.Copy(vinfo.value + pos, buff, 0, 1);
-            bool buff2 = ((buff[0] == 0) ? false : true);
-            value = buff2;
+            value = ((buff[0] == 0) ? false : true);
             return rt;
         }
         public static int get_value(TV_INFO vinfo, ref sbyte value, int pos)
