@@ -243,7 +243,7 @@ namespace CYVADOR
         /// </summary>
         public static int load_variable(string fname, ref string err_msg)
         {
-            int num = 0;
+            int str_size = 0;
 
             EngAPI.OutLog(" Variable definition file loading start");
             if (File.Exists(fname))
@@ -254,15 +254,15 @@ namespace CYVADOR
                 err_msg = "!! " + fname + "は存在しません。";
                 return -1;
             }
-            int num3 = 0;
-            int num4 = 0;
-            string text = "";
-            byte[] array = new byte[MAX_BYTE_LENGTH + 1];
-            string b = "";
-            int num5 = 0;
-            string text2 = "";
+            int ret = 0;
+            int result = 0;
+            string name = "";
+            byte[] bufa = new byte[MAX_BYTE_LENGTH + 1];
+            string err_cmt = "";
+            int count = 0;
+            string temp_str = "";
             uint id = 0u;
-            int num6 = 0;
+            int id_size = 0;
             // The busy flag stays at 1 from here until the end of the method, and is reset to 0 on
             // every exit after this point.
             set_vconf_busy_flag(1);
@@ -280,134 +280,134 @@ namespace CYVADOR
             }
             while (true)
             {
-                int num7 = 0;
-                string text3;
+                int pos = 0;
+                string line;
                 string text4;
-                if ((text3 = (text4 = strmR.ReadLine())) == null)
+                if ((line = (text4 = strmR.ReadLine())) == null)
                 {
                     break;
                 }
                 // Blank and comment lines are still counted, so the line numbers in error messages
                 // match the file.
-                num5++;
+                count++;
                 EngAPI.OutLog(string.Concat(new string[]
                 {
                     "# ",
-                    num5.ToString("D4"),
+                    count.ToString("D4"),
                     "  ",
-                    text3
+                    line
                 }));
-                text3 = text3.Trim();
+                line = line.Trim();
                 // Lines of two characters or fewer cannot hold "XX:" and are skipped rather than
                 // rejected.
-                if (text3.Length <= 2)
+                if (line.Length <= 2)
                 {
                     continue;
                 }
-                string text5 = text3.Substring(0, 2);
-                if (text5 == "//")
+                string sub_str = line.Substring(0, 2);
+                if (sub_str == "//")
                 {
                     continue;
                 }
-                num = class_str.copy_str_to_byte(text3, array, MAX_BYTE_LENGTH);
+                str_size = class_str.copy_str_to_byte(line, bufa, MAX_BYTE_LENGTH);
                 // Needs at least five bytes, such as "EC:" plus two more bytes.
-                if (num < 5)
+                if (str_size < 5)
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "format erro");
+                    result = load_data_error(ref err_msg, count, line, "format erro");
                     break;
                 }
                 // Byte 2 must be ':' (58 in ASCII), so a line always starts with a two-letter
                 // command followed by a colon.
-                if (array[2] != 58)
+                if (bufa[2] != 58)
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "format erro");
+                    result = load_data_error(ref err_msg, count, line, "format erro");
                     break;
                 }
-                text5 = class_str.get_str_from_ch(array, ref num7, 2, MAX_BYTE_LENGTH);
-                int num8 = identify_cmd(text5);
-                if (num8 < 0)
+                sub_str = class_str.get_str_from_ch(bufa, ref pos, 2, MAX_BYTE_LENGTH);
+                int cmd = identify_cmd(sub_str);
+                if (cmd < 0)
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "command error");
+                    result = load_data_error(ref err_msg, count, line, "command error");
                     break;
                 }
                 // From here on the parser reads the sub-command fields after the "XX:" prefix.
-                num7 += 2;
+                pos += 2;
                 // The first field must be the NAME tag. Its eight hex characters give the byte
                 // length of the name that follows, so "00000010" reads a 16-byte name.
-                text5 = class_str.get_spec_str_from_ch(array, ref num7, 4, MAX_BYTE_LENGTH, "NAME");
-                if (text5 == "")
+                sub_str = class_str.get_spec_str_from_ch(bufa, ref pos, 4, MAX_BYTE_LENGTH, "NAME");
+                if (sub_str == "")
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "format error");
+                    result = load_data_error(ref err_msg, count, line, "format error");
                     break;
                 }
-                text2 = text5;
-                num3 = class_str.get_hexdata_from_str(array, ref num7, 8, MAX_BYTE_LENGTH, ref num6);
-                if (num3 < 0)
+                temp_str = sub_str;
+                ret = class_str.get_hexdata_from_str(bufa, ref pos, 8, MAX_BYTE_LENGTH, ref id_size);
+                if (ret < 0)
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "command name length error");
+                    result = load_data_error(ref err_msg, count, line, "command name length error");
                     break;
                 }
                 // A name of zero length or one that reads as empty is rejected.
-                text2 = class_str.get_str_from_ch(array, ref num7, num6, MAX_BYTE_LENGTH);
-                if (text2 == "")
+                temp_str = class_str.get_str_from_ch(bufa, ref pos, id_size, MAX_BYTE_LENGTH);
+                if (temp_str == "")
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, "command name error");
+                    result = load_data_error(ref err_msg, count, line, "command name error");
                     break;
                 }
-                text2 = text2.Trim();
-                if (num8 == 7)
+                temp_str = temp_str.Trim();
+                if (cmd == 7)
                 {
-                    text2 = text2.Trim();
+                    temp_str = temp_str.Trim();
                 }
                 // Only EC, SV, DV, CE, AL and RP (indexes 0 to 5) carry an eight-hex-digit ID
                 // field. That ID is passed to the loader together with the byte position just
                 // after it.
-                if (ck_id_binary_type(num8))
+                if (ck_id_binary_type(cmd))
                 {
-                    // Errors in the ID field are recorded in num4 but do not break out of the
+                    // Errors in the ID field are recorded in result but do not break out of the
                     // loop, so the loader is still called for this line.
-                    text5 = class_str.get_spec_str_from_ch(array, ref num7, 4, MAX_BYTE_LENGTH, "ID  ");
-                    if (text5 == "")
+                    sub_str = class_str.get_spec_str_from_ch(bufa, ref pos, 4, MAX_BYTE_LENGTH, "ID  ");
+                    if (sub_str == "")
                     {
-                        num4 = load_data_error(ref err_msg, num5, text3, "format error");
+                        result = load_data_error(ref err_msg, count, line, "format error");
                     }
-                    num3 = class_str.get_hexdata_from_str(array, ref num7, 8, MAX_BYTE_LENGTH, ref num6);
-                    if (num3 < 0)
+                    ret = class_str.get_hexdata_from_str(bufa, ref pos, 8, MAX_BYTE_LENGTH, ref id_size);
+                    if (ret < 0)
                     {
-                        num4 = load_data_error(ref err_msg, num5, text3, "command name error");
+                        result = load_data_error(ref err_msg, count, line, "command name error");
                     }
-                    id = (uint)num6;
-                    if (num8 == 0)
+                    id = (uint)id_size;
+                    if (cmd == 0)
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 1)
+                    else if (cmd == 1)
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 2)
+                    else if (cmd == 2)
                     {
                         if (id == 8305u)
                         {
-                            num3 = 0;
+                            ret = 0;
                         }
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 4)
+                    else if (cmd == 4)
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 5)
+                    else if (cmd == 5)
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 3)
+                    else if (cmd == 3)
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
                     else
                     {
-                        num3 = METHOD_PTR_tab[num8].method(num8, text2, id, text3, num, array, ref num7, ref b);
+                        ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
                 }
                 else
@@ -415,63 +415,63 @@ namespace CYVADOR
                     // Commands without an ID field go straight to their loaders with id 0. MF and
                     // SP lines match none of the branches below, so they are accepted without
                     // being loaded.
-                    if (num8 == 7)
+                    if (cmd == 7)
                     {
-                        num3 = class_load_PP.load_pp(num8, text, 0u, text3, num, array, ref num7, ref b);
+                        ret = class_load_PP.load_pp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 8)
+                    else if (cmd == 8)
                     {
-                        num3 = class_load_FPP.load_fpp(num8, text, 0u, text3, num, array, ref num7, ref b);
+                        ret = class_load_FPP.load_fpp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 9)
+                    else if (cmd == 9)
                     {
-                        num3 = class_load_RCP.load_rcp(num8, text, 0u, text3, num, array, ref num7, ref b);
+                        ret = class_load_RCP.load_rcp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (num8 == 11)
+                    else if (cmd == 11)
                     {
-                        num3 = class_load_TRACE.load_trace(num8, text2, 0u, text3, num, array, ref num7, ref b);
+                        ret = class_load_TRACE.load_trace(cmd, temp_str, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
                 }
-                if (num3 < 0)
+                if (ret < 0)
                 {
-                    num4 = load_data_error(ref err_msg, num5, text3, b);
+                    result = load_data_error(ref err_msg, count, line, err_cmt);
                     break;
                 }
             }
             // Cross-checks run only if the last loader call (or ID parse) returned a non-negative
             // value. They run in a fixed order, and the first failure ends them with a result of
             // -1.
-            if (num3 >= 0)
+            if (ret >= 0)
             {
                 // This loop runs once; each break exits at the first failing check.
                 while (true)
                 {
-                    num3 = class_V_load_check.link_var_check();
-                    if (num3 < 0)
+                    ret = class_V_load_check.link_var_check();
+                    if (ret < 0)
                     {
                         EngAPI.OutLog(" !! link_var check error");
-                        num4 = -1;
+                        result = -1;
                         break;
                     }
-                    num3 = class_V_load_check.al_ce_check();
-                    if (num3 < 0)
+                    ret = class_V_load_check.al_ce_check();
+                    if (ret < 0)
                     {
                         EngAPI.OutLog(" !! CE link check error");
-                        num4 = -1;
+                        result = -1;
                         break;
                     }
-                    num3 = class_V_load_check.ce_rp_check();
-                    if (num3 < 0)
+                    ret = class_V_load_check.ce_rp_check();
+                    if (ret < 0)
                     {
                         EngAPI.OutLog(" !! CE / Report check error");
-                        num4 = -1;
+                        result = -1;
                         break;
                     }
-                    num3 = class_V_load_check.rp_v_check();
-                    if (num3 < 0)
+                    ret = class_V_load_check.rp_v_check();
+                    if (ret < 0)
                     {
                         EngAPI.OutLog(" !! Report link check error");
-                        num4 = -1;
+                        result = -1;
                         break;
                     }
                     break;
@@ -479,7 +479,7 @@ namespace CYVADOR
             }
             set_vconf_busy_flag(0);
             EngAPI.OutLog(" Variable definition file loading end");
-            return num4;
+            return result;
         }
 
         /// <summary>
