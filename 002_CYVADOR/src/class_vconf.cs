@@ -282,8 +282,7 @@ namespace CYVADOR
             {
                 int pos = 0;
                 string line;
-                string text4;
-                if ((line = (text4 = strmR.ReadLine())) == null)
+                if ((line = strmR.ReadLine()) == null)
                 {
                     break;
                 }
