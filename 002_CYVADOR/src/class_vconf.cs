@@ -267,7 +267,7 @@ namespace CYVADOR
             // every exit after this point.
             set_vconf_busy_flag(1);
             setup_method_array();
-            for (int i = 0; i < 13; i++)
+            for (int i = 0; i < SCMD_FUNC; i++)
             {
                 cmd_count[i] = (hash_size[i] = 0);
             }
@@ -354,7 +354,7 @@ namespace CYVADOR
                     break;
                 }
                 temp_str = temp_str.Trim();
-                if (cmd == 7)
+                if (cmd == CMD_PP)
                 {
                     temp_str = temp_str.Trim();
                 }
@@ -376,15 +376,15 @@ namespace CYVADOR
                         result = load_data_error(ref err_msg, count, line, "command name error");
                     }
                     id = (uint)id_size;
-                    if (cmd == 0)
+                    if (cmd == CMD_EC)
                     {
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 1)
+                    else if (cmd == CMD_SV)
                     {
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 2)
+                    else if (cmd == CMD_DV)
                     {
                         if (id == 8305u)
                         {
@@ -392,15 +392,15 @@ namespace CYVADOR
                         }
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 4)
+                    else if (cmd == CMD_AL)
                     {
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 5)
+                    else if (cmd == CMD_RP)
                     {
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 3)
+                    else if (cmd == CMD_CE)
                     {
                         ret = METHOD_PTR_tab[cmd].method(cmd, temp_str, id, line, str_size, bufa, ref pos, ref err_cmt);
                     }
@@ -414,19 +414,19 @@ namespace CYVADOR
                     // Commands without an ID field go straight to their loaders with id 0. MF and
                     // SP lines match none of the branches below, so they are accepted without
                     // being loaded.
-                    if (cmd == 7)
+                    if (cmd == CMD_PP)
                     {
                         ret = class_load_PP.load_pp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 8)
+                    else if (cmd == CMD_FPP)
                     {
                         ret = class_load_FPP.load_fpp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 9)
+                    else if (cmd == CMD_RCP)
                     {
                         ret = class_load_RCP.load_rcp(cmd, name, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
-                    else if (cmd == 11)
+                    else if (cmd == CMD_TRACE)
                     {
                         ret = class_load_TRACE.load_trace(cmd, temp_str, 0u, line, str_size, bufa, ref pos, ref err_cmt);
                     }
@@ -502,7 +502,7 @@ namespace CYVADOR
         /// </summary>
         private static bool ck_id_binary_type(int cmd)
         {
-            if (cmd >= 0 && cmd <= 5)
+            if (cmd >= CMD_EC && cmd <= CMD_RP)
             {
                 return true;
             }
