@@ -6,11 +6,11 @@ namespace CYVADOR
         {
             DSHMSG msg = default(DSHMSG);
             int num = 0;
-            int num2 = 0;
+            int ret = 0;
             TPORTG_INFO tportg_info = new TPORTG_INFO();
             TCACT_ERR_INFO info2 = new TCACT_ERR_INFO();
-            num2 = class_S3F23.DecodeS3F23(ref smsg, ref tportg_info);
-            if (num2 < 0)
+            ret = class_S3F23.DecodeS3F23(ref smsg, ref tportg_info);
+            if (ret < 0)
             {
                 num = 1;
                 info2.caack = num;
