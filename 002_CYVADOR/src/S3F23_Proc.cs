@@ -5,15 +5,13 @@ namespace CYVADOR
         public static int S3F23_r_proc(ref DSHMSG smsg, int trid)
         {
             DSHMSG msg = default(DSHMSG);
-            int num = 0;
             int ret = 0;
             TPORTG_INFO tportg_info = new TPORTG_INFO();
             TCACT_ERR_INFO info2 = new TCACT_ERR_INFO();
             ret = class_S3F23.DecodeS3F23(ref smsg, ref tportg_info);
             if (ret < 0)
             {
-                num = 1;
-                info2.caack = num;
+                info2.caack = 1;
             }
             if (class_S3F23.EncodeS3F24(ref msg, info2) < 0)
             {
