@@ -96,15 +96,15 @@ namespace CYVADOR
                             break;
 
                         case 2:
-                            ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.attr_list[i].capacity, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                             break;
 
                         case 3:
-                            ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.attr_list[i].car_access_status, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                             break;
 
                         case 4:
-                            ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.attr_list[i].id_status, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                             break;
 
                         case 5:
@@ -130,11 +130,11 @@ namespace CYVADOR
                             break;
 
                         case 8:
-                            ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.attr_list[i].map_status, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                             break;
 
                         case 9:
-                            ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.attr_list[i].subst_count, 1);
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                             break;
 
                         case 10:
@@ -206,7 +206,7 @@ namespace CYVADOR
             info.slot_list = new int[count];
             for (int i = 0; i < count; i++)
             {
-                ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.slot_list[i], 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.slot_list[i], 1);
                 if (ret < 0)
                 {
                     break;
@@ -230,7 +230,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 0x29, ref erinfo.caack, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.caack, 1);
                 if (ret < 0)
                 {
                     break;
@@ -247,7 +247,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref erinfo.err_list[i].errcode, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                     if (ret < 0)
                     {
                         break;
@@ -342,15 +342,15 @@ namespace CYVADOR
                             break;
 
                         case 2:
-                            ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[i].capacity, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                             break;
 
                         case 3:
-                            ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[i].car_access_status, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                             break;
 
                         case 4:
-                            ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[i].id_status, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                             break;
 
                         case 5:
@@ -366,11 +366,11 @@ namespace CYVADOR
                             break;
 
                         case 8:
-                            ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[i].map_status, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                             break;
 
                         case 9:
-                            ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[i].subst_count, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                             break;
 
                         case 10:
@@ -441,7 +441,7 @@ namespace CYVADOR
                 }
                 for (int i = 0; i < info.attr_list[x].slot_map.count; i++)
                 {
-                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.attr_list[x].slot_map.slot_list[i], 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[x].slot_map.slot_list[i], 1);
                     if (ret < 0)
                     {
                         break;
@@ -499,7 +499,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].errcode, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[index].errcode, 1);
                     if (ret < 0)
                     {
                         break;

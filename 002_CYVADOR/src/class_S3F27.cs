@@ -23,7 +23,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.mode, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.mode, 1);
                 ret = HSMS.D_GetITEM_L(ref smsg);
                 if (ret < 0)
                 {
@@ -63,7 +63,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.caack, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.caack, 1);
                 if (ret < 0)
                 {
                     break;
@@ -85,7 +85,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref rsp_info.err_list[i].errcode, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list[i].errcode, 1);
                     if (ret < 0)
                     {
                         break;
@@ -117,7 +117,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.mode, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.mode, 1);
                 if (ret < 0)
                 {
                     break;
@@ -129,7 +129,7 @@ namespace CYVADOR
                 }
                 for (int i = 0; i < info.count; i++)
                 {
-                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.list[i], 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.list[i], 1);
                     if (ret < 0)
                     {
                         break;
@@ -157,7 +157,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, 8, ref erinfo.caack, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref erinfo.caack, 1);
                 if (ret < 0)
                 {
                     break;
@@ -185,12 +185,12 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].port, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[index].port, 1);
                     if (ret < 0)
                     {
                         break;
                     }
-                    ret = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].errcode, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[index].errcode, 1);
                     if (ret < 0)
                     {
                         break;
