@@ -436,10 +436,10 @@ namespace PrinoRix
 			// throw here.
 			string kcjid = id_list[cbId.SelectedIndex];
 
-			string kobjdubj = txtObjspec.Text;		/// objspec
+			string kobjspec = txtObjspec.Text;		/// objspec
 			string kobjtype = txtObjtype.Text;		/// objtype
 			obj_info.clear();
-			obj_info.init_set( kcjid, kobjdubj, kobjtype );
+			obj_info.init_set( kcjid, kobjspec, kobjtype );
 
 
 			/// attr_index 0 : ObjID
