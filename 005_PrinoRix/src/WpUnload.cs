@@ -277,7 +277,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_FOUP_WAIT_FOR_CULLOUT:                // FOUPｸﾛｰｽﾞ完了, 搬出待ち
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             disp_state(" FOUPｸﾛｰｽﾞ完了, 搬出待ち");
                             send_monitor_msg(WP_SUB.DSHWP_CARIN_COMPLETED, 0);
@@ -287,7 +287,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_READY_TO_UNLOAD:           // 搬出開始状態
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             disp_state(" 搬出開始");
                             send_monitor_msg(WP_SUB.DSHWP_READY_TO_UNLOAD, 0);
@@ -299,7 +299,7 @@ namespace PrinoRix
                         break;
 
                     case WP_SUB.EQ_UNLOAD_TURN_FINISH:
-                        if (qmsg.code == 1547)
+                        if (qmsg.code == DshWpInfo.REQ_MSG_S6F11)
                         {
                             load_port_association_status = 0;// Not Association
                             EngAPI.M_SV.set_value(8204, load_port_association_status);
