@@ -66,7 +66,7 @@ namespace PrinoRix
                     // An update message is sent only while a job is executing or paused.
                     if (w_state == STATE_JOB_EXECUTION || w_state == STATE_JOB_PAUSED)
                     {
-                        DshWpInfo.send_wp_msg(1, WM_DSH_USER_UPDATE, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, WM_DSH_USER_UPDATE, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
                 else
