@@ -7,7 +7,6 @@ namespace PrinoRix
     {
         private const int STATE_JOB_EXECUTION = 4;
         private const int STATE_JOB_PAUSED = 8;
-        private const int WM_DSH_USER_UPDATE = 785;
 
         //------------------------------------------------------------------
         private static void OutLog(string str)
@@ -66,7 +65,7 @@ namespace PrinoRix
                     // An update message is sent only while a job is executing or paused.
                     if (w_state == STATE_JOB_EXECUTION || w_state == STATE_JOB_PAUSED)
                     {
-                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, WM_DSH_USER_UPDATE, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                        DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_MSG_S3F17, 0, 0, IntPtr.Zero, IntPtr.Zero);
                     }
                 }
                 else

@@ -7,7 +7,6 @@ namespace PrinoRix
     class s6f11_proc
     {
         private const int SHIFT_CE = 1;
-        private const int WM_DSH_USER_EVENT = 1547;
 
         static formMain fm;
 
@@ -75,7 +74,7 @@ namespace PrinoRix
             int wp_msg =  CE_proc.S6F11_Process(ref ce);
             if(wp_msg != 0)
             {
-                DshWpInfo.send_wp_msg(wp_msg,WM_DSH_USER_EVENT,0,0,IntPtr.Zero,IntPtr.Zero);
+                DshWpInfo.send_wp_msg(wp_msg,DshWpInfo.REQ_MSG_S6F11,0,0,IntPtr.Zero,IntPtr.Zero);
             }
             ce.Dispose();
             ceinfo.Dispose();
