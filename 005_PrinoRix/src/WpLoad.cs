@@ -196,7 +196,7 @@ namespace PrinoRix
                 // Does nothing until the HSMS state reads 0 and the communication state reads 5.
                 // The 10 ms poll keeps this from spinning and does not consume a trigger.
                 if ((hsms_st != 0)
-                    || (st != 5)) {
+                    || (st != sim_const.ST_COMMUNICATING)) {
                     Thread.Sleep(10);
                     continue;
                 }

@@ -856,7 +856,7 @@ namespace PrinoRix
 			OutLog("  EQ comm state = " + rt.ToString() + "\r\n");
 
 			// 5 is the only state value treated as established.
-			if (rt == 5)
+			if (rt == sim_const.ST_COMMUNICATING)
 				OutLog("--- 通信確立済み");
 			else
 				OutLog("--- 通信未確立");
