@@ -113,10 +113,8 @@ namespace PrinoRix
         static CYVADOR.class_CALLBACK.callback_S2F32 cback_s2f31 = new CYVADOR.class_CALLBACK.callback_S2F32(callback_s2f31);
         private static int callback_s2f31(int end_status, int tiack, uint upara)
         {
-            int status = tiack;
-
             DshLog.log("  ! SendS2F31Callback() end_status = " + end_status.ToString() + "\r\n");
-            DshLog.log("    tiack = " + status.ToString() + "\r\n");
+            DshLog.log("    tiack = " + tiack.ToString() + "\r\n");
                
             return 0;
         }
