@@ -41,7 +41,7 @@ Class class_wp_ope
 
             fm.set_form_prop(f_monitor)
             f_monitor.Show(fm)
-            class_form_info.set_form_info(19, f_monitor)
+            class_form_info.set_form_info(class_form_info.FX_WP, f_monitor)
         End if
 
         Call init_control_access()

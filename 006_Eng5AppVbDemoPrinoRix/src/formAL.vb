@@ -70,7 +70,7 @@ Public Partial Class formAL
         class_formid.fAL = Nothing
         fm.btnAl.Enabled = True
         post_closing()
-        class_form_info.reset_form_info(8)
+        class_form_info.reset_form_info(class_form_info.FX_AL)
     End Sub
     
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click

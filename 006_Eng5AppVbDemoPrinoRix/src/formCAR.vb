@@ -38,7 +38,7 @@ Public Partial Class formCAR
         ' opened again.
         class_formid.fCAR = Nothing
         Me.fm.btnCar.Enabled = True
-        class_form_info.reset_form_info(12)
+        class_form_info.reset_form_info(class_form_info.FX_CAR)
     End Sub
     
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click

@@ -63,7 +63,7 @@ Partial Public Class formCE
         ' This only raises close_flag on the table form; it does not close that form here.
         Me.post_closing()
 
-        class_form_info.reset_form_info(6)
+        class_form_info.reset_form_info(class_form_info.FX_CE)
     End Sub
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
         Me.Close()

@@ -55,7 +55,7 @@ Public Partial Class formCJ
         ' can be opened again.
         class_formid.fCJ = Nothing
         fm.btnCj.Enabled = True
-        class_form_info.reset_form_info(15)
+        class_form_info.reset_form_info(class_form_info.FX_CJ)
     End Sub
     
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnQuit.Click

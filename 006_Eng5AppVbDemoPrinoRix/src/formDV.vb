@@ -96,7 +96,7 @@ Public Partial Class formDV
 
         ' The list window is told to close through close_flag, and only if one is open.
         post_closing()
-        class_form_info.reset_form_info(2)
+        class_form_info.reset_form_info(class_form_info.FX_DV)
     End Sub
     '------------------------------------------------------------------------------
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click

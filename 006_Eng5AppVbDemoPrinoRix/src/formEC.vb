@@ -76,7 +76,7 @@ Partial Public Class formEC
         class_formid.fEC = Nothing
         fm.btnEc.Enabled = True
         post_closing()
-        class_form_info.reset_form_info(0)
+        class_form_info.reset_form_info(class_form_info.FX_EC)
     End Sub
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click
         Me.Close()

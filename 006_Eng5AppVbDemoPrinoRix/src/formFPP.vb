@@ -31,7 +31,7 @@ Public Partial Class formFPP
         ' form's slot is reset.
         fpp_class.Dispose()
         fm.btnFpp.Enabled = True
-        class_form_info.reset_form_info(10)
+        class_form_info.reset_form_info(class_form_info.FX_FPP)
     End Sub
     
     ' =============================================================

@@ -101,7 +101,7 @@ Partial Public Class formLIMIT
         If obj_info IsNot Nothing Then
             obj_info.clear()
         End If
-        class_form_info.reset_form_info(5)
+        class_form_info.reset_form_info(class_form_info.FX_LIMIT)
 
     End Sub
 

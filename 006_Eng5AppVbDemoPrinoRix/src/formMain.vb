@@ -377,7 +377,7 @@ Public Partial Class formMain
         ' Each window opener disables its own button, so only one copy of that window is opened
         ' from here.
         Me.btnAl.Enabled = False
-        class_form_info.set_form_info(8, class_formid.fAL)
+        class_form_info.set_form_info(class_form_info.FX_AL, class_formid.fAL)
     End Sub
 
     Private Sub btnCar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCar.Click
@@ -385,7 +385,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fCAR)
         class_formid.fCAR.Show()
         Me.btnCar.Enabled = False
-        class_form_info.set_form_info(12, class_formid.fCAR)
+        class_form_info.set_form_info(class_form_info.FX_CAR, class_formid.fCAR)
     End Sub
 
     Private Sub btnCe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCe.Click
@@ -394,7 +394,7 @@ Public Partial Class formMain
         class_formid.fCE = New formCE()
         class_formid.fCE.Show()
         Me.btnCe.Enabled = False
-        class_form_info.set_form_info(6, class_formid.fCE)
+        class_form_info.set_form_info(class_form_info.FX_CE, class_formid.fCE)
     End Sub
 
     Private Sub btnCj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCj.Click
@@ -402,7 +402,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fCJ)
         class_formid.fCJ.Show()
         Me.btnCj.Enabled = False
-        class_form_info.set_form_info(15, class_formid.fCJ)
+        class_form_info.set_form_info(class_form_info.FX_CJ, class_formid.fCJ)
     End Sub
 
     Private Sub btnDv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDv.Click
@@ -410,7 +410,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fDV)
         class_formid.fDV.Show()
         Me.btnDv.Enabled = False
-        class_form_info.set_form_info(2, class_formid.fDV)
+        class_form_info.set_form_info(class_form_info.FX_DV, class_formid.fDV)
     End Sub
 
     Private Sub btnEc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEc.Click
@@ -418,7 +418,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fEC)
         class_formid.fEC.Show()
         Me.btnEc.Enabled = False
-        class_form_info.set_form_info(0, class_formid.fEC)
+        class_form_info.set_form_info(class_form_info.FX_EC, class_formid.fEC)
     End Sub
 
     Private Sub btnLimit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLimit.Click
@@ -426,7 +426,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fLIMIT)
         class_formid.fLIMIT.Show()
         Me.btnLimit.Enabled = False
-        class_form_info.set_form_info(5, class_formid.fLIMIT)
+        class_form_info.set_form_info(class_form_info.FX_LIMIT, class_formid.fLIMIT)
     End Sub
 
     Private Sub btnPp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPp.Click
@@ -434,7 +434,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fPP)
         class_formid.fPP.Show()
         Me.btnPp.Enabled = False
-        class_form_info.set_form_info(9, class_formid.fPP)
+        class_form_info.set_form_info(class_form_info.FX_PP, class_formid.fPP)
     End Sub
 
     Private Sub btnFpp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFpp.Click
@@ -442,7 +442,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fFPP)
         class_formid.fFPP.Show()
         Me.btnFpp.Enabled = False
-        class_form_info.set_form_info(10, class_formid.fFPP)
+        class_form_info.set_form_info(class_form_info.FX_FPP, class_formid.fFPP)
     End Sub
 
     Private Sub btnPrj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrj.Click
@@ -450,7 +450,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fPRJ)
         class_formid.fPRJ.Show()
         Me.btnPrj.Enabled = False
-        class_form_info.set_form_info(16, class_formid.fPRJ)
+        class_form_info.set_form_info(class_form_info.FX_PRJ, class_formid.fPRJ)
     End Sub
 
     Private Sub btnRcp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRcp.Click
@@ -458,7 +458,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fRCP)
         class_formid.fRCP.Show()
         Me.btnRcp.Enabled = False
-        class_form_info.set_form_info(11, class_formid.fRCP)
+        class_form_info.set_form_info(class_form_info.FX_RCP, class_formid.fRCP)
     End Sub
 
     Private Sub btnRp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRp.Click
@@ -466,7 +466,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fRP)
         class_formid.fRP.Show()
         Me.btnRp.Enabled = False
-        class_form_info.set_form_info(7, class_formid.fRP)
+        class_form_info.set_form_info(class_form_info.FX_RP, class_formid.fRP)
     End Sub
 
     Private Sub btnSpool_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSpool.Click
@@ -474,7 +474,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fSPOOL)
         class_formid.fSPOOL.Show()
         Me.btnSpool.Enabled = False
-        class_form_info.set_form_info(17, class_formid.fSPOOL)
+        class_form_info.set_form_info(class_form_info.FX_SPOOL, class_formid.fSPOOL)
     End Sub
 
     Private Sub btnSubst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubst.Click
@@ -482,7 +482,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fSUBST)
         class_formid.fSUBST.Show()
         Me.btnSubst.Enabled = False
-        class_form_info.set_form_info(13, class_formid.fSUBST)
+        class_form_info.set_form_info(class_form_info.FX_SUBST, class_formid.fSUBST)
     End Sub
 
     Private Sub btnSv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSv.Click
@@ -490,14 +490,14 @@ Public Partial Class formMain
         set_form_prop(class_formid.fSV)
         class_formid.fSV.Show()
         Me.btnSv.Enabled = False
-        class_form_info.set_form_info(1, class_formid.fSV)
+        class_form_info.set_form_info(class_form_info.FX_SV, class_formid.fSV)
     End Sub
 
     Private Sub btnV_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnV.Click
         class_formid.fV = New formV
         class_formid.fV.Show()
         Me.btnV.Enabled = False
-        class_form_info.set_form_info(3, class_formid.fV)
+        class_form_info.set_form_info(class_form_info.FX_V, class_formid.fV)
     End Sub
 
     Private Sub btnTrace_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTrace.Click
@@ -505,7 +505,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fTRACE)
         class_formid.fTRACE.Show()
         Me.btnTrace.Enabled = False
-        class_form_info.set_form_info(4, class_formid.fTRACE)
+        class_form_info.set_form_info(class_form_info.FX_TRACE, class_formid.fTRACE)
     End Sub
 
     Private Sub btnTermMsg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTermMsg.Click
@@ -513,7 +513,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fS10F1)
         btnTermMsg.Enabled = False
         class_formid.fS10F1.Show()
-        class_form_info.set_form_info(14, class_formid.fS10F1)
+        class_form_info.set_form_info(class_form_info.FX_TERM_MSG, class_formid.fS10F1)
     End Sub
 
     Private Sub btnMsgSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMsgSend.Click
@@ -521,7 +521,7 @@ Public Partial Class formMain
         Me.btnMsgSend.Enabled = False
         set_form_prop(f_SendReq)
         f_SendReq.Show()
-        class_form_info.set_form_info(18, f_SendReq)
+        class_form_info.set_form_info(class_form_info.FX_SEND_REQ, f_SendReq)
     End Sub
 
     Private Sub btnEnable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnable.Click
@@ -608,7 +608,7 @@ Public Partial Class formMain
 
         Me.btnAck.Enabled = False
         class_formid.fAckSet.Show()
-        class_form_info.set_form_info(26, class_formid.fAckSet)
+        class_form_info.set_form_info(class_form_info.FX_ACKSET, class_formid.fAckSet)
     End Sub
 
     Private Sub txtCommState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -635,7 +635,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fS2F41)
         class_formid.fS2F41.Show()
         Me.btnS2F41.Enabled = False
-        class_form_info.set_form_info(23, class_formid.fS2F41)
+        class_form_info.set_form_info(class_form_info.FX_S2F41, class_formid.fS2F41)
     End Sub
 
     Private Sub btnS2F49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS2F49.Click
@@ -643,7 +643,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fS2F49)
         class_formid.fS2F49.Show()
         Me.btnS2F49.Enabled = False
-        class_form_info.set_form_info(24, class_formid.fS2F49)
+        class_form_info.set_form_info(class_form_info.FX_S2F49, class_formid.fS2F49)
     End Sub
 
     Private Sub btnS3F17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnS3F17.Click
@@ -651,7 +651,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fS3F17)
         class_formid.fS3F17.Show()
         Me.btnS3F17.Enabled = False
-        class_form_info.set_form_info(25, class_formid.fS3F17)
+        class_form_info.set_form_info(class_form_info.FX_S3F17, class_formid.fS3F17)
     End Sub
 
     Private Sub btnPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPort.Click
@@ -659,7 +659,7 @@ Public Partial Class formMain
         set_form_prop(class_formid.fPORT)
         class_formid.fPORT.Show()
         Me.btnPort.Enabled = False
-        class_form_info.set_form_info(22, class_formid.fPORT)
+        class_form_info.set_form_info(class_form_info.FX_PORT, class_formid.fPORT)
     End Sub
 
     Private Sub setup_host_job_list()
@@ -1159,7 +1159,7 @@ close_file:
             class_wp_ope.h_monitor = class_wp_ope.f_monitor.Handle
             Me.set_form_prop(class_wp_ope.f_monitor)
             class_wp_ope.f_monitor.Show(Me)
-            class_form_info.set_form_info(19, class_wp_ope.f_monitor)
+            class_form_info.set_form_info(class_form_info.FX_WP, class_wp_ope.f_monitor)
         End If
         Me.btnMonitor.Enabled = False
     End Sub
@@ -1230,7 +1230,7 @@ close_file:
 
         class_formid.fRestore.fm = Me
         class_formid.fRestore.Show()
-        class_form_info.set_form_info(27, class_formid.fRestore)
+        class_form_info.set_form_info(class_form_info.FX_RESTORE, class_formid.fRestore)
         Me.btnRestore.Enabled = False
     End Sub
 

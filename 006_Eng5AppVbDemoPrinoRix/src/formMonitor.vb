@@ -67,7 +67,7 @@ Public Class formMonitor
         formMain.fm.btnMonitor.Enabled = True
         DshWpInfo.wp_monitor = Nothing
         class_wp_ope.f_monitor = Nothing
-        class_form_info.reset_form_info(19)
+        class_form_info.reset_form_info(class_form_info.FX_WP)
 
     End Sub
 

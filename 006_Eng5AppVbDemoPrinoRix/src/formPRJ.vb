@@ -75,7 +75,7 @@ Partial Public Class formPRJ
         ' Clearing fPRJ and re-enabling btnPrj lets the main form open this screen again.
         class_formid.fPRJ = Nothing
         formMain.fm.btnPrj.Enabled = True
-        class_form_info.reset_form_info(16)
+        class_form_info.reset_form_info(class_form_info.FX_PRJ)
     End Sub
 
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click

@@ -64,7 +64,7 @@ Public Partial Class formRP
         class_formid.fRP = Nothing
         formMain.fm.btnRp.Enabled = True
         post_closing()
-        class_form_info.reset_form_info(7)
+        class_form_info.reset_form_info(class_form_info.FX_RP)
     End Sub
     
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click

@@ -26,7 +26,7 @@ Public Class formRestore
         fm.btnRestore.Enabled = True
 
         ' class_form_info.vb内にあるclassを初期化する関数
-        class_form_info.reset_form_info(27)
+        class_form_info.reset_form_info(class_form_info.FX_RESTORE)
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click

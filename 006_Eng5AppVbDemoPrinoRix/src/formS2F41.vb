@@ -67,7 +67,7 @@ Partial Public Class formS2F41
         ' again.
         class_formid.fS2F41 = Nothing
         formMain.fm.btnS2F41.Enabled = True
-        class_form_info.reset_form_info(23)
+        class_form_info.reset_form_info(class_form_info.FX_S2F41)
     End Sub
 
     ''' <summary>

@@ -91,7 +91,7 @@ Public Partial Class formS2F49
         cmd_info.Dispose()
         class_formid.fS2F41 = Nothing
         formMain.fm.btnS2F49.Enabled = True
-        class_form_info.reset_form_info(24)
+        class_form_info.reset_form_info(class_form_info.FX_S2F49)
     End Sub
 
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click

@@ -87,7 +87,7 @@ Public Partial Class formS3F17
         '  ボタン制御
         formMain.fm.btnS3F17.Enabled = True
 
-        class_form_info.reset_form_info(25)
+        class_form_info.reset_form_info(class_form_info.FX_S3F17)
     End Sub
 
 

@@ -40,7 +40,7 @@ Partial Public Class formSUBST
         ' goes away.
         class_formid.fSUBST = Nothing
         fm.btnSubst.Enabled = True
-        class_form_info.reset_form_info(13)
+        class_form_info.reset_form_info(class_form_info.FX_SUBST)
     End Sub
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
         Me.Close()

@@ -89,7 +89,7 @@ Public Class formSV
         class_formid.fSV = Nothing
         fm.btnSv.Enabled = True
         post_closing()
-        class_form_info.reset_form_info(1)
+        class_form_info.reset_form_info(class_form_info.FX_SV)
 
     End Sub
 

@@ -80,7 +80,7 @@ Public Class formTRACE
     Private Sub formTRACE_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         class_formid.fTRACE = Nothing
         fm.btnTrace.Enabled = True
-        class_form_info.reset_form_info(4)
+        class_form_info.reset_form_info(class_form_info.FX_TRACE)
     End Sub
 
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click

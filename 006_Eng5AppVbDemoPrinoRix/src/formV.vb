@@ -64,7 +64,7 @@ Public Partial Class formV
         fm.btnV.Enabled = True
         ' Tells an open grid window to close along with this one.
         post_closing()
-        class_form_info.reset_form_info(3)
+        class_form_info.reset_form_info(class_form_info.FX_V)
     End Sub
     
     Private Sub btnQuit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnQuit.Click
