@@ -325,7 +325,7 @@ Public Partial Class formAL
                 ' Message 3007 makes the UI thread refresh txtS5F1Count. SendMessage blocks
                 ' this worker until WndProc has handled it, so the shown count is current when
                 ' the send finishes.
-                WinAPI.SendMessage(h_alarm, 3007, 0, 0)
+                WinAPI.SendMessage(h_alarm, wm_msg.WM_s5f1_count, 0, 0)
             End If
             obj_info.Dispose()
         End If
@@ -338,7 +338,7 @@ Public Partial Class formAL
             s5f1_count += 1
             ' This is the same completion path as the waiting thread. Setting s5f1_end_flag
             ' lets the next timer tick send the next report.
-            WinAPI.SendMessage(h_alarm, 3007, 0, 0)
+            WinAPI.SendMessage(h_alarm, wm_msg.WM_s5f1_count, 0, 0)
         Else
         End If
         Return 0
@@ -395,7 +395,7 @@ Public Partial Class formAL
                 btnNAlarm.Enabled = True
                 btnShowDgv.Enabled = True
                 f_dgv = Nothing
-            Case 3007
+            Case wm_msg.WM_s5f1_count
                 txtS5F1Count.Text = s5f1_count.ToString()
         End Select
         MyBase.WndProc(m)
