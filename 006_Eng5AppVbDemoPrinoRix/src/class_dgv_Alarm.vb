@@ -78,16 +78,16 @@ Class class_dgv_Alarm
             ' One TAL_INFO is built per ALID and disposed once its row is written.
             al_class = New TAL_INFO(id_list(cnt))
             clm_data(0) = (cnt + 1).ToString()		 ' No
-            clm_data(1) = al_class.name ' name
-            clm_data(2) = al_class.alid.ToString() ' ALID
+            clm_data(CLM_NAME) = al_class.name ' name
+            clm_data(CLM_ID) = al_class.alid.ToString() ' ALID
             ' Only 1 shows as enabled ("o"), every other value shows "x".
             If (al_class.enabled = 1) Then ' ALED
-                clm_data(3) = "o"
+                clm_data(CLM_ALED) = "o"
             Else
-                clm_data(3) = "x"
+                clm_data(CLM_ALED) = "x"
             End If
-            clm_data(4) = al_class.alcd.ToString() ' ALCD
-            clm_data(5) = al_class.altx ' ALTX
+            clm_data(CLM_ALCD) = al_class.alcd.ToString() ' ALCD
+            clm_data(CLM_ALTX) = al_class.altx ' ALTX
             class_dgv.PutRowData(row, clm_data)	   ' show data
             row = row + 1
             al_class.Dispose()

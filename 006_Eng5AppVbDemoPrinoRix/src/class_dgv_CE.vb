@@ -86,14 +86,14 @@ Class class_dgv_CE
             ' No.
             clm_data(0) = (cnt + 1).ToString()
             ' Name 
-            clm_data(1) = ce_class.name
+            clm_data(CLM_NAME) = ce_class.name
             'CEID
-            clm_data(2) = ce_class.ceid.ToString()
+            clm_data(CLM_ID) = ce_class.ceid.ToString()
             ' CEED 
             If (ce_class.enabled = True) Then
-                clm_data(3) = "o"
+                clm_data(CLM_CEED) = "o"
             Else
-                clm_data(3) = "x"
+                clm_data(CLM_CEED) = "x"
             End If
 
             'Linked REPORT
@@ -102,8 +102,8 @@ Class class_dgv_CE
             ' which keeps r_index in step with the row count.
             If (ce_class.rp_count = 0) Then
                 '表示するデータがないので，空欄 にする 
-                clm_data(4) = ""
-                clm_data(5) = ""
+                clm_data(CLM_ORDER) = ""
+                clm_data(CLM_REPORT) = ""
                 class_dgv.PutRowData(r_index, clm_data)
 
                 r_index = r_index + 1
@@ -113,12 +113,12 @@ Class class_dgv_CE
                     ' and 5, so the event columns of continuation rows are left untouched.
                     If (rp = 0) Then
                         ' The order shown is zero-based.
-                        clm_data(4) = rp.ToString()
-                        clm_data(5) = ce_class.rpname_list(rp)
+                        clm_data(CLM_ORDER) = rp.ToString()
+                        clm_data(CLM_REPORT) = ce_class.rpname_list(rp)
                         class_dgv.PutRowData(r_index, clm_data)
                     Else
-                        class_dgv.PutCellData(4, r_index, rp.ToString())
-                        class_dgv.PutCellData(5, r_index, ce_class.rpname_list(rp))
+                        class_dgv.PutCellData(CLM_ORDER, r_index, rp.ToString())
+                        class_dgv.PutCellData(CLM_REPORT, r_index, ce_class.rpname_list(rp))
 
                     End If
                     r_index = r_index + 1

@@ -87,17 +87,17 @@ Class class_dgv_Report
             ' No.
             clm_data(0) = (cnt + 1).ToString()
             ' Name 
-            clm_data(1) = rp_class.name
+            clm_data(CLM_NAME) = rp_class.name
             ' RPID
-            clm_data(2) = rp_class.rpid.ToString()
+            clm_data(CLM_ID) = rp_class.rpid.ToString()
             ' Linked V
             Dim v_count As Integer = rp_class.v_count
             ' A report with no variables still takes one blank-order row, which keeps r_index in
             ' step with the row count.
             If (rp_class.v_count = 0) Then
-                clm_data(3) = ""
-                clm_data(4) = ""
-                clm_data(5) = ""
+                clm_data(CLM_ORDER) = ""
+                clm_data(CLM_VNAME) = ""
+                clm_data(CLM_VID) = ""
                 class_dgv.PutRowData(r_index, clm_data)
                 r_index = r_index + 1
             Else
@@ -105,16 +105,16 @@ Class class_dgv_Report
                     ' The first variable writes the whole row. Later variables write only columns
                     ' 3 to 5, so the report columns of continuation rows are left untouched.
                     If (v = 0) Then
-                        clm_data(3) = v.ToString()                ' Order
-                        clm_data(4) = rp_class.vname_list(v)       ' Link VName
+                        clm_data(CLM_ORDER) = v.ToString()                ' Order
+                        clm_data(CLM_VNAME) = rp_class.vname_list(v)       ' Link VName
                         ' vname_list and vid_list are read at the same index, so each name is
                         ' shown beside its own VID.
-                        clm_data(5) = rp_class.vid_list(v).ToString()   ' Link VID
+                        clm_data(CLM_VID) = rp_class.vid_list(v).ToString()   ' Link VID
                         class_dgv.PutRowData(r_index, clm_data)
                     Else
-                        class_dgv.PutCellData(3, r_index, v.ToString())
-                        class_dgv.PutCellData(4, r_index, rp_class.vname_list(v))
-                        class_dgv.PutCellData(5, r_index, rp_class.vid_list(v).ToString())
+                        class_dgv.PutCellData(CLM_ORDER, r_index, v.ToString())
+                        class_dgv.PutCellData(CLM_VNAME, r_index, rp_class.vname_list(v))
+                        class_dgv.PutCellData(CLM_VID, r_index, rp_class.vid_list(v).ToString())
 
                     End If
                     r_index = r_index + 1

@@ -92,12 +92,12 @@ Class class_dgv_v
             ' Each TV_INFO is read completely into dst before it is disposed.
             tv_info = New CYVADOR.TV_INFO(id_list(i))
             dst(0) = (i + 1).ToString
-            dst(1) = tv_info.name
-            dst(2) = tv_info.vid.ToString
-            dst(3) = CYVADOR.HSMS.get_ic_name(tv_info.format)
+            dst(CLM_NAME) = tv_info.name
+            dst(CLM_ID) = tv_info.vid.ToString
+            dst(CLM_FMT) = CYVADOR.HSMS.get_ic_name(tv_info.format)
             ' A zero value pointer shows as "(null)". A format with no case in
             ' ptr_to_string_by_format shows "null(error".
-            dst(4) = class_dsh_lib.ptr_to_string_by_format(tv_info.value, tv_info.format)
+            dst(CLM_VAL) = class_dsh_lib.ptr_to_string_by_format(tv_info.value, tv_info.format)
             class_dgv.PutRowData(i, dst)
             tv_info.Dispose()
         Next
