@@ -88,7 +88,7 @@ namespace PrinoRix
             class_formid.fRP = null;
             formMain.fm.btnRp.Enabled = true;
             post_closing();
-            class_form_info.reset_form_info (7);
+            class_form_info.reset_form_info (class_form_info.FX_RP);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)
