@@ -1,5 +1,5 @@
 #!/bin/sh
-# Starts one program in its own working directory: ./start.sh cs-equip | cs-host
+# Starts one program in its own working directory: ./start.sh cs-equip | cs-host | vb-equip | vb-host | calvonor
 #   run/cnf      -> cnf (the programs read ..\cnf\...)
 #   run/logmon2  -> the HSMS log monitor stand-in (..\logmon2\logmon2.exe)
 #   run/<name>/  working directory: the build output linked in (stand-in programs beside the
@@ -18,7 +18,7 @@ calvonor) BIN=$ROOT/003_CalvoNor/bin/Debug/net48 EXE=CalvoNor.exe ;;
 vb-equip) BIN=$ROOT/006_Eng5AppVbDemoPrinoRix/src/bin/Debug/net48 EXE=Eng5AppVbDemoPrinoRix.exe SIDE=1 ;;
 vb-host)  BIN=$ROOT/006_Eng5AppVbDemoPrinoRix/src/bin/Debug/net48 EXE=Eng5AppVbDemoPrinoRix.exe SIDE=0
           mkdir -p "$RUN/vb-host"; ln -sfn .. "$RUN/vb-host/CyvaDor5" ;;  # reads CurrentDirectory\CyvaDor5\cnf\JobSche.txt
-*) echo "usage: $0 cs-equip|cs-host" >&2; exit 2 ;;
+*) echo "usage: $0 cs-equip|cs-host|vb-equip|vb-host|calvonor" >&2; exit 2 ;;
 esac
 [ -f "$BIN/$EXE" ] || { echo "$BIN/$EXE not built" >&2; exit 1; }
 DIR=$RUN/$1
