@@ -18,35 +18,35 @@ namespace CYVADOR
             }
             IntPtr ptr = DSH_Malloc.AllocMem(BUFF_SIZE, 9210);
             HSMS.D_InitItemGet(ref smsg);
-            int num;
+            int ret;
             while (true)
             {
-                num = HSMS.D_GetITEM_LX(ref smsg, 3);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_LX(ref smsg, 3);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetITEM_A(ref smsg, ref info.action);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_A(ref smsg, ref info.action);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, 0x29, ref info.port, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.port, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetITEM_L(ref smsg);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_L(ref smsg);
+                if (ret < 0)
                 {
                     break;
                 }
-                info.count = num;
-                if (num <= 0)
+                info.count = ret;
+                if (ret <= 0)
                 {
                     break;
                 }
-                info.list = new TPORT_PARA[num];
+                info.list = new TPORT_PARA[ret];
                 int index = 0;
                 while (true)
                 {
@@ -55,33 +55,33 @@ namespace CYVADOR
                         break;
                     }
                     info.list[index] = new TPORT_PARA();
-                    num = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num < 0)
+                    ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_GetITEM_A(ref smsg, ref info.list[index].name);
-                    if (num < 0)
+                    ret = HSMS.D_GetITEM_A(ref smsg, ref info.list[index].name);
+                    if (ret < 0)
                     {
                         break;
                     }
                     info.list[index].format = smsg.next;
-                    num = HSMS.D_GetItem(ref smsg, smsg.next, ptr, BUFF_SIZE);
-                    if (num < 0)
+                    ret = HSMS.D_GetItem(ref smsg, smsg.next, ptr, BUFF_SIZE);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    info.list[index].size = num;
-                    if (num > 0)
+                    info.list[index].size = ret;
+                    if (ret > 0)
                     {
-                        info.list[index].value = class_data_lib.PtrToFormatData(ptr, info.list[index].format, num, 5549);
+                        info.list[index].value = class_data_lib.PtrToFormatData(ptr, info.list[index].format, ret, 5549);
                     }
                     index++;
                 }
                 break;
             }
             DSH_Malloc.FreeMemory(ptr);
-            if (num < 0)
+            if (ret < 0)
             {
                 return -1;
             }
@@ -93,35 +93,35 @@ namespace CYVADOR
             while (true)
             {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 3, 0x1a, 0, BUFF_SIZE);
-                int num = HSMS.D_PutITEM_L(ref smsg, 2);
-                if (num < 0)
+                int ret = HSMS.D_PutITEM_L(ref smsg, 2);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, 8, ref erinfo.caack, 1);
-                if (num < 0)
+                ret = HSMS.D_PutItem(ref smsg, 8, ref erinfo.caack, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutITEM_L(ref smsg, erinfo.err_count);
-                if (num < 0)
+                ret = HSMS.D_PutITEM_L(ref smsg, erinfo.err_count);
+                if (ret < 0)
                 {
                     break;
                 }
                 for (int i = 0; i < erinfo.err_count; i++)
                 {
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    ret = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutItem(ref smsg, 0x29, ref erinfo.err_list[i].errcode, 1);
-                    if (num < 0)
+                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref erinfo.err_list[i].errcode, 1);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);
-                    if (num < 0)
+                    ret = HSMS.D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);
+                    if (ret < 0)
                     {
                         break;
                     }
@@ -134,22 +134,22 @@ namespace CYVADOR
         public static int EncodeS3F25(ref DSHMSG smsg, TPORT_INFO info)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 3, 0x19, 1, BUFF_SIZE);
-            int num;
+            int ret;
             while (true)
             {
-                num = HSMS.D_PutITEM_L(ref smsg, 3);
-                if (num < 0)
+                ret = HSMS.D_PutITEM_L(ref smsg, 3);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutITEM_A(ref smsg, info.action);
-                if (num < 0)
+                ret = HSMS.D_PutITEM_A(ref smsg, info.action);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, 0x29, ref info.port, 1);
-                num = HSMS.D_PutITEM_L(ref smsg, info.count);
-                if (num < 0)
+                ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.port, 1);
+                ret = HSMS.D_PutITEM_L(ref smsg, info.count);
+                if (ret < 0)
                 {
                     break;
                 }
@@ -162,18 +162,18 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        num = HSMS.D_PutITEM_L(ref smsg, 2);
-                        if (num < 0)
+                        ret = HSMS.D_PutITEM_L(ref smsg, 2);
+                        if (ret < 0)
                         {
                             break;
                         }
-                        num = HSMS.D_PutITEM_A(ref smsg, info.list[index].name);
-                        if (num < 0)
+                        ret = HSMS.D_PutITEM_A(ref smsg, info.list[index].name);
+                        if (ret < 0)
                         {
                             break;
                         }
-                        num = HSMS.D_PutItem(ref smsg, info.list[index].format, info.list[index].value, info.list[index].size);
-                        if (num < 0)
+                        ret = HSMS.D_PutItem(ref smsg, info.list[index].format, info.list[index].value, info.list[index].size);
+                        if (ret < 0)
                         {
                             break;
                         }
@@ -182,7 +182,7 @@ namespace CYVADOR
                 }
                 break;
             }
-            if (num < 0)
+            if (ret < 0)
             {
                 DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
@@ -194,28 +194,28 @@ namespace CYVADOR
         {
             erinfo.clear();
             HSMS.D_InitItemGet(ref smsg);
-            int num;
+            int ret;
             while (true)
             {
-                num = HSMS.D_GetITEM_LX(ref smsg, 2);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, 8, ref erinfo.caack, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref smsg, 8, ref erinfo.caack, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetITEM_L(ref smsg);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_L(ref smsg);
+                if (ret < 0)
                 {
                     break;
                 }
-                erinfo.err_count = num;
-                if (num > 0)
+                erinfo.err_count = ret;
+                if (ret > 0)
                 {
-                    erinfo.err_list = new TERR_INFO[num];
+                    erinfo.err_list = new TERR_INFO[ret];
                 }
                 int index = 0;
                 while (true)
@@ -225,18 +225,18 @@ namespace CYVADOR
                         break;
                     }
                     erinfo.err_list[index] = new TERR_INFO();
-                    num = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num < 0)
+                    ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].errcode, 1);
-                    if (num < 0)
+                    ret = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].errcode, 1);
+                    if (ret < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[index].errtext);
-                    if (num < 0)
+                    ret = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[index].errtext);
+                    if (ret < 0)
                     {
                         break;
                     }
@@ -244,7 +244,7 @@ namespace CYVADOR
                 }
                 break;
             }
-            if (num < 0)
+            if (ret < 0)
             {
                 return -1;
             }
