@@ -6,8 +6,8 @@ namespace CYVADOR
 
         public static int DecodeS5F3(ref DSHMSG smsg, ref TAL_S5F3_INFO info)
         {
-            int num = 0;
-            uint srcValue = 0;
+            int ret = 0;
+            uint tmp_id = 0;
             if (info == null)
             {
                 info = new TAL_S5F3_INFO();
@@ -19,22 +19,22 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
             while (true)
             {
-                num = HSMS.D_GetITEM_LX(ref smsg, 2);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, 8, ref info.enabled, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref smsg, 8, ref info.enabled, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_ALID_format(), ref srcValue, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_ALID_format(), ref tmp_id, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                if (num == 0)
+                if (ret == 0)
                 {
                     info.count = EngAPI.M_AL.id_count;
                     info.alid_list = new uint[info.count];
@@ -42,46 +42,46 @@ namespace CYVADOR
                 }
                 else
                 {
-                    info.add_id(srcValue);
+                    info.add_id(tmp_id);
                 }
                 break;
             }
-            return num < 0 ? -1 : 0;
+            return ret < 0 ? -1 : 0;
         }
 
         public static int EncodeS5F4(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 5, 4, 0, BUFF_SIZE);
-            int num = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
-            return num;
+            int ret = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            return ret;
         }
 
         public static int EncodeS5F3(ref DSHMSG smsg, TAL_S5F3_INFO info)
         {
-            int num = 0;
+            int ret = 0;
             int ALID_format = HSMS_LIB.get_ALID_format();
             while (true)
             {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 5, 3, 1, BUFF_SIZE);
-                num = HSMS.D_PutITEM_L(ref smsg, 2);
-                if (num < 0)
+                ret = HSMS.D_PutITEM_L(ref smsg, 2);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, 8, ref info.enabled, 1);
-                if (num < 0)
+                ret = HSMS.D_PutItem(ref smsg, 8, ref info.enabled, 1);
+                if (ret < 0)
                 {
                     break;
                 }
                 if (info.count == 0)
                 {
-                    num = HSMS.D_PutItem(ref smsg, ALID_format, System.IntPtr.Zero, 0);   // all ALIDs: zero-length ALID
+                    ret = HSMS.D_PutItem(ref smsg, ALID_format, System.IntPtr.Zero, 0);   // all ALIDs: zero-length ALID
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, ALID_format, ref info.alid_list[0], 1);
+                ret = HSMS.D_PutItem(ref smsg, ALID_format, ref info.alid_list[0], 1);
                 break;
             }
-            if (num < 0)
+            if (ret < 0)
             {
                 DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
@@ -91,10 +91,10 @@ namespace CYVADOR
 
         public static int DecodeS5F4(ref DSHMSG smsg, ref int ack)
         {
-            int num = 0;
+            int ret = 0;
             HSMS.D_InitItemGet(ref smsg);
-            num = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
-            if (num < 0)
+            ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            if (ret < 0)
             {
                 return -1;
             }
