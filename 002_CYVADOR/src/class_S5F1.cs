@@ -14,18 +14,18 @@ namespace CYVADOR
                 return -1;
             }
             HSMS_LIB.setup_DSHMSG(ref smsg, 5, 1, 1, BUFF_SIZE);
-            int num = 0;
-            num = HSMS.D_PutITEM_L(ref smsg, 3);
-            byte bitsToFlip = (byte) info.alcd;
+            int ret = 0;
+            ret = HSMS.D_PutITEM_L(ref smsg, 3);
+            byte tmp = (byte) info.alcd;
             if (on_off != 0)
             {
-                bitsToFlip = (byte) (bitsToFlip | 0x80);
+                tmp = (byte) (tmp | 0x80);
             }
-            num |= HSMS.D_PutItem(ref smsg, 8, ref bitsToFlip, 1);
-            num |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(0), ref id, 1);
+            ret |= HSMS.D_PutItem(ref smsg, 8, ref tmp, 1);
+            ret |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(0), ref id, 1);
             string buffer = EngAPI.arrange_altx(info.altx);
-            num |= HSMS.D_PutItem(ref smsg, 0x10, buffer, EngAPI.get_altx_size());
-            if (num < 0)
+            ret |= HSMS.D_PutItem(ref smsg, 0x10, buffer, EngAPI.get_altx_size());
+            if (ret < 0)
             {
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 return -1;
@@ -36,8 +36,8 @@ namespace CYVADOR
         public static int DecodeS5F2(ref DSHMSG smsg, ref int ack)
         {
             HSMS.D_InitItemGet(ref smsg);
-            int num = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
-            if (num < 0)
+            int ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            if (ret < 0)
             {
                 return -1;
             }
@@ -51,16 +51,16 @@ namespace CYVADOR
             {
                 info = new TAL_INFO();
             }
-            int num = 0;
+            int ret = 0;
             while (true)
             {
-                num = HSMS.D_GetITEM_LX(ref smsg, 3);
-                if (num < 0)
+                ret = HSMS.D_GetITEM_LX(ref smsg, 3);
+                if (ret < 0)
                 {
                     break;
                 }
-                num |= HSMS.D_GetItem(ref smsg, 8, ref info.alcd, 1);
-                if (num < 0)
+                ret |= HSMS.D_GetItem(ref smsg, 8, ref info.alcd, 1);
+                if (ret < 0)
                 {
                     break;
                 }
@@ -73,15 +73,15 @@ namespace CYVADOR
                     on_off = 1;
                 }
                 info.alcd &= 0x7f;
-                num = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(0), ref info.alid, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(0), ref info.alid, 1);
+                if (ret < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetITEM_A(ref smsg, ref info.altx);
+                ret = HSMS.D_GetITEM_A(ref smsg, ref info.altx);
                 break;
             }
-            if (num < 0)
+            if (ret < 0)
             {
                 info.clear();
                 return -1;
@@ -92,8 +92,8 @@ namespace CYVADOR
         public static int EncodeS5F2(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 5, 2, 0, BUFF_SIZE);
-            int num = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
-            if (num < 0)
+            int ret = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            if (ret < 0)
             {
                 DSH_Malloc.FreeMemory(smsg.buffer);
                 return -1;
