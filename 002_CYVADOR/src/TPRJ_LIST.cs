@@ -497,9 +497,9 @@ namespace CYVADOR {
         /// 16, with its byte length as the size.
         /// </summary>
         public void add_para(string pname, string val) {
-            IntPtr x1;
-            x1 = DSH_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
-            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(val), x1);
+            IntPtr ptr;
+            ptr = DSH_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(val), ptr);
         }
         //---------------------------------------------------
         //RCMD情報のコピー
