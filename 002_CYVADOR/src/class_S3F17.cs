@@ -271,7 +271,7 @@ namespace CYVADOR
         public static int EncodeS3F17(ref DSHMSG smsg, TCACT_INFO info)
         {
             int ret;
-            uint srcValue = HSMS_LIB.get_dataid(3);
+            uint dataid = HSMS_LIB.get_dataid(3);
             int formatId = HSMS_LIB.get_data_format(14);
             HSMS_LIB.setup_DSHMSG(ref smsg, 3, 0x11, 1, BUFF_SIZE);
             while (true)
@@ -281,7 +281,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref srcValue, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
                 if (ret < 0)
                 {
                     break;
