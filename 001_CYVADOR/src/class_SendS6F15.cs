@@ -15,67 +15,67 @@ namespace CYVADOR
         public int SendS6F15(uint ceid, nint save_ptr)
         {
             DSHMSG smsg = new DSHMSG();
-            int num = class_S6F15.EncodeS6F15(ref smsg, ceid);
-            if (num < 0)
+            int ret = class_S6F15.EncodeS6F15(ref smsg, ceid);
+            if (ret < 0)
             {
                 return -1;
             }
-            num = this.SendS6F15_go(ref smsg, save_ptr);
-            return num;
+            ret = this.SendS6F15_go(ref smsg, save_ptr);
+            return ret;
         }
 
         public int SendS6F15(uint ceid, class_CALLBACK.callback_S6F16 callback, uint upara)
         {
             DSHMSG smsg = new DSHMSG();
-            int num = class_S6F15.EncodeS6F15(ref smsg, ceid);
-            if (num < 0)
+            int ret = class_S6F15.EncodeS6F15(ref smsg, ceid);
+            if (ret < 0)
             {
                 return -1;
             }
-            class_struct.TS6F15_save ts = new class_struct.TS6F15_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
-            Marshal.StructureToPtr(ts, p, false);
-            num = this.SendS6F15_go(ref smsg, p);
-            if (num < 0)
+            class_struct.TS6F15_save save = new class_struct.TS6F15_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x25A7);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            ret = this.SendS6F15_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS6F15_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F15, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F15, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         public static int callback_S6F15(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
-            int num = 0;
+            int ret = 0;
             TCE_CONTENT info = new TCE_CONTENT();
-            class_struct.TS6F15_save ts = (class_struct.TS6F15_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F15_save));
+            class_struct.TS6F15_save save = (class_struct.TS6F15_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F15_save));
             // The reply is decoded only when the exchange succeeded; otherwise the callback
             // receives an empty content object.
             if (end_status >= 0)
             {
-                num = class_S6F15.DecodeS6F16(ref rsmsg, ref info);
+                ret = class_S6F15.DecodeS6F16(ref rsmsg, ref info);
                 // A reply that fails to decode is reported as end_status -1 rather than as the
                 // send status.
-                if (num < 0)
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, info, ts.upara);
+                save.callback_app(end_status, info, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, info, save_ptr);
+                save.callback_class(end_status, info, save_ptr);
             }
             // Freed last, after the callback has used the saved fields.
             DSH_Malloc.FreeMemory(save_ptr);
@@ -84,7 +84,7 @@ namespace CYVADOR
 
         public int SendS6F15_wait(uint ceid, ref TCE_CONTENT info)
         {
-            int num = 0;
+            int ret = 0;
             // info is the output target for the decoded reply, so a null reference is rejected
             // before anything is sent.
             if (info == null)
@@ -93,24 +93,24 @@ namespace CYVADOR
             }
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            num = class_S6F15.EncodeS6F15(ref smsg, ceid);
-            if (num < 0)
+            ret = class_S6F15.EncodeS6F15(ref smsg, ceid);
+            if (ret < 0)
             {
                 return -1;
             }
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
             // With no callback and a reply buffer, the request waits for the reply instead of
             // returning at once.
-            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
-            if (num >= 0)
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S6F15.DecodeS6F16(ref rsmsg, ref info);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S6F15.DecodeS6F16(ref rsmsg, ref info);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }

@@ -14,67 +14,67 @@ namespace CYVADOR
         public int SendS6F19(uint rpid, nint save_ptr)
         {
             DSHMSG smsg = new DSHMSG();
-            int num = class_S6F19.EncodeS6F19(ref smsg, rpid);
-            if (num < 0)
+            int ret = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (ret < 0)
             {
                 return -1;
             }
-            num = this.SendS6F19_go(ref smsg, save_ptr);
-            return num;
+            ret = this.SendS6F19_go(ref smsg, save_ptr);
+            return ret;
         }
 
         public int SendS6F19(uint rpid, class_CALLBACK.callback_S6F20 callback, uint upara)
         {
             DSHMSG smsg = new DSHMSG();
-            int num = class_S6F19.EncodeS6F19(ref smsg, rpid);
-            if (num < 0)
+            int ret = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (ret < 0)
             {
                 return -1;
             }
-            class_struct.TS6F19_save ts = new class_struct.TS6F19_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
+            class_struct.TS6F19_save save = new class_struct.TS6F19_save();
+            save.callback_app = callback;
+            save.upara = upara;
             // The report id is kept with the callback because the reply decoder needs it to fill
             // the content.
-            ts.rpid = rpid;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x25A7);
-            Marshal.StructureToPtr(ts, p, false);
-            num = this.SendS6F19_go(ref smsg, p);
-            if (num < 0)
+            save.rpid = rpid;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x25A7);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            ret = this.SendS6F19_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS6F19_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F19, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F19, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         public static int callback_S6F19(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
-            int num = 0;
+            int ret = 0;
             TRP_CONTENT info = new TRP_CONTENT();
-            class_struct.TS6F19_save ts = (class_struct.TS6F19_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F19_save));
+            class_struct.TS6F19_save save = (class_struct.TS6F19_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F19_save));
             if (end_status >= 0)
             {
                 // Decoding uses the report id saved at send time, not a value from the reply.
-                num = class_S6F19.DecodeS6F20(ref rsmsg, ts.rpid, ref info);
-                if (num < 0)
+                ret = class_S6F19.DecodeS6F20(ref rsmsg, save.rpid, ref info);
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, info, ts.upara);
+                save.callback_app(end_status, info, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, info, save_ptr);
+                save.callback_class(end_status, info, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -82,7 +82,7 @@ namespace CYVADOR
 
         public int SendS6F19_wait(uint rpid, ref TRP_CONTENT info)
         {
-            int num = 0;
+            int ret = 0;
             // A null output object is rejected before any message is built.
             if (info == null)
             {
@@ -90,22 +90,22 @@ namespace CYVADOR
             }
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            num = class_S6F19.EncodeS6F19(ref smsg, rpid);
-            if (num < 0)
+            ret = class_S6F19.EncodeS6F19(ref smsg, rpid);
+            if (ret < 0)
             {
                 return -1;
             }
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
-            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
-            if (num >= 0)
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S6F19.DecodeS6F20(ref rsmsg, rpid, ref info);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S6F19.DecodeS6F20(ref rsmsg, rpid, ref info);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }

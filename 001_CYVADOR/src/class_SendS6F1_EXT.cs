@@ -13,40 +13,40 @@ namespace CYVADOR
 
         public int SendS6F1(ref DSHMSG smsg, class_CALLBACK.callback_ack callback, uint upara)
         {
-            TS6F1_save ts_save = new TS6F1_save();
-            ts_save.callback = callback;
-            ts_save.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts_save), 0x247B);
-            Marshal.StructureToPtr(ts_save, p, false);
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 1, cback_S6F1, p);
+            TS6F1_save save = new TS6F1_save();
+            save.callback = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x247B);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 1, cback_S6F1, save_ptr);
             // The caller's message is freed here whether or not the send succeeded.
             HSMS_LIB.free_DSHMSG(ref smsg);
-            if (num < 0)
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         private static int callback_S6F1(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
-            TS6F1_save ts_save = (TS6F1_save) Marshal.PtrToStructure(save_ptr, typeof(TS6F1_save));
+            TS6F1_save save = (TS6F1_save) Marshal.PtrToStructure(save_ptr, typeof(TS6F1_save));
             // On a failed exchange the callback is called with the failure status and no item.
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
-                int num = 0;
-                int p = 0;
-                num = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref p, 1);
-                if (num < 0)
+                int ret = 0;
+                int ack = 0;
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
-                ts_save.callback(end_status, p, ts_save.upara);
+                save.callback(end_status, ack, save.upara);
             }
             else
             {
-                ts_save.callback(end_status, 0, ts_save.upara);
+                save.callback(end_status, 0, save.upara);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;

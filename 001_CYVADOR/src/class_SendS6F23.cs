@@ -16,32 +16,32 @@ namespace CYVADOR
             // The encoder result is not checked, so the message is sent whatever the encoder
             // returns.
             class_S6F23.EncodeS6F23(ref smsg, rsdc);
-            int num = this.SendS6F23_go(ref smsg, save_ptr);
-            return num;
+            int ret = this.SendS6F23_go(ref smsg, save_ptr);
+            return ret;
         }
 
         public int SendS6F23(int rsdc, class_CALLBACK.callback_S6F24 callback, uint upara)
         {
             DSHMSG smsg = new DSHMSG();
             class_S6F23.EncodeS6F23(ref smsg, rsdc);
-            class_struct.TS6F23_save ts = new class_struct.TS6F23_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x258A);
-            Marshal.StructureToPtr(ts, p, false);
-            int num = this.SendS6F23_go(ref smsg, p);
-            if (num < 0)
+            class_struct.TS6F23_save save = new class_struct.TS6F23_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x258A);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            int ret = this.SendS6F23_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS6F23_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F23, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 9, cback_S6F23, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         private static int callback_S6F23(ref DSHMSG rsmsg, int end_status, nint save_ptr)
@@ -50,7 +50,7 @@ namespace CYVADOR
             // The acknowledge starts at 1, so a failed exchange reports 1 rather than 0 to the
             // callback.
             int ack = 1;
-            class_struct.TS6F23_save ts = (class_struct.TS6F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F23_save));
+            class_struct.TS6F23_save save = (class_struct.TS6F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS6F23_save));
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
@@ -61,13 +61,13 @@ namespace CYVADOR
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, ack, ts.upara);
+                save.callback_app(end_status, ack, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, ack, save_ptr);
+                save.callback_class(end_status, ack, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -79,17 +79,17 @@ namespace CYVADOR
             DSHMSG rsmsg = new DSHMSG();
             // Encoder result is not checked here either; the send status decides the outcome.
             class_S6F23.EncodeS6F23(ref smsg, rsdc);
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
-            int num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) IntPtr.Zero);
-            if (num >= 0)
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
+            int ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S6F23.DecodeS6F24(ref rsmsg, ref ack);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S6F23.DecodeS6F24(ref rsmsg, ref ack);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }
