@@ -11,64 +11,64 @@ namespace CYVADOR
 
         public int SendS7F17(TPPID_LIST list, nint save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
             // The encoder result is ignored in the asynchronous forms, but the waiting form
             // rejects a failed encode.
             class_S7F17.EncodeS7F17(ref smsg, list);
-            num = this.SendS7F17_go(ref smsg, save_ptr);
-            return num;
+            ret = this.SendS7F17_go(ref smsg, save_ptr);
+            return ret;
         }
 
         public int SendS7F17(TPPID_LIST list, class_CALLBACK.callback_S7F18 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
             class_S7F17.EncodeS7F17(ref smsg, list);
-            class_struct.TS7F17_save ts = new class_struct.TS7F17_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
-            Marshal.StructureToPtr(ts, p, false);
-            num = this.SendS7F17_go(ref smsg, p);
-            if (num < 0)
+            class_struct.TS7F17_save save = new class_struct.TS7F17_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2490);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            ret = this.SendS7F17_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS7F17_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F17, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F17, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         private static int callback_rsp(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
             // Read as TTYPE_ACK_save while the sender stored TS7F17_save; the shared fields must
             // keep matching layout.
-            class_struct.TTYPE_ACK_save ts = (class_struct.TTYPE_ACK_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TTYPE_ACK_save));
-            int num = 0;
-            int p = 0;
+            class_struct.TTYPE_ACK_save save = (class_struct.TTYPE_ACK_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TTYPE_ACK_save));
+            int ret = 0;
+            int ack = 0;
             if (end_status >= 0)
             {
                 // Item reading is reset before the reply is passed to the decoder.
                 HSMS.D_InitItemGet(ref rsmsg);
-                num = class_S7F17.DecodeS7F18(ref rsmsg, ref p);
-                if (num < 0)
+                ret = class_S7F17.DecodeS7F18(ref rsmsg, ref ack);
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, p, ts.upara);
+                save.callback_app(end_status, ack, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, p, save_ptr);
+                save.callback_class(end_status, ack, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -78,23 +78,23 @@ namespace CYVADOR
         {
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            int num = class_S7F17.EncodeS7F17(ref smsg, list);
+            int ret = class_S7F17.EncodeS7F17(ref smsg, list);
             // In this form an encode failure returns -1 before any buffer is allocated.
-            if (num < 0)
+            if (ret < 0)
             {
                 return -1;
             }
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
-            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
-            if (num >= 0)
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) 0);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S7F17.DecodeS7F18(ref rsmsg, ref ack7);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S7F17.DecodeS7F18(ref rsmsg, ref ack7);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }

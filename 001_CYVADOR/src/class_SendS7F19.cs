@@ -11,42 +11,42 @@ namespace CYVADOR
 
         public int SendS7F19(nint save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
             class_S7F19.EncodeS7F19(ref smsg);
-            num = this.SendS7F19_go(ref smsg, save_ptr);
-            return num;
+            ret = this.SendS7F19_go(ref smsg, save_ptr);
+            return ret;
         }
 
         public int SendS7F19(class_CALLBACK.callback_S7F20 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
             class_S7F19.EncodeS7F19(ref smsg);
-            class_struct.TS7F19_save ts = new class_struct.TS7F19_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
-            Marshal.StructureToPtr(ts, p, false);
-            num = this.SendS7F19_go(ref smsg, p);
-            if (num < 0)
+            class_struct.TS7F19_save save = new class_struct.TS7F19_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2490);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            ret = this.SendS7F19_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS7F19_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F19, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F19, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         private static int callback_rsp(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
-            class_struct.TS7F19_save ts = (class_struct.TS7F19_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS7F19_save));
-            int num = 0;
+            class_struct.TS7F19_save save = (class_struct.TS7F19_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS7F19_save));
+            int ret = 0;
             // A new empty list is passed to the callback when the exchange or the decode fails.
             TPPID_LIST lists = new TPPID_LIST();
             if (end_status >= 0)
@@ -54,19 +54,19 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 // A decode failure turns the outcome into end_status -1 but the partly filled list
                 // is still delivered.
-                num = class_S7F19.DecodeS7F20(ref rsmsg, ref lists);
-                if (num < 0)
+                ret = class_S7F19.DecodeS7F20(ref rsmsg, ref lists);
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, lists, ts.upara);
+                save.callback_app(end_status, lists, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, lists, save_ptr);
+                save.callback_class(end_status, lists, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -79,22 +79,22 @@ namespace CYVADOR
         {
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            int num = class_S7F19.EncodeS7F19(ref smsg);
-            if (num < 0)
+            int ret = class_S7F19.EncodeS7F19(ref smsg);
+            if (ret < 0)
             {
                 return -1;
             }
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
-            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
-            if (num >= 0)
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x24B9);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) 0);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S7F19.DecodeS7F20(ref rsmsg, ref list);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S7F19.DecodeS7F20(ref rsmsg, ref list);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }

@@ -20,13 +20,13 @@ namespace CYVADOR
                 return -1;
             }
             DSHMSG smsg = new DSHMSG();
-            int num = class_S7F23.EncodeS7F23(ref smsg, tfpp_info);
-            if (num < 0)
+            int ret = class_S7F23.EncodeS7F23(ref smsg, tfpp_info);
+            if (ret < 0)
             {
                 return -1;
             }
-            num = this.SendS7F23_go(ref smsg, save_ptr);
-            return num;
+            ret = this.SendS7F23_go(ref smsg, save_ptr);
+            return ret;
         }
 
         /// <summary>
@@ -49,54 +49,54 @@ namespace CYVADOR
         public int SendS7F23(TFPP_INFO info, class_CALLBACK.callback_S7F24 callback, uint upara)
         {
             DSHMSG smsg = new DSHMSG();
-            int num = class_S7F23.EncodeS7F23(ref smsg, info);
-            if (num < 0)
+            int ret = class_S7F23.EncodeS7F23(ref smsg, info);
+            if (ret < 0)
             {
                 return -1;
             }
-            class_struct.TS7F23_save ts = new class_struct.TS7F23_save();
-            ts.callback_app = callback;
-            ts.upara = upara;
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(ts), 0x2490);
-            Marshal.StructureToPtr(ts, p, false);
-            num = this.SendS7F23_go(ref smsg, p);
-            if (num < 0)
+            class_struct.TS7F23_save save = new class_struct.TS7F23_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            nint save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2490);
+            Marshal.StructureToPtr(save, save_ptr, false);
+            ret = this.SendS7F23_go(ref smsg, save_ptr);
+            if (ret < 0)
             {
-                DSH_Malloc.FreeMemory(p);
+                DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS7F23_go(ref DSHMSG smsg, nint save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F23, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, (nint) 0, 9, cback_S7F23, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         private static int callback_S7F23(ref DSHMSG rsmsg, int end_status, nint save_ptr)
         {
-            int num = 0;
+            int ret = 0;
             // The acknowledge starts at 1, so a failed exchange is reported with 1 rather than 0.
-            int p = 1;
-            class_struct.TS7F23_save ts = (class_struct.TS7F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS7F23_save));
+            int ack = 1;
+            class_struct.TS7F23_save save = (class_struct.TS7F23_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS7F23_save));
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Only the first item of the reply is read as the acknowledge.
-                num = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref p, 1);
-                if (num < 0)
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
+                if (ret < 0)
                 {
                     end_status = -1;
                 }
             }
-            if (ts.callback_class == null)
+            if (save.callback_class == null)
             {
-                ts.callback_app(end_status, p, ts.upara);
+                save.callback_app(end_status, ack, save.upara);
             }
             else
             {
-                ts.callback_class(end_status, p, save_ptr);
+                save.callback_class(end_status, ack, save_ptr);
             }
             DSH_Malloc.FreeMemory(save_ptr);
             return 0;
@@ -122,23 +122,23 @@ namespace CYVADOR
         {
             DSHMSG smsg = new DSHMSG();
             DSHMSG rsmsg = new DSHMSG();
-            int num = class_S7F23.EncodeS7F23(ref smsg, info);
-            if (num < 0)
+            int ret = class_S7F23.EncodeS7F23(ref smsg, info);
+            if (ret < 0)
             {
                 return -1;
             }
             // Reply buffer is freed after both the sent and received messages.
-            nint p = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2491);
-            num = MsgSendReq.send_req(ref smsg, p, 9, null, (nint) 0);
-            if (num >= 0)
+            nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2491);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) 0);
+            if (ret >= 0)
             {
-                rsmsg = (DSHMSG) Marshal.PtrToStructure(p, typeof(DSHMSG));
-                num = class_S7F23.DecodeS7F24(ref rsmsg, ref ack7);
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                ret = class_S7F23.DecodeS7F24(ref rsmsg, ref ack7);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);
-            DSH_Malloc.FreeMemory(p);
-            return num;
+            DSH_Malloc.FreeMemory(ptr);
+            return ret;
         }
     }
 }
