@@ -21,10 +21,10 @@ namespace CYVADOR
         /// </summary>
         public int SendS15F9(string rcpid, IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
             // Any negative encode result becomes -1; the encoder's own code is not passed back.
-            if ((num = class_S15F9.EncodeS15F9(ref smsg, rcpid)) < 0)
+            if ((ret = class_S15F9.EncodeS15F9(ref smsg, rcpid)) < 0)
             {
                 return -1;
             }
@@ -33,35 +33,35 @@ namespace CYVADOR
 
         public int SendS15F9(string rcpid, class_CALLBACK.callback_S15F10 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S15F9.EncodeS15F9(ref smsg, rcpid)) < 0)
+            if ((ret = class_S15F9.EncodeS15F9(ref smsg, rcpid)) < 0)
             {
                 return -1;
             }
             // callback_class is left unset here, so the callback dispatches to callback_app with
             // upara.
-            class_struct.TS15F9_save structure = new class_struct.TS15F9_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x245e);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS15F9_save save = new class_struct.TS15F9_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x245e);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // On a failed send no callback will run, so the saved block is freed here; on success
             // the callback owns it.
-            if ((num = this.SendS15F9_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS15F9_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS15F9_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The message is freed right after send_req returns, whether or not the send
             // succeeded.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 15, cback_S15F9, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 15, cback_S15F9, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -71,12 +71,12 @@ namespace CYVADOR
         private static int callback_S15F9(ref DSHMSG rsmsg, int end_status, IntPtr save_ptr)
         {
             class_struct.TS15F9_save save = (class_struct.TS15F9_save) Marshal.PtrToStructure(save_ptr, typeof(class_struct.TS15F9_save));
-            int num = 0;
+            int ret = 0;
             TRCP_S15F10_INFO rcp_info = new TRCP_S15F10_INFO();
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S15F9.DecodeS15F10(ref rsmsg, ref rcp_info)) < 0)
+                if ((ret = class_S15F9.DecodeS15F10(ref rsmsg, ref rcp_info)) < 0)
                 {
                     // A decode failure is reported as end_status -1 with whatever rcp_info holds
                     // so far.
@@ -102,7 +102,7 @@ namespace CYVADOR
         /// </summary>
         public int SendS15F9_wait(string rcpid, ref TRCP_S15F10_INFO rsp_info)
         {
-            int num;
+            int ret;
             TRCP_INFO rcp_info = new TRCP_INFO();
             rcp_info = EngAPI.M_RCP.get_TRCP_INFO(rcpid);
             if (rcp_info == null)
@@ -110,26 +110,26 @@ namespace CYVADOR
                 return -1;
             }
             new TRCP_S15F10_INFO();
-            DSHMSG dshmsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S15F9.EncodeS15F9(ref dshmsg, rcpid)) < 0)
+            DSHMSG smsg = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S15F9.EncodeS15F9(ref smsg, rcpid)) < 0)
             {
                 return -1;
             }
             // Buffer that send_req fills with the reply message when no callback is given.
-            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(dshmsg), 0x245f);
-            if ((num = MsgSendReq.send_req(ref dshmsg, ptr, 15, null, IntPtr.Zero)) >= 0)
+            IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x245f);
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 15, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The return value is the decode result, so a good send with a bad reply still
                 // returns negative.
-                num = class_S15F9.DecodeS15F10(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S15F9.DecodeS15F10(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
-            HSMS_LIB.free_DSHMSG(ref dshmsg);
+            HSMS_LIB.free_DSHMSG(ref smsg);
             // Both the request and the reply buffer are freed on every path after the encode step.
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }
