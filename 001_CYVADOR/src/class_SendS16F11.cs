@@ -30,9 +30,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F11(TPRJ_INFO info, IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
+            if ((ret = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
             {
                 // The encoder's own negative code is replaced by -1.
                 return -1;
@@ -53,32 +53,32 @@ namespace CYVADOR
 
         public int SendS16F11(TPRJ_INFO info, class_CALLBACK.callback_S16F12 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
+            if ((ret = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
             {
                 return -1;
             }
             // Only callback_app and upara are set, so the callback dispatches to callback_app.
-            class_struct.TS16F11_save structure = new class_struct.TS16F11_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F11_save save = new class_struct.TS16F11_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // A failed send means the callback never runs, so the block is freed here instead.
-            if ((num = this.SendS16F11_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F11_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F11_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The request message is released after the send call regardless of its result.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F11, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F11, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -90,9 +90,9 @@ namespace CYVADOR
             TPRJ_ERR_INFO prj_info = new TPRJ_ERR_INFO();
             if (end_status >= 0)
             {
-                int num;
+                int ret;
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S16F11.DecodeS16F12(ref rsmsg, ref prj_info)) < 0)
+                if ((ret = class_S16F11.DecodeS16F12(ref rsmsg, ref prj_info)) < 0)
                 {
                     // A decode failure is passed on as end_status -1 along with the partly filled
                     // prj_info.
@@ -128,26 +128,26 @@ namespace CYVADOR
 
         public int SendS16F11_wait(TPRJ_INFO info, ref TPRJ_ERR_INFO rsp_info)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S16F11.EncodeS16F11(ref smsg, info)) < 0)
             {
                 return -1;
             }
             // send_req writes the reply message into this buffer when no callback is given.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The result is the decode status, so a good send can still return negative.
-                num = class_S16F11.DecodeS16F12(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S16F11.DecodeS16F12(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // The request and the reply buffer are released on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }

@@ -16,9 +16,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F15(TPRJ_LIST list, IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
+            if ((ret = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
             {
                 return -1;
             }
@@ -27,33 +27,33 @@ namespace CYVADOR
 
         public int SendS16F15(TPRJ_LIST list, class_CALLBACK.callback_S16F16 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
+            if ((ret = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
             {
                 return -1;
             }
             // Only callback_app and upara are filled, so the callback always takes the
             // callback_app branch.
-            class_struct.TS16F15_save structure = new class_struct.TS16F15_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F15_save save = new class_struct.TS16F15_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // If the send fails the callback never runs, so the block is freed here.
-            if ((num = this.SendS16F15_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F15_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F15_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The request message is freed as soon as send_req returns.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F15, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F15, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -65,9 +65,9 @@ namespace CYVADOR
             TMPRJ_ERR_INFO tmprj_err_info = new TMPRJ_ERR_INFO();
             if (end_status >= 0)
             {
-                int num;
+                int ret;
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S16F15.DecodeS16F16(ref rsmsg, ref tmprj_err_info)) < 0)
+                if ((ret = class_S16F15.DecodeS16F16(ref rsmsg, ref tmprj_err_info)) < 0)
                 {
                     // A decode failure is reported as -1 together with the partly filled
                     // tmprj_err_info.
@@ -89,26 +89,26 @@ namespace CYVADOR
 
         public int SendS16F15_wait(TPRJ_LIST list, ref TMPRJ_ERR_INFO rsp_info)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S16F15.EncodeS16F15(ref smsg, list)) < 0)
             {
                 return -1;
             }
             // send_req fills this buffer with the reply when it waits.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The decode status becomes the return value even when the send itself succeeded.
-                num = class_S16F15.DecodeS16F16(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S16F15.DecodeS16F16(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // Both buffers are released on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }

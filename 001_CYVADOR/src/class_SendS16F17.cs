@@ -16,9 +16,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F17(TPRJ_DEQ_INFO list, IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
+            if ((ret = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
             {
                 return -1;
             }
@@ -27,33 +27,33 @@ namespace CYVADOR
 
         public int SendS16F17(TPRJ_DEQ_INFO list, class_CALLBACK.callback_S16F18 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
+            if ((ret = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
             {
                 return -1;
             }
             // With callback_class unset, the reply is dispatched to callback_app together with
             // upara.
-            class_struct.TS16F17_save structure = new class_struct.TS16F17_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F17_save save = new class_struct.TS16F17_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // A failed send means no callback will ever run, so the block is freed here.
-            if ((num = this.SendS16F17_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F17_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F17_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The request message is freed once send_req returns, whatever the result.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F17, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F17, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -65,9 +65,9 @@ namespace CYVADOR
             TMPRJ_ERR_INFO tmprj_err_info = new TMPRJ_ERR_INFO();
             if (end_status >= 0)
             {
-                int num;
+                int ret;
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S16F17.DecodeS16F18(ref rsmsg, ref tmprj_err_info)) < 0)
+                if ((ret = class_S16F17.DecodeS16F18(ref rsmsg, ref tmprj_err_info)) < 0)
                 {
                     // A decode failure becomes end_status -1 and comes with the partly filled
                     // reply info.
@@ -89,27 +89,27 @@ namespace CYVADOR
 
         public int SendS16F17_wait(TPRJ_DEQ_INFO list, ref TMPRJ_ERR_INFO rsp_info)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S16F17.EncodeS16F17(ref smsg, list)) < 0)
             {
                 return -1;
             }
             // This buffer receives the reply message from send_req in the waiting form.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The decode status is returned, so a good send with a bad reply still returns
                 // negative.
-                num = class_S16F17.DecodeS16F18(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S16F17.DecodeS16F18(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // Both the request and the reply buffer are freed on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }

@@ -16,9 +16,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F19(IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F19.EncodeS16F19(ref smsg)) < 0)
+            if ((ret = class_S16F19.EncodeS16F19(ref smsg)) < 0)
             {
                 return -1;
             }
@@ -27,32 +27,32 @@ namespace CYVADOR
 
         public int SendS16F19(class_CALLBACK.callback_S16F20 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F19.EncodeS16F19(ref smsg)) < 0)
+            if ((ret = class_S16F19.EncodeS16F19(ref smsg)) < 0)
             {
                 return -1;
             }
             // Only callback_app is set, so the callback dispatches to it with upara.
-            class_struct.TS16F19_save structure = new class_struct.TS16F19_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F19_save save = new class_struct.TS16F19_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // If the send fails the callback never runs, so the block is freed here.
-            if ((num = this.SendS16F19_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F19_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F19_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The request message is freed after send_req returns.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F19, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F19, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -64,9 +64,9 @@ namespace CYVADOR
             TPRJ_STATE_LIST prj_state_list = new TPRJ_STATE_LIST();
             if (end_status >= 0)
             {
-                int num;
+                int ret;
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S16F19.DecodeS16F20(ref rsmsg, ref prj_state_list)) < 0)
+                if ((ret = class_S16F19.DecodeS16F20(ref rsmsg, ref prj_state_list)) < 0)
                 {
                     // A decode failure is reported as end_status -1 together with the partial
                     // list.
@@ -88,26 +88,26 @@ namespace CYVADOR
 
         public int SendS16F19_wait(ref TPRJ_STATE_LIST rsp_info)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S16F19.EncodeS16F19(ref smsg)) < 0)
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S16F19.EncodeS16F19(ref smsg)) < 0)
             {
                 return -1;
             }
             // This buffer receives the reply message when send_req waits.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The decode status is returned, so a good send can still return negative.
-                num = class_S16F19.DecodeS16F20(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S16F19.DecodeS16F20(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // Both buffers are freed on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }

@@ -17,9 +17,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F21(IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F21.EncodeS16F21(ref smsg)) < 0)
+            if ((ret = class_S16F21.EncodeS16F21(ref smsg)) < 0)
             {
                 return -1;
             }
@@ -28,31 +28,31 @@ namespace CYVADOR
 
         public int SendS16F21(class_CALLBACK.callback_S16F22 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F21.EncodeS16F21(ref smsg)) < 0)
+            if ((ret = class_S16F21.EncodeS16F21(ref smsg)) < 0)
             {
                 return -1;
             }
             // Only callback_app and upara are set, so the callback takes the callback_app branch.
-            class_struct.TS16F21_save structure = new class_struct.TS16F21_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F21_save save = new class_struct.TS16F21_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // A failed send means no callback, so the block is freed here.
-            if ((num = this.SendS16F21_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F21_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F21_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F21, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F21, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         private static int callback_S16F21(ref DSHMSG rsmsg, int end_status, IntPtr save_ptr)
@@ -88,29 +88,29 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F21_wait(ref int prj_space)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
             // Cleared first so an early failure does not leave a stale value.
             prj_space = 0;
-            if ((num = class_S16F21.EncodeS16F21(ref smsg)) < 0)
+            if ((ret = class_S16F21.EncodeS16F21(ref smsg)) < 0)
             {
                 return -1;
             }
             // send_req writes the reply message into this buffer.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The item cursor is reset before reading, just as the callback does.
-                HSMS.D_InitItemGet(ref structure);
-                num = HSMS.D_GetItem(ref structure, HSMS.ICODE_U2, ref prj_space, 1);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                HSMS.D_InitItemGet(ref rsmsg);
+                ret = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_U2, ref prj_space, 1);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // Both buffers are freed before the status is turned into 0 or -1.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            if (num >= 0)
+            if (ret >= 0)
             {
                 return 0;
             }

@@ -16,9 +16,9 @@ namespace CYVADOR
         /// </summary>
         public int SendS16F27(TCJ_CMD_INFO info, IntPtr save_ptr)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
+            if ((ret = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
             {
                 return -1;
             }
@@ -27,32 +27,32 @@ namespace CYVADOR
 
         public int SendS16F27(TCJ_CMD_INFO info, class_CALLBACK.callback_S16F28 callback, uint upara)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            if ((num = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
+            if ((ret = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
             {
                 return -1;
             }
             // With callback_class unset, the reply goes to callback_app with upara.
-            class_struct.TS16F27_save structure = new class_struct.TS16F27_save();
-            structure.callback_app = callback;
-            structure.upara = upara;
-            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(structure), 0x2422);
-            Marshal.StructureToPtr(structure, save_ptr, false);
+            class_struct.TS16F27_save save = new class_struct.TS16F27_save();
+            save.callback_app = callback;
+            save.upara = upara;
+            IntPtr save_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(save), 0x2422);
+            Marshal.StructureToPtr(save, save_ptr, false);
             // If the send fails the callback never runs, so the block is freed here.
-            if ((num = this.SendS16F27_go(ref smsg, save_ptr)) < 0)
+            if ((ret = this.SendS16F27_go(ref smsg, save_ptr)) < 0)
             {
                 DSH_Malloc.FreeMemory(save_ptr);
             }
-            return num;
+            return ret;
         }
 
         public int SendS16F27_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
             // The request message is freed after send_req returns.
-            int num = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F27, save_ptr);
+            int ret = MsgSendReq.send_req(ref smsg, IntPtr.Zero, 14, cback_S16F27, save_ptr);
             HSMS_LIB.free_DSHMSG(ref smsg);
-            return num;
+            return ret;
         }
 
         /// <summary>
@@ -64,9 +64,9 @@ namespace CYVADOR
             TCJ_CMD_ERR_INFO tcj_cmd_err_info = new TCJ_CMD_ERR_INFO();
             if (end_status >= 0)
             {
-                int num;
+                int ret;
                 HSMS.D_InitItemGet(ref rsmsg);
-                if ((num = class_S16F27.DecodeS16F28(ref rsmsg, ref tcj_cmd_err_info)) < 0)
+                if ((ret = class_S16F27.DecodeS16F28(ref rsmsg, ref tcj_cmd_err_info)) < 0)
                 {
                     // A decode failure is reported as end_status -1 together with the partly
                     // filled info.
@@ -88,26 +88,26 @@ namespace CYVADOR
 
         public int SendS16F27_wait(TCJ_CMD_INFO info, ref TCJ_CMD_ERR_INFO rsp_info)
         {
-            int num;
+            int ret;
             DSHMSG smsg = new DSHMSG();
-            DSHMSG structure = new DSHMSG();
-            if ((num = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
+            DSHMSG rsmsg = new DSHMSG();
+            if ((ret = class_S16F27.EncodeS16F27(ref smsg, info)) < 0)
             {
                 return -1;
             }
             // This buffer receives the reply from send_req when waiting.
             IntPtr ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x242c);
-            if ((num = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
+            if ((ret = MsgSendReq.send_req(ref smsg, ptr, 14, null, IntPtr.Zero)) >= 0)
             {
-                structure = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
+                rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
                 // The decode status is returned even when the send succeeded.
-                num = class_S16F27.DecodeS16F28(ref structure, ref rsp_info);
-                HSMS_LIB.free_DSHMSG(ref structure);
+                ret = class_S16F27.DecodeS16F28(ref rsmsg, ref rsp_info);
+                HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             // Both buffers are freed on every path after encoding.
             HSMS_LIB.free_DSHMSG(ref smsg);
             DSH_Malloc.FreeMemory(ptr);
-            return num;
+            return ret;
         }
     }
 }
