@@ -138,7 +138,7 @@ namespace CYVADOR
             // Buffer for the reply message; the reply is copied out, decoded, and both messages
             // and the buffer are freed before returning.
             nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 9341);
-            ret = MsgSendReq.send_req(ref smsg, ptr, 8, null, (nint) IntPtr.Zero);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 8, null, IntPtr.Zero);
             if (ret >= 0)
             {
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));

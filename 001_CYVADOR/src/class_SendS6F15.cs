@@ -101,7 +101,7 @@ namespace CYVADOR
             nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
             // With no callback and a reply buffer, the request waits for the reply instead of
             // returning at once.
-            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, IntPtr.Zero);
             if (ret >= 0)
             {
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));

@@ -96,7 +96,7 @@ namespace CYVADOR
                 return -1;
             }
             nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x2589);
-            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, IntPtr.Zero);
             if (ret >= 0)
             {
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));

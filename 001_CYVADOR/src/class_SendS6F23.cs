@@ -80,7 +80,7 @@ namespace CYVADOR
             // Encoder result is not checked here either; the send status decides the outcome.
             class_S6F23.EncodeS6F23(ref smsg, rsdc);
             nint ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(smsg), 0x258C);
-            int ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, (nint) IntPtr.Zero);
+            int ret = MsgSendReq.send_req(ref smsg, ptr, 9, null, IntPtr.Zero);
             if (ret >= 0)
             {
                 rsmsg = (DSHMSG) Marshal.PtrToStructure(ptr, typeof(DSHMSG));
