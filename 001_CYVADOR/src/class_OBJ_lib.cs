@@ -8,8 +8,8 @@ namespace CYVADOR
 
         public static int DecodeObject(ref DSHMSG smsg, ref TCJ_INFO info)
         {
-            int num;
-            int num2 = 0;
+            int i;
+            int ret = 0;
             int length = HSMS.D_GetITEM_L(ref smsg);
             if (length < 0)
             {
@@ -21,38 +21,38 @@ namespace CYVADOR
                 info.attr_list = new TOBJ_ATTR_INFO[length];
             }
             IntPtr buff = DSH_Malloc.AllocMem(O_SIZE, 0x2350);
-            for (num = 0; num < length; num++)
+            for (i = 0; i < length; i++)
             {
-                TOBJ_ATTR_INFO toba = info.attr_list[num] = new TOBJ_ATTR_INFO();
-                num2 = DecodeTOBJ_ATTR_INFO(ref smsg, ref toba);
-                if (num2 < 0)
+                TOBJ_ATTR_INFO ainfo = info.attr_list[i] = new TOBJ_ATTR_INFO();
+                ret = DecodeTOBJ_ATTR_INFO(ref smsg, ref ainfo);
+                if (ret < 0)
                 {
                     break;
                 }
-                if (toba.attr_index == 0)
+                if (ainfo.attr_index == 0)
                 {
-                    info.cjid = toba.cjid;
+                    info.cjid = ainfo.cjid;
                 }
             }
             DSH_Malloc.FreeMemory(buff);
-            return num2;
+            return ret;
         }
 
         public static int DecodePauseEvent(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo, int count, IntPtr buff)
         {
-            int num2 = 0;
+            int rc = 0;
             ainfo.pause_event_list = new TPAUSE_EVENT();
             ainfo.pause_event_list.ce_count = count;
             ainfo.pause_event_list.ceid_list = new uint[count];
             for (int i = 0; i < count; i++)
             {
-                num2 = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
-                if (num2 < 0)
+                rc = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
+                if (rc < 0)
                 {
                     break;
                 }
             }
-            if (num2 < 0)
+            if (rc < 0)
             {
                 return -1;
             }
@@ -62,26 +62,26 @@ namespace CYVADOR
         public static int DecodePRJobStatus(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo, int count, IntPtr buff)
         {
             ainfo.prj_state_list = new TPRJ_STATE_LIST();
-            int num = 0;
+            int rc = 0;
             ainfo.prj_state_list.count = count;
             ainfo.prj_state_list.prj_state_list = new TPRJ_STATE[count];
             for (int i = 0; i < count; i++)
             {
                 ainfo.prj_state_list.prj_state_list[i] = new TPRJ_STATE();
-                num = HSMS.D_GetITEM_L(ref smsg);
-                if (num != 2)
+                rc = HSMS.D_GetITEM_L(ref smsg);
+                if (rc != 2)
                 {
-                    num = -1;
+                    rc = -1;
                     break;
                 }
-                num = HSMS.D_GetITEM_A(ref smsg, ref ainfo.prj_state_list.prj_state_list[i].prjid);
-                if (num < 0)
+                rc = HSMS.D_GetITEM_A(ref smsg, ref ainfo.prj_state_list.prj_state_list[i].prjid);
+                if (rc < 0)
                 {
                     break;
                 }
-                num = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
             }
-            if (num < 0)
+            if (rc < 0)
             {
                 return -1;
             }
@@ -90,13 +90,13 @@ namespace CYVADOR
 
         public static int DecodeTOBJ_ATTR_INFO(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo)
         {
-            int num;
+            int i;
             IntPtr buff = DSH_Malloc.AllocMem(O_SIZE, 0x2351);
-            int index = HSMS.D_GetITEM_LX(ref smsg, 2);
-            if (index >= 0)
+            int ret = HSMS.D_GetITEM_LX(ref smsg, 2);
+            if (ret >= 0)
             {
-                index = HSMS.D_GetITEM_A(ref smsg, ref ainfo.attrid);
-                if (index > 0)
+                ret = HSMS.D_GetITEM_A(ref smsg, ref ainfo.attrid);
+                if (ret > 0)
                 {
                     int attr_index = class_ObjTab.GetCjObjAttrIdIndex(ainfo.attrid);
                     if (attr_index >= 0)
@@ -105,27 +105,27 @@ namespace CYVADOR
                         switch (attr_index)
                         {
                             case 0:
-                                index = HSMS.D_GetITEM_A(ref smsg, ref ainfo.cjid);
+                                ret = HSMS.D_GetITEM_A(ref smsg, ref ainfo.cjid);
                                 break;
 
                             case 3:
-                                index = HSMS.D_GetITEM_A(ref smsg, ref ainfo.data_collect_plan);
+                                ret = HSMS.D_GetITEM_A(ref smsg, ref ainfo.data_collect_plan);
                                 break;
 
                             case 2:
                             {
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index < 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret < 0)
                                 {
                                     break;
                                 }
-                                TOBJ_TEXT_INFO toti2 = ainfo.curr_prjob_list = new TOBJ_TEXT_INFO();
-                                toti2.text_count = index;
-                                toti2.text_list = new string[index];
-                                for (num = 0; num < toti2.text_count; num++)
+                                TOBJ_TEXT_INFO tobj = ainfo.curr_prjob_list = new TOBJ_TEXT_INFO();
+                                tobj.text_count = ret;
+                                tobj.text_list = new string[ret];
+                                for (i = 0; i < tobj.text_count; i++)
                                 {
-                                    index = HSMS.D_GetITEM_A(ref smsg, ref toti2.text_list[num]);
-                                    if (index < 0)
+                                    ret = HSMS.D_GetITEM_A(ref smsg, ref tobj.text_list[i]);
+                                    if (ret < 0)
                                     {
                                         break;
                                     }
@@ -134,18 +134,18 @@ namespace CYVADOR
                             }
                             case 1:
                             {
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index < 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret < 0)
                                 {
                                     break;
                                 }
-                                TOBJ_TEXT_INFO toti = ainfo.car_input_spec_list = new TOBJ_TEXT_INFO();
-                                toti.text_count = index;
-                                toti.text_list = new string[index];
-                                for (num = 0; num < toti.text_count; num++)
+                                TOBJ_TEXT_INFO tobj = ainfo.car_input_spec_list = new TOBJ_TEXT_INFO();
+                                tobj.text_count = ret;
+                                tobj.text_list = new string[ret];
+                                for (i = 0; i < tobj.text_count; i++)
                                 {
-                                    index = HSMS.D_GetITEM_A(ref smsg, ref toti.text_list[num]);
-                                    if (index < 0)
+                                    ret = HSMS.D_GetITEM_A(ref smsg, ref tobj.text_list[i]);
+                                    if (ret < 0)
                                     {
                                         break;
                                     }
@@ -153,73 +153,73 @@ namespace CYVADOR
                                 break;
                             }
                             case 4:
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index < 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret < 0)
                                 {
                                     break;
                                 }
-                                index = DecodeMOStat(ref smsg, ref ainfo, index, buff);
+                                ret = DecodeMOStat(ref smsg, ref ainfo, ret, buff);
                                 break;
 
                             case 5:
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index < 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret < 0)
                                 {
                                     break;
                                 }
-                                index = DecodeMOSpec(ref smsg, ref ainfo, index, buff);
+                                ret = DecodeMOSpec(ref smsg, ref ainfo, ret, buff);
                                 break;
 
                             case 6:
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index >= 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret >= 0)
                                 {
-                                    index = DecodePauseEvent(ref smsg, ref ainfo, index, buff);
+                                    ret = DecodePauseEvent(ref smsg, ref ainfo, ret, buff);
                                 }
                                 break;
 
                             case 7:
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index >= 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret >= 0)
                                 {
-                                    index = DecodePrCtrlSpec(ref smsg, ref ainfo, index, buff);
+                                    ret = DecodePrCtrlSpec(ref smsg, ref ainfo, ret, buff);
                                 }
                                 break;
 
                             case 8:
-                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
                                 break;
 
                             case 9:
-                                index = HSMS.D_GetITEM_L(ref smsg);
-                                if (index < 0)
+                                ret = HSMS.D_GetITEM_L(ref smsg);
+                                if (ret < 0)
                                 {
                                     break;
                                 }
-                                index = DecodePRJobStatus(ref smsg, ref ainfo, index, buff);
+                                ret = DecodePRJobStatus(ref smsg, ref ainfo, ret, buff);
                                 break;
 
                             case 10:
-                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
                                 break;
 
                             case 11:
-                                index = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
+                                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
                                 break;
                         }
                     }
                     else
                     {
-                        index = -1;
+                        ret = -1;
                     }
                 }
                 else
                 {
-                    index = -1;
+                    ret = -1;
                 }
             }
             DSH_Malloc.FreeMemory(buff);
-            if (index < 0)
+            if (ret < 0)
             {
                 return -1;
             }
@@ -228,7 +228,7 @@ namespace CYVADOR
 
         public static int DecodeMOSpec(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo, int count, IntPtr buff)
         {
-            int num3 = 0;
+            int rc = 0;
             TMTRL_OUT_SPEC_LIST tmtrl_out_spec_list = ainfo.mtrl_out_spec_list = new TMTRL_OUT_SPEC_LIST();
             tmtrl_out_spec_list.count = count;
             if (count > 0)
@@ -237,82 +237,82 @@ namespace CYVADOR
                 for (int i = 0; i < count; i++)
                 {
                     tmtrl_out_spec_list.mtrs_list[i] = new TMTRL_OUT_SPEC();
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_spec_list.mtrs_list[i].src_carid);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_spec_list.mtrs_list[i].src_carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_L(ref smsg);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_L(ref smsg);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    tmtrl_out_spec_list.mtrs_list[i].src_slot_count = num3;
-                    if (num3 > 0)
+                    tmtrl_out_spec_list.mtrs_list[i].src_slot_count = rc;
+                    if (rc > 0)
                     {
-                        tmtrl_out_spec_list.mtrs_list[i].src_slotid_list = new int[num3];
+                        tmtrl_out_spec_list.mtrs_list[i].src_slotid_list = new int[rc];
                         for (int j = 0; j < tmtrl_out_spec_list.mtrs_list[i].src_slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
-                        if (num3 < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_spec_list.mtrs_list[i].dst_carid);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_spec_list.mtrs_list[i].dst_carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_L(ref smsg);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_L(ref smsg);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    tmtrl_out_spec_list.mtrs_list[i].dst_slot_count = num3;
-                    if (num3 > 0)
+                    tmtrl_out_spec_list.mtrs_list[i].dst_slot_count = rc;
+                    if (rc > 0)
                     {
-                        tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list = new int[num3];
+                        tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list = new int[rc];
                         for (int j = 0; j < tmtrl_out_spec_list.mtrs_list[i].dst_slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
-                        if (num3 < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    if (num3 < 0)
+                    if (rc < 0)
                     {
                         break;
                     }
                 }
             }
-            if (num3 < 0)
+            if (rc < 0)
             {
                 return -1;
             }
@@ -321,7 +321,7 @@ namespace CYVADOR
 
         public static int DecodeMOStat(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo, int count, IntPtr buff)
         {
-            int num3 = 0;
+            int rc = 0;
             TMTRL_OUT_STAT_LIST tmtrl_out_stat_list = ainfo.mtrl_out_state_list = new TMTRL_OUT_STAT_LIST();
             tmtrl_out_stat_list.count = count;
             if (count > 0)
@@ -330,60 +330,60 @@ namespace CYVADOR
                 for (int i = 0; i < count; i++)
                 {
                     tmtrl_out_stat_list.mtr_list[i] = new TMTRL_OUT_STAT();
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].mtrl_status, 1);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].mtrl_status, 1);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_stat_list.mtr_list[i].carid);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_A(ref smsg, ref tmtrl_out_stat_list.mtr_list[i].carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_L(ref smsg);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_L(ref smsg);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    tmtrl_out_stat_list.mtr_list[i].slot_count = num3;
-                    if (num3 > 0)
+                    tmtrl_out_stat_list.mtr_list[i].slot_count = rc;
+                    if (rc > 0)
                     {
-                        tmtrl_out_stat_list.mtr_list[i].slotid_list = new int[num3];
+                        tmtrl_out_stat_list.mtr_list[i].slotid_list = new int[rc];
                         for (int j = 0; j < tmtrl_out_stat_list.mtr_list[i].slot_count; j++)
                         {
-                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].slotid_list[j], 1);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tmtrl_out_stat_list.mtr_list[i].slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
                     }
-                    if (num3 < 0)
+                    if (rc < 0)
                     {
                         break;
                     }
                 }
             }
-            if (num3 < 0)
+            if (rc < 0)
             {
-                return num3;
+                return rc;
             }
             return 0;
         }
 
         public static int DecodePrCtrlSpec(ref DSHMSG smsg, ref TOBJ_ATTR_INFO ainfo, int count, IntPtr buff)
         {
-            int num3 = 0;
+            int rc = 0;
             TCTRL_SPEC_LIST tctrl_spec_list = ainfo.ctrl_spec_list = new TCTRL_SPEC_LIST();
             tctrl_spec_list.count = count;
             if (count > 0)
@@ -392,123 +392,123 @@ namespace CYVADOR
                 for (int i = 0; i < count; i++)
                 {
                     tctrl_spec_list.cslist[i] = new TCTRL_SPEC();
-                    num3 = HSMS.D_GetITEM_LX(ref smsg, 3);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_LX(ref smsg, 3);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_A(ref smsg, ref tctrl_spec_list.cslist[i].prjid);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_A(ref smsg, ref tctrl_spec_list.cslist[i].prjid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num3 = HSMS.D_GetITEM_L(ref smsg);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_L(ref smsg);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    tctrl_spec_list.cslist[i].ctrl_rule_count = num3;
-                    if (num3 > 0)
+                    tctrl_spec_list.cslist[i].ctrl_rule_count = rc;
+                    if (rc > 0)
                     {
-                        tctrl_spec_list.cslist[i].ctrl_rule_list = new TCTRL_RULE[num3];
+                        tctrl_spec_list.cslist[i].ctrl_rule_list = new TCTRL_RULE[rc];
                         for (int j = 0; j < tctrl_spec_list.cslist[i].ctrl_rule_count; j++)
                         {
                             tctrl_spec_list.cslist[i].ctrl_rule_list[j] = new TCTRL_RULE();
-                            num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            num3 = HSMS.D_GetITEM_A(ref smsg, ref tctrl_spec_list.cslist[i].ctrl_rule_list[j].name);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetITEM_A(ref smsg, ref tctrl_spec_list.cslist[i].ctrl_rule_list[j].name);
+                            if (rc < 0)
                             {
                                 break;
                             }
                             tctrl_spec_list.cslist[i].ctrl_rule_list[j].fmt = smsg.next;
-                            num3 = HSMS.D_GetItem(ref smsg, smsg.next, buff, O_SIZE);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, smsg.next, buff, O_SIZE);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            tctrl_spec_list.cslist[i].ctrl_rule_list[j].asize = num3;
+                            tctrl_spec_list.cslist[i].ctrl_rule_list[j].asize = rc;
                             tctrl_spec_list.cslist[i].ctrl_rule_list[j].value = class_data_lib.PtrToFormatData(buff, tctrl_spec_list.cslist[i].ctrl_rule_list[j].fmt, tctrl_spec_list.cslist[i].ctrl_rule_list[j].asize, 5529);
                         }
-                        if (num3 < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    num3 = HSMS.D_GetITEM_L(ref smsg);
-                    if (num3 < 0)
+                    rc = HSMS.D_GetITEM_L(ref smsg);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    tctrl_spec_list.cslist[i].out_rule_count = num3;
-                    if (num3 > 0)
+                    tctrl_spec_list.cslist[i].out_rule_count = rc;
+                    if (rc > 0)
                     {
-                        tctrl_spec_list.cslist[i].out_rule_list = new TOUT_RULE[num3];
+                        tctrl_spec_list.cslist[i].out_rule_list = new TOUT_RULE[rc];
                         for (int k = 0; k < tctrl_spec_list.cslist[i].out_rule_count; k++)
                         {
                             tctrl_spec_list.cslist[i].out_rule_list[k] = new TOUT_RULE();
-                            num3 = HSMS.D_GetITEM_LX(ref smsg, 2);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetITEM_LX(ref smsg, 2);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            num3 = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref tctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                             tctrl_spec_list.cslist[i].out_rule_list[k].fmt = smsg.next;
-                            num3 = HSMS.D_GetItem(ref smsg, smsg.next, buff, O_SIZE);
-                            if (num3 < 0)
+                            rc = HSMS.D_GetItem(ref smsg, smsg.next, buff, O_SIZE);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            tctrl_spec_list.cslist[i].out_rule_list[k].asize = num3;
+                            tctrl_spec_list.cslist[i].out_rule_list[k].asize = rc;
                             tctrl_spec_list.cslist[i].out_rule_list[k].value = class_data_lib.PtrToFormatData(buff, tctrl_spec_list.cslist[i].out_rule_list[k].fmt, tctrl_spec_list.cslist[i].out_rule_list[k].asize, 5530);
                         }
-                        if (num3 < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
                 }
             }
-            if (num3 < 0)
+            if (rc < 0)
             {
-                return num3;
+                return rc;
             }
             return 0;
         }
 
         public static int EncodeMOSpec(ref DSHMSG smsg, TOBJ_ATTR_INFO ainfo)
         {
-            int num = 0;
+            int rc = 0;
             TMTRL_OUT_SPEC_LIST mtrl_out_spec_list = ainfo.mtrl_out_spec_list;
-            num = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.count);
+            rc = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.count);
             if (mtrl_out_spec_list.count > 0)
             {
                 for (int i = 0; i < mtrl_out_spec_list.count; i++)
                 {
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_A(ref smsg, mtrl_out_spec_list.mtrs_list[i].src_carid);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_A(ref smsg, mtrl_out_spec_list.mtrs_list[i].src_carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.mtrs_list[i].src_slot_count);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.mtrs_list[i].src_slot_count);
+                    if (rc < 0)
                     {
                         break;
                     }
@@ -516,29 +516,29 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < mtrl_out_spec_list.mtrs_list[i].src_slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].src_slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
-                        if (num < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_A(ref smsg, mtrl_out_spec_list.mtrs_list[i].dst_carid);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_A(ref smsg, mtrl_out_spec_list.mtrs_list[i].dst_carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.mtrs_list[i].dst_slot_count);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, mtrl_out_spec_list.mtrs_list[i].dst_slot_count);
+                    if (rc < 0)
                     {
                         break;
                     }
@@ -546,24 +546,24 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < mtrl_out_spec_list.mtrs_list[i].dst_slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_spec_list.mtrs_list[i].dst_slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
-                        if (num < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    if (num < 0)
+                    if (rc < 0)
                     {
                         break;
                     }
                 }
             }
-            if (num < 0)
+            if (rc < 0)
             {
                 return -1;
             }
@@ -572,67 +572,67 @@ namespace CYVADOR
 
         public static int EncodeMOStat(ref DSHMSG smsg, TOBJ_ATTR_INFO ainfo)
         {
-            int num;
+            int rc;
             TMTRL_OUT_STAT_LIST mtrl_out_state_list = ainfo.mtrl_out_state_list;
-            num = HSMS.D_PutITEM_L(ref smsg, mtrl_out_state_list.count);
+            rc = HSMS.D_PutITEM_L(ref smsg, mtrl_out_state_list.count);
             if (mtrl_out_state_list.count > 0)
             {
                 for (int i = 0; i < mtrl_out_state_list.count; i++)
                 {
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].mtrl_status, 1);
-                    if (num < 0)
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].mtrl_status, 1);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, 2);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_A(ref smsg, mtrl_out_state_list.mtr_list[i].carid);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_A(ref smsg, mtrl_out_state_list.mtr_list[i].carid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, mtrl_out_state_list.mtr_list[i].slot_count);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, mtrl_out_state_list.mtr_list[i].slot_count);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    if (num > 0)
+                    if (rc > 0)
                     {
                         for (int j = 0; j < mtrl_out_state_list.mtr_list[i].slot_count; j++)
                         {
-                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].slotid_list[j], 1);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref mtrl_out_state_list.mtr_list[i].slotid_list[j], 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
                     }
-                    if (num < 0)
+                    if (rc < 0)
                     {
                         break;
                     }
                 }
             }
-            if (num < 0)
+            if (rc < 0)
             {
-                return num;
+                return rc;
             }
             return 0;
         }
 
         public static int EncodeObjAttr(ref DSHMSG smsg, TCJ_INFO info)
         {
-            int num;
+            int rc;
             int attr_count = (info == null) ? 0 : info.attr_count;
-            num = HSMS.D_PutITEM_L(ref smsg, attr_count);
+            rc = HSMS.D_PutITEM_L(ref smsg, attr_count);
             if (attr_count == 0)
             {
                 return 0;
@@ -640,33 +640,33 @@ namespace CYVADOR
             for (int i = 0; i < attr_count; i++)
             {
                 int index = info.attr_list[i].attr_index;
-                TOBJ_ATTR_INFO toba = info.attr_list[i];
-                num = HSMS.D_PutITEM_L(ref smsg, 2);
-                string src = class_ObjTab.GetCjObjAttrIdByIndex(index);
-                HSMS.D_PutITEM_A(ref smsg, src);
+                TOBJ_ATTR_INFO ainfo = info.attr_list[i];
+                rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                string attrid = class_ObjTab.GetCjObjAttrIdByIndex(index);
+                HSMS.D_PutITEM_A(ref smsg, attrid);
                 switch (index)
                 {
                     case 0:
-                        toba.cjid = info.cjid;
-                        num = HSMS.D_PutITEM_A(ref smsg, toba.cjid);
+                        ainfo.cjid = info.cjid;
+                        rc = HSMS.D_PutITEM_A(ref smsg, ainfo.cjid);
                         break;
 
                     case 3:
-                        num = HSMS.D_PutITEM_A(ref smsg, toba.data_collect_plan);
+                        rc = HSMS.D_PutITEM_A(ref smsg, ainfo.data_collect_plan);
                         break;
 
                     case 2:
                     {
-                        TOBJ_TEXT_INFO curr_prjob_list = toba.curr_prjob_list;
-                        num = HSMS.D_PutITEM_L(ref smsg, curr_prjob_list.text_count);
-                        if (num < 0)
+                        TOBJ_TEXT_INFO curr_prjob_list = ainfo.curr_prjob_list;
+                        rc = HSMS.D_PutITEM_L(ref smsg, curr_prjob_list.text_count);
+                        if (rc < 0)
                         {
                             break;
                         }
                         for (int k = 0; k < curr_prjob_list.text_count; k++)
                         {
-                            num = HSMS.D_PutITEM_A(ref smsg, curr_prjob_list.text_list[k]);
-                            if (num < 0)
+                            rc = HSMS.D_PutITEM_A(ref smsg, curr_prjob_list.text_list[k]);
+                            if (rc < 0)
                             {
                                 break;
                             }
@@ -675,16 +675,16 @@ namespace CYVADOR
                     }
                     case 1:
                     {
-                        TOBJ_TEXT_INFO car_input_spec_list = toba.car_input_spec_list;
-                        num = HSMS.D_PutITEM_L(ref smsg, car_input_spec_list.text_count);
-                        if (num < 0)
+                        TOBJ_TEXT_INFO car_input_spec_list = ainfo.car_input_spec_list;
+                        rc = HSMS.D_PutITEM_L(ref smsg, car_input_spec_list.text_count);
+                        if (rc < 0)
                         {
                             break;
                         }
                         for (int j = 0; j < car_input_spec_list.text_count; j++)
                         {
-                            num = HSMS.D_PutITEM_A(ref smsg, car_input_spec_list.text_list[j]);
-                            if (num < 0)
+                            rc = HSMS.D_PutITEM_A(ref smsg, car_input_spec_list.text_list[j]);
+                            if (rc < 0)
                             {
                                 break;
                             }
@@ -692,43 +692,43 @@ namespace CYVADOR
                         break;
                     }
                     case 4:
-                        num = EncodeMOStat(ref smsg, toba);
+                        rc = EncodeMOStat(ref smsg, ainfo);
                         break;
 
                     case 5:
-                        num = EncodeMOSpec(ref smsg, toba);
+                        rc = EncodeMOSpec(ref smsg, ainfo);
                         break;
 
                     case 6:
-                        num = EncodePauseEvent(ref smsg, toba);
+                        rc = EncodePauseEvent(ref smsg, ainfo);
                         break;
 
                     case 7:
-                        num = EncodePrCtrlSpec(ref smsg, toba);
+                        rc = EncodePrCtrlSpec(ref smsg, ainfo);
                         break;
 
                     case 8:
-                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref toba.processing_order_mgmt, 1);
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
                         break;
 
                     case 9:
-                        num = EncodePRJobStatus(ref smsg, toba);
+                        rc = EncodePRJobStatus(ref smsg, ainfo);
                         break;
 
                     case 10:
-                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref toba.start_method, 1);
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
                         break;
 
                     case 11:
-                        num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref toba.state, 1);
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
                         break;
                 }
-                if (num < 0)
+                if (rc < 0)
                 {
                     break;
                 }
             }
-            if (num < 0)
+            if (rc < 0)
             {
                 HSMS_LIB.free_DSHMSG(ref smsg);
                 return -1;
@@ -738,17 +738,17 @@ namespace CYVADOR
 
         public static int EncodePauseEvent(ref DSHMSG smsg, TOBJ_ATTR_INFO ainfo)
         {
-            int num2 = 0;
-            num2 = HSMS.D_PutITEM_L(ref smsg, ainfo.pause_event_list.ce_count);
+            int rc = 0;
+            rc = HSMS.D_PutITEM_L(ref smsg, ainfo.pause_event_list.ce_count);
             for (int i = 0; i < ainfo.pause_event_list.ce_count; i++)
             {
-                num2 = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
-                if (num2 < 0)
+                rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
+                if (rc < 0)
                 {
                     break;
                 }
             }
-            if (num2 < 0)
+            if (rc < 0)
             {
                 return -1;
             }
@@ -757,25 +757,25 @@ namespace CYVADOR
 
         public static int EncodePrCtrlSpec(ref DSHMSG smsg, TOBJ_ATTR_INFO ainfo)
         {
-            int num = 0;
+            int rc = 0;
             TCTRL_SPEC_LIST ctrl_spec_list = ainfo.ctrl_spec_list;
-            num = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.count);
+            rc = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.count);
             if (ctrl_spec_list.count > 0)
             {
                 for (int i = 0; i < ctrl_spec_list.count; i++)
                 {
-                    num = HSMS.D_PutITEM_L(ref smsg, 3);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, 3);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_A(ref smsg, ctrl_spec_list.cslist[i].prjid);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_A(ref smsg, ctrl_spec_list.cslist[i].prjid);
+                    if (rc < 0)
                     {
                         break;
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_count);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_count);
+                    if (rc < 0)
                     {
                         break;
                     }
@@ -783,30 +783,30 @@ namespace CYVADOR
                     {
                         for (int j = 0; j < ctrl_spec_list.cslist[i].ctrl_rule_count; j++)
                         {
-                            num = HSMS.D_PutITEM_L(ref smsg, 2);
-                            if (num < 0)
+                            rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            num = HSMS.D_PutITEM_A(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_list[j].name);
-                            if (num < 0)
+                            rc = HSMS.D_PutITEM_A(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_list[j].name);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            num = HSMS.D_PutItem(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_list[j].fmt, ctrl_spec_list.cslist[i].ctrl_rule_list[j].value, ctrl_spec_list.cslist[i].ctrl_rule_list[j].asize);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, ctrl_spec_list.cslist[i].ctrl_rule_list[j].fmt, ctrl_spec_list.cslist[i].ctrl_rule_list[j].value, ctrl_spec_list.cslist[i].ctrl_rule_list[j].asize);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            ctrl_spec_list.cslist[i].ctrl_rule_list[j].asize = num;
+                            ctrl_spec_list.cslist[i].ctrl_rule_list[j].asize = rc;
                         }
-                        if (num < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
-                    num = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.cslist[i].out_rule_count);
-                    if (num < 0)
+                    rc = HSMS.D_PutITEM_L(ref smsg, ctrl_spec_list.cslist[i].out_rule_count);
+                    if (rc < 0)
                     {
                         break;
                     }
@@ -814,56 +814,56 @@ namespace CYVADOR
                     {
                         for (int k = 0; k < ctrl_spec_list.cslist[i].out_rule_count; k++)
                         {
-                            num = HSMS.D_PutITEM_L(ref smsg, 2);
-                            if (num != 2)
+                            rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                            if (rc != 2)
                             {
-                                num = -1;
+                                rc = -1;
                                 break;
                             }
-                            num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ctrl_spec_list.cslist[i].out_rule_list[k].status, 1);
+                            if (rc < 0)
                             {
                                 break;
                             }
-                            num = HSMS.D_PutItem(ref smsg, ctrl_spec_list.cslist[i].out_rule_list[k].fmt, ctrl_spec_list.cslist[i].out_rule_list[k].value, ctrl_spec_list.cslist[i].out_rule_list[k].asize);
-                            if (num < 0)
+                            rc = HSMS.D_PutItem(ref smsg, ctrl_spec_list.cslist[i].out_rule_list[k].fmt, ctrl_spec_list.cslist[i].out_rule_list[k].value, ctrl_spec_list.cslist[i].out_rule_list[k].asize);
+                            if (rc < 0)
                             {
                                 break;
                             }
                         }
-                        if (num < 0)
+                        if (rc < 0)
                         {
                             break;
                         }
                     }
                 }
             }
-            if (num < 0)
+            if (rc < 0)
             {
-                return num;
+                return rc;
             }
             return 0;
         }
 
         public static int EncodePRJobStatus(ref DSHMSG smsg, TOBJ_ATTR_INFO ainfo)
         {
-            int num = 0;
-            num = HSMS.D_PutITEM_L(ref smsg, ainfo.prj_state_list.count);
+            int rc = 0;
+            rc = HSMS.D_PutITEM_L(ref smsg, ainfo.prj_state_list.count);
             for (int i = 0; i < ainfo.prj_state_list.count; i++)
             {
-                num = HSMS.D_PutITEM_L(ref smsg, 2);
-                if (num < 0)
+                rc = HSMS.D_PutITEM_L(ref smsg, 2);
+                if (rc < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutITEM_A(ref smsg, ainfo.prj_state_list.prj_state_list[i].prjid);
-                if (num < 0)
+                rc = HSMS.D_PutITEM_A(ref smsg, ainfo.prj_state_list.prj_state_list[i].prjid);
+                if (rc < 0)
                 {
                     break;
                 }
-                num = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.prj_state_list.prj_state_list[i].state, 1);
             }
-            if (num < 0)
+            if (rc < 0)
             {
                 return -1;
             }
