@@ -1223,7 +1223,7 @@ namespace CYVADOR
         {
             if (check_get_format(id, 41, 1) < 0) return -1;
 
-            IntPtr ival = class_data_lib.set_value_to_ptr((byte)val);
+            IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
             DSH_Malloc.FreeMemory(ival);
 
@@ -1235,7 +1235,7 @@ namespace CYVADOR
         {
             if (check_get_format(id, 26, 1) < 0) return -1;
 
-            IntPtr ival = class_data_lib.set_value_to_ptr((short)val);
+            IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
             DSH_Malloc.FreeMemory(ival);
 
@@ -1258,7 +1258,7 @@ namespace CYVADOR
         {
             if (check_get_format(id, 28, 1) < 0) return -1;
 
-            IntPtr ival = class_data_lib.set_value_to_ptr((int)val);
+            IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
             DSH_Malloc.FreeMemory(ival);
 
@@ -1281,7 +1281,7 @@ namespace CYVADOR
         {
             if (check_get_format(id, 24, 1) < 0) return -1;
 
-            IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
+            IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
             DSH_Malloc.FreeMemory(ival);
 
