@@ -179,25 +179,25 @@ namespace CYVADOR
         /// </summary>
         public int set(string id, TCAR_INFO src_info)
         {
-            int x = 0;
+            int result = 0;
 
             get_mutex();
             try
             {
             src_info.carid = id;
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
                 allocate_id(id);
-                srcinfo = get_TCAR_INFO(id);
+                info = get_TCAR_INFO(id);
             }
             else
             {
                 // Clearing first empties fields that copy leaves alone. copy replaces slot_list
                 // only when src_info has slots, so without this the old slots would stay behind.
-                srcinfo.clear();
+                info.clear();
             }
-            x = TCAR_INFO.copy(ref srcinfo, src_info);
+            result = TCAR_INFO.copy(ref info, src_info);
             v_change = 1;
             }
             finally
@@ -205,7 +205,7 @@ namespace CYVADOR
                 rls_mutex();
             }
 
-            return x;
+            return result;
 
         }
 
@@ -217,23 +217,23 @@ namespace CYVADOR
         /// </summary>
         public int get(string id, ref TCAR_INFO dst_info)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
+            TCAR_INFO src_info = get_TCAR_INFO(id);
 
-            if (srcinfo == null)
+            if (src_info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                x = TCAR_INFO.copy(ref dst_info, srcinfo);
+                result = TCAR_INFO.copy(ref dst_info, src_info);
 
             }
 
             rls_mutex();
 
-            return x;
+            return result;
 
         }
 
@@ -246,18 +246,18 @@ namespace CYVADOR
         /// </summary>
         public int set_state(string id, int state)
         {
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.state = state;
+                info.state = state;
 
             }
             v_change = 1;
@@ -265,68 +265,68 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
 
         public int get_state(string id, ref int state)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                state = srcinfo.state;
+                state = info.state;
 
             }
             rls_mutex();
-            return x;
+            return result;
 
         }
 
         public int set_capacity(string id, int capacity)
         {
 
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.capacity = capacity;
+                info.capacity = capacity;
                 v_change = 1;
             }
 
 
 
             rls_mutex();
-            return x;
+            return result;
 
         }
 
         public int get_capacity(string id, ref int capacity)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                capacity = srcinfo.capacity;
+                capacity = info.capacity;
 
             }
 
@@ -334,7 +334,7 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
 
 
 
@@ -345,18 +345,18 @@ namespace CYVADOR
         public int set_map_status(string id, int map_status)
         {
 
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.map_status = map_status;
+                info.map_status = map_status;
                 v_change = 1;
             }
 
@@ -364,47 +364,47 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
 
         }
 
 
         public int get_map_status(string id, ref int map_status)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                map_status = srcinfo.map_status;
+                map_status = info.map_status;
 
             }
 
 
 
             rls_mutex();
-            return x;
+            return result;
         }
         public int set_id_status(string id, int id_status)
         {
 
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.id_status = id_status;
+                info.id_status = id_status;
                 v_change = 1;
             }
 
@@ -412,24 +412,24 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
 
         }
 
         public int get_id_status(string id, ref int id_status)
         {
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                id_status = srcinfo.id_status;
+                id_status = info.id_status;
 
             }
 
@@ -440,24 +440,24 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
         public int set_acc_status(string id, int acc_status)
         {
 
-            int x = 0;
+            int result = 0;
 
             get_mutex();
 
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.acc_status = acc_status;
+                info.acc_status = acc_status;
                 v_change = 1;
             }
 
@@ -466,47 +466,47 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
 
         public int get_acc_status(string id, ref int acc_status)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
 
             }
             else
             {
 
-                acc_status = srcinfo.acc_status;
+                acc_status = info.acc_status;
 
 
             }
 
 
             rls_mutex();
-            return x;
+            return result;
 
 
         }
         public int set_usage(string id, string usage)
         {
-            int x = 0;
+            int result = 0;
 
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.usage = usage;
+                info.usage = usage;
                 v_change = 1;
             }
 
@@ -514,45 +514,45 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
 
         public int get_usage(string id, ref string usage)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
 
             }
             else
             {
 
-                usage = srcinfo.usage;
+                usage = info.usage;
 
 
             }
 
 
             rls_mutex();
-            return x;
+            return result;
         }
         public int set_location(string id, string location)
         {
-            int x = 0;
+            int result = 0;
 
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.location = location;
+                info.location = location;
                 v_change = 1;
             }
 
@@ -560,30 +560,30 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
         public int set_location(string id, ref string location)
         {
 
-            int x = 0;
+            int result = 0;
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
 
             }
             else
             {
 
-                location = srcinfo.location;
+                location = info.location;
 
 
             }
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
         public int add_slot(string id, int slot_id, int status, string substid,
@@ -591,17 +591,17 @@ namespace CYVADOR
         {
 
 
-            int x = 0;
+            int result = 0;
 
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.add_slot(slot_id, status, substid, mid, s_loc);
+                info.add_slot(slot_id, status, substid, mid, s_loc);
                 v_change = 1;
             }
 
@@ -609,7 +609,7 @@ namespace CYVADOR
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
 
@@ -621,33 +621,33 @@ namespace CYVADOR
         /// </summary>
         public int set_slot_list(string id, TSLOT_INFO[] list, int count)
         {
-            int x = 0;
+            int result = 0;
             if (list == null) return -1;
 
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                srcinfo.slot_list = null;
-                srcinfo.slot_count = count;
+                info.slot_list = null;
+                info.slot_count = count;
                 if (count > 0)
                 {
-                    srcinfo.slot_list = new TSLOT_INFO[count];
+                    info.slot_list = new TSLOT_INFO[count];
                     for (int i = 0; i < count; i++)
                     {
-                        srcinfo.slot_list[i] = new TSLOT_INFO();
-                        TSLOT_INFO.copy(ref srcinfo.slot_list[i], list[i]);
+                        info.slot_list[i] = new TSLOT_INFO();
+                        TSLOT_INFO.copy(ref info.slot_list[i], list[i]);
                     }
                     v_change = 1;
 
                 }
             }
             rls_mutex();
-            return x;
+            return result;
         }
 
         /// <summary>
@@ -656,30 +656,30 @@ namespace CYVADOR
         /// </summary>
         public int get_slot_list(string id, ref TSLOT_INFO[] list, ref int count)
         {
-            int x = 0;
+            int result = 0;
             get_mutex();
-            TCAR_INFO srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null)
+            TCAR_INFO info = get_TCAR_INFO(id);
+            if (info == null)
             {
-                x = -1;
+                result = -1;
             }
             else
             {
-                count = srcinfo.slot_count;
+                count = info.slot_count;
                 if (count > 0)
                 {
                     list = new TSLOT_INFO[count];
                     for (int i = 0; i < count; i++)
                     {
                         list[i] = new TSLOT_INFO();
-                        TSLOT_INFO.copy(ref list[i], srcinfo.slot_list[i]);
+                        TSLOT_INFO.copy(ref list[i], info.slot_list[i]);
                     }
                 }
             }
 
 
             rls_mutex();
-            return x;
+            return result;
         }
 
 
@@ -692,7 +692,7 @@ namespace CYVADOR
         /// </summary>
         public int get_id_list(string[] id_list, int max_id)
         {
-            int x = 0;
+            int result = 0;
             if (id_count == 0) return 0;
             if (id_count > max_id) return -1;
             get_mutex();
@@ -701,12 +701,12 @@ namespace CYVADOR
             {
                 if (carid_list[i] != null)
                 {
-                    id_list[x++] = carid_list[i];
-                    if (x == max_id) break;
+                    id_list[result++] = carid_list[i];
+                    if (result == max_id) break;
                 }
             }
             rls_mutex();
-            return x;
+            return result;
 
         }
 
@@ -741,17 +741,17 @@ namespace CYVADOR
         public void delete(string id)
         {
             int x = 0;
-            TCAR_INFO srcinfo;
+            TCAR_INFO info;
 
             x = get_x(id);
             if (x == -1) return;
 
-            srcinfo = get_TCAR_INFO(id);
-            if (srcinfo == null) return;
+            info = get_TCAR_INFO(id);
+            if (info == null) return;
             get_mutex();
 
 
-            srcinfo.clear();
+            info.clear();
             car_info_tab[x] = null;
 
             // Removing the hash entry stops get_x and get_TCAR_INFO from finding id, and lets
@@ -963,7 +963,7 @@ namespace CYVADOR
         /// </summary>
         public int copy(TCAR_INFO src_info)
         {
-            int x = 0;
+            int retv = 0;
             if (src_info == null) return -1;
 
             state = src_info.state;
@@ -991,7 +991,7 @@ namespace CYVADOR
 
                 }
             }
-            return x;
+            return retv;
 
         }
 
@@ -1001,7 +1001,7 @@ namespace CYVADOR
         /// </summary>
         public static int copy(ref TCAR_INFO dst_info, TCAR_INFO src_info)
         {
-            int x = 0;
+            int retv = 0;
             if (dst_info == null) return -1;
 
             dst_info.state = src_info.state;
@@ -1029,7 +1029,7 @@ namespace CYVADOR
 
                 }
             }
-            return x;
+            return retv;
 
         }
         // list += car appends a copy of car (list += x in the programs); a car already in the list stays once.
@@ -1102,7 +1102,7 @@ namespace CYVADOR
         /// </summary>
         public static int copy(ref TSLOT_INFO dst_info, TSLOT_INFO src_info)
         {
-            int x = 0;
+            int retv = 0;
             if (src_info == null) return -1;
 
             dst_info.state = src_info.state;
@@ -1111,7 +1111,7 @@ namespace CYVADOR
             dst_info.substid = src_info.substid;
             dst_info.location = src_info.location;
 
-            return x;
+            return retv;
 
         }
 
