@@ -211,7 +211,7 @@ namespace CYVADOR
                                         if (smsg.length >= 3)
                                         {
                                             HSMS.D_InitItemGet(ref smsg);
-                                            HSMS.D_GetItem(ref smsg, 8, ref DALRODEX_INFO.mb_ack,
+                                            HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref DALRODEX_INFO.mb_ack,
                                                 1);
                                         }
                                         WinAPI.SetEvent(DALRODEX_INFO.mb_event);

@@ -578,7 +578,7 @@ namespace CYVADOR
         public static int EncodeS2F32(ref DSHMSG smsg, int tiack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 32, 0, BUFF_SIZE);
-            HSMS.D_PutItem(ref smsg, 8, ref tiack, 1);	// <B>
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref tiack, 1);	// <B>
 
             return 0;
         }
@@ -604,7 +604,7 @@ namespace CYVADOR
         {
             int n;
             HSMS.D_InitItemGet(ref smsg);
-            n = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);    // <B>
+            n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);    // <B>
             if (n < 0)
                 return -1;
 
@@ -706,7 +706,7 @@ namespace CYVADOR
         public static int EncodeS2F34(ref DSHMSG smsg, int drack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 34, 0, 8);
-            HSMS.D_PutItem(ref smsg,8,ref drack,1);	// <B>
+            HSMS.D_PutItem(ref smsg,HSMS.ICODE_B,ref drack,1);	// <B>
 
             return 0;
         }
@@ -790,7 +790,7 @@ namespace CYVADOR
             int n;
 
             HSMS.D_InitItemGet(ref smsg);
-            n = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (n < 0)
                 return -1;
 
@@ -894,7 +894,7 @@ namespace CYVADOR
         public static int EncodeS2F36(ref DSHMSG smsg, int lrack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 36, 0, 8);
-            HSMS.D_PutItem(ref smsg, 8, ref lrack, 1);	// <B>
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref lrack, 1);	// <B>
 
             return 0;
         }
@@ -972,7 +972,7 @@ namespace CYVADOR
             int n;
 
             HSMS.D_InitItemGet(ref smsg);
-            n = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);		// <B>
+            n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);		// <B>
             if (n < 0)
                 return -1;
 
@@ -1000,7 +1000,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                 n = HSMS.D_GetItem(ref smsg, 9, ref ceed, 1);	// <BOOL>
+                 n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ceed, 1);	// <BOOL>
                 if (n < 0)
                 {
                     break;
@@ -1036,7 +1036,7 @@ namespace CYVADOR
         public static int EncodeS2F38(ref DSHMSG smsg, int erack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 38, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref erack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref erack, 1);
 
             return 0;
         }
@@ -1057,7 +1057,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                n = HSMS.D_PutItem(ref smsg, 9, ref info.ceed, 1);	// <BOOL>
+                n = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.ceed, 1);	// <BOOL>
                 if (n < 0)
                 {
                     break;
@@ -1093,7 +1093,7 @@ namespace CYVADOR
             int n;
 
             HSMS.D_InitItemGet(ref smsg);
-            n = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);		// <B>
+            n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);		// <B>
             if (n < 0)
                 return -1;
 
@@ -1235,7 +1235,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                n = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.hc_ack, 1);   	// <B>
+                n = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);   	// <B>
                 if (n < 0)
                 {
                     break;
@@ -1257,7 +1257,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    n = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);   	// 	<B>
+                    n = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);   	// 	<B>
                     if (n < 0)
                     {
                         break;
@@ -1394,7 +1394,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                n = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.hc_ack, 1);   	// <B>
+                n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);   	// <B>
                 if (n < 0)
                 {
                     break;
@@ -1419,7 +1419,7 @@ namespace CYVADOR
                     {
                         break;
                     }   
-                    n = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);   	// <B>
+                    n = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);   	// <B>
                     if (n < 0)
                     {
                         break;

@@ -54,11 +54,11 @@ namespace CYVADOR
                 if (d < 0) break;
                 // The format code 44 is used for every ID item in this method (VID, link VID,
                 // CEID).
-                d = HSMS.D_PutItem(ref smsg, 44, ref info.vid, 1);
+                d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.vid, 1);
                 if (d < 0) break;
                 d = HSMS.D_PutITEM_A(ref smsg, info.name);
                 if (d < 0) break;
-                d = HSMS.D_PutItem(ref smsg, 44, ref ff, 1);
+                d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref ff, 1);
                 if (d < 0) break;
                 // VFMT 0 and 61 are both sent as a single 28-format value; 0 falls back to
                 // zero_data when no value pointer is set.
@@ -66,16 +66,16 @@ namespace CYVADOR
                 {
                     if (info.value == (IntPtr)0)
                     {
-                        d = HSMS.D_PutItem(ref smsg, 28, ref zero_data, 1);
+                        d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, ref zero_data, 1);
                     }
                     else
                     {
-                        d = HSMS.D_PutItem(ref smsg, 28, info.value, 1);
+                        d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, info.value, 1);
                     }
                 }
                 else if (ff == 61)
                 {
-                    d = HSMS.D_PutItem(ref smsg, 28, info.value, 1);
+                    d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, info.value, 1);
                 }
                 else
                 {
@@ -136,7 +136,7 @@ namespace CYVADOR
                         d = HSMS.D_PutITEM_L(ref smsg, info.link_v_count);
                         for (x = 0; x < info.link_v_count; x++)
                         {
-                            d = HSMS.D_PutItem(ref smsg, 44, ref info.link_vid_list[x], 1);
+                            d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.link_vid_list[x], 1);
                             if (d < 0) break;
                         }
                     }
@@ -156,7 +156,7 @@ namespace CYVADOR
                         {
                             d = HSMS.D_PutITEM_L(ref smsg, 3);
                             if (d < 0) break;
-                            d = HSMS.D_PutItem(ref smsg, 8, ref info.limit.limitid_list[x].limit_id, 1);
+                            d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref info.limit.limitid_list[x].limit_id, 1);
                             if (d < 0) break;
                             // For format 16 the upper and lower limits are stored as ANSI strings
                             // and sent as A items; for other formats they are sent as one raw
@@ -204,7 +204,7 @@ namespace CYVADOR
                         d = HSMS.D_PutITEM_L(ref smsg, 2);
                         d = HSMS.D_PutITEM_A(ref smsg, info.ce_name_list[x]);
                         if (d < 0) break;
-                        d = HSMS.D_PutItem(ref smsg, 44, ref info.ceid_list[x], 1);
+                        d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.ceid_list[x], 1);
                         if (d < 0) break;
                     }
                 }
@@ -239,24 +239,24 @@ namespace CYVADOR
             // >
             d = HSMS.D_PutITEM_L(ref smsg, 8);
             val = (ushort)dt.Year;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             val = (ushort)dt.Month;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             // DayOfWeek converts to 0 for Sunday up to 6 for Saturday.
             val = Convert.ToUInt16(dt.DayOfWeek);
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             val = (ushort)dt.Day;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             val = (ushort)dt.Hour;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             val = (ushort)dt.Minute;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             val = (ushort)dt.Second;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
             // Sent as full milliseconds 0-999, unlike the log timestamp, which keeps hundredths
             // only.
             val = (ushort)dt.Millisecond;
-            d |= HSMS.D_PutItem(ref smsg, 42, ref val, 1);
+            d |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_U2, ref val, 1);
 
             if (d < 0) return -1;
             return d;

@@ -36,12 +36,12 @@ namespace CYVADOR
                 {
                     break;
                 }
-                r = HSMS.D_GetItem(ref smsg, 44, ref info.index, 1);
+                r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.index, 1);
                 if (r < 0)
                 {
                     break;
                 }
-                r = HSMS.D_GetItem(ref smsg, 44, ref info.state, 1);
+                r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
                 if (r < 0)
                 {
                     break;

@@ -60,7 +60,7 @@ namespace CYVADOR
 
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                HSMS.D_PutItem(ref smsg, 9, ref erinfo.acka, 1);
+                HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref erinfo.acka, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_PutITEM_L(ref smsg, erinfo.err_count);
@@ -69,7 +69,7 @@ namespace CYVADOR
                 {
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_PutItem(ref smsg, 41, ref erinfo.err_list.err_list[loop].errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list.err_list[loop].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, erinfo.err_list.err_list[loop].errtext);
                     if (rc < 0) break;
@@ -137,7 +137,7 @@ namespace CYVADOR
 
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, 9, ref erinfo.acka, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref erinfo.acka, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);
@@ -150,7 +150,7 @@ namespace CYVADOR
                     erinfo.err_list.err_list[loop] = new TERR_INFO();
                     rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list.err_list[loop].errcode, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list.err_list[loop].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list.err_list[loop].errtext);
                     if (rc < 0) break;

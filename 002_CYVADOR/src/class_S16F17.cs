@@ -61,7 +61,7 @@ namespace CYVADOR
 
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    HSMS.D_PutItem(ref smsg, 9, ref rsp_info.acka, 1);
+                    HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref rsp_info.acka, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
                     if (rc < 0) break;
@@ -70,7 +70,7 @@ namespace CYVADOR
                     {
                         rc = HSMS.D_PutITEM_L(ref smsg, 2);
                         if (rc < 0) break;
-                        rc = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.err_list.err_list[loop].errcode, 1);
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list.err_list[loop].errcode, 1);
                         if (rc < 0) break;
                         rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list.err_list[loop].errtext);
                         if (rc < 0) break;
@@ -137,7 +137,7 @@ namespace CYVADOR
 
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, 9, ref rsp_info.acka, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref rsp_info.acka, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);
@@ -151,7 +151,7 @@ namespace CYVADOR
                     rsp_info.err_list.err_list[loop] = new TERR_INFO();
                     rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.err_list.err_list[loop].errcode, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list.err_list[loop].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_GetITEM_A(ref smsg, ref rsp_info.err_list.err_list[loop].errtext);
                     if (rc < 0) break;

@@ -21,7 +21,7 @@ namespace CYVADOR
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_A(ref smsg, ref info.ctljobid);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, 41, ref info.cmd, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.cmd, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);      // L[0]: no parameter (as EncodeS16F27 puts it)
@@ -57,7 +57,7 @@ namespace CYVADOR
             {
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, 9, ref info.acka, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.acka, 1);
                 if (rc < 0) break;
                 if (info.rsp_info == null)
                     rc = HSMS.D_PutITEM_L(ref smsg, 0);
@@ -65,7 +65,7 @@ namespace CYVADOR
                 {
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_PutItem(ref smsg, 41, ref info.rsp_info.errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.rsp_info.errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, info.rsp_info.errtext);
                 }
@@ -90,7 +90,7 @@ namespace CYVADOR
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_A(ref smsg, info.ctljobid);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, 41, ref info.cmd, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.cmd, 1);
                 if (rc < 0) break;
                 if (info.cp_info == null)
                     rc = HSMS.D_PutITEM_L(ref smsg, 0);
@@ -123,7 +123,7 @@ namespace CYVADOR
             {
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, 9, ref info.acka, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.acka, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);
@@ -131,7 +131,7 @@ namespace CYVADOR
 
                 if (rc == 2)
                 {
-                    rc = HSMS.D_GetItem(ref smsg, 41, ref info.rsp_info.errcode, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.rsp_info.errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_GetITEM_A(ref smsg, ref info.rsp_info.errtext);
                 }

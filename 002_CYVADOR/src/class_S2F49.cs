@@ -166,7 +166,7 @@ namespace CYVADOR
                     break;
                 }
 
-                rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.hc_ack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
@@ -177,7 +177,7 @@ namespace CYVADOR
                     rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].cp_name);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
                     if (rc < 0) break;
                 }
 
@@ -328,7 +328,7 @@ namespace CYVADOR
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);   //List
                 if (rc < 0) break;
 
-                rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.hc_ack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);
@@ -347,7 +347,7 @@ namespace CYVADOR
                     rc = HSMS.D_GetITEM_A(ref smsg, ref rsp_info.err_list[i].cp_name);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
                     if (rc < 0) break;
                 }
 

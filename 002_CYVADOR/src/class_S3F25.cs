@@ -31,7 +31,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, 0x29, ref info.port, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.port, 1);
                 if (ret < 0)
                 {
                     break;
@@ -98,7 +98,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 8, ref erinfo.caack, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref erinfo.caack, 1);
                 if (ret < 0)
                 {
                     break;
@@ -115,7 +115,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, 0x29, ref erinfo.err_list[i].errcode, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                     if (ret < 0)
                     {
                         break;
@@ -147,7 +147,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 0x29, ref info.port, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.port, 1);
                 ret = HSMS.D_PutITEM_L(ref smsg, info.count);
                 if (ret < 0)
                 {
@@ -202,7 +202,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, 8, ref erinfo.caack, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref erinfo.caack, 1);
                 if (ret < 0)
                 {
                     break;
@@ -230,7 +230,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_GetItem(ref smsg, 0x29, ref erinfo.err_list[index].errcode, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[index].errcode, 1);
                     if (ret < 0)
                     {
                         break;

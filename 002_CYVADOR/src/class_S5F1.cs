@@ -21,10 +21,10 @@ namespace CYVADOR
             {
                 tmp = (byte) (tmp | 0x80);
             }
-            ret |= HSMS.D_PutItem(ref smsg, 8, ref tmp, 1);
+            ret |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref tmp, 1);
             ret |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(0), ref id, 1);
             string buffer = EngAPI.arrange_altx(info.altx);
-            ret |= HSMS.D_PutItem(ref smsg, 0x10, buffer, EngAPI.get_altx_size());
+            ret |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, buffer, EngAPI.get_altx_size());
             if (ret < 0)
             {
                 HSMS_LIB.free_DSHMSG(ref smsg);
@@ -36,7 +36,7 @@ namespace CYVADOR
         public static int DecodeS5F2(ref DSHMSG smsg, ref int ack)
         {
             HSMS.D_InitItemGet(ref smsg);
-            int ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            int ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (ret < 0)
             {
                 return -1;
@@ -59,7 +59,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret |= HSMS.D_GetItem(ref smsg, 8, ref info.alcd, 1);
+                ret |= HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref info.alcd, 1);
                 if (ret < 0)
                 {
                     break;
@@ -92,7 +92,7 @@ namespace CYVADOR
         public static int EncodeS5F2(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 5, 2, 0, BUFF_SIZE);
-            int ret = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            int ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (ret < 0)
             {
                 DSH_Malloc.FreeMemory(smsg.buffer);

@@ -24,7 +24,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, 8, ref info.enabled, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref info.enabled, 1);
                 if (ret < 0)
                 {
                     break;
@@ -52,7 +52,7 @@ namespace CYVADOR
         public static int EncodeS5F4(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 5, 4, 0, BUFF_SIZE);
-            int ret = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            int ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return ret;
         }
 
@@ -68,7 +68,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 8, ref info.enabled, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref info.enabled, 1);
                 if (ret < 0)
                 {
                     break;
@@ -93,7 +93,7 @@ namespace CYVADOR
         {
             int ret = 0;
             HSMS.D_InitItemGet(ref smsg);
-            ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (ret < 0)
             {
                 return -1;

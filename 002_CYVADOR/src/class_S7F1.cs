@@ -30,7 +30,7 @@ namespace CYVADOR
                 }
                 // The length is read as format 44 and is the last item, so its result decides
                 // success.
-                ret = HSMS.D_GetItem(ref smsg, 44, ref info.length, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.length, 1);
                 break;
             }
             if (ret < 0) return -1;
@@ -53,7 +53,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_PutItem(ref smsg, 44, ref info.length, 1);
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.length, 1);
                 break;
             }
             if (ret < 0) return -1;
@@ -63,7 +63,7 @@ namespace CYVADOR
         public static int DecodeS7F2(ref DSHMSG smsg, ref int ack)
         {
             HSMS.D_InitItemGet(ref smsg);
-            int ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            int ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (ret < 0) return -1;
             return 0;
 
@@ -71,7 +71,7 @@ namespace CYVADOR
         public static int EncodeS7F2(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 2, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }

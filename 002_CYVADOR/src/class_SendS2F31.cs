@@ -82,7 +82,7 @@ public class class_SendS2F31
                 if (end_status >= 0) 
                 {
                         HSMS.D_InitItemGet(ref rsmsg);
-                        st = HSMS.D_GetItem(ref rsmsg, 8, ref dat_ack, 1);
+                        st = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref dat_ack, 1);
                         // A reply that is missing the ack item is reported as a failure with
                         // end_status -1.
                         if (st < 0) end_status = -1;
