@@ -58,7 +58,7 @@ Public Partial Class formCAR
             Return
         End If
         For index As Integer = 0 To Me.id_count - 1
-            Me.cbId.Items.Add(CObj(Me.id_list(index)))
+            Me.cbId.Items.Add(Me.id_list(index))
         Next
         Me.cbId.SelectedIndex = 0
     End Sub
