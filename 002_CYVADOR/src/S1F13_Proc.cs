@@ -18,7 +18,7 @@ namespace CYVADOR
 
             int cstate = EngAPI.GEM_comm_state;
 
-            if ( cstate != (int)GEM_COMM_STATE.COMMUNICATING )
+            if ( cstate != GEM_COMM_STATE.COMMUNICATING )
             {
                 // Refuses with ack 1 unless an enable request is pending and a callback is
                 // registered; otherwise the state is set to COMMUNICATING, and the enable thread
@@ -26,7 +26,7 @@ namespace CYVADOR
                 if ( class_EnableComm.get_enable_busy_flag() == 0 || class_EnableComm.callback_x == null ) ack = 1;
                 else
                 {
-                    EngAPI.set_engine_comm_state ( (int)GEM_COMM_STATE.COMMUNICATING );
+                    EngAPI.set_engine_comm_state ( GEM_COMM_STATE.COMMUNICATING );
                 }
             }
 
@@ -58,10 +58,10 @@ namespace CYVADOR
             // Encode results are OR-ed, so any negative return leaves ret negative, but encoding
             // continues after a failure.
             ret |= HSMS.D_PutITEM_L ( ref smsg, 2 );
-            ret |= HSMS.D_PutItem ( ref smsg, (int)DATA_TYPE.BINARY, ref ack01, 1 );
+            ret |= HSMS.D_PutItem ( ref smsg, DATA_TYPE.BINARY, ref ack01, 1 );
             ret |= HSMS.D_PutITEM_L ( ref smsg, 2 );
-            ret |= HSMS.D_PutItem ( ref smsg, (int)DATA_TYPE.ASCII, mdln, mdln_size );
-            ret |= HSMS.D_PutItem ( ref smsg, (int)DATA_TYPE.ASCII, swrev, swrev_size );
+            ret |= HSMS.D_PutItem ( ref smsg, DATA_TYPE.ASCII, mdln, mdln_size );
+            ret |= HSMS.D_PutItem ( ref smsg, DATA_TYPE.ASCII, swrev, swrev_size );
 
             return ret;
         }

@@ -488,7 +488,7 @@ namespace CYVADOR {
             list[count].cpval_size = size;
             // The stored value is the pointer returned by class_data_lib.PtrToFormatData with
             // MEM_CP_VAL_TAG. clear is what releases it.
-            list[count].cpval = class_data_lib.PtrToFormatData(val, fmt, size, (int)MEMTYPE.MEM_CP_VAL_TAG);
+            list[count].cpval = class_data_lib.PtrToFormatData(val, fmt, size, MEMTYPE.MEM_CP_VAL_TAG);
 
             count++;
         }
@@ -498,7 +498,7 @@ namespace CYVADOR {
         /// </summary>
         public void add_para(string pname, string val) {
             IntPtr ptr;
-            ptr = DSH_Malloc.StrToTasmMem(val, (int)MEMTYPE.MEM_CP_PARA_TAG);
+            ptr = DSH_Malloc.StrToTasmMem(val, MEMTYPE.MEM_CP_PARA_TAG);
             add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(val), ptr);
         }
         //---------------------------------------------------
@@ -1907,7 +1907,7 @@ namespace CYVADOR {
             // A null value is registered as an empty string.
             if(value == null) value = "";
             // 文字列の実体へのポインタ
-            x1 = DSH_Malloc.StrToTasmMem(value, (int)MEMTYPE.MEM_SET_PARA_TAG);
+            x1 = DSH_Malloc.StrToTasmMem(value, MEMTYPE.MEM_SET_PARA_TAG);
             // 文字列情報登録
             add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), x1);
             // The temporary buffer from StrToTasmMem is freed right after registration. It only
@@ -1973,7 +1973,7 @@ namespace CYVADOR {
             list[last_pos].val_data.link_list[i].link_case = 0;
             list[last_pos].val_data.link_list[i].format = format;
             list[last_pos].val_data.link_list[i].size = size;
-            list[last_pos].val_data.link_list[i].value = class_data_lib.PtrToFormatData(pval, format, size, (int)MEMTYPE.MEM_SET_VAL_TAG);
+            list[last_pos].val_data.link_list[i].value = class_data_lib.PtrToFormatData(pval, format, size, MEMTYPE.MEM_SET_VAL_TAG);
             list[last_pos].val_data.link_count++;
             list[last_pos].val_data.link_pos++;
             return 0;

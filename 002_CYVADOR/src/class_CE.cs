@@ -212,7 +212,7 @@ namespace CYVADOR
             for (; i < id_count; i++)
             {
                 if (i >= max_buff) break;
-                list_buff[i] = (UInt32)ce_info_tab[i].ceid;
+                list_buff[i] = ce_info_tab[i].ceid;
             }
             return i;
         }
@@ -222,7 +222,7 @@ namespace CYVADOR
             for (; i < id_count; i++)
             {
                 if (i >= max_buff) break;
-                list_buff[i] = (UInt32)ce_info_tab[i].ceid;
+                list_buff[i] = ce_info_tab[i].ceid;
                 name_buff[i] = ce_info_tab[i].name;
             }
             return i;
@@ -343,7 +343,7 @@ namespace CYVADOR
                 TCE_INFO ce_info;
                 for (int i = 0; i < cee_list.count; i++)
                 {
-                    ce_info = get_TCE_INFO((UInt32)cee_list.ce_list[i].ceid);
+                    ce_info = get_TCE_INFO(cee_list.ce_list[i].ceid);
                     if (ce_info == null)
                     {
                         // An unknown ceid stops the loop and returns -1 with the lock released.

@@ -71,7 +71,7 @@ namespace CYVADOR
             byte val = 0;
             if (class_Reserved_V.get_reserved_SVID(2, ref svid) == -1) return -1;
             int ret = EngAPI.M_SV.get_value(svid, ref val);
-            if (ret == 0) return (int)val;
+            if (ret == 0) return val;
             return -1;
         }
         public static int HSMS_comm_state

@@ -248,7 +248,7 @@ namespace CYVADOR
             }
 
             int max_alloc_len = HSMS_LIB.get_data_fmt_size(info.format);
-            info.old_min = class_data_lib.PtrToFormatData(val, info.format, (ushort)1, 5568);
+            info.old_min = class_data_lib.PtrToFormatData(val, info.format, 1, 5568);
 
 
         }
@@ -262,7 +262,7 @@ namespace CYVADOR
             }
 
             int max_alloc_len = HSMS_LIB.get_data_fmt_size(info.format);
-            info.old_max = class_data_lib.PtrToFormatData(val, info.format, (ushort)1, 5569);
+            info.old_max = class_data_lib.PtrToFormatData(val, info.format, 1, 5569);
 
 
 

@@ -49,9 +49,9 @@ namespace CYVADOR
             {
                 rtn = HSMS.D_GetITEM_LX(ref smsg, 6);
                 if (rtn < 0) break;
-                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.index, 1);
+                rtn = HSMS.D_GetItem(ref smsg, SECS_ELEMENT.U4, ref info.index, 1);
                 if (rtn < 0) break;
-                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.state, 1);
+                rtn = HSMS.D_GetItem(ref smsg, SECS_ELEMENT.U4, ref info.state, 1);
                 if (rtn < 0) break;
                 // Both strings are read before the check, so a failure in either shows up as a
                 // negative rtn.

@@ -19,7 +19,7 @@ namespace CYVADOR
             {
                 rtn = HSMS.D_PutITEM_L(ref smsg, 3);
                 if (rtn < 0) break;
-                rtn = HSMS.D_PutItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.rpid, 1);
+                rtn = HSMS.D_PutItem(ref smsg, SECS_ELEMENT.U4, ref info.rpid, 1);
                 if (rtn < 0) break;
                 rtn = HSMS.D_PutITEM_A(ref smsg, info.name);
                 if (rtn < 0) break;
@@ -32,7 +32,7 @@ namespace CYVADOR
                     if (rtn < 0) break;
                     rtn = HSMS.D_PutITEM_A(ref smsg, info.vname_list[i]);
                     if (rtn < 0) break;
-                    rtn = HSMS.D_PutItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.vid_list[i], 1);
+                    rtn = HSMS.D_PutItem(ref smsg, SECS_ELEMENT.U4, ref info.vid_list[i], 1);
                     if (rtn < 0) break;
                 }
                 break;
@@ -55,7 +55,7 @@ namespace CYVADOR
                     rtn = -1;
                     break;
                 }
-                rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.rpid, 1);
+                rtn = HSMS.D_GetItem(ref smsg, SECS_ELEMENT.U4, ref info.rpid, 1);
                 if (rtn < 0) break;
                 rtn = HSMS.D_GetITEM_A(ref smsg, ref info.name);
                 if (rtn < 0) break;
@@ -72,7 +72,7 @@ namespace CYVADOR
                         if (rtn < 0) break;
                         rtn = HSMS.D_GetITEM_A(ref smsg, ref info.vname_list[i]);
                         if (rtn < 0) break;
-                        rtn = HSMS.D_GetItem(ref smsg, (int)SECS_ELEMENT.U4, ref info.vid_list[i], 1);
+                        rtn = HSMS.D_GetItem(ref smsg, SECS_ELEMENT.U4, ref info.vid_list[i], 1);
                         if (rtn < 0) break;
                     }
                 }

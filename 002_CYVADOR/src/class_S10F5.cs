@@ -28,7 +28,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                rc = HSMS.D_GetItem(ref smsg, (int)DATA_FMT.B, ref info.tid, 1);
+                rc = HSMS.D_GetItem(ref smsg, DATA_FMT.B, ref info.tid, 1);
                 if (rc < 0)
                 {
                     break;
@@ -83,7 +83,7 @@ namespace CYVADOR
 
 			int ei;
 
-			ei = HSMS.D_PutItem(ref smsg, (int)DATA_FMT.B, ref ack, 1);
+			ei = HSMS.D_PutItem(ref smsg, DATA_FMT.B, ref ack, 1);
 			if (ei < 0){
 				DSH_Malloc.FreeMemory(smsg.buffer);
 				return -1;
@@ -111,7 +111,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                rc = HSMS.D_PutItem(ref smsg, (int)DATA_FMT.B, ref info.tid, 1);
+                rc = HSMS.D_PutItem(ref smsg, DATA_FMT.B, ref info.tid, 1);
                 if (rc < 0)
                 {
                     break;
@@ -156,7 +156,7 @@ namespace CYVADOR
             HSMS.D_InitItemGet(ref smsg);
 
             // Expects a single binary item as the whole body.
-            rc = HSMS.D_GetItem(ref smsg, (int)DATA_FMT.B, ref ack, 1);
+            rc = HSMS.D_GetItem(ref smsg, DATA_FMT.B, ref ack, 1);
             if (rc < 0)
             {
                 return -1;

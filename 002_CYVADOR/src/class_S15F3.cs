@@ -19,7 +19,7 @@ namespace CYVADOR
             // single check after the last item catches it.
             rc = HSMS.D_PutITEM_L(ref smsg, 2);
             rc |= HSMS.D_PutITEM_A(ref smsg, info.rmnsspec);
-            rc |= HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rmnscmd, 1);
+            rc |= HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rmnscmd, 1);
             if (rc < 0) return -1;
             return 0;
         }
@@ -37,7 +37,7 @@ namespace CYVADOR
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_A(ref smsg, ref info.rmnsspec);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rmnscmd, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rmnscmd, 1);
                 break;
             }
             if (rc < 0) { return -1; }
@@ -52,7 +52,7 @@ namespace CYVADOR
             while (true) {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 15, 4, 0, BUFF_SIZE);
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
                 if (rc < 0) break;
                 // err_count must not exceed the length of err_list, because the loop indexes
                 // err_list up to err_count minus one.
@@ -61,7 +61,7 @@ namespace CYVADOR
                 {
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.err_list[i].errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].errtext);
                     if (rc < 0) break;
@@ -86,7 +86,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref smsg);
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
                 if (rc < 0) break;
                 // The returned count becomes err_count; a count of zero leaves err_list untouched,
                 // so it may hold a previous list or null.

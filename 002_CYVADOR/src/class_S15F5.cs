@@ -63,7 +63,7 @@ namespace CYVADOR
                 HSMS_LIB.setup_DSHMSG(ref smsg, 15, 6, 0, BUFF_SIZE);
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
                 if (rc < 0) break;
@@ -101,7 +101,7 @@ namespace CYVADOR
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0)
                     break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rmack, 1);
                 if (rc < 0)
                     break;
                 rc = HSMS.D_GetITEM_L(ref smsg);

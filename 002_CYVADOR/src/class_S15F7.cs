@@ -43,11 +43,11 @@ namespace CYVADOR
             {
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U4, ref rsp_info.rmspace, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U4, ref rsp_info.rmspace, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.rmack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.rmack, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.rcp_rsp.err_count);
                 if (rc < 0) break;
@@ -55,7 +55,7 @@ namespace CYVADOR
                 {
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     // A failure on the text item is not tested inside the loop; the next iteration
                     // or the final check still sees rc negative only if it is the last result.
@@ -79,11 +79,11 @@ namespace CYVADOR
             {
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U4, ref info.rmspace, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U4, ref info.rmspace, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.rmack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.rmack, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
@@ -98,7 +98,7 @@ namespace CYVADOR
                         info.rcp_rsp.err_list[i] = new TERR_INFO();
                         rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                         if (rc < 0) break;
-                        rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.err_list[i].errcode, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.err_list[i].errcode, 1);
                         if (rc < 0) break;
                         rc = HSMS.D_GetITEM_A(ref smsg, ref info.rcp_rsp.err_list[i].errtext);
                         if (rc < 0) break;

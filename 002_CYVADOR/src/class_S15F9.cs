@@ -40,13 +40,13 @@ namespace CYVADOR
                 // list.
                 rc = HSMS.D_PutITEM_L(ref smsg, 3);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcpstat, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcpstat, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.rcpver);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.rmack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.rmack, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.rcp_rsp.err_count);
                 if (rc < 0) break;
@@ -55,7 +55,7 @@ namespace CYVADOR
                     // Each error here is wrapped in its own two-item list, which the S15F8 and
                     // S15F4 encoders do not add.
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
-                    rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref rsp_info.rcp_rsp.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, rsp_info.rcp_rsp.err_list[i].errtext);
                 }
@@ -77,7 +77,7 @@ namespace CYVADOR
             {
                 rc = HSMS.D_GetITEM_LX(ref smsg, 3);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rcpstat, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rcpstat, 1);
                 if (rc < 0) break;
                 // The version read result is overwritten by the next call without a check, so a
                 // bad version item shows up only as a failed list read after it.
@@ -88,7 +88,7 @@ namespace CYVADOR
                 // rcp_rsp is always replaced with a new object, so any earlier error data in info
                 // is dropped.
                 info.rcp_rsp = new TRCP_ERR_INFO();
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.rmack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.rmack, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
@@ -103,7 +103,7 @@ namespace CYVADOR
                         info.rcp_rsp.err_list[i] = new TERR_INFO();
                         rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                         if (rc < 0) break;
-                        rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.err_list[i].errcode, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.rcp_rsp.err_list[i].errcode, 1);
                         if (rc < 0) break;
                         rc = HSMS.D_GetITEM_A(ref smsg, ref info.rcp_rsp.err_list[i].errtext);
                         if (rc < 0) break;

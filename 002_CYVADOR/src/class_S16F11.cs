@@ -56,7 +56,7 @@ namespace CYVADOR
             {
                 rc = HSMS.D_GetITEM_A(ref smsg, ref info.prjid);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.B, ref info.mf, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.B, ref info.mf, 1);
                 if (rc < 0) break;
                 // Material format 13 means carriers with slot lists and 14 means a flat list of
                 // material id strings; any other value fails decoding.
@@ -85,7 +85,7 @@ namespace CYVADOR
                             for (kk = 0; kk < mm; kk++)
                             {
                                 info.car_list[ii].slot_list[kk] = new TSLOT_INFO();
-                                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.car_list[ii].slot_list[kk].slotid, 1);
+                                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.car_list[ii].slot_list[kk].slotid, 1);
                                 if (rc < 0) break;
                             }
                             if (rc < 0) break;
@@ -119,7 +119,7 @@ namespace CYVADOR
                 }
                 rc = HSMS.D_GetITEM_LX(ref smsg, 3);
                 if (rc < 0) break;
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.prrecipemethod, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.prrecipemethod, 1);
                 if (rc < 0) break;
                 info.rcp_info = new TRCP_INFO();
                 rc = HSMS.D_GetITEM_A(ref smsg, ref info.rcp_info.rcpid);
@@ -151,7 +151,7 @@ namespace CYVADOR
                     }
                     if (rc < 0) break;
                 }
-                rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.prprocessstart, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.prprocessstart, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
@@ -203,14 +203,14 @@ namespace CYVADOR
                 if (rc < 0) break;
                 // The put result is not stored, so a failure writing the acceptance flag is not
                 // detected by the check after it.
-                HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.acka, 1);
+                HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.acka, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, info.err_count);
                 if (rc < 0) break;
                 for (int i = 0; i < info.err_count; i++) {
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.err_list[i].errcode, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_PutITEM_A(ref smsg, info.err_list[i].errtext);
                     if (rc < 0) break;
@@ -252,7 +252,7 @@ namespace CYVADOR
             while (true) {
                 rc = HSMS.D_PutITEM_A(ref smsg, info.prjid);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.B, ref info.mf, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.B, ref info.mf, 1);
                 if (rc < 0) break;
                 int mm;
                 if (info.mf == 13)
@@ -272,7 +272,7 @@ namespace CYVADOR
                             if (rc < 0) break;
                             mm = info.car_list[i].slot_count;
                             for (int j = 0; j < mm; j++) {
-                                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.car_list[i].slot_list[j].slotid, 1);
+                                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.car_list[i].slot_list[j].slotid, 1);
                                 if (rc < 0) break;
                             }
                             if (rc < 0) break;
@@ -299,7 +299,7 @@ namespace CYVADOR
                 }
                 rc = HSMS.D_PutITEM_L(ref smsg, 3);
                 if (rc < 0) break;
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.prrecipemethod, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.prrecipemethod, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_A(ref smsg, info.rcp_info.rcpid);
                 if (rc < 0) break;
@@ -323,7 +323,7 @@ namespace CYVADOR
                     }
                     if (rc < 0) break;
                 }
-                rc = HSMS.D_PutItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.prprocessstart, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.prprocessstart, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_PutITEM_L(ref smsg, info.ceid_count);
                 if (rc < 0) break;
@@ -366,7 +366,7 @@ namespace CYVADOR
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (rc < 0) break;
                 // The flag read result is not stored, so a bad acceptance item is not caught here.
-                HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.acka, 1);
+                HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.BOOLEAN, ref info.acka, 1);
                 if (rc < 0) break;
                 rc = HSMS.D_GetITEM_L(ref smsg);
                 if (rc < 0) break;
@@ -379,7 +379,7 @@ namespace CYVADOR
                     info.err_list[i] = new TERR_INFO();
                     rc = HSMS.D_GetITEM_LX(ref smsg, 2);
                     if (rc < 0) break;
-                    rc = HSMS.D_GetItem(ref smsg, (int)HSMS.SECSI_FMT_CODE.U1, ref info.err_list[i].errcode, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.SECSI_FMT_CODE.U1, ref info.err_list[i].errcode, 1);
                     if (rc < 0) break;
                     rc = HSMS.D_GetITEM_A(ref smsg, ref info.err_list[i].errtext);
                     if (rc < 0) break;

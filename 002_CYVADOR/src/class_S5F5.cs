@@ -103,7 +103,7 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        HSMS.D_PutItem(ref smsg, (int)HSMS_LIB.FMT_1B, ref list.list[i].alcd, 1);
+                        HSMS.D_PutItem(ref smsg, HSMS_LIB.FMT_1B, ref list.list[i].alcd, 1);
                         HSMS.D_PutItem(ref smsg, HSMS_LIB.get_ALID_format(), ref list.list[i].alid, 1);
                         // ALTX goes through normalize_altx before it is encoded.
                         String new_altx = class_AL.normalize_altx(list.list[i].altx);
@@ -182,7 +182,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_GetItem(ref smsg, (int)HSMS_LIB.FMT_1B, ref list.list[i].alcd, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.FMT_1B, ref list.list[i].alcd, 1);
                     if (ret < 0)
                     {
                         break;

@@ -109,7 +109,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one binary byte as the acknowledge code; ack5 stays 0 if the send failed.
-                ret = HSMS.D_GetItem(ref rsmsg, (int)class_DEF.itemFormat.Bnr, ref ack5, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, class_DEF.itemFormat.Bnr, ref ack5, 1);
                 if (ret < 0) end_status = -1;
             }
 
@@ -145,7 +145,7 @@ namespace CYVADOR
 
             // Reply buffer filled by send_req, which waits because no callback is passed.
             IntPtr send_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(SMsg), 9331);
-            ret = MsgSendReq.send_req(ref SMsg, send_ptr, 7, (class_CALLBACK.callback_send_rsp)null, (IntPtr)0);
+            ret = MsgSendReq.send_req(ref SMsg, send_ptr, 7, null, (IntPtr)0);
 
             if (ret >= 0)
             {

@@ -92,7 +92,7 @@ namespace CYVADOR
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
-                ret = HSMS.D_GetItem(ref rsmsg, (int)class_DEF.itemFormat.Bnr, ref ack, 1);
+                ret = HSMS.D_GetItem(ref rsmsg, class_DEF.itemFormat.Bnr, ref ack, 1);
                 // A failed read is reported as end_status -1.
                 if (ret < 0) end_status = -1;
             }
@@ -133,13 +133,13 @@ namespace CYVADOR
 
             // Reply buffer for the waiting call, since no callback is passed.
             IntPtr send_ptr = DSH_Malloc.AllocMem(Marshal.SizeOf(SMsg), 9609);
-            ret = MsgSendReq.send_req(ref SMsg, send_ptr, 9, (class_CALLBACK.callback_send_rsp)null, (IntPtr)0);
+            ret = MsgSendReq.send_req(ref SMsg, send_ptr, 9, null, (IntPtr)0);
 
             if(ret >= 0)
             {
                 RMsg = (DSHMSG)Marshal.PtrToStructure(send_ptr, typeof(DSHMSG));
                 HSMS.D_InitItemGet(ref RMsg);
-                ret = HSMS.D_GetItem(ref RMsg, (int)class_DEF.itemFormat.Bnr, ref ack, 1);
+                ret = HSMS.D_GetItem(ref RMsg, class_DEF.itemFormat.Bnr, ref ack, 1);
                 HSMS_LIB.free_DSHMSG(ref RMsg);
             }
 

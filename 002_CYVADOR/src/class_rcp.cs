@@ -483,7 +483,7 @@ namespace CYVADOR
             this.attr_list[this.para_count].attrid = para_name;
             // String parameters use format A, and their size is the byte length of the string, not
             // its character count.
-            this.attr_list[this.para_count].format = (int)FormatCode.A;
+            this.attr_list[this.para_count].format = FormatCode.A;
             this.attr_list[this.para_count].asize = class_str.get_str_byte_length(para_val);
             this.attr_list[this.para_count].attrdata = class_data_lib.set_value_to_ptr(para_val);
             this.para_count++;
@@ -995,7 +995,7 @@ namespace CYVADOR
         {
             IntPtr p;
             p =DSH_Malloc.StrToTasmMem(attrstr, 0x0559);
-            this.set(attrid, (int)FormatCode.A, class_str.get_str_byte_length(attrstr), p);
+            this.set(attrid, FormatCode.A, class_str.get_str_byte_length(attrstr), p);
             // p is freed right after set, so the attribute keeps only what PtrToFormatData
             // returned, never p itself.
             DSH_Malloc.FreeMemory(p);

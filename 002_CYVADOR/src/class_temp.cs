@@ -49,7 +49,7 @@ namespace CYVADOR
                     ret = HSMS.D_GetITEM_L ( ref smsg);
                     // The direction item must equal CMDIR.NONE or CMDIR.EQ; any other value aborts
                     // decoding.
-                    if(ret != (int)CMDIR.NONE && ret != (int)CMDIR.EQ)
+                    if(ret != CMDIR.NONE && ret != CMDIR.EQ)
                     {
                         ret = -1;
                         break;
@@ -57,7 +57,7 @@ namespace CYVADOR
                     // r_count holds the direction value, so the section-name block below is read
                     // only when that value is EQ and greater than zero.
                     r_count = info.r_count = ret;
-                    if(ret == (int)CMDIR.EQ)
+                    if(ret == CMDIR.EQ)
                     {
                         if(r_count > 0)
                         {
@@ -120,7 +120,7 @@ namespace CYVADOR
                 // The result of the list header read is overwritten at once; only the rmack read
                 // decides whether decoding goes on.
                 ret = HSMS.D_GetITEM_LX ( ref smsg,  2);
-                ret = HSMS.D_GetItem ( ref smsg, (int)TCF.FT_B, ref info.rmack, 1);
+                ret = HSMS.D_GetItem ( ref smsg, TCF.FT_B, ref info.rmack, 1);
                 if(ret < 0)
                 {
                     break;
@@ -141,7 +141,7 @@ namespace CYVADOR
                         TERR_INFO err = new TERR_INFO();
                         ret = HSMS.D_GetITEM_LX ( ref smsg,  2);
 
-                        ret = HSMS.D_GetItem ( ref smsg, (int)TCF.FT_B, ref err.errcode, 1);
+                        ret = HSMS.D_GetItem ( ref smsg, TCF.FT_B, ref err.errcode, 1);
                         if(ret < 0)
                         {
                             e_list.Add(err);
@@ -176,7 +176,7 @@ namespace CYVADOR
         /// </summary>
         public static int Decoder_TRCP_SECNM(ref DSHMSG smsg, ref TRCP_SECNM m_info)
         {
-            IntPtr temp_buff = DSH_Malloc.AllocMem(buff_size, (int)SRC.INIT_DIPTR);
+            IntPtr temp_buff = DSH_Malloc.AllocMem(buff_size, SRC.INIT_DIPTR);
 
             int ret = 0, error= 0;
             int format;
@@ -222,7 +222,7 @@ namespace CYVADOR
                     // format gives asize 3.
                     attr.asize = ret/HSMS_LIB.get_data_fmt_size(format);
                     attr.attrdata = class_data_lib.PtrToFormatData(temp_buff, format, 
-                        attr.asize, (int)SRC.TEMP);
+                        attr.asize, SRC.TEMP);
 
                     attrs.Add(attr);
                     success_count++;

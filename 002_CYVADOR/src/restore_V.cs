@@ -31,7 +31,7 @@ namespace CYVADOR
 
 			do {
 				uint tvid = 0;
-				rc = HSMS.D_GetItem(ref smsg, (int)DATA_FMT.U4, ref tvid, 1);
+				rc = HSMS.D_GetItem(ref smsg, DATA_FMT.U4, ref tvid, 1);
 				if (rc < 0){
 					break;
 				}
@@ -48,7 +48,7 @@ namespace CYVADOR
 					break;
 				}
 				//-----
-				rc = HSMS.D_GetItem (ref smsg, (int)DATA_FMT.U4, ref wk_info.format, 1);
+				rc = HSMS.D_GetItem (ref smsg, DATA_FMT.U4, ref wk_info.format, 1);
 				if (rc < 0){
 					break;
 				}
@@ -57,11 +57,11 @@ namespace CYVADOR
 
 				// Link-type variables carry a count and a list of linked ids in place of a value,
 				// and they have no limits list.
-				if (fmt == (int)DATA_FMT.VARIABLE_ID){
+				if (fmt == DATA_FMT.VARIABLE_ID){
 					int elem_count = 0;
 
 					// 1st  get link count
-					rc =  HSMS.D_GetItem(ref smsg, (int)DATA_FMT.I4, ref elem_count, 1);
+					rc =  HSMS.D_GetItem(ref smsg, DATA_FMT.I4, ref elem_count, 1);
 					if (rc < 0){
 						break;
 					}
@@ -78,7 +78,7 @@ namespace CYVADOR
 
 						for (int i=0; i<elem_count; i++){
 							rc = HSMS.D_GetItem( ref smsg, 
-								(int)DATA_FMT.U4,
+								DATA_FMT.U4,
 								ref wk_info.link_vid_list[i], 1);
 							if (rc < 0){
 								break;
@@ -89,8 +89,8 @@ namespace CYVADOR
 						}
 					}
 				}
-				else if ( fmt != (int)DATA_FMT.A2 && 
-					fmt != (int)DATA_FMT.A3){
+				else if ( fmt != DATA_FMT.A2 && 
+					fmt != DATA_FMT.A3){
 					// smsg.next passes the format of the next item. rc is the element count, so
 					// the byte size is element size times count; for example, 4 elements of 4
 					// bytes give 16 bytes.
@@ -101,8 +101,8 @@ namespace CYVADOR
 					}
 					wk_info.asize = rc;
 
-					int size = (int)(HSMS_LIB.get_data_fmt_size( 
-						wk_info.format)) * rc;
+					int size = HSMS_LIB.get_data_fmt_size( 
+						wk_info.format) * rc;
 					wk_info.value = 
 						DSH_Malloc.AllocMem(size, 7010);
 
@@ -110,8 +110,8 @@ namespace CYVADOR
 						tmp, size);
 
 				}
-				else if ( fmt == (int)DATA_FMT.A2 || 
-					fmt == (int)DATA_FMT.A3){
+				else if ( fmt == DATA_FMT.A2 || 
+					fmt == DATA_FMT.A3){
 					rc = HSMS.D_GetItem( ref smsg, 
 						smsg.next, tmp, BUFF_SIZE);
 					if ( rc < 0){
@@ -129,7 +129,7 @@ namespace CYVADOR
 					}
 				}
 			//----------
-				if (fmt != (int)DATA_FMT.VARIABLE_ID){
+				if (fmt != DATA_FMT.VARIABLE_ID){
 					rc =  HSMS.D_GetITEM_L(ref smsg);
 					if (rc < 0){
 						break;
@@ -152,17 +152,17 @@ namespace CYVADOR
 							}
 
 							rc = HSMS.D_GetItem ( ref smsg, 
-								(int)DATA_FMT.B,
+								DATA_FMT.B,
 								ref wk_info.limit.limitid_list[i].limit_id, 1);
 							if (rc < 0){
 								break;
 							}
 
-							if (fmt != (int)DATA_FMT.A2 && 
-								fmt != (int)DATA_FMT.A3){
+							if (fmt != DATA_FMT.A2 && 
+								fmt != DATA_FMT.A3){
 								// Each bound holds one element sized by the format.
-								int size = (int) (HSMS_LIB.get_data_fmt_size( 
-									fmt));
+								int size = HSMS_LIB.get_data_fmt_size( 
+									fmt);
 
 								wk_info.limit.limitid_list[i].upperdb 
 									= DSH_Malloc.AllocMem(size, 7013);
@@ -181,8 +181,8 @@ namespace CYVADOR
 									break;
 								}
 							}
-							else if (fmt == (int)DATA_FMT.A2 || 
-								fmt == (int)DATA_FMT.A3){
+							else if (fmt == DATA_FMT.A2 || 
+								fmt == DATA_FMT.A3){
 								string temp_str = "";
 
 								rc = HSMS.D_GetITEM_A( ref smsg, 
@@ -249,7 +249,7 @@ namespace CYVADOR
 						}
 
 						rc =  HSMS.D_GetItem( ref smsg, 
-							(int)DATA_FMT.U4,
+							DATA_FMT.U4,
 							ref wk_info.ceid_list[i], 1);
 						if (rc < 0){
 							break;
@@ -277,56 +277,56 @@ namespace CYVADOR
 					//-----
 					while (true){
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Year = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Month = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.DayOfWeek = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Day = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Hour = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Minute = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
 						wk_info.tstamp.Second = x;
 
 						rc = HSMS.D_GetItem_U2( ref smsg, 
-							(int)DATA_FMT.U2, ref x, 1);
+							DATA_FMT.U2, ref x, 1);
 						if ( rc < 0 ){
 							break;
 						}
@@ -382,7 +382,7 @@ namespace CYVADOR
 				src_info.format,
 				dest_info.asize);
 
-			if (src_info.format == (int)DATA_FMT.VARIABLE_ID 
+			if (src_info.format == DATA_FMT.VARIABLE_ID 
 				&& src_info.link_v_count > 0){
 
 				dest_info.link_v_count = src_info.link_v_count;
