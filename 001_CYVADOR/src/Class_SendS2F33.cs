@@ -210,7 +210,7 @@ namespace CYVADOR
                         ref smsg,          // ref DSHMSG smsg,
                         res_ptr,                // ref TRSPS rsps,
                         PRILAVEL.SECOND_9,  // int to_sec, 
-                        (class_CALLBACK.callback_send_rsp)null,           // send_rsp_callback callback, 
+                        null,           // send_rsp_callback callback, 
                         IntPtr.Zero);
 
             // Only a successful exchange yields a reply to decode; rc then carries the decode

@@ -16,7 +16,7 @@ namespace CYVADOR
             if (rtn < 0)
             {
                 err_info.acka = 1;
-                err_info.rsp_info.errcode = (byte)1;
+                err_info.rsp_info.errcode = 1;
                 err_info.rsp_info.errtext = info.ctljobid;
             }
 

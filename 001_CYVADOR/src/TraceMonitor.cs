@@ -163,7 +163,7 @@ namespace CYVADOR
 
             trmon.time_count++;
            
-            sa_l = (long)trmon.t_start_m;
+            sa_l = trmon.t_start_m;
                       
             DALRODEX_INFO.GetLocalTime(ref time);  // get new time
 
