@@ -499,7 +499,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_ControlState change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, wm_msg.WM_control, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_control, d, 0);
 
 			// S1F15 reqOffLine ---
 			class_SendS1F15 so = new class_SendS1F15();
@@ -534,7 +534,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_Access2Mode change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, d, 0);
 
 			// S3F27
 			send_s3f27();
@@ -558,7 +558,7 @@ namespace PrinoRix
 				OutLog( "  !! SV_Access2Mode change fail. ei="+i.ToString() );
 			}
 
-			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, (int)d, 0);
+			WinAPI.SendMessage(this.Handle, wm_msg.WM_access, d, 0);
 
 			// S3F27
 			send_s3f27();
