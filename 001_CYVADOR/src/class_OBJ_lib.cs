@@ -29,7 +29,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                if (ainfo.attr_index == 0)
+                if (ainfo.attr_index == OBJECT_CONST.EN_ObjID)
                 {
                     info.cjid = ainfo.cjid;
                 }
@@ -104,15 +104,15 @@ namespace CYVADOR
                         ainfo.attr_index = attr_index;
                         switch (attr_index)
                         {
-                            case 0:
+                            case OBJECT_CONST.EN_ObjID:
                                 ret = HSMS.D_GetITEM_A(ref smsg, ref ainfo.cjid);
                                 break;
 
-                            case 3:
+                            case OBJECT_CONST.EN_DataCollectionPlan:
                                 ret = HSMS.D_GetITEM_A(ref smsg, ref ainfo.data_collect_plan);
                                 break;
 
-                            case 2:
+                            case OBJECT_CONST.EN_CurrentPRJob:
                             {
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret < 0)
@@ -132,7 +132,7 @@ namespace CYVADOR
                                 }
                                 break;
                             }
-                            case 1:
+                            case OBJECT_CONST.EN_CarrierInputSpec:
                             {
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret < 0)
@@ -152,7 +152,7 @@ namespace CYVADOR
                                 }
                                 break;
                             }
-                            case 4:
+                            case OBJECT_CONST.EN_MtrlOutByStatus:
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret < 0)
                                 {
@@ -161,7 +161,7 @@ namespace CYVADOR
                                 ret = DecodeMOStat(ref smsg, ref ainfo, ret, buff);
                                 break;
 
-                            case 5:
+                            case OBJECT_CONST.EN_MtrlOutSpec:
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret < 0)
                                 {
@@ -170,7 +170,7 @@ namespace CYVADOR
                                 ret = DecodeMOSpec(ref smsg, ref ainfo, ret, buff);
                                 break;
 
-                            case 6:
+                            case OBJECT_CONST.EN_PauseEvent:
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret >= 0)
                                 {
@@ -178,7 +178,7 @@ namespace CYVADOR
                                 }
                                 break;
 
-                            case 7:
+                            case OBJECT_CONST.EN_ProcessingCtrlSpec:
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret >= 0)
                                 {
@@ -186,11 +186,11 @@ namespace CYVADOR
                                 }
                                 break;
 
-                            case 8:
+                            case OBJECT_CONST.EN_ProcessingOrderMgmt:
                                 ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
                                 break;
 
-                            case 9:
+                            case OBJECT_CONST.EN_PRJobStatusList:
                                 ret = HSMS.D_GetITEM_L(ref smsg);
                                 if (ret < 0)
                                 {
@@ -199,11 +199,11 @@ namespace CYVADOR
                                 ret = DecodePRJobStatus(ref smsg, ref ainfo, ret, buff);
                                 break;
 
-                            case 10:
+                            case OBJECT_CONST.EN_StartMethod:
                                 ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
                                 break;
 
-                            case 11:
+                            case OBJECT_CONST.EN_State:
                                 ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
                                 break;
                         }
@@ -646,16 +646,16 @@ namespace CYVADOR
                 HSMS.D_PutITEM_A(ref smsg, attrid);
                 switch (index)
                 {
-                    case 0:
+                    case OBJECT_CONST.EN_ObjID:
                         ainfo.cjid = info.cjid;
                         rc = HSMS.D_PutITEM_A(ref smsg, ainfo.cjid);
                         break;
 
-                    case 3:
+                    case OBJECT_CONST.EN_DataCollectionPlan:
                         rc = HSMS.D_PutITEM_A(ref smsg, ainfo.data_collect_plan);
                         break;
 
-                    case 2:
+                    case OBJECT_CONST.EN_CurrentPRJob:
                     {
                         TOBJ_TEXT_INFO curr_prjob_list = ainfo.curr_prjob_list;
                         rc = HSMS.D_PutITEM_L(ref smsg, curr_prjob_list.text_count);
@@ -673,7 +673,7 @@ namespace CYVADOR
                         }
                         break;
                     }
-                    case 1:
+                    case OBJECT_CONST.EN_CarrierInputSpec:
                     {
                         TOBJ_TEXT_INFO car_input_spec_list = ainfo.car_input_spec_list;
                         rc = HSMS.D_PutITEM_L(ref smsg, car_input_spec_list.text_count);
@@ -691,35 +691,35 @@ namespace CYVADOR
                         }
                         break;
                     }
-                    case 4:
+                    case OBJECT_CONST.EN_MtrlOutByStatus:
                         rc = EncodeMOStat(ref smsg, ainfo);
                         break;
 
-                    case 5:
+                    case OBJECT_CONST.EN_MtrlOutSpec:
                         rc = EncodeMOSpec(ref smsg, ainfo);
                         break;
 
-                    case 6:
+                    case OBJECT_CONST.EN_PauseEvent:
                         rc = EncodePauseEvent(ref smsg, ainfo);
                         break;
 
-                    case 7:
+                    case OBJECT_CONST.EN_ProcessingCtrlSpec:
                         rc = EncodePrCtrlSpec(ref smsg, ainfo);
                         break;
 
-                    case 8:
+                    case OBJECT_CONST.EN_ProcessingOrderMgmt:
                         rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.processing_order_mgmt, 1);
                         break;
 
-                    case 9:
+                    case OBJECT_CONST.EN_PRJobStatusList:
                         rc = EncodePRJobStatus(ref smsg, ainfo);
                         break;
 
-                    case 10:
+                    case OBJECT_CONST.EN_StartMethod:
                         rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref ainfo.start_method, 1);
                         break;
 
-                    case 11:
+                    case OBJECT_CONST.EN_State:
                         rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref ainfo.state, 1);
                         break;
                 }
