@@ -60,39 +60,39 @@ namespace CYVADOR
 			// hold. attr_index is reset to 0 at the end, so a second clear only nulls cjid.
 			switch (attr_index)
 			{
-				case 0: cjid = null; break;
-				case 1:
+				case OBJECT_CONST.EN_ObjID: cjid = null; break;
+				case OBJECT_CONST.EN_CarrierInputSpec:
 					car_input_spec_list?.clear();
 					car_input_spec_list = null;
 					break;
-				case 2:
+				case OBJECT_CONST.EN_CurrentPRJob:
 					curr_prjob_list?.clear();
 					curr_prjob_list = null;
 					break;
-				case 3: data_collect_plan = null; break;
-				case 4:
+				case OBJECT_CONST.EN_DataCollectionPlan: data_collect_plan = null; break;
+				case OBJECT_CONST.EN_MtrlOutByStatus:
 					mtrl_out_state_list?.clear();
 					mtrl_out_state_list = null;
 					break;
-				case 5:
+				case OBJECT_CONST.EN_MtrlOutSpec:
 					mtrl_out_spec_list?.clear();
 					mtrl_out_spec_list = null;
 					break;
-				case 6:
+				case OBJECT_CONST.EN_PauseEvent:
 					pause_event_list?.clear();
 					pause_event_list = null;
 					break;
-				case 7:
+				case OBJECT_CONST.EN_ProcessingCtrlSpec:
 					ctrl_spec_list?.clear();
 					ctrl_spec_list = null;
 					break;
-				case 8: processing_order_mgmt = 0; break;
-				case 9:
+				case OBJECT_CONST.EN_ProcessingOrderMgmt: processing_order_mgmt = 0; break;
+				case OBJECT_CONST.EN_PRJobStatusList:
 					prj_state_list?.clear();
 					prj_state_list = null;
 					break;
-				case 10: start_method = 0; break;
-				case 11: state = 0; break;
+				case OBJECT_CONST.EN_StartMethod: start_method = 0; break;
+				case OBJECT_CONST.EN_State: state = 0; break;
 			}
 			attrid = null;
 			attr_index = 0;
@@ -104,7 +104,7 @@ namespace CYVADOR
 		/// </summary>
 		public void set_cjid(string id)
 		{
-			attr_index = 0;
+			attr_index = OBJECT_CONST.EN_ObjID;
 			cjid = id;
 		}
 
@@ -113,68 +113,68 @@ namespace CYVADOR
 			get { return data_collect_plan; }
 			set
 			{
-				attr_index = 3;
+				attr_index = OBJECT_CONST.EN_DataCollectionPlan;
 				data_collect_plan = value;
 			}
 		}
 
 		public void set_car_input_spec_list(TOBJ_TEXT_INFO list)
 		{
-			attr_index = 1;
+			attr_index = OBJECT_CONST.EN_CarrierInputSpec;
 			TOBJ_TEXT_INFO.copy(ref car_input_spec_list, list);
 		}
 
 		public void set_curr_prjob_list(TOBJ_TEXT_INFO list)
 		{
-			attr_index = 2;
+			attr_index = OBJECT_CONST.EN_CurrentPRJob;
 			TOBJ_TEXT_INFO.copy(ref curr_prjob_list, list);
 		}
 
 		public void set_mtrl_out_state_list(TMTRL_OUT_STAT_LIST list)
 		{
-			attr_index = 4;
+			attr_index = OBJECT_CONST.EN_MtrlOutByStatus;
 			TMTRL_OUT_STAT_LIST.copy(ref mtrl_out_state_list, list);
 		}
 
 		public void set_mtrl_out_spec_list(TMTRL_OUT_SPEC_LIST list)
 		{
-			attr_index = 5;
+			attr_index = OBJECT_CONST.EN_MtrlOutSpec;
 			TMTRL_OUT_SPEC_LIST.copy(ref mtrl_out_spec_list, list);
 		}
 
 		public void set_pause_event_list(TPAUSE_EVENT ev_list)
 		{
-			attr_index = 6;
+			attr_index = OBJECT_CONST.EN_PauseEvent;
 			TPAUSE_EVENT.copy(ref pause_event_list, ev_list);
 		}
 
 		public void set_ctrl_spec_list(TCTRL_SPEC_LIST list)
 		{
-			attr_index = 7;
+			attr_index = OBJECT_CONST.EN_ProcessingCtrlSpec;
 			TCTRL_SPEC_LIST.copy(ref ctrl_spec_list, list);
 		}
 
 		public void set_prj_state_list(TPRJ_STATE_LIST list)
 		{
-			attr_index = 9;
+			attr_index = OBJECT_CONST.EN_PRJobStatusList;
 			TPRJ_STATE_LIST.copy(ref prj_state_list, list);
 		}
 
 		public void set_processing_order_mgmt(int order_mgmt)
 		{
-			attr_index = 8;
+			attr_index = OBJECT_CONST.EN_ProcessingOrderMgmt;
 			processing_order_mgmt = order_mgmt;
 		}
 
 		public void set_start_method(int method)
 		{
-			attr_index = 10;
+			attr_index = OBJECT_CONST.EN_StartMethod;
 			start_method = method;
 		}
 
 		public void set_state(int st)
 		{
-			attr_index = 11;
+			attr_index = OBJECT_CONST.EN_State;
 			state = st;
 		}
 
@@ -199,18 +199,18 @@ namespace CYVADOR
 
 			switch (src_info.attr_index)
 			{
-				case 0: dst_info.cjid = src_info.cjid; break;
-				case 1: ret = TOBJ_TEXT_INFO.copy(ref dst_info.car_input_spec_list, src_info.car_input_spec_list); break;
-				case 2: ret = TOBJ_TEXT_INFO.copy(ref dst_info.curr_prjob_list, src_info.curr_prjob_list); break;
-				case 3: dst_info.data_collect_plan = src_info.data_collect_plan; break;
-				case 4: ret = TMTRL_OUT_STAT_LIST.copy(ref dst_info.mtrl_out_state_list, src_info.mtrl_out_state_list); break;
-				case 5: ret = TMTRL_OUT_SPEC_LIST.copy(ref dst_info.mtrl_out_spec_list, src_info.mtrl_out_spec_list); break;
-				case 6: ret = TPAUSE_EVENT.copy(ref dst_info.pause_event_list, src_info.pause_event_list); break;
-				case 7: ret = TCTRL_SPEC_LIST.copy(ref dst_info.ctrl_spec_list, src_info.ctrl_spec_list); break;
-				case 8: dst_info.processing_order_mgmt = src_info.processing_order_mgmt; break;
-				case 9: ret = TPRJ_STATE_LIST.copy(ref dst_info.prj_state_list, src_info.prj_state_list); break;
-				case 10: dst_info.start_method = src_info.start_method; break;
-				case 11: dst_info.state = src_info.state; break;
+				case OBJECT_CONST.EN_ObjID: dst_info.cjid = src_info.cjid; break;
+				case OBJECT_CONST.EN_CarrierInputSpec: ret = TOBJ_TEXT_INFO.copy(ref dst_info.car_input_spec_list, src_info.car_input_spec_list); break;
+				case OBJECT_CONST.EN_CurrentPRJob: ret = TOBJ_TEXT_INFO.copy(ref dst_info.curr_prjob_list, src_info.curr_prjob_list); break;
+				case OBJECT_CONST.EN_DataCollectionPlan: dst_info.data_collect_plan = src_info.data_collect_plan; break;
+				case OBJECT_CONST.EN_MtrlOutByStatus: ret = TMTRL_OUT_STAT_LIST.copy(ref dst_info.mtrl_out_state_list, src_info.mtrl_out_state_list); break;
+				case OBJECT_CONST.EN_MtrlOutSpec: ret = TMTRL_OUT_SPEC_LIST.copy(ref dst_info.mtrl_out_spec_list, src_info.mtrl_out_spec_list); break;
+				case OBJECT_CONST.EN_PauseEvent: ret = TPAUSE_EVENT.copy(ref dst_info.pause_event_list, src_info.pause_event_list); break;
+				case OBJECT_CONST.EN_ProcessingCtrlSpec: ret = TCTRL_SPEC_LIST.copy(ref dst_info.ctrl_spec_list, src_info.ctrl_spec_list); break;
+				case OBJECT_CONST.EN_ProcessingOrderMgmt: dst_info.processing_order_mgmt = src_info.processing_order_mgmt; break;
+				case OBJECT_CONST.EN_PRJobStatusList: ret = TPRJ_STATE_LIST.copy(ref dst_info.prj_state_list, src_info.prj_state_list); break;
+				case OBJECT_CONST.EN_StartMethod: dst_info.start_method = src_info.start_method; break;
+				case OBJECT_CONST.EN_State: dst_info.state = src_info.state; break;
 			}
 
 			return ret;
