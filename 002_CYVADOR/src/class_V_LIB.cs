@@ -14,7 +14,7 @@ namespace CYVADOR
             TV_INFO vinfo = class_V.get_TV_INFO(vid);
             if (vinfo == null) return -1;
             format = vinfo.format;
-            if (format != 0)
+            if (format != HSMS.ICODE_L)
             {
                 // not list
                 ret = do_put_item(ref smsg, vinfo); // V 변수 item 구성
@@ -131,7 +131,7 @@ namespace CYVADOR
 
             // List variables (format 0) have no value buffer, so the no-data check applies only to
             // scalar formats.
-            if (vinfo.format != 0)
+            if (vinfo.format != HSMS.ICODE_L)
             {
                 if (vinfo.value == IntPtr.Zero)
                 {
@@ -143,71 +143,71 @@ namespace CYVADOR
             // a value.
             switch (vinfo.format)
             {
-                case 0:
+                case HSMS.ICODE_L:
                     sFormat = "L";
                     _i4 = vinfo.link_v_count;
                     str_val = _i4.ToString();
                     break;
-                case 8:
+                case HSMS.ICODE_B:
                     sFormat = "B";
                     ret = vinfo.get_value(ref _u1);
                     str_val = _u1.ToString();
                     break;
-                case 9:
+                case HSMS.ICODE_BOOLEAN:
                     sFormat = "BOOLEAN";
                     ret = vinfo.get_value(ref _bool);
                     str_val = _bool.ToString();
                     break;
-                case 16:
+                case HSMS.ICODE_A:
                     sFormat = "A";
                     ret = vinfo.get_value(ref str_val);
                     break;
-                case 41:
+                case HSMS.ICODE_U1:
                     sFormat = "U1";
                     ret = vinfo.get_value(ref _u1);
                     str_val = _u1.ToString();
                     break;
-                case 25:
+                case HSMS.ICODE_I1:
                     sFormat = "I1";
                     ret = vinfo.get_value(ref _i1);
                     str_val = _i1.ToString();
                     break;
-                case 42:
+                case HSMS.ICODE_U2:
                     sFormat = "U2";
                     ret = vinfo.get_value(ref _u2);
                     str_val = _u2.ToString();
                     break;
-                case 26:
+                case HSMS.ICODE_I2:
                     sFormat = "I2";
                     ret = vinfo.get_value(ref _i2);
                     str_val = _i2.ToString();
                     break;
-                case 44:
+                case HSMS.ICODE_U4:
                     sFormat = "U4";
                     ret = vinfo.get_value(ref _u4);
                     str_val = _u4.ToString();
                     break;
-                case 28:
+                case HSMS.ICODE_I4:
                     sFormat = "I4";
                     ret = vinfo.get_value(ref _i4);
                     str_val = _i4.ToString();
                     break;
-                case 40:
+                case HSMS.ICODE_U8:
                     sFormat = "U8";
                     ret = vinfo.get_value(ref _u8);
                     str_val = _u8.ToString();
                     break;
-                case 24:
+                case HSMS.ICODE_I8:
                     sFormat = "I8";
                     ret = vinfo.get_value(ref _i8);
                     str_val = _i8.ToString();
                     break;
-                case 36:
+                case HSMS.ICODE_F4:
                     sFormat = "F4";
                     ret = vinfo.get_value(ref _f4);
                     str_val = _f4.ToString();
                     break;
-                case 32:
+                case HSMS.ICODE_F8:
                     sFormat = "F8";
                     ret = vinfo.get_value(ref _f8);
                     str_val = _f8.ToString();
