@@ -78,34 +78,34 @@ namespace CYVADOR
         {
             int len = 0;
 	        switch(fmt) {
-	        case 0:
+	        case HSMS.ICODE_L:
                 len = 0;
 		        break;
-	        case 8:
-	        case 9:
-	        case 16:
+	        case HSMS.ICODE_B:
+	        case HSMS.ICODE_BOOLEAN:
+	        case HSMS.ICODE_A:
                 len = 1;
 		        break;
-	        case 25:
-	        case 41:
+	        case HSMS.ICODE_I1:
+	        case HSMS.ICODE_U1:
                 len = 1;
 		        break;
-	        case 26:
-	        case 42:
+	        case HSMS.ICODE_I2:
+	        case HSMS.ICODE_U2:
                 len = 2;
 		        break;
-	        case 28:
-	        case 44:
+	        case HSMS.ICODE_I4:
+	        case HSMS.ICODE_U4:
                 len = 4;
 		        break;
-	        case 24:
-	        case 40:
+	        case HSMS.ICODE_I8:
+	        case HSMS.ICODE_U8:
                 len = 8;
 		        break;
-	        case 36:
+	        case HSMS.ICODE_F4:
                 len = 4;
 		        break;
-	        case 32:
+	        case HSMS.ICODE_F8:
                 len =8;
                 break;
 	        default:
