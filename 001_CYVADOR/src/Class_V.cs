@@ -253,7 +253,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             if (vinfo == null) return -1;
 
-            if (vinfo.format != 16) return -1;
+            if (vinfo.format != HSMS.ICODE_A) return -1;
 
             int ret = 0;
             // The temporary unmanaged copy is freed right after set_value returns. The stored
@@ -389,7 +389,7 @@ namespace CYVADOR
         /// </summary>
         public static int check_num_format(int fmt)
         {
-            if (fmt == 16 || fmt == 0)
+            if (fmt == HSMS.ICODE_A || fmt == HSMS.ICODE_L)
                 return (-1);
             return (0);
         }
@@ -399,8 +399,8 @@ namespace CYVADOR
         /// </summary>
         public static int check_min_max_format(int fmt)
         {
-            if (fmt == 16 || fmt == 0 ||
-                 fmt == 9)
+            if (fmt == HSMS.ICODE_A || fmt == HSMS.ICODE_L ||
+                 fmt == HSMS.ICODE_BOOLEAN)
                 return (-1);
             return (0);
         }
@@ -1049,8 +1049,8 @@ namespace CYVADOR
         {
             TV_INFO vinfo = get_TV_INFO(id);
             if (vinfo == null) return -1;
-            if (vinfo.format == 0) return -1;
-            if (vinfo.format == 16) return -1;
+            if (vinfo.format == HSMS.ICODE_L) return -1;
+            if (vinfo.format == HSMS.ICODE_A) return -1;
 
             get_mutex();
             rls_mutex();
@@ -1997,8 +1997,8 @@ namespace CYVADOR
                 id = EngAPI.M_EC.vid_list[i];
                 vinfo = EngAPI.M_EC.get_TV_INFO(id);
 
-                if ((vinfo.format != 16) && (vinfo.format != 17) && 
-                    (vinfo.format != 9) && (vinfo.format != 0))
+                if ((vinfo.format != HSMS.ICODE_A) && (vinfo.format != HSMS.ICODE_J) && 
+                    (vinfo.format != HSMS.ICODE_BOOLEAN) && (vinfo.format != HSMS.ICODE_L))
                     vid_list.id_list[list_pos++] = id;
             }
 
@@ -2007,8 +2007,8 @@ namespace CYVADOR
                 id = EngAPI.M_SV.vid_list[i];
                 vinfo = EngAPI.M_SV.get_TV_INFO(id);
 
-                if ((vinfo.format != 16) && (vinfo.format != 17) &&
-                    (vinfo.format != 9) && (vinfo.format != 0))
+                if ((vinfo.format != HSMS.ICODE_A) && (vinfo.format != HSMS.ICODE_J) &&
+                    (vinfo.format != HSMS.ICODE_BOOLEAN) && (vinfo.format != HSMS.ICODE_L))
                     vid_list.id_list[list_pos++] = id;
             }
 
@@ -2017,8 +2017,8 @@ namespace CYVADOR
                 id = EngAPI.M_DV.vid_list[i];
                 vinfo = EngAPI.M_DV.get_TV_INFO(id);
 
-                if ((vinfo.format != 16) && (vinfo.format != 17) &&
-                    (vinfo.format != 9) && (vinfo.format != 0))
+                if ((vinfo.format != HSMS.ICODE_A) && (vinfo.format != HSMS.ICODE_J) &&
+                    (vinfo.format != HSMS.ICODE_BOOLEAN) && (vinfo.format != HSMS.ICODE_L))
                     vid_list.id_list[list_pos++] = id;
             }
 
@@ -2033,7 +2033,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(vid);
             if (vinfo == null) return -1;
 
-            if (vinfo.format != 0) return -1;
+            if (vinfo.format != HSMS.ICODE_L) return -1;
             if (count > vinfo.link_v_size) return -1;
 
             int ret = 0;
@@ -2064,7 +2064,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(vid);
             if (vinfo == null) return -1;
 
-            if (vinfo.format != 0) return -1;
+            if (vinfo.format != HSMS.ICODE_L) return -1;
             if (pos >= vinfo.link_v_count) return -1;
             get_mutex();
 
@@ -2082,7 +2082,7 @@ namespace CYVADOR
         /// </summary>
         public static void del_vid_list(TV_INFO vinfo)
         {
-            if (vinfo.format != 0) return;
+            if (vinfo.format != HSMS.ICODE_L) return;
             if (vinfo.link_vid_list == null || vinfo.link_v_size == 0) return;
             if (vinfo.link_v_count == 0) return;
 
