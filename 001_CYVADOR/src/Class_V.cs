@@ -65,13 +65,13 @@ namespace CYVADOR
             if (categ < 0) return null;
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     return EngAPI.M_EC.get_TV_INFO(id);
 
-                case 1:
+                case TV_INFO.CATEG_SV:
                     return EngAPI.M_SV.get_TV_INFO(id);
 
-                case 2:
+                case TV_INFO.CATEG_DV:
                     return EngAPI.M_DV.get_TV_INFO(id);
             }
             return null;
@@ -227,15 +227,15 @@ namespace CYVADOR
         {
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     class_EC.v_change = flag;
                     break;
 
-                case 1:
+                case TV_INFO.CATEG_SV:
                     class_SV.v_change = flag;
                     break;
 
-                case 2:
+                case TV_INFO.CATEG_DV:
                     class_DV.v_change = flag;
                     break;
             }
@@ -1675,13 +1675,13 @@ namespace CYVADOR
 
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     ret = EngAPI.M_EC.resize_V_array(vid, new_size);
                     break;
-                case 1:
+                case TV_INFO.CATEG_SV:
                     ret = EngAPI.M_SV.resize_V_array(vid, new_size);
                     break;
-                case 2:
+                case TV_INFO.CATEG_DV:
                     ret = EngAPI.M_DV.resize_V_array(vid, new_size);
                     break;
             }
@@ -1704,13 +1704,13 @@ namespace CYVADOR
 
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     ret = EngAPI.M_EC.resize_V_Linklist(vid, new_size);
                     break;
-                case 1:
+                case TV_INFO.CATEG_SV:
                     ret = EngAPI.M_SV.resize_V_Linklist(vid, new_size);
                     break;
-                case 2:
+                case TV_INFO.CATEG_DV:
                     ret = EngAPI.M_DV.resize_V_Linklist(vid, new_size);
                     break;
             }
@@ -1732,13 +1732,13 @@ namespace CYVADOR
 
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     ret = EngAPI.M_EC.add_V_Linklist(vid, link_id);
                     break;
-                case 1:
+                case TV_INFO.CATEG_SV:
                     ret = EngAPI.M_SV.add_V_Linklist(vid, link_id);
                     break;
-                case 2:
+                case TV_INFO.CATEG_DV:
                     ret = EngAPI.M_DV.add_V_Linklist(vid, link_id);
                     break;
             }
@@ -1760,13 +1760,13 @@ namespace CYVADOR
 
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     ret = EngAPI.M_EC.set_V_Linklist(vid, link_id, pos);
                     break;
-                case 1:
+                case TV_INFO.CATEG_SV:
                     ret = EngAPI.M_SV.set_V_Linklist(vid, link_id, pos);
                     break;
-                case 2:
+                case TV_INFO.CATEG_DV:
                     ret = EngAPI.M_DV.set_V_Linklist(vid, link_id, pos);
                     break;
             }
@@ -1789,13 +1789,13 @@ namespace CYVADOR
 
             switch (categ)
             {
-                case 0:
+                case TV_INFO.CATEG_EC:
                     ret = EngAPI.M_EC.set_V_Linklist_all(vid, link_id_list, size);
                     break;
-                case 1:
+                case TV_INFO.CATEG_SV:
                     ret = EngAPI.M_SV.set_V_Linklist_all(vid, link_id_list, size);
                     break;
-                case 2:
+                case TV_INFO.CATEG_DV:
                     ret = EngAPI.M_DV.set_V_Linklist_all(vid, link_id_list, size);
                     break;
             }
