@@ -203,10 +203,10 @@ namespace CYVADOR
                 // v_info_tab and vid_list share the same slot index, so vid_list[ptr] holds the id
                 // this TV_INFO was built with.
                 v_info_tab[ptr] = new TV_INFO(id);
-                v_info_tab[ptr].categ = 2;              //VDC内部メモリVIDとして登録
+                v_info_tab[ptr].categ = TV_INFO.CATEG_DV;              //VDC内部メモリVIDとして登録
                 vid_list[ptr] = id;
                 // Records category 2 for the id in class_V as well as in the entry's categ field.
-                class_V.put_v_categ(id, 2);
+                class_V.put_v_categ(id, TV_INFO.CATEG_DV);
             }
             else
                 ptr = -1;
@@ -245,7 +245,7 @@ namespace CYVADOR
                 id_count++;
                 v_info_tab[ptr] = new TV_INFO(id);
                 vid_list[ptr] = id;
-                class_V.put_v_categ(id, 2);
+                class_V.put_v_categ(id, TV_INFO.CATEG_DV);
 
                 // The name is entered in hash_tab here, which lets get_id_by_name find this entry
                 // by src_info.name. src_info must not be null, since its name is read before any

@@ -283,9 +283,9 @@ namespace CYVADOR
                 v_info_tab[index] = new TV_INFO(id);
                 // categ 1 is recorded on the entry and is also passed to class_V.put_v_categ for
                 // this VID.
-                v_info_tab[index].categ = 1;
+                v_info_tab[index].categ = TV_INFO.CATEG_SV;
                 vid_list[index] = id;
-                class_V.put_v_categ(id, 1);
+                class_V.put_v_categ(id, TV_INFO.CATEG_SV);
 
             }
             else
@@ -328,7 +328,7 @@ namespace CYVADOR
                 v_info_tab[index] = new TV_INFO(id);
 
                 vid_list[index] = id;
-                class_V.put_v_categ(id, 1);
+                class_V.put_v_categ(id, TV_INFO.CATEG_SV);
 
                 hash_tab.put_x_name(index, src_info.name);
 

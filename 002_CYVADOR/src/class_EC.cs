@@ -181,10 +181,10 @@ namespace CYVADOR
 				this.id_count += 1;
 				//指定した index に ID を割り付ける
 				v_info_tab[index] = new TV_INFO(id);
-				v_info_tab[index].categ = 0;
+				v_info_tab[index].categ = TV_INFO.CATEG_EC;
 				this.vid_list[index] = id;	//ID 一覧を作る
 				// The category 0 is recorded both in the new TV_INFO and through class_V.
-				class_V.put_v_categ(id, 0);
+				class_V.put_v_categ(id, TV_INFO.CATEG_EC);
 			}
 			else
 			{
@@ -219,7 +219,7 @@ namespace CYVADOR
 				//指定した index に ID を割り付ける
 				this.v_info_tab[index] = new TV_INFO(id);
 				this.vid_list[index] = id;	//ID 一覧を作る
-				class_V.put_v_categ(id, 0);
+				class_V.put_v_categ(id, TV_INFO.CATEG_EC);
 				hash_tab.put_x_name(index, src_info.name);
 			}
 			else
