@@ -555,11 +555,11 @@ namespace CYVADOR
             // Formats 0, 9, 16 and 17 are rejected for limits; every other format is accepted.
             switch (format)
             {
-                case 0:
-                case 16:
+                case HSMS.ICODE_L:
+                case HSMS.ICODE_A:
                     return -1; // Failed
                 default:
-                    if (format == 17 || format == 9)
+                    if (format == HSMS.ICODE_J || format == HSMS.ICODE_BOOLEAN)
                         return -1; // Failed
                     break;
             }

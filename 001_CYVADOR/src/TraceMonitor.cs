@@ -320,7 +320,7 @@ namespace CYVADOR
             list.fmt = svinfo.format;
             list.asize = svinfo.asize;
 
-            if (list.fmt == 0)
+            if (list.fmt == HSMS.ICODE_L)
             {
                 list.next_count = svinfo.link_v_count;
                 if (list.next_count > 0)
@@ -405,7 +405,7 @@ namespace CYVADOR
             int ret = 0;
             TV_INFO info;
 
-            if (ds_info.fmt != 0)
+            if (ds_info.fmt != HSMS.ICODE_L)
             {
                 if (ds_info.asize == 0)
                     ds_info.val_ptr = System.IntPtr.Zero;
@@ -695,7 +695,7 @@ namespace CYVADOR
         /// </summary>
         public void clear()
         {
-            if (fmt != 0)
+            if (fmt != HSMS.ICODE_L)
             {
                 if (val_ptr != System.IntPtr.Zero)
                 {
@@ -713,7 +713,7 @@ namespace CYVADOR
         {
             for(int i=0; i<next_size; i++)
             {
-                if (next_list[i].fmt == 0)
+                if (next_list[i].fmt == HSMS.ICODE_L)
                     clear_next_link(next_list[i].next_link, next_list[i].next_size);
                 else if (next_list[i].val_ptr != System.IntPtr.Zero)
                     DSH_Malloc.FreeMemory(next_list[i].val_ptr);

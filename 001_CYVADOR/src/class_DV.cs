@@ -1940,7 +1940,7 @@ namespace CYVADOR
                 return (-1);
             // An undefined id and a non-zero format both return -1, so the result does not tell
             // the two cases apart.
-            if (v_info.format != 0)   //データ型が0(VID型)でない
+            if (v_info.format != HSMS.ICODE_L)   //データ型が0(VID型)でない
                 return (-1);
             return class_V_ope.resize_V_Linklist(v_info, new_size);
         }

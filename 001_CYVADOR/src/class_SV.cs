@@ -1374,7 +1374,7 @@ namespace CYVADOR
             if (v_info == null) return (-1);
 
             // Only entries whose format is 0 can be resized here, and any other format returns -1.
-            if (v_info.format != 0) return (-1);
+            if (v_info.format != HSMS.ICODE_L) return (-1);
 
             return (class_V_ope.resize_V_Linklist(v_info, new_size));
         }
