@@ -1314,7 +1314,7 @@ namespace CYVADOR
                         break;
                     }
                     format = info.list[i].val_data.format;
-                    if (format != 0)
+                    if (format != HSMS.ICODE_L)
                     {	// simple data type
                         n = HSMS.D_PutItem(ref smsg, format, (info.list[i].val_data.value),
                             (info.list[i].val_data.size));  
@@ -1354,7 +1354,7 @@ namespace CYVADOR
                 }
                 for (int i = 0; i < dinfo.link_count; i++)
                 {
-                    if (dinfo.link_list[i].format == 0)
+                    if (dinfo.link_list[i].format == HSMS.ICODE_L)
                     {
                         n = encode_link_data_value(ref smsg, dinfo.link_list[i]);
                     }

@@ -226,7 +226,7 @@ namespace CYVADOR{
                         );
                         // Format 0 marks a variable whose value is a list of further variables.
                         // Its entries are filled by recursion, one level per nesting depth.
-                        if (vinfo.format == 0) {
+                        if (vinfo.format == HSMS.ICODE_L) {
                             stat = this.set_v_content(ref cinfo.rp_list[i].v_list[j], vinfo);
                             if (stat < 0) {
                                 break;
@@ -254,7 +254,7 @@ namespace CYVADOR{
                 cinfo.link_list[i].value = class_data_lib.PtrToFormatData(
                     link_vinfo.value, link_vinfo.format, link_vinfo.asize, 35547
                 );
-                if (link_vinfo.format == 0) {
+                if (link_vinfo.format == HSMS.ICODE_L) {
                     stat = this.set_v_content(ref cinfo.link_list[i], link_vinfo);
                     if (stat < 0) {
                         break;

@@ -105,7 +105,7 @@ namespace CYVADOR
 
         public int set_data(int format, int size, IntPtr value)
         {
-            if (link_case != CASE_1 || value == IntPtr.Zero || format == 0) return -1;
+            if (link_case != CASE_1 || value == IntPtr.Zero || format == HSMS.ICODE_L) return -1;
 
             this.format = format;
             this.size = size;
@@ -125,7 +125,7 @@ namespace CYVADOR
 
         public int add_link_data(int format, int size, IntPtr value)
         {
-            if (link_case != CASE_2 || value == IntPtr.Zero || format == 0) return -1;
+            if (link_case != CASE_2 || value == IntPtr.Zero || format == HSMS.ICODE_L) return -1;
 
             if (link_size == 0 || link_count >= link_size) return -1;
 

@@ -87,7 +87,7 @@ namespace CYVADOR
         {
             this.name = name;
             // Format 0 marks a list-holding parameter in copy, so it cannot be set as plain data.
-            if (format == 0)
+            if (format == HSMS.ICODE_L)
                 return -1;
             val_data.set_data(format, size, value);
             return 0;
@@ -103,7 +103,7 @@ namespace CYVADOR
             // anything.
             if (val_data.link_case != 1)
                 return -1;
-            if (format == 0)
+            if (format == HSMS.ICODE_L)
                 return -1;
             if (val_data.link_size <= 0)
                 return -1;
@@ -129,7 +129,7 @@ namespace CYVADOR
             // Needs link_case 2 and a positive linkx_size, otherwise returns -1.
             if (val_data.link_case != 2)
                 return -1;
-            if (format == 0)
+            if (format == HSMS.ICODE_L)
                 return -1;
             if (val_data.linkx_size <= 0)
                 return -1;
@@ -152,7 +152,7 @@ namespace CYVADOR
             dst_info.name = src_info.name;
             dst_info.val_data.format = src_info.val_data.format;
             dst_info.val_data.size = src_info.val_data.size;
-            if (src_info.val_data.format != 0)
+            if (src_info.val_data.format != HSMS.ICODE_L)
             {
                 dst_info.val_data.value = class_data_lib.PtrToFormatData(
                               src_info.val_data.value,

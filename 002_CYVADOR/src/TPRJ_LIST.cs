@@ -1933,7 +1933,7 @@ namespace CYVADOR {
             list[count] = new TOBJ_PARA(pname, format, size, pval);
             // Format 0 marks a list parameter. It starts with no items, and size becomes
             // link_size, the most items add_link_data will accept.
-            if(format == 0) {
+            if(format == HSMS.ICODE_L) {
                 list[count].val_data.link_case = 1;
                 list[count].val_data.link_count = 0;
                 list[count].val_data.link_size = size;
@@ -1962,7 +1962,7 @@ namespace CYVADOR {
             // when it already holds link_size items. For example, a list added with size 2 accepts
             // two items, and the third call returns -1.
             if(!(count > 0)) return -1;
-            if(list[last_pos].val_data.format != 0) return -1;
+            if(list[last_pos].val_data.format != HSMS.ICODE_L) return -1;
 
             int i = list[last_pos].val_data.link_pos;
             if(!(i < list[last_pos].val_data.link_size)) return -1;

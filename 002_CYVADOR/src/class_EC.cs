@@ -1053,7 +1053,7 @@ namespace CYVADOR
 			if (v_info == null)
 				return -1;
 			// Only format 0 variables accept a link-list resize; any other format returns -1.
-			if (v_info.format != 0)
+			if (v_info.format != HSMS.ICODE_L)
 				return -1;
 
 			return class_V_ope.resize_V_Linklist(v_info, new_size);
@@ -1128,10 +1128,10 @@ namespace CYVADOR
 			switch (v_info.format)
 			{
 			// Formats 0, 9, 16 and 17 take no limit-info and return -1.
-			case 0:
-			case 16:
-			case 17:
-			case 9:
+			case HSMS.ICODE_L:
+			case HSMS.ICODE_A:
+			case HSMS.ICODE_J:
+			case HSMS.ICODE_BOOLEAN:
 				return -1;
 			default:
 				break;

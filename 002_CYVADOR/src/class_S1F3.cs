@@ -117,7 +117,7 @@ namespace CYVADOR
                             if (size > 0)
                             {
                                 int alloc_size = size;
-                                if (format == 16) alloc_size++; // just plus one 
+                                if (format == HSMS.ICODE_A) alloc_size++; // just plus one 
 
                                 list.list[loop].value = DSH_Malloc.CAllocMem(alloc_size, 1791);
                             }
@@ -182,7 +182,7 @@ namespace CYVADOR
                     if (size > 0)
                     {
                         int alloc_size = size;
-                        if (format == 16) alloc_size++; // just plus one 
+                        if (format == HSMS.ICODE_A) alloc_size++; // just plus one 
                         list.list[loop].value = DSH_Malloc.CAllocMem(alloc_size, 1792);
                     }
                     rc = HSMS.D_GetItem(ref smsg, format, list.list[loop].value, size);

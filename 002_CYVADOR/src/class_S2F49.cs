@@ -60,7 +60,7 @@ namespace CYVADOR
 
                     info.list[i].val_data.format = format;
 
-                    if (format != 0)
+                    if (format != HSMS.ICODE_L)
                     {
                         rc = HSMS.D_GetItem(ref smsg, format, tmp, BUFF_SIZE);  //data item
                         if (rc < 0) break;
@@ -136,7 +136,7 @@ namespace CYVADOR
 
             int format = pinfo.val_data.format = smsg.next;
 
-            if (format == 0)
+            if (format == HSMS.ICODE_L)
             {
                 return -1;
             }
@@ -297,7 +297,7 @@ namespace CYVADOR
 
                 for (int i = 0; i < dinfo.link_count; i++)
                 {
-                    if (dinfo.link_list[i].format == 0)
+                    if (dinfo.link_list[i].format == HSMS.ICODE_L)
                     {
                         rc = encode_link_data_value(ref smsg, dinfo.link_list[i]);
                     }

@@ -469,7 +469,7 @@ namespace CYVADOR
                     break;
                 }
                 int format = smsg.next;
-                if (format != 8 && format != 0x29)
+                if (format != HSMS.ICODE_B && format != HSMS.ICODE_U1)
                 {
                     ret = -1;
                     break;

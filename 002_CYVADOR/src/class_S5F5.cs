@@ -52,7 +52,7 @@ namespace CYVADOR
                         info.alid_list = new uint[count];
                         // Format 42 is read as two-byte ids and any other format as four-byte ids;
                         // the raw bytes are widened to uint either way.
-                        if (item_format == 42)
+                        if (item_format == HSMS.ICODE_U2)
                         {
                             Marshal.Copy(mp, ids2, 0, count);
                             for (int i = 0; i < count; i++)
