@@ -87,27 +87,27 @@ namespace CYVADOR
                     }
                     switch (info.attr_list[i].attr_index)
                     {
-                        case 0:
+                        case class_CACT_TAB.CA_ObjType:
                             ret = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[i].objtype);
                             break;
 
-                        case 1:
+                        case class_CACT_TAB.CA_ObjId:
                             ret = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[i].objid);
                             break;
 
-                        case 2:
+                        case class_CACT_TAB.CA_Capacity:
                             ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                             break;
 
-                        case 3:
+                        case class_CACT_TAB.CA_CarrierAccessingStatus:
                             ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                             break;
 
-                        case 4:
+                        case class_CACT_TAB.CA_CarrierIDStatus:
                             ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                             break;
 
-                        case 5:
+                        case class_CACT_TAB.CA_ContentMap:
                             ret = HSMS.D_GetITEM_L(ref smsg);
                             if (ret <= 0)
                             {
@@ -116,11 +116,11 @@ namespace CYVADOR
                             ret = GetContentMap(ref smsg, ref info.attr_list[i].content_map, ret);
                             break;
 
-                        case 6:
+                        case class_CACT_TAB.CA_LocationID:
                             ret = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[i].location);
                             break;
 
-                        case 7:
+                        case class_CACT_TAB.CA_SlotMap:
                             ret = HSMS.D_GetITEM_L(ref smsg);
                             if (ret <= 0)
                             {
@@ -129,15 +129,15 @@ namespace CYVADOR
                             ret = GetSlotMap(ref smsg, ref info.attr_list[i].slot_map, ret);
                             break;
 
-                        case 8:
+                        case class_CACT_TAB.CA_SlotMapStatus:
                             ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                             break;
 
-                        case 9:
+                        case class_CACT_TAB.CA_SubStrateCount:
                             ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                             break;
 
-                        case 10:
+                        case class_CACT_TAB.CA_Usage:
                             ret = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[i].usage);
                             break;
 
@@ -333,47 +333,47 @@ namespace CYVADOR
                     ret = -1;
                     switch (attrIndex)
                     {
-                        case 0:
+                        case class_CACT_TAB.CA_ObjType:
                             ret = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].objtype);
                             break;
 
-                        case 1:
+                        case class_CACT_TAB.CA_ObjId:
                             ret = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].objid);
                             break;
 
-                        case 2:
+                        case class_CACT_TAB.CA_Capacity:
                             ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                             break;
 
-                        case 3:
+                        case class_CACT_TAB.CA_CarrierAccessingStatus:
                             ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                             break;
 
-                        case 4:
+                        case class_CACT_TAB.CA_CarrierIDStatus:
                             ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                             break;
 
-                        case 5:
+                        case class_CACT_TAB.CA_ContentMap:
                             ret = DshPutContentMap(ref smsg, info, i);
                             break;
 
-                        case 6:
+                        case class_CACT_TAB.CA_LocationID:
                             ret = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].location);
                             break;
 
-                        case 7:
+                        case class_CACT_TAB.CA_SlotMap:
                             ret = DshPutSlotMap(ref smsg, info, i);
                             break;
 
-                        case 8:
+                        case class_CACT_TAB.CA_SlotMapStatus:
                             ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                             break;
 
-                        case 9:
+                        case class_CACT_TAB.CA_SubStrateCount:
                             ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                             break;
 
-                        case 10:
+                        case class_CACT_TAB.CA_Usage:
                             ret = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].usage);
                             break;
                     }
