@@ -213,17 +213,17 @@ namespace CYVADOR
         /// </summary>
         public static void setup_method_array()
         {
-            set_method_ptr(0, new method_var(class_load_V.load_v));
-            set_method_ptr(1, new method_var(class_load_V.load_v));
-            set_method_ptr(2, new method_var(class_load_V.load_v));
-            set_method_ptr(3, new method_var(class_load_CE.load_ce));
-            set_method_ptr(4, new method_var(class_load_AL.load_al));
-            set_method_ptr(5, new method_var(class_load_RP.load_rp));
-            set_method_ptr(7, new method_var(class_load_PP.load_pp));
-            set_method_ptr(8, new method_var(class_load_FPP.load_fpp));
-            set_method_ptr(9, new method_var(class_load_RCP.load_rcp));
-            set_method_ptr(10, new method_var(load_spool));
-            set_method_ptr(11, new method_var(class_load_TRACE.load_trace));
+            set_method_ptr(CMD_EC, new method_var(class_load_V.load_v));
+            set_method_ptr(CMD_SV, new method_var(class_load_V.load_v));
+            set_method_ptr(CMD_DV, new method_var(class_load_V.load_v));
+            set_method_ptr(CMD_CE, new method_var(class_load_CE.load_ce));
+            set_method_ptr(CMD_AL, new method_var(class_load_AL.load_al));
+            set_method_ptr(CMD_RP, new method_var(class_load_RP.load_rp));
+            set_method_ptr(CMD_PP, new method_var(class_load_PP.load_pp));
+            set_method_ptr(CMD_FPP, new method_var(class_load_FPP.load_fpp));
+            set_method_ptr(CMD_RCP, new method_var(class_load_RCP.load_rcp));
+            set_method_ptr(CMD_SPOOL, new method_var(load_spool));
+            set_method_ptr(CMD_TRACE, new method_var(class_load_TRACE.load_trace));
         }
 
         public static void set_vconf_busy_flag(int f)
