@@ -71,7 +71,7 @@ namespace CYVADOR
 
                 switch (cmdn)
                 {
-                    case 0:
+                    case class_vconf.SCMD_NAME:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -90,7 +90,7 @@ namespace CYVADOR
                             pp_info.name = sstr.Trim();
                         }
                         break;
-                    case 1:
+                    case class_vconf.SCMD_ID:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -110,7 +110,7 @@ namespace CYVADOR
                             pp_info.name = pp_info.fppid;
                         }
                         break;
-                    case 2://format
+                    case class_vconf.SCMD_FORM://format
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -123,17 +123,17 @@ namespace CYVADOR
                         // discarded.
                         switch (current_cmd)
                         {
-                            case 1:
+                            case class_vconf.SCMD_ID:
                                 break;
-                            case 38:
+                            case class_vconf.SCMD_CCOD:
                                 pp_info.ccode_list[tmp_vid].ccode_fmt = hval;
                                 break;
-                            case 39:
+                            case class_vconf.SCMD_PPAR:
                                 pp_info.ccode_list[tmp_vid].para_list[para_pos].para_fmt = hval;
                                 break;
                         }
                         break;
-                    case 3://size
+                    case class_vconf.SCMD_SIZE://size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -143,17 +143,17 @@ namespace CYVADOR
                         }
                         switch (current_cmd)
                         {
-                            case 1:
+                            case class_vconf.SCMD_ID:
                                 break;
-                            case 38:
+                            case class_vconf.SCMD_CCOD:
                                 pp_info.ccode_list[tmp_vid].ccode_size = hval;
                                 break;
-                            case 39:
+                            case class_vconf.SCMD_PPAR:
                                 pp_info.ccode_list[tmp_vid].para_list[para_pos].para_size = hval;
                                 break;
                         }
                         break;
-                    case 43://a_size
+                    case class_vconf.SCMD_MSIZ://a_size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -163,15 +163,15 @@ namespace CYVADOR
                         }
                         switch (current_cmd)
                         {
-                            case 1:
+                            case class_vconf.SCMD_ID:
                                 break;
-                            case 38:
+                            case class_vconf.SCMD_CCOD:
                                 break;
-                            case 39:
+                            case class_vconf.SCMD_PPAR:
                                 break;
                         }
                         break;
-                    case 36:
+                    case class_vconf.SCMD_MDLN:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -188,7 +188,7 @@ namespace CYVADOR
                             pp_info.mdln = sstr.Trim();
                         }
                         break;
-                    case 37:
+                    case class_vconf.SCMD_SOFT:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -205,7 +205,7 @@ namespace CYVADOR
                             pp_info.softrev = sstr.Trim();
                         }
                         break;
-                    case 6://体構造
+                    case class_vconf.SCMD_COUN://体構造
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -218,7 +218,7 @@ namespace CYVADOR
                         tmp_vid = -1;
                         para_num = 0;
                         break;
-                    case 38:
+                    case class_vconf.SCMD_CCOD:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -252,7 +252,7 @@ namespace CYVADOR
                             current_cmd = cmdn;
                         }
                         break;
-                    case 35://ccode内のparaの個数 
+                    case class_vconf.SCMD_PCOU://ccode内のparaの個数 
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -263,7 +263,7 @@ namespace CYVADOR
                         // This must come before any 39 record for the ccode.
                         para_pos = -1;
                         break;
-                    case 39:
+                    case class_vconf.SCMD_PPAR:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {

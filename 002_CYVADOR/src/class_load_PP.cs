@@ -56,7 +56,7 @@ namespace CYVADOR
 
                 switch (cmdn)
                 {
-                    case 1:
+                    case class_vconf.SCMD_ID:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -75,7 +75,7 @@ namespace CYVADOR
                             pp_info.name = pp_info.ppid;
                         }
                         break;
-                    case 2://format
+                    case class_vconf.SCMD_FORM://format
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -89,7 +89,7 @@ namespace CYVADOR
                             pp_info.format = 16;
                         }
                         break;
-                    case 3://size
+                    case class_vconf.SCMD_SIZE://size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -101,7 +101,7 @@ namespace CYVADOR
                             pp_info.asize = hval;
                         }
                         break;
-                    case 43://a_size
+                    case class_vconf.SCMD_MSIZ://a_size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -114,7 +114,7 @@ namespace CYVADOR
                         }
                         break;
                     
-                    case 40:
+                    case class_vconf.SCMD_PPBO:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {

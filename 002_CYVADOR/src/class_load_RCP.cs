@@ -62,7 +62,7 @@ namespace CYVADOR
 
                 switch (cmdn)
                 {
-                    case 0:
+                    case class_vconf.SCMD_NAME:
                         ret = class_str.get_hexdata_from_str( ch_buf, ref pos, 8, str_size, ref hval);
 						if(ret < 0)
 						{
@@ -79,7 +79,7 @@ namespace CYVADOR
 							rcp_info.name = sstr.Trim();
 						}
 						break;
-                    case 1:
+                    case class_vconf.SCMD_ID:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
 						if(ret < 0)
 						{
@@ -97,7 +97,7 @@ namespace CYVADOR
                             rcp_info.name = rcp_info.rcpid;
                         }
 						break;
-                    case 2://format
+                    case class_vconf.SCMD_FORM://format
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -112,7 +112,7 @@ namespace CYVADOR
                                 rcp_info.attr_list[tmp_vid].format = hval;
                         }
 						break;
-                    case 3://size
+                    case class_vconf.SCMD_SIZE://size
 						ret = class_str.get_hexdata_from_str( ch_buf, ref pos, 8, str_size, ref hval);
 						if(ret < 0)
 						{
@@ -130,7 +130,7 @@ namespace CYVADOR
                             }
                         }
                         break;
-                    case 40:
+                    case class_vconf.SCMD_PPBO:
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -154,7 +154,7 @@ namespace CYVADOR
                         }
                         break;
 
-                    case 6://入力status 体構造判定
+                    case class_vconf.SCMD_COUN://入力status 体構造判定
 
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
 						if(ret < 0)
@@ -166,7 +166,7 @@ namespace CYVADOR
                         // record then adds one attribute, from slot 0.
                         tmp_vid = -1;
                         break;
-                    case 41://parameter
+                    case class_vconf.SCMD_PNAM://parameter
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -197,7 +197,7 @@ namespace CYVADOR
                         }
 
                         break;
-                    case 42://parameter data
+                    case class_vconf.SCMD_PVAL://parameter data
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {

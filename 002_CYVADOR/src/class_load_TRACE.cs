@@ -62,7 +62,7 @@ namespace CYVADOR
                 Int32 v4bind;
                 switch (cmdn)
                 {
-                    case 1:
+                    case class_vconf.SCMD_ID:
                         ret = class_str.get_hexdata_from_str( ch_buf, ref pos, 8, str_size, ref hval);
 						if(ret < 0)
 						{
@@ -80,7 +80,7 @@ namespace CYVADOR
                         }
 
 						break;
-                    case 2://format
+                    case class_vconf.SCMD_FORM://format
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -92,7 +92,7 @@ namespace CYVADOR
                             tr_info.format = 16;
                         }
                         break;
-                    case 3://size
+                    case class_vconf.SCMD_SIZE://size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -100,7 +100,7 @@ namespace CYVADOR
                             ret = -1;
                         }
                         break;
-                    case 43://a_size
+                    case class_vconf.SCMD_MSIZ://a_size
                         ret = class_str.get_hexdata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -111,7 +111,7 @@ namespace CYVADOR
 
 
 
-                    case 30:
+                    case class_vconf.SCMD_DSPE:
                         // Two decimal fields are read. Only the second is kept as the period, both
                         // as a number and as an 8-digit zero-padded string; for example 50 becomes
                         // "00000050".
@@ -129,7 +129,7 @@ namespace CYVADOR
                         tr_info.dsper =  hval.ToString();
                         tr_info.dsper = tr_info.dsper.PadLeft(8, '0');
                         break;
-                    case 31:
+                    case class_vconf.SCMD_TOTS:
                         ret = class_str.get_decimanldata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -137,7 +137,7 @@ namespace CYVADOR
                         }
                         tr_info.totsmp = hval;
                         break;
-                    case 32:
+                    case class_vconf.SCMD_REPG:
                         ret = class_str.get_decimanldata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -147,7 +147,7 @@ namespace CYVADOR
                         break;
 
 
-                    case 6:
+                    case class_vconf.SCMD_COUN:
                         ret = class_str.get_decimanldata_from_str(ch_buf, ref pos, 8, str_size, ref hval);
                         if (ret < 0)
                         {
@@ -162,7 +162,7 @@ namespace CYVADOR
                         id = hval;
 
                         break;
-                    case 33:
+                    case class_vconf.SCMD_SVNA:
                         // More 33 records than the count given sets ret to -1 and ends the load
                         // without an error comment.
                         if (id <= tr_info.svid_count)
