@@ -21,7 +21,7 @@ namespace CYVADOR
         /// <summary>
         /// New records start with format 16; both copy methods carry format across unchanged.
         /// </summary>
-        public TPP_INFO() { format = 16; }
+        public TPP_INFO() { format = HSMS.ICODE_A; }
         /// <summary>
         /// Loads the stored record for id from EngAPI.M_PP. If none exists, every field keeps its
         /// type default, and this path does not set format to 16.

@@ -112,7 +112,7 @@ namespace CYVADOR
             // parameters.
             IntPtr valp = DSH_Malloc.StrToTasmMem(pval, 2910);
             int size = pval.Length;
-            int format = 16;
+            int format = HSMS.ICODE_A;
 
             int ret = this.set_para_case_1(pname, format, size, valp);
             DSH_Malloc.FreeMemory(valp);

@@ -86,7 +86,7 @@ namespace CYVADOR
                         {
                             // The format field is read but the format is always set to 16,
                             // whatever value the record holds.
-                            pp_info.format = 16;
+                            pp_info.format = HSMS.ICODE_A;
                         }
                         break;
                     case class_vconf.SCMD_SIZE://size

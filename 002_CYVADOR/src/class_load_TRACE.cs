@@ -89,7 +89,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            tr_info.format = 16;
+                            tr_info.format = HSMS.ICODE_A;
                         }
                         break;
                     case class_vconf.SCMD_SIZE://size
