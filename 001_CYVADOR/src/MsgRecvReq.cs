@@ -91,7 +91,7 @@ namespace CYVADOR
             CYVADOR.EngAPI.M_TMGR_S.put_mgrx_by_trid(trid, mgrx);
             CYVADOR.HSMS_LIB.copy_DSHMSG(ref tmsg.smsg, smsg);
             tmsg.trid = trid;
-            tmsg.attr = 5;
+            tmsg.attr = COMM_CONST.ATR_PASS_REQ;
             CYVADOR.EngAPI.M_TMGR_S.put_mgr_tab(mgrx, tmsg);
 
             // Queue last, so the poll thread never sees a slot whose entry is not yet filled in.
@@ -240,7 +240,7 @@ namespace CYVADOR
             tmsg.rmsg = smsg;
             // Slot state 2 marks an entry whose reply is queued; received entries are never given
             // it.
-            tmsg.state = 2;
+            tmsg.state = COMM_CONST.DA_STS_SENT;
             tmsg.callback_rsp_end = callback;
             put_rsp_queue(mgrx);
             return 0;
