@@ -290,7 +290,7 @@ namespace CYVADOR
                     {
                         // One spooled message is sent per pass while communication state is 5 or
                         // evals is 0.
-                        if (class_EngStatus.get_comm_state() == 5 || evals == 0)
+                        if (class_EngStatus.get_comm_state() == class_const.ST_COMMUNICATING || evals == 0)
                         {
                             send_set = class_Spool.get_spool_msg_queue(ref tab_index);
                             if (send_set == false)
@@ -348,7 +348,7 @@ namespace CYVADOR
 
                                 // The spool flag is raised only when communication state is not 5
                                 // and evals is nonzero.
-                                if (class_EngStatus.get_comm_state() != 5 && evals != 0)
+                                if (class_EngStatus.get_comm_state() != class_const.ST_COMMUNICATING && evals != 0)
                                 {
                                     //spool
                                     add_flag = 1;
@@ -382,7 +382,7 @@ namespace CYVADOR
                                     // Any other message is not sent here. Both branches complete
                                     // it with end_status 1 and state 10, whatever CheckSpoolMsg
                                     // returns.
-                                    if (comm_state != 5 || hsms_state != 0)
+                                    if (comm_state != class_const.ST_COMMUNICATING || hsms_state != 0)
                                     {
                                         class_Spool.init_spool_file(1, 1000, 10, 0);
                                         //spool on
@@ -461,7 +461,7 @@ namespace CYVADOR
                             // A request is refused only when HSMS state is 0, communication state
                             // is not 5 and the message is not S1F1 or S1F13. off_flag is reset to
                             // 1 on every pass.
-                            if (hsms_state == 0 && msg_state == 0 && comm_state != 5)
+                            if (hsms_state == 0 && msg_state == 0 && comm_state != class_const.ST_COMMUNICATING)
                             {
                                 off_flag = 0;
                             }

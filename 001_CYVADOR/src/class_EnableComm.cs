@@ -43,7 +43,7 @@ namespace CYVADOR
 				return -1;
 			}
 			int gEM_comm_state = EngAPI.GEM_comm_state;
-			if (gEM_comm_state == 5)
+			if (gEM_comm_state == class_const.ST_COMMUNICATING)
 			{
 				return 1;
 			}
@@ -58,7 +58,7 @@ namespace CYVADOR
 		public static int class_EnableCommunication(class_CALLBACK.callback_enable callback, uint upara)
 		{
 			int gEM_comm_state = EngAPI.GEM_comm_state;
-			if (gEM_comm_state == 5)
+			if (gEM_comm_state == class_const.ST_COMMUNICATING)
 			{
 				return 1;
 			}
@@ -105,7 +105,7 @@ namespace CYVADOR
 			while (stop_flag == 0 && enable_busy == 1)
 			{
 				int gEM_comm_state = EngAPI.GEM_comm_state;
-				if (gEM_comm_state == 5)
+				if (gEM_comm_state == class_const.ST_COMMUNICATING)
 				{
 					break;
 				}
@@ -157,7 +157,7 @@ namespace CYVADOR
 				}
 			}
 			// Only a run that reached the communicating state reports success (a stop does not).
-			if (EngAPI.GEM_comm_state != 5) end_status = -1;
+			if (EngAPI.GEM_comm_state != class_const.ST_COMMUNICATING) end_status = -1;
 			// enable_busy is cleared before the callback runs, so the callback can start a new
 			// Enable.
 			enable_busy = 0;
