@@ -159,8 +159,8 @@ namespace CYVADOR
 
             switch (eix)
             {
-                case 1:
-                case 2:
+                case HSMS.EI_POLL_TRUE:
+                case HSMS.EI_SEND_OK:
                     {
                         int length = smsg.length;
                         // An even function without the W bit is a reply. An odd function outside
@@ -279,15 +279,15 @@ namespace CYVADOR
                         break;
 
                     }
-                case 3:
+                case HSMS.EI_SEND_W2_OK:
                     resolve_mgr_by_trid(trid, 2, 0, ref smsg);
                     HSMS.D_FreeTrid(trid);
                     break;
-                case -14:
+                case HSMS.EI_TR_TIMEOUT:
                     mgr_no = resolve_mgr_by_trid(trid, 10, -14, ref smsg2);
                     HSMS.D_FreeTrid(trid);
                     break;
-                case -11:
+                case HSMS.EI_SEND_FAIL:
                     {
                         mgr_no = resolve_mgr_by_trid(trid, 10, -11, ref smsg2);
                         HSMS.D_FreeTrid(trid);
