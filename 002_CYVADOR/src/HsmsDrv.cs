@@ -234,7 +234,7 @@ namespace CYVADOR
                                 // S1F13 is always handled as online, so communication can be set
                                 // up while the equipment is offline. Other messages check the
                                 // state value, and 5 means online.
-                                if (smsg.stream == 1 && smsg.function == 13) d_value = 5;
+                                if (smsg.stream == 1 && smsg.function == 13) d_value = class_const.ST_COMMUNICATING;
                                 else
                                 {
                                     svid = EngAPI.get_comm_state_svid();
@@ -245,12 +245,12 @@ namespace CYVADOR
                                         {
                                             d_value = class_data_lib.get_numeric_value_by_format(tv.value, tv.format);
                                         }
-                                        else d_value = 5;
+                                        else d_value = class_const.ST_COMMUNICATING;
                                     }
-                                    else d_value = 5;
+                                    else d_value = class_const.ST_COMMUNICATING;
                                 }
 
-                                if (d_value == 5)
+                                if (d_value == class_const.ST_COMMUNICATING)
                                 {
                                     // respond 
                                     if (smsg.length == 0)
