@@ -144,7 +144,7 @@ namespace CYVADOR
 					// With s1f13_send at 3, the state is set to 5 without sending S1F13.
 					if (EngAPI.config.s1f13_send == 3)
 					{
-						EngAPI.set_engine_comm_state(5);
+						EngAPI.set_engine_comm_state(class_const.ST_COMMUNICATING);
 						end_status = 0;
 						break;
 					}
@@ -199,7 +199,7 @@ namespace CYVADOR
 				// the thread then reports it.
 				if (rc >= 0 && commack == 0)
 				{
-					EngAPI.set_engine_comm_state(5);
+					EngAPI.set_engine_comm_state(class_const.ST_COMMUNICATING);
 				}
 			}
 			HSMS_LIB.free_DSHMSG(ref smsg);
@@ -233,7 +233,7 @@ namespace CYVADOR
 			{
 				CancelEnable();
 			}
-			EngAPI.set_engine_comm_state(0);
+			EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
 			callback_y(0, upara_y);
 		}
 
@@ -250,7 +250,7 @@ namespace CYVADOR
 			{
 				CancelEnable();
 			}
-			EngAPI.set_engine_comm_state(0);
+			EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
 			dshcallback_y(0, upara_y);
 		}
 
@@ -295,7 +295,7 @@ namespace CYVADOR
 				Thread.Sleep(5);
 			}
 			disable_stop_flag = 0;
-			EngAPI.set_engine_comm_state(0);
+			EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
 			if (callback_style_y == 0)
 			{
 				callback_y(0, upara_y);
