@@ -123,8 +123,8 @@ namespace PrinoRix
             // Any nonzero dialog result ends the handler without allocating anything.
             if (dlg_id.DlgBox("Allocate CARID ", "AllocateするCARIDを入力してください。", "CARID001", ref repl) != 0)
                 return;
-            int num = EngAPI.M_CAR.allocate_id(repl);
-            this.OutLog("  obj_info.alloc_id() ei = " + num.ToString());
+            int ei = EngAPI.M_CAR.allocate_id(repl);
+            this.OutLog("  obj_info.alloc_id() ei = " + ei.ToString());
             // The list is rebuilt first so the new ID gets an index. If the ID is not found, for
             // example because allocation failed, the selection stays on index 0.
             this.setup_list();
@@ -154,8 +154,8 @@ namespace PrinoRix
             this.obj_info = new TCAR_INFO(this.cbId.Text);
             if (this.setup_car_info() != 0)
                 return;
-            int num = EngAPI.M_CAR.set(this.obj_info.carid, this.obj_info);
-            this.OutLog("  obj_info.set()  ei=" + num.ToString());
+            int ei = EngAPI.M_CAR.set(this.obj_info.carid, this.obj_info);
+            this.OutLog("  obj_info.set()  ei=" + ei.ToString());
             this.disp_obj_info();
         }
 
@@ -169,11 +169,11 @@ namespace PrinoRix
             else
             {
                 string carid = this.cbId.Text;
-                int num = EngAPI.M_CAR.get(carid, ref pout);
-                this.OutLog("  get()  carid = " + this.cbId.Text + "  ei=" + num.ToString());
+                int ei = EngAPI.M_CAR.get(carid, ref pout);
+                this.OutLog("  get()  carid = " + this.cbId.Text + "  ei=" + ei.ToString());
                 // obj_info is replaced only on a zero result, so a failed read keeps the previous
                 // record.
-                if (num != 0)
+                if (ei != 0)
                     return;
                 this.obj_info = pout;
                 this.disp_obj_info();
@@ -368,9 +368,9 @@ namespace PrinoRix
         private int get_slot_id()
         {
             // Text that is not a number throws instead of returning -1.
-            int num = Convert.ToInt32(this.txtSlotPos.Text, 10);
-            if (num >= 0 && num < this.obj_info.slot_count)
-                return num;
+            int slot_pos = Convert.ToInt32(this.txtSlotPos.Text, 10);
+            if (slot_pos >= 0 && slot_pos < this.obj_info.slot_count)
+                return slot_pos;
             this.OutLog(" !! slot pos error(0-24) \n");
             return -1;
         }
@@ -386,8 +386,8 @@ namespace PrinoRix
             if (this.id_count == 0)
                 return;
             string carid = this.cbId.Text;
-            int num = EngAPI.M_CAR.get(carid, ref this.obj_info);
-            if (num < 0)
+            int ei = EngAPI.M_CAR.get(carid, ref this.obj_info);
+            if (ei < 0)
                 return;
             this.disp_info(this.obj_info);
         }

@@ -78,8 +78,8 @@ Public Partial Class formCAR
         If dlg_id.DlgBox("Allocate CARID ", "AllocateするCARIDを入力してください。", "CARID001", repl) <> 0 Then
             Return
         End If
-        Dim num As Integer = EngAPI.M_CAR.allocate_id(repl)
-        Me.OutLog("  obj_info.alloc_id() ei = " & num.ToString())
+        Dim ei As Integer = EngAPI.M_CAR.allocate_id(repl)
+        Me.OutLog("  obj_info.alloc_id() ei = " & ei.ToString())
         ' The list is rebuilt first so the new ID gets an index. If the ID is not found, for
         ' example because allocation failed, the selection stays on index 0.
         Me.setup_list()
@@ -107,8 +107,8 @@ Public Partial Class formCAR
         If Me.setup_car_info() <> 0 Then
             Return
         End If
-        Dim num As Integer = EngAPI.M_CAR.[set](Me.obj_info.carid, Me.obj_info)
-        Me.OutLog("  obj_info.set()  ei=" & num.ToString())
+        Dim ei As Integer = EngAPI.M_CAR.[set](Me.obj_info.carid, Me.obj_info)
+        Me.OutLog("  obj_info.set()  ei=" & ei.ToString())
         Me.disp_obj_info()
     End Sub
     
@@ -118,11 +118,11 @@ Public Partial Class formCAR
             Me.OutLog("!!  no carrier available")
         Else
             Dim carid As String = Me.cbId.Text
-            Dim num As Integer = EngAPI.M_CAR.[get](carid, pout)
-            Me.OutLog("  get()  carid = " & Me.cbId.Text & "  ei=" & num.ToString())
+            Dim ei As Integer = EngAPI.M_CAR.[get](carid, pout)
+            Me.OutLog("  get()  carid = " & Me.cbId.Text & "  ei=" & ei.ToString())
             ' obj_info is replaced only on a zero result, so a failed read keeps the previous
             ' record.
-            If num <> 0 Then
+            If ei <> 0 Then
                 Return
             End If
             Me.obj_info = pout
@@ -295,9 +295,9 @@ Public Partial Class formCAR
     ''' </summary>
     Private Function get_slot_id() As Integer
         ' Text that is not a number throws instead of returning -1.
-        Dim num As Integer = Convert.ToInt32(Me.txtSlotPos.Text, 10)
-        If num >= 0 AndAlso num < Me.obj_info.slot_count Then
-            Return num
+        Dim slot_pos As Integer = Convert.ToInt32(Me.txtSlotPos.Text, 10)
+        If slot_pos >= 0 AndAlso slot_pos < Me.obj_info.slot_count Then
+            Return slot_pos
         End If
         Me.OutLog(" !! slot pos error(0-24) " & vbLf)
         Return -1
@@ -316,8 +316,8 @@ Public Partial Class formCAR
             Return
         End If
         Dim carid As String = Me.cbId.Text
-        Dim num As Integer = EngAPI.M_CAR.[get](carid, Me.obj_info)
-        If num < 0 Then
+        Dim ei As Integer = EngAPI.M_CAR.[get](carid, Me.obj_info)
+        If ei < 0 Then
             Return
         End If
         Me.disp_info(Me.obj_info)
