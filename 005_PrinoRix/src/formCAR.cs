@@ -188,11 +188,11 @@ namespace PrinoRix
             }
             else
             {
-                string text = this.cbId.Text;
+                string carid = this.cbId.Text;
                 // The engine result is not checked; the log line and list refresh follow either
                 // way.
-                EngAPI.M_CAR.delete(text);
-                this.OutLog("  " + text + " deleted");
+                EngAPI.M_CAR.delete(carid);
+                this.OutLog("  " + carid + " deleted");
                 this.setup_list();
             }
         }
@@ -303,11 +303,11 @@ namespace PrinoRix
         private int setup_car_info()
         {
             // Non-numeric text throws here before anything is changed.
-            int num1 = Convert.ToInt32(this.txtSlotCount.Text);
-            if (num1 <= 0 || num1 > 25)
+            int slot_count = Convert.ToInt32(this.txtSlotCount.Text);
+            if (slot_count <= 0 || slot_count > 25)
             {
-                num1 = 25;
-                this.txtSlotCount.Text = num1.ToString();
+                slot_count = 25;
+                this.txtSlotCount.Text = slot_count.ToString();
             }
             // Reads all 25 slot boxes, so every one of them must hold an integer, even those past
             // the slot count.
@@ -319,7 +319,7 @@ namespace PrinoRix
             int id_status = Convert.ToInt32(this.txtIdStatus.Text);
             int acc_status = Convert.ToInt32(this.txtAccStatus.Text);
             this.obj_info.initial_set(this.cbId.Text, max_slot, usage, map_status, id_status, acc_status, location);
-            for (int index = 0; index < num1; ++index)
+            for (int index = 0; index < slot_count; ++index)
             {
                 TSLOT_INFO pin = new TSLOT_INFO(this.car_slot_id[index], this.txtSubstid.Text, this.txtMid.Text, this.txtLocation.Text);
                 this.obj_info.add_slot(pin);

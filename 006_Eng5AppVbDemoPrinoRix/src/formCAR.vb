@@ -134,11 +134,11 @@ Public Partial Class formCAR
         If Me.cbId.SelectedIndex = -1 Then
             Me.OutLog("!!  no carrier available")
         Else
-            Dim text As String = Me.cbId.Text
+            Dim carid As String = Me.cbId.Text
             ' The engine result is not checked; the log line and list refresh follow either
             ' way.
-            EngAPI.M_CAR.delete(text)
-            Me.OutLog("  " & text & " deleted")
+            EngAPI.M_CAR.delete(carid)
+            Me.OutLog("  " & carid & " deleted")
             Me.setup_list()
         End If
     End Sub
@@ -236,10 +236,10 @@ Public Partial Class formCAR
     ''' </summary>
     Private Function setup_car_info() As Integer
         ' Non-numeric text throws here before anything is changed.
-        Dim num1 As Integer = Convert.ToInt32(Me.txtSlotCount.Text)
-        If num1 <= 0 OrElse num1 > 25 Then
-            num1 = 25
-            Me.txtSlotCount.Text = num1.ToString()
+        Dim slot_count As Integer = Convert.ToInt32(Me.txtSlotCount.Text)
+        If slot_count <= 0 OrElse slot_count > 25 Then
+            slot_count = 25
+            Me.txtSlotCount.Text = slot_count.ToString()
         End If
         ' Reads all 25 slot boxes, so every one of them must hold an integer, even those past
         ' the slot count.
@@ -251,7 +251,7 @@ Public Partial Class formCAR
         Dim id_status As Integer = Convert.ToInt32(Me.txtIdStatus.Text)
         Dim acc_status As Integer = Convert.ToInt32(Me.txtAccStatus.Text)
         Me.obj_info.initial_set(Me.cbId.Text, max_slot, usage, map_status, id_status, acc_status, location)
-        For index As Integer = 0 To num1 - 1
+        For index As Integer = 0 To slot_count - 1
             Dim pin As TSLOT_INFO = New TSLOT_INFO(Me.car_slot_id(index), Me.txtSubstid.Text, Me.txtMid.Text, Me.txtLocation.Text)
             Me.obj_info.add_slot(pin)
         Next
