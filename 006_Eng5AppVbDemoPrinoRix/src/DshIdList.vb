@@ -55,7 +55,7 @@ Public Class DshIdList
     str_id_count = n2
     If (n2 > 0) Then
       ReDim Me.str_id_list(n2 - 1)
-      id_count = n2
+      str_id_count = n2
     End If
 
     name_count = n3
