@@ -441,7 +441,6 @@ namespace PrinoRix
                             }
                             EngAPI.M_SV.set_value(8229, cjid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_CJ_INFO, cjid);
-                            // send_cj_info always returns 0, so this check never stops the thread.
                             res = send_cj_info();        // CJ情報を保持し、OKを返す
                             if (res < 0)
                             {
@@ -510,8 +509,8 @@ namespace PrinoRix
                             cj_state = EQP_State.CJOB_COMPLETED;
                             EngAPI.M_CJ.set_state(cjid, cj_state);
                             Thread.Sleep(20);
-                            // send_cj_delete always returns 0. The step stays CJ_COMPLETE until
-                            // the state is changed from outside this thread.
+                            // The step stays CJ_COMPLETE until the state is changed from outside
+                            // this thread.
                             res = send_cj_delete();
                             if (res < 0)
                             {
@@ -673,8 +672,8 @@ namespace PrinoRix
         }
 
         /// <summary>
-        /// Sends S14F9 for the control job. It returns -1 only when the id is missing. A send or
-        /// objack error is logged but 0 is still returned.
+        /// Sends S14F9 for the control job. It returns -1 when the id is missing or objack is not
+        /// 0, and otherwise the send result.
         /// </summary>
         int send_cj_info()
         {
@@ -703,12 +702,12 @@ namespace PrinoRix
             {
                 OutLog("  !! S14F9 Send error");
             }
-            return 0;
+            return ret;
         }
 
         /// <summary>
-        /// Sends S14F11 to delete the control job. Like send_cj_info, it returns -1 only when the
-        /// id is missing.
+        /// Sends S14F11 to delete the control job. Like send_cj_info, it returns -1 when the id is
+        /// missing or objack is not 0, and otherwise the send result.
         /// </summary>
         int send_cj_delete()
         {
@@ -737,7 +736,7 @@ namespace PrinoRix
             {
                 OutLog("  !! S14F11 Send error");
             }
-            return 0;
+            return ret;
         }
     }
 }

@@ -646,7 +646,7 @@ Public Class WpProc
         Else
             Call OutLog("  !! S14F9 Send error")
         End If
-        Return 0
+        Return ret
     End Function
     ''' <summary>
     ''' Reads cjid from the job list, then sends S14F11. An objack other than 0 is logged.
@@ -674,7 +674,7 @@ Public Class WpProc
         Else
             Call OutLog("  !! S14F11 Send error")
         End If
-        Return 0
+        Return ret
     End Function
 #End Region
 
