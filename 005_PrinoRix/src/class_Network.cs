@@ -22,7 +22,7 @@ namespace PrinoRix
             IPHostEntry ip = Dns.GetHostEntry(host_name);
             IPAddress[] adr = Dns.GetHostAddresses(host_name);
 
-            ne = ip.AddressList.Length;
+            ne = adr.Length;
             if (ne > 0)
             {
                 ip_list = new string[ne];
@@ -31,7 +31,7 @@ namespace PrinoRix
                 {
                     if (adr[i].AddressFamily == AddressFamily.InterNetwork)
                     {
-                        ip_list[ip_count++] = ip.AddressList[i].ToString();
+                        ip_list[ip_count++] = adr[i].ToString();
                     }
                 }
             }

@@ -18,7 +18,7 @@ Class class_Network
         host_name = Dns.GetHostName()
         ipEnt = Dns.GetHostEntry(host_name)
         ipAdrs = Dns.GetHostAddresses(host_name)
-        n = ipEnt.AddressList.Length
+        n = ipAdrs.Length
         If n <= 0 Then Exit Sub
         ' ip_list is sized for all addresses, but IPv6 entries are skipped. Only the first
         ' ip_count entries are filled. With no addresses, ip_list stays Nothing and ip_count stays
@@ -27,7 +27,7 @@ Class class_Network
         For i As Integer = 0 To n - 1
             Dim ia As IPAddress = ipAdrs(i)
             If ipAdrs(i).AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
-                ip_list(ip_count) = ipEnt.AddressList(i).ToString()
+                ip_list(ip_count) = ipAdrs(i).ToString()
                 ip_count += 1
             End If
         Next
