@@ -23,7 +23,6 @@ Class class_dgv_v
 
     Dim align_list() As DataGridViewContentAlignment =
         {
-            DataGridViewContentAlignment.MiddleLeft,
             DataGridViewContentAlignment.MiddleCenter,
             DataGridViewContentAlignment.MiddleLeft,
             DataGridViewContentAlignment.MiddleRight,
