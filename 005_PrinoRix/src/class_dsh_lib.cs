@@ -334,7 +334,6 @@ namespace PrinoRix
         /// <returns>0固定</returns>
         public static int set_value_to_ptr(ref IntPtr dst_ptr, bool value)
         {
-            dst_ptr = Marshal.AllocCoTaskMem(sizeof(byte) * 1);
             byte v = Convert.ToByte(value);
             int hr = set_value_to_ptr(ref dst_ptr, v);
             return(hr);

@@ -203,7 +203,6 @@ Public Class class_dsh_lib
     ''' True is stored as 1 and False as 0.
     ''' </summary>
     Public Shared Function set_value_to_ptr(ByRef dst_ptr As IntPtr, ByVal value As Boolean) As Integer
-        dst_ptr = Marshal.AllocCoTaskMem(1)
         Dim b As Byte = Convert.ToByte(value)
         Dim ei As Integer = set_value_to_ptr(dst_ptr, b)
         Return ei
