@@ -41,7 +41,7 @@ Class class_form_info
 
     Shared Sub set_form_info(ByVal fx As Integer, ByVal f As Form)
         If fx < 0 Then Return
-        If fx > FX_MAX Then Return
+        If fx >= FX_MAX Then Return
         form_tab(fx) = f
     End Sub
 
