@@ -22,7 +22,11 @@ namespace PrinoRix
             OutLog("  ceid      = " + info.ceid.ToString() + "  " + ce_info.name);
 
             // With display mode 0, only the ceid line is logged.
-            if (0 == formMain.fm.get_s6f11_disp_mode()) return;
+            if (0 == formMain.fm.get_s6f11_disp_mode())
+            {
+                ce_info.Dispose();
+                return;
+            }
 
             int rp_count = info.rp_count;
             OutLog("  rp count  = " + rp_count.ToString());

@@ -20,6 +20,7 @@ Class disp_ce_info
 
         ' In mode 0 only the header and the event ID with its name are logged.
         if formMain.fm.get_s6f11_disp_mode = 0 Then
+            ce_info.Dispose()
             return
         End If
 
