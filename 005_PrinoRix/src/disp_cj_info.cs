@@ -174,13 +174,12 @@ namespace PrinoRix
                     CYVADOR.TCE_INFO ce_info = new CYVADOR.TCE_INFO();
                     int result = CYVADOR.EngAPI.M_CE.get(info.ceid_list[x], ref ce_info);
                     // When a lookup returns nonzero, that event is skipped without a line, but
-                    // numbering still uses x. If entry 1 fails, only "0." and "2." appear. Dispose
-                    // runs only for lookups that succeeded.
+                    // numbering still uses x. If entry 1 fails, only "0." and "2." appear.
                     if( result == 0 )
                     {
                         OutLog("           " + x.ToString() + ". " + info.ceid_list[x] + "  " + ce_info.name );
-                        ce_info.Dispose();
                     }
+                    ce_info.Dispose();
                 }
             }
         }

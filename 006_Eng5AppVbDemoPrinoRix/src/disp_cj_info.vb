@@ -151,8 +151,8 @@ Class disp_cj_info
                 ei = CYVADOR.EngAPI.M_CE.get(info.ceid_list(i), ce_info)
                 if ei = CYVADOR.DSHEI.SUCCESS Then
                     Call OutLog("           " & i.ToString & ". " & info.ceid_list(i).ToString & "  " & ce_info.name)
-                    ce_info.Dispose()
                 End if
+                ce_info.Dispose()
             Next
         End if
     End sub
