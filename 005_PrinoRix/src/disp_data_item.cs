@@ -73,13 +73,13 @@ namespace PrinoRix
                         }
                     }
                     break;
-                // Read into a byte buffer, so a signed value prints unsigned: -1 shows as 255.
                 case HSMS.SECS_FMT_i1:
                     str_fmt = "I1";
                     Marshal.Copy(dptr, cha_data, 0, size);
+                    Buffer.BlockCopy(cha_data, 0, scha_data, 0, size);
                     for (i = 0; i < size; i++)
                     {
-                        str_value += cha_data[i].ToString();
+                        str_value += scha_data[i].ToString();
                         str_value += " ";
                         if( (i+1) % 16 == 0)
                         {
@@ -87,14 +87,13 @@ namespace PrinoRix
                         }
                     }
                     break;
-                // Read into a short buffer, so a U2 value above 32767 prints negative: 65535 shows
-                // as -1.
                 case HSMS.SECS_FMT_u2:
                     str_fmt = "U2";
                     Marshal.Copy(dptr, si_data, 0, size);
+                    Buffer.BlockCopy(si_data, 0, usi_data, 0, size * 2);
                     for (i = 0; i < size; i++)
                     {
-                        str_value += si_data[i].ToString();
+                        str_value += usi_data[i].ToString();
                         str_value += " ";
                         if( (i+1) % 16 == 0)
                         {
@@ -115,13 +114,13 @@ namespace PrinoRix
                         }
                     }
                     break;
-                // Read into an int buffer, so a U4 value above 2147483647 prints negative.
                 case HSMS.SECS_FMT_u4:
                     str_fmt = "U4";
                     Marshal.Copy(dptr, i_data, 0, size);
+                    Buffer.BlockCopy(i_data, 0, ui_data, 0, size * 4);
                     for (i = 0; i < size; i++)
                     {
-                        str_value += i_data[i].ToString();
+                        str_value += ui_data[i].ToString();
                         str_value += " ";
                         if( (i+1) % 16 == 0)
                         {
@@ -142,13 +141,13 @@ namespace PrinoRix
                         }
                     }
                     break;
-                // Read into a long buffer, so a U8 value above long.MaxValue prints negative.
                 case HSMS.SECS_FMT_u8:
                     str_fmt = "U8";
                     Marshal.Copy(dptr, l_data, 0, size);
+                    Buffer.BlockCopy(l_data, 0, ul_data, 0, size * 8);
                     for (i = 0; i < size; i++)
                     {
-                        str_value += l_data[i].ToString();
+                        str_value += ul_data[i].ToString();
                         str_value += " ";
                         if( (i+1) % 16 == 0)
                         {

@@ -64,8 +64,9 @@ Public Class disp_data_item
             Case CYVADOR.DshFmt.FMT_I1
                 vstr = "I1"
                 Call Marshal.Copy(dptr, val, 0, size)
+                Call System.Buffer.BlockCopy(val, 0, sval, 0, size)
                 For i As integer = 0 To valn - 1
-                    dspv = dspv & val(i).ToString()
+                    dspv = dspv & sval(i).ToString()
                     dspv = dspv & " "
 
                     ln = (i + 1) And &HF
@@ -77,8 +78,9 @@ Public Class disp_data_item
             Case CYVADOR.DshFmt.FMT_U2
                 vstr = "U2"
                 Call Marshal.Copy(dptr, ival, 0, size)
+                Call System.Buffer.BlockCopy(ival, 0, uval, 0, size * 2)
                 For i As integer = 0 To valn - 1
-                    dspv = dspv & ival(i).ToString()
+                    dspv = dspv & uval(i).ToString()
                     dspv = dspv & " "
 
                     ln = (i + 1) And &HF
@@ -103,8 +105,9 @@ Public Class disp_data_item
             Case CYVADOR.DshFmt.FMT_U4
                 vstr = "U4"
                 Call Marshal.Copy(dptr, iival, 0, size)
+                Call System.Buffer.BlockCopy(iival, 0, uival, 0, size * 4)
                 For i As integer = 0 To valn - 1
-                    dspv = dspv & iival(i).ToString()
+                    dspv = dspv & uival(i).ToString()
                     dspv = dspv & " "
 
                     ln = (i + 1) And &HF
@@ -129,8 +132,9 @@ Public Class disp_data_item
             Case CYVADOR.DshFmt.FMT_U8
                 vstr = "U8"
                 Call Marshal.Copy(dptr, livalc, 0, size)
+                Call System.Buffer.BlockCopy(livalc, 0, luval, 0, size * 8)
                 For i As integer = 0 To valn - 1
-                    dspv = dspv & livalc(i).ToString()
+                    dspv = dspv & luval(i).ToString()
                     dspv = dspv & " "
 
                     ln = (i + 1) And &HF
