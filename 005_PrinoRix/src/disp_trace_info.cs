@@ -54,6 +54,7 @@ class disp_trace_info
 		if(ret < 0)
 		{
 			OutLog("!!! this traceid not DllNotFoundException traceid = " + info.trid);
+			for_repgsz.Dispose();
 			return;
 		}
 		
@@ -82,6 +83,7 @@ class disp_trace_info
 				disp_a_trace_data(info, info.sv_list[sv_idx], 0);
 				sv_idx++;
 			}
+			var.Dispose();
 		}
 
 		for_repgsz.Dispose();

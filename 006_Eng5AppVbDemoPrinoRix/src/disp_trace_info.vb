@@ -54,6 +54,7 @@ Friend Class disp_trace_info
         ii = CYVADOR.EngAPI.M_TRACE.get(info.trid, tinfo)
         If ii < 0 Then
             OutLog("!!! this traceid not DllNotFoundException traceid = " & info.trid)
+            tinfo.Dispose()
             Exit Sub
         End If
         size = tinfo.repgsz
@@ -78,6 +79,7 @@ Friend Class disp_trace_info
                 idx = idx + 1
 
             Next
+            vinfo.Dispose()
         Next
         tinfo.Dispose()
 
