@@ -12,27 +12,31 @@ class dlg_id
 	public static int DlgBox(string tit,string inst,
 		                        string msg, ref string newmsg)
 	{
-		formDLG fDlg = new formDLG();
-		fDlg.setCaption(tit);
-		fDlg.setLabCap(inst);
-		fDlg.setMsg(msg);
-		fDlg.ShowDialog();
-		// newmsg is read only after ShowDialog returns, so it holds whatever the form had when it
-		// closed.
-		newmsg = fDlg.newmsg;
-		return fDlg.result;
+		using (formDLG fDlg = new formDLG())
+		{
+			fDlg.setCaption(tit);
+			fDlg.setLabCap(inst);
+			fDlg.setMsg(msg);
+			fDlg.ShowDialog();
+			// newmsg is read only after ShowDialog returns, so it holds whatever the form had when it
+			// closed.
+			newmsg = fDlg.newmsg;
+			return fDlg.result;
+		}
 	}
 	
 	public static bool DlgConfirm(string tit,string inst )
 	{
 
-		formDlgOkCancel fDlg = new formDlgOkCancel();
-		fDlg.caption = tit;
-		fDlg.message = inst;
-		fDlg.ShowDialog();
+		using (formDlgOkCancel fDlg = new formDlgOkCancel())
+		{
+			fDlg.caption = tit;
+			fDlg.message = inst;
+			fDlg.ShowDialog();
 		
-		// The result is read from a static on formDlgOkCancel, not from this form instance.
-		return formDlgOkCancel.result;
+			// The result is read from a static on formDlgOkCancel, not from this form instance.
+			return formDlgOkCancel.result;
+		}
 	}
 
 	

@@ -1,25 +1,27 @@
 Class dlg_id
   Public Shared Function DlgBox(ByVal tit As String, ByVal inst As String, ByVal msg As String, ByRef newmsg As String) As Integer
-    Dim dlg As New formDLG()
+    Using dlg As New formDLG()
 
-    dlg.setCaption(tit)
-    dlg.setLabCap(inst)
-    dlg.setMsg(msg)
-    ' ShowDialog is modal, so newmsg and the result are read only after the dialog closes.
-    dlg.ShowDialog()
-    newmsg = dlg.newmsg
+      dlg.setCaption(tit)
+      dlg.setLabCap(inst)
+      dlg.setMsg(msg)
+      ' ShowDialog is modal, so newmsg and the result are read only after the dialog closes.
+      dlg.ShowDialog()
+      newmsg = dlg.newmsg
 
-    Return dlg.result
+      Return dlg.result
+    End Using
   End Function
 
   Public Shared Function DlgConfirm(ByVal tit As String, ByVal inst As String) As Boolean
-    Dim dlg As New formDlgOkCancel()
+    Using dlg As New formDlgOkCancel()
 
-    dlg.caption = tit
-    dlg.message = inst
-    dlg.ShowDialog()
+      dlg.caption = tit
+      dlg.message = inst
+      dlg.ShowDialog()
 
-    ' The result is read from the class, not from dlg.
-    Return formDlgOkCancel.result
+      ' The result is read from the class, not from dlg.
+      Return formDlgOkCancel.result
+    End Using
   End Function
 End Class
