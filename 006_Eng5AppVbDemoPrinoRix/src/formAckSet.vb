@@ -221,15 +221,16 @@ Public Class formAckSet
 
         '===ファイルが存在する時
         sr = New System.IO.StreamReader("ack_list.txt")
-
-        ' Convert.ToInt32 of Nothing gives 0, so a short file yields 0 for the missing lines. Text
-        ' that is not a number throws FormatException.
-        For i = 0 To ACK_S14F21
-            str = sr.ReadLine
-            ack_list(i) = Convert.ToInt32(str)
-        Next
-
-        sr.Close()
+        Try
+            ' Convert.ToInt32 of Nothing gives 0, so a short file yields 0 for the missing lines. Text
+            ' that is not a number throws FormatException.
+            For i = 0 To ACK_S14F21
+                str = sr.ReadLine
+                ack_list(i) = Convert.ToInt32(str)
+            Next
+        Finally
+            sr.Close()
+        End Try
     End Sub
 
     ''' <summary>
