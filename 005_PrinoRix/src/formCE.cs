@@ -307,15 +307,13 @@ namespace PrinoRix
             }
             else
             {
-                // rspinfo is disposed only when ei is 0; on failure the instance stays in the
-                // field until the next click replaces it.
                 ei = send.SendS6F15_wait(ceid, ref rspinfo);
                 OutLog("  S6F15 send_wait() ei = " + ei);
                 if (ei == 0)
                 {
                     disp_ce_info.disp_TCE_CONTENT(rspinfo);
-                    rspinfo.Dispose();
                 }
+                rspinfo.Dispose();
             }
         }
         static int callback_S6F15(int end_status, TCE_CONTENT rspinfo, UInt32 upara)
@@ -474,8 +472,8 @@ namespace PrinoRix
             {
                 DshLog.log("    lrack   = " + lrack);
                 // In callback mode the local links are updated only when the send ended normally
-                // and lrack is 0.
-                if (lrack == 0)
+                // and lrack is 0, and not after the send-all (upara 0), which resent the links held.
+                if (lrack == 0 && upara == 235)
                 {
                     EngAPI.M_CE.update_rp_link(cee_list);
                 }
@@ -505,12 +503,13 @@ namespace PrinoRix
                 {
                     c_list.ce_list[i].rp_list[n] = ce_info.rpid_list[n];
                 }
+                ce_info.Dispose();
             }
 
             int ei;
             if (fm.get_send_mode() == 0)
             {
-                ei = class_s2f35.SendS2F35(c_list, cback_s2f35, 235);
+                ei = class_s2f35.SendS2F35(c_list, cback_s2f35, 0);
                 OutLog("  send_class.send_S2F35() ei = " + ei);
             }
             else
@@ -586,6 +585,7 @@ namespace PrinoRix
                     TCE_CONTENT ce_info = new TCE_CONTENT();
                     ei = ce_info.get_content(obj_ce, ref ce_info);
                     if (ei == 0) disp_ce_info.disp_TCE_CONTENT(ce_info);
+                    ce_info.Dispose();
                 }
             }
             // Set on every outcome so the repeat timer can send the next event; without it, a
@@ -613,6 +613,7 @@ namespace PrinoRix
                     TCE_CONTENT ce_info = new TCE_CONTENT();
                     int ei = ce_info.get_content(obj_ce, ref ce_info);
                     if (ei == 0) disp_ce_info.disp_TCE_CONTENT(ce_info);
+                    ce_info.Dispose();
                 }
             }
             DshLog.log("\n");

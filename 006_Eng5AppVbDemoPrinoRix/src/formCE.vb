@@ -261,9 +261,9 @@ Partial Public Class formCE
             OutLog("  S6F15 send_wait() ei = " + ei.ToString())
             If ei = 0
                 disp_ce_info.disp_TCE_CONTENT(rspinfo)
-                ' In wait mode the response is disposed only after a successful display.
-                rspinfo.Dispose()
             End If
+            ' In wait mode the response is disposed after the result is checked.
+            rspinfo.Dispose()
 
         End If
     End Sub
@@ -386,8 +386,9 @@ Partial Public Class formCE
         DshLog.log("    upara = " + upara.ToString() + Chr(10))
         If (end_status = 0)
             DshLog.log("    lrack   = " + lrack.ToString())
-            ' The internal links are updated only when the reply arrived and lrack is 0.
-            If (lrack = 0)
+            ' The internal links are updated only when the reply arrived and lrack is 0, and not
+            ' after the send-all (upara 0), which resent the links already held.
+            If (lrack = 0 AndAlso upara = 235)
                 EngAPI.M_CE.update_rp_link(cee_list)
             End If
         End If
@@ -412,9 +413,10 @@ Partial Public Class formCE
             For n As Integer = 0 To tinfo.rp_count - 1
                 ce_list.ce_list(index).rp_list(n) = tinfo.rpid_list(n)
             Next
+            tinfo.Dispose()
         Next
         If (fm.get_send_mode() = 0)
-            Dim ei As Integer = class_s2f35.SendS2F35(ce_list, cback_s2f35, 235)
+            Dim ei As Integer = class_s2f35.SendS2F35(ce_list, cback_s2f35, 0)
             OutLog("  send_class.send_S2F35() ei = " + ei.ToString())
         Else
             Dim ei As Integer = class_s2f35.SendS2F35_wait(ce_list, lrack)
@@ -473,6 +475,7 @@ Partial Public Class formCE
                 If(ei=0) Then
                     disp_ce_info.disp_TCE_CONTENT(cecon)
                 End If
+                cecon.Dispose()
             End If
         End If
         ' This is set whatever ei was, so a failed send still lets the next timer tick go ahead.
@@ -498,6 +501,7 @@ Partial Public Class formCE
                 If(ei=0) Then
                     disp_ce_info.disp_TCE_CONTENT(cecon)
                 End If
+                cecon.Dispose()
             End If
         End If
         DshLog.log(Chr(10))
