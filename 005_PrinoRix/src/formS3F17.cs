@@ -117,6 +117,7 @@ namespace PrinoRix
             next_attr = 0;
 
             // A fresh info object replaces the old one, dropping all attributes added so far.
+            obj_info.Dispose();
             obj_info = new TCACT_INFO(cbAction.Text, cbCarId.Text, port);
             lstAttr.Items.Clear();
             cact_info_flag = 1;
@@ -195,6 +196,7 @@ namespace PrinoRix
             if (cact_info_flag != 1)
             {
                 OutLog(" !! no data setting");
+                if (cont_flag == 1) ready_flag = 1;
                 return;
             }
             rsp_info = new TCACT_ERR_INFO();
@@ -207,6 +209,7 @@ namespace PrinoRix
             {
                 ei = s3f17_info.SendS3F17(obj_info, cback_s3f17, 317);
                 OutLog("  s3f17_info.send_s3f17() ei = " + ei.ToString());
+                if (ei != 0 && cont_flag == 1) ready_flag = 1;
             }
             else
             {
@@ -215,8 +218,9 @@ namespace PrinoRix
                 if (ei == 0)
                 {
                     disp_port.disp_TCACT_ERR_INFO(rsp_info);
-                    rsp_info.Dispose();
                 }
+                rsp_info.Dispose();
+                if (cont_flag == 1) ready_flag = 1;
             }
             // Only the display list is cleared; obj_info keeps its attributes for the next send.
             lstAttr.Items.Clear();
@@ -237,6 +241,7 @@ namespace PrinoRix
                     ready_flag = 1;
                 }
             }
+            if (end_status != 0 && cont_flag == 1) ready_flag = 1;
             rsp_info.Dispose();
             return 0;
         }

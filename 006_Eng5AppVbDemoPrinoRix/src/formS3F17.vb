@@ -262,6 +262,7 @@ Public Partial Class formS3F17
         next_attr = 0    '
 
         ' A fresh info object replaces the old one, dropping all attributes added so far.
+        obj_info.Dispose()
         obj_info = New TCACT_INFO(cbAction.Text, carid, port)
         lstAttr.Items.Clear()        ' クリア
         ' Sending is refused until Init has run at least once. The flag is never cleared
@@ -393,6 +394,7 @@ Public Partial Class formS3F17
         '  control
         If (cact_info_flag <> 1) Then
             OutLog(" !! no data setting")
+            If (cont_flag = 1) Then ready_flag = 1
             Return
         End If
 
@@ -408,15 +410,17 @@ Public Partial Class formS3F17
         If (formMain.fm.get_send_mode() = 0) Then
             ei = s3f17_info.SendS3F17(obj_info, cback_s3f17, 317)
             OutLog("  s3f17_info.send_s3f17() ei = " + ei.ToString())
+            If (ei <> 0 AndAlso cont_flag = 1) Then ready_flag = 1
         Else                                            ' SEND WAIT
             '
             ei = s3f17_info.SendS3F17_wait(obj_info, rsp_info)
             OutLog("  S3F17 send_wait() ei = " & ei.ToString())
             If (ei = 0) Then
                 disp_port.disp_TCACT_ERR_INFO(rsp_info)
-                ' Disposed here only when the wait succeeded.
-                rsp_info.Dispose()
             End If
+            ' Disposed here whether or not the wait succeeded.
+            rsp_info.Dispose()
+            If (cont_flag = 1) Then ready_flag = 1
         End If
 
         ' Only the display list is cleared. obj_info keeps its attributes, so later sends,
@@ -447,6 +451,7 @@ Public Partial Class formS3F17
             End If
 
         End If
+        If (end_status <> 0 AndAlso t1_enabled = True) Then ready_flag = 1
 
         rsp_info.Dispose()
 
@@ -491,6 +496,7 @@ Public Partial Class formS3F17
         Else
             cont_flag = 0
             ready_flag = 0
+            t1_enabled = False
             Me.timer1.Enabled = False
             Me.timer1.Enabled = False
 
