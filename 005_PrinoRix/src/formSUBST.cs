@@ -195,6 +195,7 @@ namespace PrinoRix
 			// Reloads obj_info from the engine. Any unsaved single-field edits are lost. The
 			// result code is ignored, and substid is forced to the combo text whatever the lookup
 			// returned.
+			obj_info.clear();
 			EngAPI.M_SUBST.get(cbId.Text, ref this.obj_info);
 			obj_info.substid = cbId.Text;
 			return cbId.Text;
@@ -275,8 +276,8 @@ namespace PrinoRix
 			}
 			TSUBST_INFO info = new TSUBST_INFO();
 			int ei = EngAPI.M_SUBST.get(id, ref info);
-			// Negative means not found, and obj_info is kept as it was. A positive code still
-			// copies the data but skips the display.
+			// Negative means not found, and obj_info holds only the ID that get_id set. A positive
+			// code still copies the data but skips the display.
 			if( ei<0 ){
 				OutLog(" !! " + id + " not found");
 				return;

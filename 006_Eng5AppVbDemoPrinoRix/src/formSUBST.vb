@@ -79,6 +79,7 @@ Partial Public Class formSUBST
 
         ' The return value is not checked, and substid is then overwritten with the combo text
         ' whatever the lookup found.
+        obj_info.clear()
         EngAPI.M_SUBST.[get](Me.cbId.Text, obj_info)
         obj_info.substid = Me.cbId.Text
         Return Me.cbId.Text
@@ -177,8 +178,8 @@ Partial Public Class formSUBST
         ' 仮にデータがなかった場合 obj_info には、以前取得済みの値が残ってしまう
 
         Dim tmp As New TSUBST_INFO
-        ' A negative result means the ID is unknown. obj_info is replaced only after the lookup
-        ' succeeds, so a failed lookup leaves the previously shown record intact.
+        ' A negative result means the ID is unknown. obj_info then holds only the ID that get_id
+        ' set.
         ei = EngAPI.M_SUBST.[get](id, tmp)
         If (ei < 0) Then
             OutLog(" !! " & id & " not found")
