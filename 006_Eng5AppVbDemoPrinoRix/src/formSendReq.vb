@@ -394,7 +394,7 @@ Partial Public Class formSendReq
         sendmsg.stream = 6
         sendmsg.function = 11
         sendmsg.buffer = buf
-        sendmsg.length = 2048
+        sendmsg.length = 1024
 
         D_InitItemPut(sendmsg)
         i = D_PutItem(sendmsg, 0, IntPtr.Zero, 3)           ' L, 3
