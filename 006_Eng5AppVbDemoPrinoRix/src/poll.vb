@@ -84,7 +84,9 @@ Public Class poll
         Marshal.StructureToPtr(wk, pmmsg, False)
         msg.mmsg = pmmsg
         Marshal.StructureToPtr(msg, pmsg, False)
-        mlist.Enqueue(pmsg)
+        SyncLock mlist
+            mlist.Enqueue(pmsg)
+        End SyncLock
     End Sub
     '--------------------------------------------------------------------
 
@@ -94,7 +96,10 @@ Public Class poll
                 Threading.Thread.Sleep(10)
                 Continue While
             Else
-                Dim pmsg As IntPtr = mlist.Dequeue()
+                Dim pmsg As IntPtr
+                SyncLock mlist
+                    pmsg = mlist.Dequeue()
+                End SyncLock
                 Dim msg As POLL_MSG = Marshal.PtrToStructure(pmsg, GetType(POLL_MSG))
                 Dim mmsg As CYVADOR.DSHMSG = Marshal.PtrToStructure(msg.mmsg, GetType(CYVADOR.DSHMSG))
 
