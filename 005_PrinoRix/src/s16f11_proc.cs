@@ -29,9 +29,7 @@ namespace PrinoRix
 			int				rc				= 0;
 
 			rc	= CYVADOR.class_S16F11.DecodeS16F11(ref smsg, ref prj_info);
-			// Only codes below -1 count as a decode failure here; -1 still goes on to store the
-			// job.
-			if(rc < -1) {
+			if(rc < 0) {
 				acka = false;
 				err_prj_info.add_err(errcode, prjid);
 			} else {

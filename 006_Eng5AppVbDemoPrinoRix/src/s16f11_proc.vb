@@ -30,9 +30,8 @@ Friend Class s16f11_proc
         rtn = 0
 
         rtn = CYVADOR.class_S16F11.DecodeS16F11(smsg, tPRJ)
-        ' Only results below -1 count as decode failure. A result of -1 still goes on to be
-        ' stored.
-        If rtn < -1 Then
+        ' Any negative result counts as decode failure and nothing is stored.
+        If rtn < 0 Then
             ack = False
             ' prjid is still empty at this point, so the error text is empty.
             err_info.add_err(errcode, prjid)
