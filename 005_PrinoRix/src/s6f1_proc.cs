@@ -37,6 +37,7 @@ namespace PrinoRix
             sts = class_S6F1.EncodeS6F2(ref rmsg, ack);				//*** Encode S6F2 ***
             sts = EngAPI.SendResponse(ref rmsg, trid);
             trinfo.Dispose();
+            wafer.Dispose();
         }
 
     }

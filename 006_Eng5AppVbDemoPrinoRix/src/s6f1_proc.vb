@@ -21,7 +21,6 @@ Public Class s6f1_proc
         '--------------------------------
         ret = 0
         trace_data = New CYVADOR.TTRACE_DATA
-        trace_data = New CYVADOR.TTRACE_DATA
 
         ret = CYVADOR.class_S6F1.DecodeS6F1(smsg, trace_data)
         If ret < 0 Then
@@ -36,5 +35,6 @@ Public Class s6f1_proc
 
         ret = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
         trace_data.Dispose()
+        td.Dispose()
     End Sub
 End Class
