@@ -32,6 +32,7 @@ namespace PrinoRix
                 sts = EngAPI.M_FPP.get(fppid, ref fpp_info);
                 if (sts < 0)
                 {
+                    fpp_info.Dispose();
                     fpp_info = new TFPP_INFO();
                     sts = -1;
                 }

@@ -41,6 +41,7 @@ Class s7f25_proc
                 ' A fresh object replaces anything a failed lookup may have left behind. The
                 ' request then gets S7F26 with the requested ID and an empty model, revision and
                 ' code list.
+                fpp_info.Dispose()
                 fpp_info = New TFPP_INFO()
                 index = -1
             End If
