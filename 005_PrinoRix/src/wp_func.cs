@@ -53,7 +53,10 @@ namespace PrinoRix
             rls_mutex();
 
             if (abort_flag != 0)
+            {
+                Marshal.FreeCoTaskMem(data_ptr);
                 return -1;
+            }
 
             // Copies the message out before freeing the block, because data_ptr cannot be read
             // after FreeCoTaskMem.

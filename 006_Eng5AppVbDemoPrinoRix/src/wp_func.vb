@@ -19,6 +19,7 @@ Public Class wp_func
       msg_ptr = CType(msg_queue.Dequeue(), IntPtr)
     End If
     If (abort_flag <> 0) Then
+      Runtime.InteropServices.Marshal.FreeCoTaskMem(msg_ptr)
       Return -1
     End If
 
