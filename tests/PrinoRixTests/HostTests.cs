@@ -102,6 +102,7 @@ namespace PrinoRixTests
 			ui.Click("formCAR", "btnQuit");
 			Send("btnS2F41", "formS2F41", new[] { "btnSend" }, "S2F41");
 			Send("btnS3F17", "formS3F17", new[] { "btnSetAll", "btnSend" }, "S3F17");
+			Repeat("btnS3F17", "formS3F17", "btnSetAll", "S3F17", "btnCont", "btnCont");
 			Send("btnPort", "formPort", new[] { "btnAdd", "btnSetAll", "btnSend", "btnAddAllPort", "btnSendA", "btnGAdd", "btnGSetAll", "btnGSend" }, "S3F25", "S3F27", "S3F23",
 				@"para count = 3\s(.|\n)*S3F25(.|\n)*para count = 3\s(.|\n)*S3F23");     // 全設定 starts the list anew
 			Send("btnTermMsg", "formS10F1", new[] { "btnSendS10F3" }, "S10F3");

@@ -400,6 +400,7 @@ Public Class HostTests
     Public Sub CarrierActionIsAccepted()
         Dim mark As Integer = Use("btnS3F17", "formS3F17", "btnSetAll", "btnSend", "btnQuit")
         Logged(mark, "S3F17 send_wait\(\) ei = 0", "caack    = 0")
+        Repeats(Use("btnS3F17", "formS3F17", "btnSetAll", "btnCont"), "formS3F17", "btnCont", "S3F17")
     End Sub
 
     <Fact>
