@@ -270,6 +270,9 @@ namespace PrinoRixTests
 			ui.Pick("formFPP", "cbBlock", 1);
 			foreach (var b in new[] { "btnS7F25", "btnGetInfo", "btnQuit" }) ui.Click("formFPP", b);
 			Assert.True(ui.WaitLog(@"S7F25 send_wait\(block mode\) ei=0(.|\n)*fpp_class.get\(\) ei=0\s+\S+ \S+ -----.*\s+\S+ \S+\s+id         = FPP_H2\s", f));
+			ui.Pick("formMain", "cbBlock", 0);         // a send-all answered through the callback leaves the host's links (CE 3's below)
+			Send("btnCe", "formCE", new[] { "btnInit", "btnS2F35AllSend" }, @"send_S2F35 Callback\(\) end_status = 0\n.*\n.*lrack   = 0");
+			ui.Pick("formMain", "cbBlock", 1);
 			Send("btnCe", "formCE", new[] { "btnInit", "btnInitLink", "btnAddRpid", "btnS2F35", "btnS2F35AllSend" }, @"S2F35 send_wait\(\) ei = 0(.|\n)*S2F35 send_wait\(\) ei = 0");
 			int r = d.Remote.Mark();
 			foreach (var c in new[] { "click formMain btnCe", "click formCE getAllRpid", "click formCE btnQuit" }) d.Remote.Do(c);
