@@ -156,6 +156,15 @@ namespace PrinoRixTests
 			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
 				d.Remote.Do(c);
 			ui.Click("formMain", "btnWpStop");
+			foreach (var c in new[] { "click formMain btnAck", "pick formAckSet cbS14F9 1", "click formAckSet btnSet", "click formAckSet btnQuit", "click formMain btnWpStart" })
+				d.Remote.Do(c);                         // a refused S14F9 ends the host's run before its control job is ready
+			m = ui.Mark();
+			ui.Click("formMain", "btnWpStart");
+			Assert.True(ui.WaitLog("S14F9 objack error", m, 60));
+			Assert.False(Ui.Wait(() => ui.Text("formMonitor", "txtNote").Contains("Control Job Ready"), 2));
+			foreach (var c in new[] { "click formMain btnAck", "click formAckSet btnDefault", "click formAckSet btnQuit", "click formMain btnLoadStop", "click formMain btnWpStop" })
+				d.Remote.Do(c);
+			ui.Click("formMain", "btnWpStop");
 		}
 	
 		[Fact]

@@ -130,6 +130,24 @@ Public Class EquipmentTests
         ui.Click("formAckSet", "btnDefault")
         ui.Click("formAckSet", "btnQuit")
         d.Remote.Do("click formMain btnWpStop")
+        ' a refused S14F9 ends the host's run: a control job then sent by hand runs on the
+        ' equipment, and no host flow deletes it
+        ui.Click("formMain", "btnAck")
+        ui.Pick("formAckSet", "cbS14F9", 1)
+        ui.Click("formAckSet", "btnSet")
+        d.Remote.Do("click formMain btnWpStart")
+        ui.Click("formMain", "btnWpStart")
+        Assert.True(d.Remote.WaitLog("S14F9 objack error", 90))
+        ui.Click("formAckSet", "btnDefault")
+        ui.Click("formAckSet", "btnQuit")
+        Dim mark As Integer = ui.Log().Length
+        For Each c As String In {"click formMain btnCj", "click formCJ btnAlloc", "answer CJ_HAND", "click formCJ btnSetInfo", "click formCJ btnS14F9", "click formCJ btnQuit"}
+            d.Remote.Do(c)
+        Next
+        Assert.True(ui.WaitLog("s6f11 ceid=15826", 60, mark))
+        Assert.False(ui.WaitLog("S14F11 : Delete Object Request", 5, mark))
+        ui.Click("formMain", "btnWpStop")
+        d.Remote.Do("click formMain btnWpStop")
     End Sub
 
     <Fact>
