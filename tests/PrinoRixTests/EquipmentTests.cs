@@ -198,6 +198,13 @@ namespace PrinoRixTests
 				ui.Click(form, set);
 				Assert.True(ui.WaitLog(@"objid      = " + id + @"B\n.*state      = \d+\n.*attr_count = 11\s", m));
 			}
+			if (form == "formSUBST")   // an ID with no stored record keeps none of SUBST_T1's fields
+			{
+				ui.Type(form, "cbId", id + "B");
+				ui.Click(form, get);
+				ui.Click(form, "btnGetLotId");
+				Assert.True(ui.WaitLog(@"B not found\n.*obj_info.lot_id\(get\) = \n", m, 10));
+			}
 			int r = d.Remote.Mark();
 			if (form == "formTRACE") ui.Click(form, "btnEnable");     // J21: the engine sends the samples, host J73
 			Assert.True(form != "formTRACE" || ui.WaitLog("trace enable\\(\\) ei = 0", m) && d.Remote.WaitLog("S6F1 : Trace Data", r, 60));

@@ -244,6 +244,11 @@ Public Class EquipmentTests
         ui.Click("formSUBST", "btnAlloc")
         ui.Answer("SUBST_T1")
         ui.Click("formSUBST", "btnSetInfo")
+        at = ui.Log().Length                ' an ID with no stored record keeps none of SUBST_T1's fields
+        ui.Type("formSUBST", "cbId", "SUBST_T2")
+        ui.Click("formSUBST", "btnGetInfo")
+        ui.Click("formSUBST", "btnGetLotId")
+        Assert.True(ui.WaitLog("SUBST_T2 not found\n.*obj_info.lot_id\(get\) = \n", 10, at))
         ui.Click("formSUBST", "btnQuit")
         Shows("btnSubst", "formSUBST", "btnGetInfo", "TSUBST_INFO Class Information")
         ' the table view: its timer switched on is kept in timer_sv.txt when the view is closed
