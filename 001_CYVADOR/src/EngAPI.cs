@@ -815,93 +815,93 @@ namespace CYVADOR
         //
         private void wait_all_thread_out()
         {
-            int farme_no = 0;
+            int flag = 0;
 
             while (true)
             {
 
                 Thread.Sleep(2);
 
-                farme_no = class_EnableComm.get_active_flag();
-                if (farme_no != 0)
+                flag = class_EnableComm.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = class_EnableComm.get_active_flag2();
-                if (farme_no != 0)
+                flag = class_EnableComm.get_active_flag2();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = class_DriverIF.get_active_flag();
-                if (farme_no != 0)
+                flag = class_DriverIF.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgSendReq.get_active_flag();
-                if (farme_no != 0)
+                flag = MsgSendReq.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgSendReq.get_active_flag2();
-                if (farme_no != 0)
+                flag = MsgSendReq.get_active_flag2();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgRecvReq.get_active_flag();
-                if (farme_no != 0)
+                flag = MsgRecvReq.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgRecvReq.get_active_flag2();
-                if (farme_no != 0)
+                flag = MsgRecvReq.get_active_flag2();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgRecvProc.get_active_flag();
-                if (farme_no != 0)
+                flag = MsgRecvProc.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = MsgPassReq.get_active_flag();
-                if (farme_no != 0)
+                flag = MsgPassReq.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = M_SV.get_active_flag();
-                if (farme_no != 0)
+                flag = M_SV.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = TraceMonitor.get_active_flag();
-                if (farme_no != 0)
+                flag = TraceMonitor.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = class_LimitMonitor.get_active_flag();
-                if (farme_no != 0)
+                flag = class_LimitMonitor.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = class_EnableComm.get_active_flag();
-                if (farme_no != 0)
+                flag = class_EnableComm.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
 
-                farme_no = class_backup.get_active_flag();
-                if (farme_no != 0)
+                flag = class_backup.get_active_flag();
+                if (flag != 0)
                 {
                     continue;
                 }
