@@ -901,9 +901,9 @@ namespace CYVADOR
 
         public static int get_value(uint id, bool[] value, int size)
         {
-            // Format 9 is the format bool arrays are checked against here. Each typed array read
+            // ICODE_BOOLEAN is the format bool arrays are checked against here. Each typed array read
             // below has its own format code. The caller's array must hold at least size elements.
-            if (check_get_format(id, 9, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_BOOLEAN, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             // The variable is looked up a second time after the check, outside the lock. The lock
@@ -917,7 +917,7 @@ namespace CYVADOR
         public static int get_value(uint id, sbyte[] value, int size)
         {
 
-            if (check_get_format(id, 25, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I1, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -930,7 +930,7 @@ namespace CYVADOR
         public static int get_value(uint id, byte[] value, int size)
         {
 
-            if (check_get_format(id, 41, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U1, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -945,7 +945,7 @@ namespace CYVADOR
         public static int get_value(uint id, short[] value, int size)
         {
 
-            if (check_get_format(id, 26, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I2, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -957,7 +957,7 @@ namespace CYVADOR
         public static int get_value(uint id, ushort[] value, int size)
         {
 
-            if (check_get_format(id, 42, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U2, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -970,7 +970,7 @@ namespace CYVADOR
         public static int get_value(uint id, int[] value, int size)
         {
 
-            if (check_get_format(id, 28, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I4, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -982,7 +982,7 @@ namespace CYVADOR
         public static int get_value(uint id, uint[] value, int size)
         {
 
-            if (check_get_format(id, 44, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U4, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -995,7 +995,7 @@ namespace CYVADOR
         public static int get_value(uint id, long[] value, int size)
         {
 
-            if (check_get_format(id, 24, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I8, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -1008,7 +1008,7 @@ namespace CYVADOR
         public static int get_value(uint id, ulong[] value, int size)
         {
 
-            if (check_get_format(id, 40, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U8, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -1021,7 +1021,7 @@ namespace CYVADOR
         public static int get_value(uint id, float[] value, int size)
         {
 
-            if (check_get_format(id, 36, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_F4, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -1034,7 +1034,7 @@ namespace CYVADOR
         public static int get_value(uint id, double[] value, int size)
         {
 
-            if (check_get_format(id, 32, size) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_F8, size) < 0) return -1;
 
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
@@ -1208,7 +1208,7 @@ namespace CYVADOR
         /// </summary>
         public static int check_value(uint id, sbyte val)
         {
-            if (check_get_format(id, 25, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I1, 1) < 0) return -1;
 
             // The sbyte is widened to short before it is placed in the buffer. The comparison
             // therefore reads a 2-byte buffer for this variable.
@@ -1221,7 +1221,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, byte val)
         {
-            if (check_get_format(id, 41, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U1, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
@@ -1233,7 +1233,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, short val)
         {
-            if (check_get_format(id, 26, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I2, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
@@ -1243,7 +1243,7 @@ namespace CYVADOR
         }
         public static int check_value(uint id, ushort val)
         {
-            if (check_get_format(id, 42, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U2, 1) < 0) return -1;
 
             // The ushort is widened to a 4-byte int buffer before the range check.
             IntPtr ival = class_data_lib.set_value_to_ptr((int)val);
@@ -1256,7 +1256,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, int val)
         {
-            if (check_get_format(id, 28, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I4, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
@@ -1266,7 +1266,7 @@ namespace CYVADOR
         }
         public static int check_value(uint id, uint val)
         {
-            if (check_get_format(id, 44, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U4, 1) < 0) return -1;
 
             // The uint is widened to an 8-byte long buffer before the range check.
             IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
@@ -1279,7 +1279,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, long val)
         {
-            if (check_get_format(id, 24, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_I8, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr(val);
             int ret = check_value(id, ival);
@@ -1289,7 +1289,7 @@ namespace CYVADOR
         }
         public static int check_value(uint id, ulong val)
         {
-            if (check_get_format(id, 40, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_U8, 1) < 0) return -1;
 
             // The cast keeps the ulong's bit pattern in an 8-byte buffer.
             IntPtr ival = class_data_lib.set_value_to_ptr((long)val);
@@ -1302,7 +1302,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, float val)
         {
-            if (check_get_format(id, 36, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_F4, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr((float)val);
             int ret = check_value(id, ival);
@@ -1313,7 +1313,7 @@ namespace CYVADOR
 
         public static int check_value(uint id, double val)
         {
-            if (check_get_format(id, 32, 1) < 0) return -1;
+            if (check_get_format(id, HSMS.ICODE_F8, 1) < 0) return -1;
 
             IntPtr ival = class_data_lib.set_value_to_ptr((double)val);
             int ret = check_value(id, ival);
@@ -1908,14 +1908,14 @@ namespace CYVADOR
             // Existing limits are cleared before the format is examined. A variable of a refused
             // format therefore ends up with its old limits cleared.
             if (vinfo.limit != null) vinfo.limit.clear();
-            // Formats 0, 16, 17 and 9 cannot carry limits and return -1. Every other format gets a
+            // Formats L, A, J and BOOLEAN cannot carry limits and return -1. Every other format gets a
             // copy of info.
             switch (vinfo.format)
             {
-                case 0:
-                case 16:
-                case 17:
-                case 9:
+                case HSMS.ICODE_L:
+                case HSMS.ICODE_A:
+                case HSMS.ICODE_J:
+                case HSMS.ICODE_BOOLEAN:
                     ret = -1;
                     break;
                 default:
