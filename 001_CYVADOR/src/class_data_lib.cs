@@ -509,18 +509,18 @@ namespace CYVADOR
             {
                 switch (format)
                 {
-                    case 8:
-                    case 9:
-                    case 25:
-                    case 41:
+                    case HSMS.ICODE_B:
+                    case HSMS.ICODE_BOOLEAN:
+                    case HSMS.ICODE_I1:
+                    case HSMS.ICODE_U1:
                         val = IntPtr_to_u8(ptr);
                         break;
-                    case 26:
-                    case 42:
+                    case HSMS.ICODE_I2:
+                    case HSMS.ICODE_U2:
                         val = IntPtr_to_u16(ptr);
                         break;
-                    case 28:
-                    case 44:
+                    case HSMS.ICODE_I4:
+                    case HSMS.ICODE_U4:
                         val = IntPtr_to_i32(ptr);
                         break;
                     case 27:
