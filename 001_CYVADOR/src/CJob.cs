@@ -1348,7 +1348,7 @@ namespace CYVADOR
         {
             var ptr = Marshal.StringToCoTaskMemAnsi(para);
             var len = class_str.get_str_byte_length(para);
-            set_para(name, 16, len, ptr);
+            set_para(name, HSMS.ICODE_A, len, ptr);
             Marshal.FreeCoTaskMem(ptr);
             return 0;
         }
@@ -1369,7 +1369,7 @@ namespace CYVADOR
         {
             var ptr = Marshal.StringToCoTaskMemAnsi(para);
             var len = class_str.get_str_byte_length(para);
-            set_para_val(16, len, ptr);
+            set_para_val(HSMS.ICODE_A, len, ptr);
             Marshal.FreeCoTaskMem(ptr);
             return 0;
         }

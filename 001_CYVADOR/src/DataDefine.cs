@@ -516,7 +516,7 @@ namespace CYVADOR
             if (value == null)
                 value = "";
             strptr = DSH_Malloc.StrToTasmMem(value, 3010);
-            add_para(pname, 16, class_str.get_str_byte_length(value), strptr);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), strptr);
             DSH_Malloc.FreeMemory(strptr);
         }
         /// <summary>
@@ -679,7 +679,7 @@ namespace CYVADOR
             if (value == null)
                 value = "";
             strptr = DSH_Malloc.StrToTasmMem(value, 3010);
-            add_para(pname, 16, class_str.get_str_byte_length(value), strptr);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), strptr);
             DSH_Malloc.FreeMemory(strptr);
         }
         public void add_para(String name, int format, int size, IntPtr val)

@@ -114,7 +114,7 @@ namespace CYVADOR
         {
             if (pval == null) pval = "";    //! 增加空字符
             IntPtr ptr = DSH_Malloc.StrToTasmMem(pval, 1352);
-            int ret = add_link_data(16,
+            int ret = add_link_data(HSMS.ICODE_A,
                                     pval.Length, ptr);
             DSH_Malloc.FreeMemory(ptr);
             return ret;

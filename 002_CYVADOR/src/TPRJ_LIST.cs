@@ -1952,7 +1952,7 @@ namespace CYVADOR {
 
             l = class_str.get_str_byte_length(val);
             pval = class_data_lib.set_value_to_ptr(val);
-            ts = add_link_data(16, l, pval);
+            ts = add_link_data(HSMS.ICODE_A, l, pval);
             // pval is released after the item has been stored.
             DSH_Malloc.FreeMemory(pval);
             return ts;

@@ -114,7 +114,7 @@ namespace CYVADOR
             // pointer-based overload. The buffer is freed as soon as that call returns, so the
             // entry must not keep p.
             IntPtr p = PRILAVEL_Malloc.StrToTasmMem(value, 3010);
-            this.add_para(pname, 16, class_str.get_str_byte_length(value), p);
+            this.add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), p);
             PRILAVEL_Malloc.FreeMemory(p);
 
         }
@@ -303,7 +303,7 @@ namespace CYVADOR
             // Same path as TPORTG_INFO.add_para: the temporary native buffer is freed right after
             // the typed overload returns.
             IntPtr p = PRILAVEL_Malloc.StrToTasmMem(value, 3010);
-            this.add_para(pname, 16, class_str.get_str_byte_length(value), p);
+            this.add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), p);
             PRILAVEL_Malloc.FreeMemory(p);
 
         }
