@@ -2,7 +2,7 @@ namespace CYVADOR
 {
     public class class_S5F1
     {
-        public static int alcd_fmt = 8;
+        public static int alcd_fmt = HSMS.ICODE_B;
         private static int BUFF_SIZE = 0x100;
 
         public static int EncodeS5F1(ref DSHMSG smsg, uint id, int on_off)

@@ -87,7 +87,7 @@ namespace CYVADOR
 				HSMS.D_InitItemGet( ref rsmsg );
 				// The reply is read as one item into ack7; if that read fails, end_status is
 				// forced to -1 and ack7 stays 0.
-				flag = HSMS.D_GetItem( ref rsmsg, 8, ref ack7, 1 );
+				flag = HSMS.D_GetItem( ref rsmsg, HSMS.ICODE_B, ref ack7, 1 );
 				if ( 0 > flag ) end_status = -1;
 			}
 			// The application callback gets upara, while the class callback gets save_ptr, which

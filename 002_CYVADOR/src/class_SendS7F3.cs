@@ -93,7 +93,7 @@ namespace CYVADOR
 
 			if ( end_status >= 0 ) {
 				HSMS.D_InitItemGet( ref rsmsg );
-				flag = HSMS.D_GetItem( ref rsmsg, 8, ref ack7, 1 );
+				flag = HSMS.D_GetItem( ref rsmsg, HSMS.ICODE_B, ref ack7, 1 );
 				if ( 0 > flag ) end_status = -1;
 			}
 			if ( IData.callback_class == null )
