@@ -46,7 +46,7 @@ namespace CYVADOR
             ainfo.pause_event_list.ceid_list = new uint[count];
             for (int i = 0; i < count; i++)
             {
-                rc = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_CEID), ref ainfo.pause_event_list.ceid_list[i], 1);
                 if (rc < 0)
                 {
                     break;
@@ -742,7 +742,7 @@ namespace CYVADOR
             rc = HSMS.D_PutITEM_L(ref smsg, ainfo.pause_event_list.ce_count);
             for (int i = 0; i < ainfo.pause_event_list.ce_count; i++)
             {
-                rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(9), ref ainfo.pause_event_list.ceid_list[i], 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_CEID), ref ainfo.pause_event_list.ceid_list[i], 1);
                 if (rc < 0)
                 {
                     break;

@@ -76,7 +76,7 @@ namespace CYVADOR
 
                 // The format for the port number comes from the data format table entry 14, and
                 // both encode and decode must use it.
-                retx = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(14), ref info.port, 1) ;
+                retx = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN), ref info.port, 1) ;
                 if (retx < 0)
                     return -1;
             }
@@ -292,7 +292,7 @@ namespace CYVADOR
             // static field that decode fills.
             uint dataid = HSMS_LIB.get_dataid(3);
             int attr_count;
-            int format_id = HSMS_LIB.get_data_format(14) ;
+            int format_id = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN) ;
 
             HSMS_LIB.setup_DSHMSG(ref smsg, 3, 17, 1, BUFF_SIZE);
 

@@ -85,7 +85,7 @@ namespace CYVADOR
                             ret = HSMS.D_PutITEM_L(ref smsg, 3);
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(14), ref rsp_info.err_list[i].port, 1);
+                            ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN), ref rsp_info.err_list[i].port, 1);
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.err_list[i].errcode, 1);        //U1

@@ -23,7 +23,7 @@ namespace CYVADOR
                 tmp = (byte)(tmp | 0x80);
             ret = ret | HSMS.D_PutItem(ref smsg, HSMS_LIB.x_Binary, ref tmp, 1);
             //S5F202<B ALCD
-            ret = ret | HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(0), ref id, 1);
+            ret = ret | HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_ALID), ref id, 1);
             //S5F203 <U[4] ALID 
             string text = EngAPI.arrange_altx(info.altx);
             ret = ret | HSMS.D_PutItem(ref smsg, HSMS_LIB.x_ASCII, text, EngAPI.get_altx_size());
@@ -75,7 +75,7 @@ namespace CYVADOR
                         on_off = 1; // on
 
                     info.alcd = info.alcd & 0x7F;
-                    ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(0), ref info.alid, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_ALID), ref info.alid, 1);
                     //<UB  ALID
                     if (ret >= 0)
                         ret = HSMS.D_GetITEM_A(ref smsg, ref info.altx);

@@ -18,7 +18,7 @@ namespace CYVADOR
             int rv = 0;
 
             HSMS.D_PutITEM_L(ref smsg, 4);                                                  //L,4
-            int fmt = HSMS_LIB.get_data_format(6);                                          //get TRID data format
+            int fmt = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_TRID);                                          //get TRID data format
             if (fmt == SECSType.ASCII)
                 rv = HSMS.D_PutITEM_A(ref smsg, minfo.trid);                                //A, TRID
             else
@@ -30,7 +30,7 @@ namespace CYVADOR
             if (rv >= 0)
             {
                 int data = minfo.sample_no * minfo.repgsz + minfo.curr_r_size;
-                fmt = HSMS_LIB.get_data_format(7);
+                fmt = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_SMPLN);
                 rv = HSMS.D_PutItem(ref smsg, fmt, ref data, 1);                            //id, SMPLN ( sample_no * repgsz + r_size)
                 if (rv >= 0)
                 {
@@ -138,8 +138,8 @@ namespace CYVADOR
             string trid = "";
             int id = 0;
             TTRACE_INFO t_info = new TTRACE_INFO();
-            int tr_format = HSMS_LIB.get_data_format(6);
-            int smpln_format = HSMS_LIB.get_data_format(7);
+            int tr_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_TRID);
+            int smpln_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_SMPLN);
             minfo.clear();
             nint ptr = DSH_Malloc.AllocMem(1024, 2850);
             HSMS.D_InitItemGet(ref smsg);                                                       //access start site

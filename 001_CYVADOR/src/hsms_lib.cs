@@ -185,8 +185,7 @@ namespace CYVADOR
         }
         public static int get_ALID_format()
         {
-            // Index 0 is X_FMT_ALID.
-            return (get_data_format(0));
+            return (get_data_format(X_FMT_ALID));
         }
         public static int get_dataid_format()
         {

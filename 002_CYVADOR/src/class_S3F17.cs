@@ -46,7 +46,7 @@ namespace CYVADOR
                 {
                     break;
                 }
-                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(14), ref info.port, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN), ref info.port, 1);
                 if (ret < 0)
                 {
                     break;
@@ -272,7 +272,7 @@ namespace CYVADOR
         {
             int ret;
             uint dataid = HSMS_LIB.get_dataid(3);
-            int formatId = HSMS_LIB.get_data_format(14);
+            int formatId = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN);
             HSMS_LIB.setup_DSHMSG(ref smsg, 3, 0x11, 1, BUFF_SIZE);
             while (true)
             {

@@ -80,7 +80,7 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(14), ref rsp_info.err_list[i].port, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN), ref rsp_info.err_list[i].port, 1);
                     if (ret < 0)
                     {
                         break;

@@ -22,7 +22,7 @@ namespace CYVADOR
                 tmp = (byte) (tmp | 0x80);
             }
             ret |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref tmp, 1);
-            ret |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(0), ref id, 1);
+            ret |= HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_ALID), ref id, 1);
             string buffer = EngAPI.arrange_altx(info.altx);
             ret |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, buffer, EngAPI.get_altx_size());
             if (ret < 0)
@@ -73,7 +73,7 @@ namespace CYVADOR
                     on_off = 1;
                 }
                 info.alcd &= 0x7f;
-                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(0), ref info.alid, 1);
+                ret = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_ALID), ref info.alid, 1);
                 if (ret < 0)
                 {
                     break;

@@ -16,7 +16,7 @@ namespace CYVADOR
             while (true)
             {
                 HSMS.D_PutITEM_L(ref smsg, 4);
-                int trid_format = HSMS_LIB.get_data_format(6);
+                int trid_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_TRID);
                 // Format 16 sends TRID as text; any other format sends it as a number converted
                 // from minfo.trid.
                 if (trid_format == 16)
@@ -35,7 +35,7 @@ namespace CYVADOR
                 // SMPLN is the index of the first sample in this report. For example, sample_no 2
                 // with repgsz 5 and curr_r_size 3 gives 13.
                 int start_index = minfo.sample_no * minfo.repgsz + minfo.curr_r_size;
-                trid_format = HSMS_LIB.get_data_format(7);
+                trid_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_SMPLN);
                 ret = HSMS.D_PutItem(ref smsg, trid_format, ref start_index, 1);
                 if (ret < 0)
                 {
@@ -174,8 +174,8 @@ namespace CYVADOR
             String trid = "";
             int trid_int = 0;
             TTRACE_INFO trace_info = new TTRACE_INFO();
-            var trid_format = HSMS_LIB.get_data_format(6);
-            var smpln_format = HSMS_LIB.get_data_format(7);
+            var trid_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_TRID);
+            var smpln_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_SMPLN);
             TTRACE_INFO temp;
             // Scratch space for one SV value of up to 256 bytes, freed once whatever the result.
             IntPtr temp_sv = PRILAVEL_Malloc.AllocMem(256, 2850);
