@@ -98,7 +98,7 @@ namespace CYVADOR
         public static int check_clock_svid(uint id)
         {
             uint rsv_id = INVALID_ID;
-            int ret = get_reserved_SVID(0, ref rsv_id);
+            int ret = get_reserved_SVID(class_const.SVX_RSV_CLOCK, ref rsv_id);
             if (ret < 0)
             {
                 return (-1);

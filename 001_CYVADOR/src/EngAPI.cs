@@ -940,7 +940,7 @@ namespace CYVADOR
             uint svid = 0;
             byte s = 0;
 
-            if (class_Reserved_V.get_reserved_SVID(1, ref svid) == -1)       // state SVID
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref svid) == -1)       // state SVID
             {
                 return -1;
             }
@@ -965,7 +965,7 @@ namespace CYVADOR
 
             byte value = (byte)state;
 
-            if (class_Reserved_V.get_reserved_SVID(1, ref svid) == -1)       // state SVID
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref svid) == -1)       // state SVID
             {
                 return -1;
             }
@@ -1049,7 +1049,7 @@ namespace CYVADOR
         {
             uint svid = 0;
 
-            if (class_Reserved_V.get_reserved_SVID(1, ref svid) < 0)        // comm state SVID
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref svid) < 0)        // comm state SVID
             {
                 return uint.MaxValue;
             }
@@ -1066,7 +1066,7 @@ namespace CYVADOR
         {
             uint ecid = 0;
 
-            if (class_Reserved_V.get_reserved_ECID(0, ref ecid) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_MDLN, ref ecid) < 0)
             {
                 return uint.MaxValue;
             }
@@ -1079,7 +1079,7 @@ namespace CYVADOR
         {
             uint ecid = 0;
 
-            if (class_Reserved_V.get_reserved_ECID(1, ref ecid) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_SOFTREV, ref ecid) < 0)
             {
                 return uint.MaxValue;
             }
@@ -1114,7 +1114,7 @@ namespace CYVADOR
             uint ecid = 0;
             string str;
 
-            if (class_Reserved_V.get_reserved_ECID(0, ref ecid) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_MDLN, ref ecid) < 0)
             {
                 return "      ";
             }
@@ -1146,7 +1146,7 @@ namespace CYVADOR
             uint ecid = 0;
             string str;
 
-            if (class_Reserved_V.get_reserved_ECID(1, ref ecid) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_SOFTREV, ref ecid) < 0)
             {
                 return "      ";
             }

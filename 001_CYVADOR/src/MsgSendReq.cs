@@ -334,10 +334,10 @@ namespace CYVADOR
                             {
                                 smsg = pinfo.smsg;
 
-                                // evals is read from the EC named by reserved ECID 5. A lookup
+                                // evals is read from the EC reserved as ECX_RSV_SPOOL_ENABLE. A lookup
                                 // failure leaves it at 0, which keeps add_flag at 0.
                                 evals = 0;
-                                if (class_Reserved_V.get_reserved_ECID(5, ref eid) != -1)
+                                if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_SPOOL_ENABLE, ref eid) != -1)
                                 {
                                     rtcd = EngAPI.M_EC.get_value(eid, ref evals);
                                     if (rtcd < 0)

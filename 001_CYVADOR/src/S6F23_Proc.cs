@@ -37,7 +37,7 @@ namespace CYVADOR
         public static void purge_spool_msg()
         {
             uint siid = 0;
-            class_Reserved_V.get_reserved_SVID(4, ref siid);
+            class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_SPOOL_ACTUAL, ref siid);
             class_Spool.purge();                                        // Spool buffer에 있는 data를 clear한다.
         }
     }

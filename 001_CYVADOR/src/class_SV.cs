@@ -153,7 +153,7 @@ namespace CYVADOR
             while (abort_flag == 0)
             {
                 //  get V pointer
-                if (class_Reserved_V.get_reserved_SVID(0, ref vid) == 0)
+                if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_CLOCK, ref vid) == 0)
                 {
                     DateTime dt = DateTime.Now;
 

@@ -140,7 +140,7 @@ namespace CYVADOR
 			{
 				// The reserved id is looked up on every pass. A nonzero return restarts the loop
 				// without writing.
-				if (class_Reserved_V.get_reserved_SVID(0, ref sv_id) != 0) continue;
+				if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_CLOCK, ref sv_id) != 0) continue;
 
                 DateTime nowtime = DateTime.Now;
 				str = nowtime.ToString("yyyyMMddHHmmssff");

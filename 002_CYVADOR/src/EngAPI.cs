@@ -585,7 +585,7 @@ namespace CYVADOR
         public static int get_GEM_comm_state()
         {
             uint svid = 0;
-            if (class_Reserved_V.get_reserved_SVID(1, ref svid) == -1)
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref svid) == -1)
                 return -1;
             byte comm_state = 0;
             int ret = M_SV.get_value(svid, ref comm_state);
@@ -602,7 +602,7 @@ namespace CYVADOR
             uint svid = 0;
             class_EngStatus.set_comm_state(state);
             byte comm_state = (byte)state;
-            if (class_Reserved_V.get_reserved_SVID(1, ref svid) == -1)
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref svid) == -1)
                 return -1;
             return M_SV.set_value(svid, comm_state);
         }
@@ -661,7 +661,7 @@ namespace CYVADOR
         public static uint get_comm_state_svid()
         {
             uint id = 0;
-            if (class_Reserved_V.get_reserved_SVID(1, ref id) < 0)
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_COMMUNICATING, ref id) < 0)
                 return uint.MaxValue;
             return id;
         }
@@ -669,7 +669,7 @@ namespace CYVADOR
         public static uint get_mdln_id()
         {
             uint id = 0;
-            if (class_Reserved_V.get_reserved_ECID(0, ref id) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_MDLN, ref id) < 0)
                 return uint.MaxValue;
             return id;
         }
@@ -677,7 +677,7 @@ namespace CYVADOR
         public static uint get_softrev_id()
         {
             uint id = 0;
-            if (class_Reserved_V.get_reserved_ECID(1, ref id) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_SOFTREV, ref id) < 0)
                 return uint.MaxValue;
             return id;
         }
@@ -705,7 +705,7 @@ namespace CYVADOR
         public static string get_mdln()
         {
             uint id = 0;
-            if (class_Reserved_V.get_reserved_ECID(0, ref id) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_MDLN, ref id) < 0)
                 return "      ";
             TV_INFO tv = new TV_INFO();
             tv = M_EC.get_TV_INFO(id);
@@ -725,7 +725,7 @@ namespace CYVADOR
         public static string get_softrev()
         {
             uint id = 0;
-            if (class_Reserved_V.get_reserved_ECID(1, ref id) < 0)
+            if (class_Reserved_V.get_reserved_ECID(class_const.ECX_RSV_SOFTREV, ref id) < 0)
                 return "      ";
             TV_INFO tv = new TV_INFO();
             tv = M_EC.get_TV_INFO(id);

@@ -74,7 +74,7 @@ namespace CYVADOR
         {
             uint rsvsid = 0;
             // The reserved SVID that is looked up here is not used by the purge.
-            int ret = class_Reserved_V.get_reserved_SVID(4, ref rsvsid);
+            int ret = class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_SPOOL_ACTUAL, ref rsvsid);
             class_Spool.purge();
         }
 

@@ -58,7 +58,7 @@ namespace CYVADOR
         {
             uint svid = 0;
             byte val=(byte)state;
-            if (class_Reserved_V.get_reserved_SVID(2, ref svid) == -1) return -1;
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_SPOOL_STATE, ref svid) == -1) return -1;
             return EngAPI.M_SV.set_value(svid, val);
         }
         /// <summary>
@@ -69,7 +69,7 @@ namespace CYVADOR
         {
             uint svid = 0;
             byte val = 0;
-            if (class_Reserved_V.get_reserved_SVID(2, ref svid) == -1) return -1;
+            if (class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_SPOOL_STATE, ref svid) == -1) return -1;
             int ret = EngAPI.M_SV.get_value(svid, ref val);
             if (ret == 0) return val;
             return -1;

@@ -283,29 +283,29 @@ namespace CYVADOR
 
 			TVLIMIT_EVENT_INFO q_info = new TVLIMIT_EVENT_INFO();
 
-			ret = class_Reserved_V.get_reserved_CEID(2, ref ceid);
+			ret = class_Reserved_V.get_reserved_CEID(class_const.CEX_RSV_LIMIT, ref ceid);
 			if( ret == 0 )snd_s6f11 = 1;
 
-			ret = class_Reserved_V.get_reserved_SVID(7, ref vid);
+			ret = class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_LIMIT_VID, ref vid);
 			if( ret == 0 )
 			{
 				EngAPI.M_SV.set_value(vid, info.vid);
 			}
-			ret = class_Reserved_V.get_reserved_SVID(10, ref dir_id);
+			ret = class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_LIMIT_DIR, ref dir_id);
 			if( ret == 0 )
 			{
                 // Direction and limit id are narrowed to a byte, so only the low 8 bits of each
                 // reach the status variable.
                 EngAPI.M_SV.set_value(dir_id, (byte)dir);
 			}
-			ret  = class_Reserved_V.get_reserved_SVID(8, ref value_id);
+			ret  = class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_LIMIT_DVVAL, ref value_id);
 			if( ret == 0 )
 			{
                 string v =  class_data_lib.ptr_to_string_by_format(info.value, info.format, info.asize);
 				EngAPI.M_SV.set_value(value_id, v);
 			}
 
-			ret = class_Reserved_V.get_reserved_SVID(9, ref id_id);
+			ret = class_Reserved_V.get_reserved_SVID(class_const.SVX_RSV_LIMIT_ID, ref id_id);
 			if( ret == 0 )
 			{
 				EngAPI.M_SV.set_value(id_id, (byte)limitid);

@@ -100,7 +100,7 @@ namespace CYVADOR{
 		public static Int32 check_clock_svid(UInt32 id)
 		{
 			UInt32 clock_id=INVALID_ID;
-			Int32 retc = get_reserved_SVID(0,ref clock_id);
+			Int32 retc = get_reserved_SVID(class_const.SVX_RSV_CLOCK,ref clock_id);
 			if(retc<0)
 				return -1;
 			
