@@ -161,7 +161,7 @@ public class class_DriverIF
         strm = smsg.stream;
         fucn = smsg.function;
         // Packs stream and function into one key, e.g. S6F6 gives 6*256+6 = 0x0606, matching the
-        // hex case labels below.
+        // message-code case labels below.
         stmfunc = strm * 256 + fucn;
         wbit = smsg.wbit;
 
@@ -232,14 +232,14 @@ public class class_DriverIF
 
                     switch (stmfunc)
                     {
-                        case 0x0228:   /* S2F40 */
-                        case 0x0310:   /* S3F16 */
-                        case 0x041A:   /* S4F26 */
+                        case class_const.M_S2F40:
+                        case class_const.M_S3F16:
+                        case class_const.M_S4F26:
                         case HSMS.S6F6:
-                        case 0x071E:   /* S7F30 */
-                        case 0x0E18:   /* S14F24 */
-                        case 0x0F02:   /* S15F2 */
-                        case 0x1002:   /* S16F2 */
+                        case class_const.M_S7F30:
+                        case class_const.M_S14F24:
+                        case class_const.M_S15F2:
+                        case class_const.M_S16F2:
                             // These acknowledgements are for messages with no waiting manager.
                             // When a mailbox event is registered, the first byte of the ack item
                             // is copied into mb_ack before the event is signalled, and only if the
@@ -255,10 +255,10 @@ public class class_DriverIF
                             }
                             DrvIF_free_DSHMSG(ref smsg, 1);
                             return;
-                        case 0x0102:   /* S1F2 */
-                        case 0x0104:   /* S1F4 */
+                        case class_const.M_S1F2:
+                        case class_const.M_S1F4:
                         case HSMS.S1F14:
-                        case 0x0502:   /* S5F2 */
+                        case class_const.M_S5F2:
                             // These replies return here without freeing the message buffer, unlike
                             // the other branches.
                             return;

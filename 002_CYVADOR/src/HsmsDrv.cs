@@ -192,19 +192,19 @@ namespace CYVADOR
                             if (ret != 0) return;
                             switch (command)
                             {
-                                case (1 << 8) + 2:      // S1F2
-                                case (1 << 8) + 4:      // S1F4
-                                case (1 << 8) + 14:     // S1F14
-                                case (5 << 8) + 2:      // S5F2
+                                case class_const.M_S1F2:
+                                case class_const.M_S1F4:
+                                case class_const.M_S1F14:
+                                case class_const.M_S5F2:
                                     break;
-                                case (2 << 8) + 40:     // S2F40
-                                case (3 << 8) + 16:     // S3F16
-                                case (4 << 8) + 26:     // S4F26
-                                case (6 << 8) + 6:      // S6F6
-                                case (7 << 8) + 30:     // S7F30
-                                case (14 << 8) + 24:    // S14F24
-                                case (15 << 8) + 2:     // S15F2
-                                case (16 << 8) + 2:     // S16F2
+                                case class_const.M_S2F40:
+                                case class_const.M_S3F16:
+                                case class_const.M_S4F26:
+                                case class_const.M_S6F6:
+                                case class_const.M_S7F30:
+                                case class_const.M_S14F24:
+                                case class_const.M_S15F2:
+                                case class_const.M_S16F2:
                                     // response
                                     if (DALRODEX_INFO.mb_event != IntPtr.Zero)
                                     {
