@@ -60,7 +60,7 @@ namespace CYVADOR
                 if (rc < 0) break;
                 // Material format 13 means carriers with slot lists and 14 means a flat list of
                 // material id strings; any other value fails decoding.
-                if (info.mf == 13)
+                if (info.mf == class_const.MF_CARRIER)
                 {
                     rc = HSMS.D_GetITEM_L(ref smsg);
                     if (rc < 0) break;
@@ -94,7 +94,7 @@ namespace CYVADOR
                         if (rc < 0) break;
                     }
                 }
-                else if (info.mf == 14)
+                else if (info.mf == class_const.MF_MATERIAL)
                 {
                     rc = HSMS.D_GetITEM_L(ref smsg);
                     if (rc < 0) break;
@@ -255,7 +255,7 @@ namespace CYVADOR
                 rc = HSMS.D_PutItem(ref smsg, HSMS.SECSI_FMT_CODE.B, ref info.mf, 1);
                 if (rc < 0) break;
                 int mm;
-                if (info.mf == 13)
+                if (info.mf == class_const.MF_CARRIER)
                 {
                     // car_count and mid_count must match the lengths of car_list and mid_list,
                     // since both loops index them up to the count.
@@ -280,7 +280,7 @@ namespace CYVADOR
                         if (rc < 0) break;
                     }
                 }
-                else if (info.mf == 14)
+                else if (info.mf == class_const.MF_MATERIAL)
                 {
                     rc = HSMS.D_PutITEM_L(ref smsg, info.mid_count);
                     if (rc < 0) break;
