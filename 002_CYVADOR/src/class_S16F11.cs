@@ -48,7 +48,7 @@ namespace CYVADOR
         /// </summary>
         public static int DecodePrj(ref DSHMSG smsg,ref TPRJ_INFO info)
         {
-            int rc = 0,ncount,ii,kk,mm,oo;
+            int rc = 0,ncount,ii,kk,mm;
             // Unmanaged scratch buffer for parameter values; it is freed after the loop on every
             // path, success or failure.
             IntPtr data_buf = DSH_Malloc.AllocMem(O_SIZE, 9130);
@@ -77,8 +77,7 @@ namespace CYVADOR
                             if (rc < 0) break;
                             rc = HSMS.D_GetITEM_L(ref smsg);
                             if (rc < 0) break;
-                            oo = info.car_list[ii].slot_count = rc;
-                            mm = oo;
+                            mm = info.car_list[ii].slot_count = rc;
                             // A slot list is always allocated, even with a count of zero, so
                             // slot_list is never null after a successful read.
                             info.car_list[ii].slot_list = new TSLOT_INFO[mm];
@@ -139,8 +138,7 @@ namespace CYVADOR
                         if (rc < 0) break;
                         // The format of the next item is taken before reading it, so a parameter
                         // value can be of any type and is stored together with its format.
-                        oo = info.rcp_info.attr_list[ii].format = smsg.next;
-                        mm = oo;
+                        mm = info.rcp_info.attr_list[ii].format = smsg.next;
 
                         rc = HSMS.D_GetItem(ref smsg, mm, data_buf, O_SIZE);
                         if (rc < 0) break;
@@ -315,10 +313,10 @@ namespace CYVADOR
                         if (rc < 0) break;
                         rc = HSMS.D_PutITEM_A(ref smsg, info.rcp_info.attr_list[i].attrid);
                         if (rc < 0) break;
-                        int oo = info.rcp_info.attr_list[i].format;
+                        int format = info.rcp_info.attr_list[i].format;
                         // The value is written in the format and size recorded at decode time, so
                         // format and asize must stay consistent with attrdata.
-                        rc = HSMS.D_PutItem(ref smsg, oo, info.rcp_info.attr_list[i].attrdata, info.rcp_info.attr_list[i].asize);
+                        rc = HSMS.D_PutItem(ref smsg, format, info.rcp_info.attr_list[i].attrdata, info.rcp_info.attr_list[i].asize);
                         if (rc < 0) break;
                     }
                     if (rc < 0) break;
