@@ -16,15 +16,15 @@ namespace CYVADOR
 
 
 			int chk_flp = 0;
-			int upper_dir = 0;
+			int dir = 0;
 			int chk_top = 0;
 			
 			int sel_no = 0;
 
 			int f_index = info.format;
 			
-			int[] w_llsit = new int[8];
-			for(i = 0; i < 8; i++ ) w_llsit[i] = -1;
+			int[] lmtflag = new int[8];
+			for(i = 0; i < 8; i++ ) lmtflag[i] = -1;
 			
             int upper_c = 0, lower_c = 0;
   
@@ -67,7 +67,7 @@ namespace CYVADOR
 
 				//limit 判定
 				upper_c= lower_c = 0;
-				// At most eight bands are read, matching the eight slots of w_llsit. A null entry
+				// At most eight bands are read, matching the eight slots of lmtflag. A null entry
 				// ends the scan, so bands after a gap are never checked.
 				for(i = 0; i < info.limit.limitid_count && i < 8; i++)
 				{
@@ -99,7 +99,7 @@ namespace CYVADOR
 						if( chk_flp >= 0 )
 						{
 							// 新しい値 が 上限値以上  上方向のリミットチェック
-							 w_llsit[i] = 0; //上方向
+							 lmtflag[i] = 0; //上方向
 							 upper_c++;
                             
 
@@ -110,7 +110,7 @@ namespace CYVADOR
 
 					 // A downward crossing is the mirror case: the running max was at or above
 					 // upperdb and the new value is at or below lowerdb. If both tests hit for the
-					 // same band, the downward mark overwrites the upward one in w_llsit, but
+					 // same band, the downward mark overwrites the upward one in lmtflag, but
 					 // upper_c has already been counted.
 					 chk_flp = TV_INFO.compare_vdval(info.old_max, pInfo.upperdb, f_index, info.asize);
 					if( chk_flp >= 0 )
@@ -123,7 +123,7 @@ namespace CYVADOR
 						if( chk_flp  <= 0 )
 						{
 							// 新しい値 が 下限値以下		下方向のリミットチェック
-							 w_llsit[i] = 1; //下方向
+							 lmtflag[i] = 1; //下方向
 							 lower_c++;
 
 
@@ -137,7 +137,7 @@ namespace CYVADOR
 				{
 					for(i = 0; i < 8; i++) 
 					{
-						if(w_llsit[i] == 0)
+						if(lmtflag[i] == 0)
 						{
 							sel_no = i;
 							break;
@@ -146,7 +146,7 @@ namespace CYVADOR
 
 					for(i = sel_no + 1; i < 8; i++) 
 					{
-						if(w_llsit[i] == 0)
+						if(lmtflag[i] == 0)
 						{
 							//大きい値がリミットチェックの条件になる
 							//もとめた値をリミットに上限値とする
@@ -160,7 +160,7 @@ namespace CYVADOR
 					//アクションあり
 					chk_top = 1;
 					//上判定
-					upper_dir  = 0;
+					dir  = 0;
 			
 
 					info.limit.c_limitid = info.limit.limitid_list[sel_no].limit_id;
@@ -170,7 +170,7 @@ namespace CYVADOR
 					// 下限方向のリミット判定
 					for(i = 0; i < 8; i++) 
 					{
-						if(w_llsit[i] == 1)
+						if(lmtflag[i] == 1)
 						{
 							sel_no = i;
 							break;
@@ -180,7 +180,7 @@ namespace CYVADOR
 					// Among downward crossings, the band with the smallest lowerdb is reported.
 					for(i = sel_no + 1; i < 8; i++) 
 					{
-						if(w_llsit[i] == 1)
+						if(lmtflag[i] == 1)
 						{
 							// 小さい値がリミットチェックの条件になる
 							//もとめた値をリミットに下限値とする
@@ -194,7 +194,7 @@ namespace CYVADOR
 					//アクションあり
 					chk_top = 1;
 					//下判定
-					upper_dir = 1;
+					dir = 1;
 
 					info.limit.c_limitid = info.limit.limitid_list[sel_no].limit_id;
 				}
@@ -211,7 +211,7 @@ namespace CYVADOR
 					//max値を設定
 					put_old_max_val(info, info.value);
 					//接続性限界イベント出力
-					limit_send_s6f11( info, upper_dir, info.limit.c_limitid);
+					limit_send_s6f11( info, dir, info.limit.c_limitid);
 
 				}
 				else
