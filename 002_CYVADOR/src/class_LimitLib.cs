@@ -37,10 +37,10 @@ namespace CYVADOR
 			EngAPI.UpLog_ptr_to_str_by_format("      old_value =", old_value , info.format);
 			// State 0 means never checked. The first value only seeds the running min and max, so
 			// the first sample can never raise an event.
-			if( info.limit.lmt_state == 0)
+			if( info.limit.lmt_state == class_const.ST_LIMIT_RESET)
 			{
 				//初期状態
-				info.limit.lmt_state =1;
+				info.limit.lmt_state =class_const.ST_LIMIT_IN_RANGE;
 				//min max初期状態
 				put_old_min_val(info, info.value);
 				put_old_max_val(info, info.value);
@@ -63,7 +63,7 @@ namespace CYVADOR
                 EngAPI.UpLog(" value changed");
 
 				//変化あり
-				info.limit.lmt_state = 1;
+				info.limit.lmt_state = class_const.ST_LIMIT_IN_RANGE;
 
 				//limit 判定
 				upper_c= lower_c = 0;
@@ -99,7 +99,7 @@ namespace CYVADOR
 						if( chk_flp >= 0 )
 						{
 							// 新しい値 が 上限値以上  上方向のリミットチェック
-							 lmtflag[i] = 0; //上方向
+							 lmtflag[i] = class_const.DIR_LIMIT_UP; //上方向
 							 upper_c++;
                             
 
@@ -123,7 +123,7 @@ namespace CYVADOR
 						if( chk_flp  <= 0 )
 						{
 							// 新しい値 が 下限値以下		下方向のリミットチェック
-							 lmtflag[i] = 1; //下方向
+							 lmtflag[i] = class_const.DIR_LIMIT_DOWN; //下方向
 							 lower_c++;
 
 
@@ -137,7 +137,7 @@ namespace CYVADOR
 				{
 					for(i = 0; i < 8; i++) 
 					{
-						if(lmtflag[i] == 0)
+						if(lmtflag[i] == class_const.DIR_LIMIT_UP)
 						{
 							sel_no = i;
 							break;
@@ -146,7 +146,7 @@ namespace CYVADOR
 
 					for(i = sel_no + 1; i < 8; i++) 
 					{
-						if(lmtflag[i] == 0)
+						if(lmtflag[i] == class_const.DIR_LIMIT_UP)
 						{
 							//大きい値がリミットチェックの条件になる
 							//もとめた値をリミットに上限値とする
@@ -160,7 +160,7 @@ namespace CYVADOR
 					//アクションあり
 					chk_top = 1;
 					//上判定
-					dir  = 0;
+					dir  = class_const.DIR_LIMIT_UP;
 			
 
 					info.limit.c_limitid = info.limit.limitid_list[sel_no].limit_id;
@@ -170,7 +170,7 @@ namespace CYVADOR
 					// 下限方向のリミット判定
 					for(i = 0; i < 8; i++) 
 					{
-						if(lmtflag[i] == 1)
+						if(lmtflag[i] == class_const.DIR_LIMIT_DOWN)
 						{
 							sel_no = i;
 							break;
@@ -180,7 +180,7 @@ namespace CYVADOR
 					// Among downward crossings, the band with the smallest lowerdb is reported.
 					for(i = sel_no + 1; i < 8; i++) 
 					{
-						if(lmtflag[i] == 1)
+						if(lmtflag[i] == class_const.DIR_LIMIT_DOWN)
 						{
 							// 小さい値がリミットチェックの条件になる
 							//もとめた値をリミットに下限値とする
@@ -194,7 +194,7 @@ namespace CYVADOR
 					//アクションあり
 					chk_top = 1;
 					//下判定
-					dir = 1;
+					dir = class_const.DIR_LIMIT_DOWN;
 
 					info.limit.c_limitid = info.limit.limitid_list[sel_no].limit_id;
 				}
@@ -205,7 +205,7 @@ namespace CYVADOR
 				if(chk_top != 0)
 				{
 					//上下どちらかのリミットにかかっていた
-					info.limit.lmt_state = 2;
+					info.limit.lmt_state = class_const.ST_LIMIT_OUT_RANGE;
 					//min値を設定
 					put_old_min_val(info, info.value);
 					//max値を設定
