@@ -1113,7 +1113,7 @@ namespace CYVADOR
             int rt = check_format_pos(vinfo, V_FORMAT.R4, pos);
             if (rt < 0) return rt;
             float[] buff = new float[1];
-            buff[0] = (float)value;
+            buff[0] = value;
             System.Runtime.InteropServices.Marshal.Copy(buff, 0, vinfo.value + 4 * pos, 1);
             return rt;
         }
@@ -1123,7 +1123,7 @@ namespace CYVADOR
             int rt = check_format_pos(vinfo, V_FORMAT.R8, pos);
             if (rt < 0) return rt;
             double[] buff = new double[1];
-            buff[0] = (double)value;
+            buff[0] = value;
             System.Runtime.InteropServices.Marshal.Copy(buff, 0, vinfo.value + 8 * pos, 1);
             return rt;
         }
