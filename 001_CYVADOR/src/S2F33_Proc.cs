@@ -5,25 +5,25 @@ namespace CYVADOR {
 		{
 			int rsp = 0,ecode = 0;
 			DSHMSG rmsg = new DSHMSG();
-			TRP_LIST	I2F33info = new TRP_LIST();
+			TRP_LIST	reqlist = new TRP_LIST();
 			TRP_INFO reinfo = new TRP_INFO();
 
-			rsp = class_S2F33.DecodeS2F33(ref smsg, ref I2F33info);
+			rsp = class_S2F33.DecodeS2F33(ref smsg, ref reqlist);
 
 			if (rsp == 0)
 			{
-				if (I2F33info.count == 0) {
+				if (reqlist.count == 0) {
 					EngAPI.M_RP.init(EngAPI.M_RP.max_count);
 					class_Report.v_change = 1;
 				}
 				else {
-					for(int i = 0;i < I2F33info.count;i++){
+					for(int i = 0;i < reqlist.count;i++){
 
 						//RPID에 대하여  
-						uint rpid = I2F33info.rp_list[i].rpid;
+						uint rpid = reqlist.rp_list[i].rpid;
 					
 						//No V page -삭제
-						if (I2F33info.rp_list[i].count == 0) {
+						if (reqlist.rp_list[i].count == 0) {
 							EngAPI.M_RP.delete(rpid);
 							class_Report.v_change = 1;
 							continue;
@@ -43,7 +43,7 @@ namespace CYVADOR {
 
 
 						//vid count
-						reinfo.v_count = I2F33info.rp_list[i].count;	
+						reinfo.v_count = reqlist.rp_list[i].count;	
 
 						//vid, name 할당
 						if(reinfo.v_count > 0)	
@@ -53,10 +53,10 @@ namespace CYVADOR {
 						reinfo.vname_list = new string[reinfo.v_count];
 
 						//vid에 대하여 
-						for(int j = 0; j < I2F33info.rp_list[i].count; j++)
+						for(int j = 0; j < reqlist.rp_list[i].count; j++)
 						{
 							//rid,vID에 기능 확인(vid가 존재하는지 확인)
-							TV_INFO pVid = class_V.get_TV_INFO(I2F33info.rp_list[i].vid_list[j]);
+							TV_INFO pVid = class_V.get_TV_INFO(reqlist.rp_list[i].vid_list[j]);
 							if(pVid == null)
 							{
 								//리포트 정의 오류 
@@ -66,7 +66,7 @@ namespace CYVADOR {
 
 
 							//get vname
-							reinfo.vid_list[j] = I2F33info.rp_list[i].vid_list[j];
+							reinfo.vid_list[j] = reqlist.rp_list[i].vid_list[j];
 							reinfo.vname_list[j] = pVid.name;
 						}
 
@@ -94,7 +94,7 @@ namespace CYVADOR {
 			class_S2F33.EncodeS2F34(ref rmsg,ecode);
             rsp = EngAPI.SendResponse(ref rmsg, (uint)trid);
 
-			I2F33info.clear();
+			reqlist.clear();
 			
 			return rsp;
 		}

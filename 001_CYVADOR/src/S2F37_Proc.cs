@@ -5,13 +5,13 @@ namespace CYVADOR {
 		{
 			int rsp = 0,erack = 0;
 			DSHMSG rmsg = new DSHMSG();
-			TEDER_INFO	I2F37info = new TEDER_INFO() ;
+			TEDER_INFO	teder_info = new TEDER_INFO() ;
 
-			rsp = class_S2F37.DecodeS2F37(ref smsg, ref I2F37info);
+			rsp = class_S2F37.DecodeS2F37(ref smsg, ref teder_info);
 
 			if (rsp == 0)
 			{
-				if (I2F37info.count == 0)
+				if (teder_info.count == 0)
 				{
 					//get ceid list from TCE_MAP
 					uint[] ceid_list = new uint[EngAPI.M_CE.max_count];
@@ -19,14 +19,14 @@ namespace CYVADOR {
 					int count = EngAPI.M_CE.get_id_list(ceid_list, EngAPI.M_CE.max_count);
 					for(int i = 0;i < count;i++)
 					{
-						EngAPI.M_CE.set_ceed(ceid_list[i],I2F37info.ceed);
+						EngAPI.M_CE.set_ceed(ceid_list[i],teder_info.ceed);
 					}
 				}
 				else
 				{
-					for (int i = 0; i < I2F37info.count; i++)
+					for (int i = 0; i < teder_info.count; i++)
 					{
-						TCE_INFO pCeInfo = EngAPI.M_CE.get_TCE_INFO(I2F37info.id_list[i]);
+						TCE_INFO pCeInfo = EngAPI.M_CE.get_TCE_INFO(teder_info.id_list[i]);
 
 						if (pCeInfo == null)
 						{
@@ -37,9 +37,9 @@ namespace CYVADOR {
 
 					if (erack == 0) 
 					{
-						for (int i = 0; i < I2F37info.count; i++)
+						for (int i = 0; i < teder_info.count; i++)
 						{
-							EngAPI.M_CE.set_ceed(I2F37info.id_list[i], I2F37info.ceed);
+							EngAPI.M_CE.set_ceed(teder_info.id_list[i], teder_info.ceed);
 						}
 					}
 				}
@@ -53,7 +53,7 @@ namespace CYVADOR {
 			class_S2F37.EncodeS2F38(ref rmsg,erack);
             rsp = EngAPI.SendResponse(ref rmsg, (uint)trid);
 
-			I2F37info.clear();			
+			teder_info.clear();			
 			
 			return rsp;
 		}

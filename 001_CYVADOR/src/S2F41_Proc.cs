@@ -7,22 +7,22 @@ namespace CYVADOR {
 
 			DSHMSG rmsg = new DSHMSG();
 			int rsack = 0;
-			TRCMD_INFO		I2Finfo = new TRCMD_INFO();
+			TRCMD_INFO		reqinfo = new TRCMD_INFO();
 			TRCMD_ERR_INFO	drinfo  = new TRCMD_ERR_INFO();
 
-			rsp = class_S2F41.DecodeS2F41(ref smsg,ref I2Finfo);
+			rsp = class_S2F41.DecodeS2F41(ref smsg,ref reqinfo);
 			
 			if (rsp < 0) rsack = 1;
 			else rsack = 2;
 		
 			//send s2f42
-			I2Finfo.clear();	
+			reqinfo.clear();	
 			drinfo.hc_ack = rsack;
 
 			class_S2F41.EncodeS2F42(ref rmsg,drinfo);
             rsp = EngAPI.SendResponse(ref rmsg,(uint)trid);
 
-			I2Finfo.Dispose();
+			reqinfo.Dispose();
 			drinfo.Dispose();
 			
 			return rsp;
