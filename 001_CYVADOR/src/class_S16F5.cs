@@ -23,13 +23,13 @@ namespace CYVADOR
 			}
 
 			IntPtr buffer = DSH_Malloc.AllocMem(BUFF_SIZE, 9160);
-			uint dsf = 0;
+			uint dataid = 0;
 
 			HSMS.D_InitItemGet(ref smsg);
 			rtn = HSMS.D_GetITEM_LX(ref smsg, 4);
 			if (rtn >= 0)
 			{
-				rtn = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dsf, 1);
+				rtn = HSMS.D_GetItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
 				// Requires a positive count from the data id read, stricter than the >= 0 checks
 				// on the other items.
 				if (rtn > 0)
@@ -123,11 +123,11 @@ namespace CYVADOR
             HSMS_LIB.setup_DSHMSG(ref smsg, 16, 5, 1, BUFF_SIZE);
 
 			// A fresh data id is taken for each request.
-			uint dsf = HSMS_LIB.get_dataid(16);
+			uint dataid = HSMS_LIB.get_dataid(16);
 			rtn = HSMS.D_PutITEM_L(ref smsg, 4);
 			if (rtn >= 0)
 			{
-				rtn = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dsf, 1);
+				rtn = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
 				// Requires a positive return here, as the decode does.
 				if (rtn > 0)
 				{
