@@ -1902,17 +1902,17 @@ namespace CYVADOR {
         //　　なし
         //---------------------------------------------------
         public void add_para(string pname, string value) {
-            IntPtr x1;
+            IntPtr strptr;
 
             // A null value is registered as an empty string.
             if(value == null) value = "";
             // 文字列の実体へのポインタ
-            x1 = DSH_Malloc.StrToTasmMem(value, MEMTYPE.MEM_SET_PARA_TAG);
+            strptr = DSH_Malloc.StrToTasmMem(value, MEMTYPE.MEM_SET_PARA_TAG);
             // 文字列情報登録
-            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), x1);
+            add_para(pname, HSMS.ICODE_A, class_str.get_str_byte_length(value), strptr);
             // The temporary buffer from StrToTasmMem is freed right after registration. It only
             // needs to live for the add_para call.
-            DSH_Malloc.FreeMemory(x1);
+            DSH_Malloc.FreeMemory(strptr);
         }
         //---------------------------------------------------
         //パラメータ情報の追加
