@@ -39,7 +39,6 @@ namespace CYVADOR
             Int32 ret_int = 0;
             IntPtr memptr = IntPtr.Zero;
             Int32 buf_len = 0;
-            Int32 i;
             Int32 sub_cmd;
 
             al_info = new TAL_INFO(id);

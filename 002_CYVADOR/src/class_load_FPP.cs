@@ -32,7 +32,7 @@ namespace CYVADOR
 
             int ret = 0;
             int hval = 0;
-            int tmp_vid = 0, i;
+            int tmp_vid = 0;
             int current_cmd = 0;
             int ccode_pos = 0;
             int para_pos = 0;
@@ -67,7 +67,6 @@ namespace CYVADOR
 
                 //----------
                 IntPtr ptr = IntPtr.Zero;
-                Int32 v4bind;
 
                 switch (cmdn)
                 {

@@ -22,7 +22,6 @@ namespace CYVADOR
             string sstr;
 
             int ret = 0, hval = 0;
-            int i;
             int cmdn;
 
             while (true)
@@ -52,7 +51,6 @@ namespace CYVADOR
 
                 //----------
                 IntPtr ptr = IntPtr.Zero;
-                Int32 v4bind;
 
                 switch (cmdn)
                 {

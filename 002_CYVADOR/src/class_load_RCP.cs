@@ -21,7 +21,6 @@ namespace CYVADOR
             string sstr;
 
             int ret = 0, hval = 0;
-            int i;
             int current_cmd = 0;
             int tmp_vid = 0;
             int para_pos = 0;
@@ -30,7 +29,6 @@ namespace CYVADOR
             // Holds the text of the last parameter-data record (42). Format and size records that
             // follow apply it to the current attribute.
             string bin_data = "";
-            int bin_int;
             while (true)
             {
                 if (pos >= str_size)
@@ -58,7 +56,6 @@ namespace CYVADOR
 
                 //----------
                 IntPtr ptr = IntPtr.Zero;
-                Int32 v4bind;
 
                 switch (cmdn)
                 {

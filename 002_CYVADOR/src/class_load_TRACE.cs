@@ -28,7 +28,6 @@ namespace CYVADOR
             int id = 0;
 
 
-            int tmp_svid;
             int cmdn;
 
     
@@ -59,7 +58,6 @@ namespace CYVADOR
 
                 //----------
                 IntPtr ptr = IntPtr.Zero;
-                Int32 v4bind;
                 switch (cmdn)
                 {
                     case class_vconf.SCMD_ID:
