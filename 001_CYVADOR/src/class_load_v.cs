@@ -88,7 +88,6 @@ namespace CYVADOR
             int[] ret_int = new int[1];
             int buf_len = 0;
             int list_counter = 0;
-            int ce_count = 0;
             int sub_cmd;
             int lmt_idx = 0;
             // Set when a value would run past the buffer or a list is full. It, or a negative err,

@@ -276,8 +276,7 @@ namespace CYVADOR
         public static void limit_send_s6f11( TV_INFO info, int dir, int limitid)
 		{ 
 			uint ceid =0;
-			int ceid_ret =0, snd_s6f11 =0, ret;
-			uint idx=0, chk_index=0;
+			int snd_s6f11 =0, ret;
 			uint vid = 0, dir_id = 0, value_id = 0, id_id = 0;
 			IntPtr value = IntPtr.Zero;
 

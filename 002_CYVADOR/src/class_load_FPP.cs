@@ -34,7 +34,6 @@ namespace CYVADOR
             int hval = 0;
             int tmp_vid = 0;
             int current_cmd = 0;
-            int ccode_pos = 0;
             int para_pos = 0;
             int body_size = 0;
             int para_num = 0;

@@ -23,7 +23,6 @@ namespace CYVADOR
             int ret = 0, hval = 0;
             int current_cmd = 0;
             int tmp_vid = 0;
-            int para_pos = 0;
             int tmp_size = 0;
             int cmdn;
             // Holds the text of the last parameter-data record (42). Format and size records that
