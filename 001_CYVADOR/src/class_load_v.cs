@@ -37,7 +37,7 @@ namespace CYVADOR
 
         private const int DATAFMT_ARRAY = 0;
         private const int DATAFMT_ASCII = 16;
-        private const int DATAFMT_BINARY = 17;
+        private const int DATAFMT_JIS8 = 17;
 
         private const int CODE_TYPE_EUC = 9302;
         private const int CODE_TYPE_SJIS = 9303;
@@ -296,7 +296,7 @@ namespace CYVADOR
                             pos += buf_len;
                             string str2 = new string(r_buf);
                             if (i == DATAFMT_ASCII || 
-                                i == DATAFMT_BINARY)
+                                i == DATAFMT_JIS8)
                             {
                                 // For text formats, nominal and value are separate buffers
                                 // converted with different code types.
