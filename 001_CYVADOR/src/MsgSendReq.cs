@@ -196,11 +196,11 @@ namespace CYVADOR
                 }
 
                 // A wait-bit message whose reply is still S0F0 got no reply in time, and the
-                // result is -14.
+                // result is EI_TR_TIMEOUT.
                 if (smsg.wbit != 0 && pinfo.rmsg.stream == 0 &&
                     pinfo.rmsg.function == 0)
                 {
-                    rtcd = -14;
+                    rtcd = HSMS.EI_TR_TIMEOUT;
                 }
                 else
                 {

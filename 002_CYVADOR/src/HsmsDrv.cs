@@ -123,8 +123,9 @@ namespace CYVADOR
                     ret = HSMS.D_PollDevice(device, ref smsg, ref trid);
                     // These return codes mean there is nothing more to handle in this pass. Any
                     // other code is one event and goes to AnalizePollResult.
-                    if ((ret == 0) || (ret == (-1)) || (ret == (-2)) ||
-                        (ret == (-3)) || (ret == (-1)) || (ret == (-10))) break;
+                    if ((ret == HSMS.EI_NORMAL) || (ret == HSMS.EI_ERROR) ||
+                        (ret == HSMS.EI_DVR_NOT_OPENED) || (ret == HSMS.EI_DVR_ALREADY_OPENED) ||
+                        (ret == HSMS.EI_ERROR) || (ret == HSMS.EI_POLL_FALSE)) break;
                     AnalizePollResult(ret, device, ref smsg, trid);
                 }
                 Thread.Sleep(3);
@@ -174,7 +175,7 @@ namespace CYVADOR
                             ret = HSMS.D_Receive(trid, ref smsg);
                             if (ret == 0)
                             {
-                                if (smsg.function == 0) status = (-11);
+                                if (smsg.function == 0) status = HSMS.EI_SEND_FAIL;
                                 else status = 0;
                             }
 
@@ -284,19 +285,19 @@ namespace CYVADOR
                     HSMS.D_FreeTrid(trid);
                     break;
                 case HSMS.EI_TR_TIMEOUT:
-                    mgr_no = resolve_mgr_by_trid(trid, 10, -14, ref smsg2);
+                    mgr_no = resolve_mgr_by_trid(trid, 10, HSMS.EI_TR_TIMEOUT, ref smsg2);
                     HSMS.D_FreeTrid(trid);
                     break;
                 case HSMS.EI_SEND_FAIL:
                     {
-                        mgr_no = resolve_mgr_by_trid(trid, 10, -11, ref smsg2);
+                        mgr_no = resolve_mgr_by_trid(trid, 10, HSMS.EI_SEND_FAIL, ref smsg2);
                         HSMS.D_FreeTrid(trid);
                         // free memory
                         HSMS_LIB.free_DSHMSG(ref smsg);
                     }
                     break;
                 default:
-                    mgr_no = resolve_mgr_by_trid(trid, 10, -11, ref smsg2);
+                    mgr_no = resolve_mgr_by_trid(trid, 10, HSMS.EI_SEND_FAIL, ref smsg2);
                     HSMS.D_FreeTrid(trid);
                     break;
             }
