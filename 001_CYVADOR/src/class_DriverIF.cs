@@ -112,18 +112,18 @@ public class class_DriverIF
             // -1, -2, -3 and -10 only sleep 3 ms before the next poll; every other value,
             // including the error codes, goes to AnalizePollResult.
             len = HSMS.D_PollDevice(device, ref smsg, ref trid);
-            if (len < 0 && len != -10)
+            if (len < 0 && len != HSMS.EI_POLL_FALSE)
             {
                 EngAPI.OutLog("###### <thread>  Driver I/F poll_msg_thread() ei=" + len.ToString());
             }
 
             switch (len)
             {
-                case 0:
-                case -1:
-                case -2:
-                case -3:
-                case -10:
+                case HSMS.EI_NORMAL:
+                case HSMS.EI_ERROR:
+                case HSMS.EI_DVR_NOT_OPENED:
+                case HSMS.EI_DVR_ALREADY_OPENED:
+                case HSMS.EI_POLL_FALSE:
                     Thread.Sleep(3);
                     break;
                 default:
@@ -169,14 +169,14 @@ public class class_DriverIF
         DSHMSG temp_smsg = new DSHMSG();
         switch (eix)
         {
-            case 3:
+            case HSMS.EI_SEND_W2_OK:
                 // eix 3 carries no message body to receive, so only the pending transaction is
                 // resolved, with state 2 and status 0.
                 resolve_mgr_by_trid(trid, 2, 0, ref smsg);
                 HSMS.D_FreeTrid(trid);  // mgr だけで良い
                 break;
-            case 1:
-            case 2:
+            case HSMS.EI_POLL_TRUE:
+            case HSMS.EI_SEND_OK:
                 length = smsg.length;
 
                 // An even function with the W-bit clear is treated as a reply to one of our own
@@ -205,7 +205,7 @@ public class class_DriverIF
                         {
                             // A reply with function 0 is passed to the waiting transaction as
                             // status -11 rather than success.
-                            rec_ret = -11;
+                            rec_ret = HSMS.EI_SEND_FAIL;
                         }
                         else
                         {
@@ -348,13 +348,13 @@ public class class_DriverIF
                     HSMS.D_FreeTrid(trid);
                 }
                 break;
-            case -14:  /* EI_TR_TIMEOUT */
+            case HSMS.EI_TR_TIMEOUT:
                 EngAPI.OutLog(" ## EI_TR_TIMEOUT detected");
                 if (trid >= 0)
                 {
                     rec_status = resolve_mgr_by_trid(trid,
                                     10,
-                                    -14, ref temp_smsg);
+                                    HSMS.EI_TR_TIMEOUT, ref temp_smsg);
                     // For timeout, send-fail, abort and unknown errors, the trid is freed only
                     // when a manager owned it. An unknown error code is reported to the manager as
                     // -11, the same as a send failure.
@@ -364,13 +364,13 @@ public class class_DriverIF
                     }
                 }
                 break;
-            case -11:  /* EI_SEND_FAIL */
+            case HSMS.EI_SEND_FAIL:
                 EngAPI.OutLog(" ## EI_SEND_FAIL detected");
                 if (trid >= 0)
                 {
                     rec_status = resolve_mgr_by_trid(trid,
                                 10,
-                                -11, ref temp_smsg);
+                                HSMS.EI_SEND_FAIL, ref temp_smsg);
                     if (rec_status >= 0)
                     {
                         HSMS.D_FreeTrid(trid);
@@ -378,13 +378,13 @@ public class class_DriverIF
                     }
                 }
                 break;
-            case -15:  /* EI_ABORT */
+            case HSMS.EI_ABORT:
                 EngAPI.OutLog(" ## EI_ABORT detected");
                 if (trid >= 0)
                 {
                     rec_status = resolve_mgr_by_trid(trid,
                                     10,
-                                    -15, ref temp_smsg);
+                                    HSMS.EI_ABORT, ref temp_smsg);
                     if (rec_status >= 0)
                     {
                         HSMS.D_FreeTrid(trid);
@@ -397,7 +397,7 @@ public class class_DriverIF
                 {
                     rec_status = resolve_mgr_by_trid(trid,
                                     10,
-                                    -11, ref temp_smsg);
+                                    HSMS.EI_SEND_FAIL, ref temp_smsg);
                     if (rec_status >= 0)
                     {
                         HSMS.D_FreeTrid(trid);
