@@ -237,13 +237,13 @@ namespace CYVADOR
                 return 0;
             }
 			
-            DSHMSG rsmg = new DSHMSG();
+            DSHMSG rsmsg = new DSHMSG();
 			
             // Function 0 with an empty body is the rejection reply for the same stream. For
             // example an unknown S2F99 with W set is answered with S2F0.
-            HSMS_LIB.setup_DSHMSG(ref rsmg, (Int16)strmCode, (Int16)0, (byte)0x00, 0);
+            HSMS_LIB.setup_DSHMSG(ref rsmsg, (Int16)strmCode, (Int16)0, (byte)0x00, 0);
 
-            CYVADOR.EngAPI.SendResponse(ref rsmg, (uint)trid);
+            CYVADOR.EngAPI.SendResponse(ref rsmsg, (uint)trid);
             return 1;
         }
 	}

@@ -146,7 +146,7 @@ public class class_DriverIF
     {
         int ret;
         int strm;
-        int fucn;
+        int func;
         int stmfunc;
         int wbit;
         int length;
@@ -159,10 +159,10 @@ public class class_DriverIF
         smsg = smsgx;
 
         strm = smsg.stream;
-        fucn = smsg.function;
+        func = smsg.function;
         // Packs stream and function into one key, e.g. S6F6 gives 6*256+6 = 0x0606, matching the
         // message-code case labels below.
-        stmfunc = strm * 256 + fucn;
+        stmfunc = strm * 256 + func;
         wbit = smsg.wbit;
 
 
@@ -182,7 +182,7 @@ public class class_DriverIF
                 // An even function with the W-bit clear is treated as a reply to one of our own
                 // requests; an odd function outside stream 9 is a primary message from the host;
                 // everything else is discarded.
-                if ((fucn & 1) == 0 && wbit == 0)
+                if ((func & 1) == 0 && wbit == 0)
                 {
                     /**
                      * receive from Reply
@@ -267,7 +267,7 @@ public class class_DriverIF
                             return;
                     }
                 }
-                else if ((fucn & 1) != 0 && strm != 9)
+                else if ((func & 1) != 0 && strm != 9)
                 {
                     /**
                      * message from Host

@@ -250,9 +250,9 @@ namespace CYVADOR
         /////////////////////////////////////////////////
         public static void copy_DSHMSG_to_ptr(IntPtr dst, DSHMSG smsg)
         {
-            DSHMSG mdsg = new DSHMSG();
-            copy_DSHMSG(ref mdsg, smsg);
-            Marshal.StructureToPtr(mdsg, dst, false); 
+            DSHMSG tmp = new DSHMSG();
+            copy_DSHMSG(ref tmp, smsg);
+            Marshal.StructureToPtr(tmp, dst, false); 
         }
         //////////////////////////
         // method : Encode_ack()
