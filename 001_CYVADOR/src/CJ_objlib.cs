@@ -187,13 +187,13 @@ namespace CYVADOR
                 // The fields are read one after another from the message cursor, so their order
                 // (index, state, objspec flag and text, objtype flag and text, cjid) must match
                 // the order in which they were written.
-                rc = HSMS.D_GetItem(ref smsg, 44, ref info.index, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.index, 1);
                 // Any negative code from one read makes the OR-combined result negative too,
                 // because the sign bit carries through a bitwise OR; for example 1 | -1 gives -1.
-                rc |= HSMS.D_GetItem(ref smsg, 44, ref info.state, 1);
-                rc |= HSMS.D_GetItem(ref smsg, 44, ref info.objspec_flag, 1);
+                rc |= HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
+                rc |= HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.objspec_flag, 1);
                 rc |= HSMS.D_GetITEM_A(ref smsg, ref info.objspec);
-                rc |= HSMS.D_GetItem(ref smsg, 44, ref info.objtype_flag, 1);
+                rc |= HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.objtype_flag, 1);
                 rc |= HSMS.D_GetITEM_A(ref smsg, ref info.objtype);
                 rc |= HSMS.D_GetITEM_A(ref smsg, ref info.cjid);
                 if (rc >= eEXIT_CODE.ok)

@@ -192,7 +192,7 @@ namespace CYVADOR
 
                 rc = HSMS.D_GetItem(
                         ref rsmsg,
-                        8,
+                        HSMS.ICODE_B,
                         ref ack_data,
                         1);
 

@@ -72,7 +72,7 @@ namespace CYVADOR
             //object id : asc
             if (rtn >= 0)
             {
-                rtn = HSMS.D_GetItem(ref smsg, 8, ref info.mf, 1);
+                rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref info.mf, 1);
                 if (rtn >= 0)
                 {
                     int i1, len;
@@ -113,7 +113,7 @@ namespace CYVADOR
                             for (j = 0; j < i1; j++)
                             {
                                 info.car_list[i].slot_list[j] = new TSLOT_INFO();
-                                rtn = HSMS.D_GetItem(ref smsg, 41, ref info.car_list[i].slot_list[j].slotid, 1);
+                                rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.car_list[i].slot_list[j].slotid, 1);
 
                                 if (rtn < 0)
                                     break;
@@ -160,7 +160,7 @@ namespace CYVADOR
                     if (rtn >= 0)
                     {
 
-                        rtn = HSMS.D_GetItem(ref smsg, 41, ref info.prrecipemethod, 1);
+                        rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.prrecipemethod, 1);
                         if (rtn >= 0)
                         {
                             info.rcp_info = new TRCP_INFO();
@@ -204,7 +204,7 @@ namespace CYVADOR
                                     }//if (rtn > 0)
 
 
-                                    rtn = HSMS.D_GetItem(ref smsg, 9, ref info.prprocessstart, 1);
+                                    rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.prprocessstart, 1);
                                     if (rtn >= 0)
                                     {
                                         rtn = HSMS.D_GetITEM_L(ref smsg);
@@ -280,7 +280,7 @@ namespace CYVADOR
                     if (rtn >= 0)
                     {
                         //ACKA
-                        HSMS.D_PutItem(ref smsg, 9, ref info.acka, 1);
+                        HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.acka, 1);
                         if (rtn >= 0)
                         {
                             rtn = HSMS.D_PutITEM_L(ref smsg, info.err_count);
@@ -293,7 +293,7 @@ namespace CYVADOR
                                         break;
 
                                     //EAC
-                                    rtn = HSMS.D_PutItem(ref smsg, 41, ref info.err_list[i].errcode, 1);
+                                    rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.err_list[i].errcode, 1);
                                     if (rtn < 0)
                                         break;
                                     
@@ -364,7 +364,7 @@ namespace CYVADOR
             if (rtn >= 0)
             {
                 //MF(S14 : char) : 1 item
-                rtn = HSMS.D_PutItem(ref smsg, 8, ref info.mf, 1);
+                rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref info.mf, 1);
 
                 if (rtn >= 0)
                 {
@@ -399,7 +399,7 @@ namespace CYVADOR
                             int u1 = info.car_list[i].slot_count;
                             for (j = 0; j < u1; j++)
                             {
-                                rtn = HSMS.D_PutItem(ref smsg, 41, ref info.car_list[i].slot_list[j].slotid, 1);
+                                rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.car_list[i].slot_list[j].slotid, 1);
 
 
                                 if (rtn < 0)
@@ -444,7 +444,7 @@ namespace CYVADOR
 
                     if (rtn >= 0)
                     {
-                        rtn = HSMS.D_PutItem(ref smsg, 41, ref info.prrecipemethod, 1);
+                        rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.prrecipemethod, 1);
                         if (rtn >= 0)
                         {
                             //recipe id
@@ -485,7 +485,7 @@ namespace CYVADOR
                                             goto error_define;
                                     }//if (rtn > 0)
 
-                                    rtn = HSMS.D_PutItem(ref smsg, 9, ref info.prprocessstart, 1);
+                                    rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.prprocessstart, 1);
 
                                     if (rtn >= 0)
                                     {
@@ -556,7 +556,7 @@ namespace CYVADOR
                     if (rtn >= 0)
                     {
                         //ACKA
-                        HSMS.D_GetItem(ref smsg, 9, ref info.acka, 1);
+                        HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref info.acka, 1);
                         if (rtn >= 0)
                         {
                             rtn = HSMS.D_GetITEM_L(ref smsg);
@@ -574,7 +574,7 @@ namespace CYVADOR
                                         break;
 
                                     //EAC
-                                    rtn = HSMS.D_GetItem(ref smsg, 41, ref info.err_list[i].errcode, 1);
+                                    rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.err_list[i].errcode, 1);
                                     if (rtn < 0)
                                         break;
 

@@ -109,7 +109,7 @@ namespace CYVADOR
                         if (rtn >= 0)
                         {
                             //ACKA
-                            HSMS.D_PutItem(ref smsg, 9, ref erinfo.acka, 1);
+                            HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref erinfo.acka, 1);
 
                             if (rtn >= 0)
                             {
@@ -123,7 +123,7 @@ namespace CYVADOR
                                             break;
 
                                         //EAC
-                                        rtn = HSMS.D_PutItem(ref smsg, 41, ref erinfo.err_list.err_list[i].errcode, 1);
+                                        rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list.err_list[i].errcode, 1);
                                         if (rtn < 0)
                                             break;
 
@@ -224,7 +224,7 @@ namespace CYVADOR
                         if (rtn >= 0)
                         {
                             //ACKA
-                            rtn = HSMS.D_GetItem(ref smsg, 9, ref erinfo.acka, 1);
+                            rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref erinfo.acka, 1);
 
                             if (rtn >= 0)
                             {
@@ -243,7 +243,7 @@ namespace CYVADOR
                                         if (rtn < 0)
                                             break;
 
-                                        rtn = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list.err_list[i].errcode, 1);
+                                        rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list.err_list[i].errcode, 1);
                                         if (rtn < 0)
                                             break;
 

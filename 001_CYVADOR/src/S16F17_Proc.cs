@@ -85,7 +85,7 @@ namespace CYVADOR
                         if (rtn >= 0)
                         {
                             //ACKA
-                            HSMS.D_PutItem(ref smsg, 9, ref rsp_info.acka, 1);
+                            HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref rsp_info.acka, 1);
                             if (rtn >= 0)
                             {
                                 //ERR list
@@ -102,7 +102,7 @@ namespace CYVADOR
                                             break;
 
                                         //ERRC
-                                        rtn = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.err_list.err_list[i].errcode, 1);
+                                        rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list.err_list[i].errcode, 1);
                                         if (rtn < 0)
                                             break;
 
@@ -205,7 +205,7 @@ namespace CYVADOR
                         if (rtn >= 0)
                         {
                             //PACKA
-                            rtn = HSMS.D_GetItem(ref smsg, 9, ref rsp_info.acka, 1);
+                            rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref rsp_info.acka, 1);
 
                             if (rtn >= 0)
                             {
@@ -225,7 +225,7 @@ namespace CYVADOR
                                         if (rtn < 0)
                                             break;
 
-                                        rtn = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.err_list.err_list[i].errcode, 1);
+                                        rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list.err_list[i].errcode, 1);
                                         if (rtn < 0)
                                             break;
 

@@ -249,7 +249,7 @@ public class class_DriverIF
                                 if (smsg.length >= 3)
                                 {
                                     HSMS.D_InitItemGet(ref smsg);
-                                    HSMS.D_GetItem(ref smsg, 8, ref DALRODEX_INFO.mb_ack, 1);
+                                    HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref DALRODEX_INFO.mb_ack, 1);
                                 }
                                 WinAPI.SetEvent(DALRODEX_INFO.mb_event);
                             }

@@ -36,7 +36,7 @@ namespace CYVADOR
                         break;
 
                     //PR JOB State
-                    rtn = HSMS.D_PutItem(ref smsg, 41, ref list.prj_state_list[i].state, 1);
+                    rtn = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref list.prj_state_list[i].state, 1);
                     if (rtn < 0)
                         break;
                 }
@@ -93,7 +93,7 @@ namespace CYVADOR
                     if (rtn < 0)
                         break;
 
-                    rtn = HSMS.D_GetItem(ref smsg, 41, ref list.prj_state_list[i].state, 1);
+                    rtn = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref list.prj_state_list[i].state, 1);
                     if (rtn < 0)
                         break;
                 }

@@ -73,7 +73,7 @@ namespace CYVADOR {
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 34, 0,8);
 
-            HSMS.D_PutItem(ref smsg, 8, ref drack,1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref drack,1);
 
             return 0;
         }
@@ -129,7 +129,7 @@ namespace CYVADOR {
             Int32 rsp = 0;
 
             HSMS.D_InitItemGet(ref smsg);
-			rsp = HSMS.D_GetItem(ref smsg, 8,ref ack,1);
+			rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B,ref ack,1);
 			if (rsp < 0) return -1;
 
 			return 0;

@@ -80,7 +80,7 @@ namespace CYVADOR
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 36, 0, 8);
 
-            HSMS.D_PutItem(ref smsg, 8, ref lrack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref lrack, 1);
 
             return 0;
         }
@@ -133,7 +133,7 @@ namespace CYVADOR
             Int32 rsp = 0;
 
             HSMS.D_InitItemGet(ref smsg);
-			rsp = HSMS.D_GetItem(ref smsg,8 , ref ack, 1);
+			rsp = HSMS.D_GetItem(ref smsg,HSMS.ICODE_B , ref ack, 1);
 			if (rsp < 0)	return -1;
 			return 0;
         }

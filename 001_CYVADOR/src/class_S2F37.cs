@@ -23,7 +23,7 @@ namespace CYVADOR {
 			rsp = HSMS.D_GetITEM_LX(ref smsg,2);
 			if (rsp >= 0)
 			{
-				rsp = HSMS.D_GetItem(ref smsg,9 , ref ceed, 1);          
+				rsp = HSMS.D_GetItem(ref smsg,HSMS.ICODE_BOOLEAN , ref ceed, 1);          
 				if (rsp >= 0)
 				{
 					info.ceed = ceed;
@@ -53,7 +53,7 @@ namespace CYVADOR {
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 2, 38, 0, 16);
 
-            HSMS.D_PutItem(ref smsg, 8, ref erack,1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref erack,1);
 
             return 0;
         }
@@ -69,7 +69,7 @@ namespace CYVADOR {
             rsp = HSMS.D_PutITEM_L(ref smsg, 2);
             if (rsp >= 0)
             {                
-				rsp = HSMS.D_PutItem(ref smsg, 9,ref info.ceed,1);          
+				rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN,ref info.ceed,1);          
                 if (rsp >= 0) 
 				{
 					rsp = HSMS.D_PutITEM_L(ref smsg,info.count);
@@ -96,7 +96,7 @@ namespace CYVADOR {
             Int32 rsp = 0;
 
             HSMS.D_InitItemGet(ref smsg);
-			rsp = HSMS.D_GetItem(ref smsg, 8,ref ack,1);
+			rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B,ref ack,1);
 			if (rsp < 0) return -1;
 			return 0;
 		}

@@ -131,7 +131,7 @@ namespace CYVADOR {
 			rsp = HSMS.D_PutITEM_L(ref smsg, 2);
 			if (rsp >= 0) 
 			{
-            	rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.hc_ack, 1);
+            	rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);
 				if (rsp >= 0)				
 				{
 					rsp = HSMS.D_PutITEM_L(ref smsg,rsp_info.err_count);
@@ -141,7 +141,7 @@ namespace CYVADOR {
 						{
 							rsp = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].cp_name);
 							if (rsp < 0)	break;
-							rsp = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+							rsp = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
 							if (rsp < 0)	break;
 						}
 					}
@@ -245,7 +245,7 @@ namespace CYVADOR {
             rsp = HSMS.D_GetITEM_LX(ref smsg,2);
             if (rsp >= 0)
             {
-                rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.hc_ack,1);
+                rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack,1);
 				if (rsp >= 0)
 				{
 					rsp = HSMS.D_GetITEM_L(ref smsg);
@@ -262,7 +262,7 @@ namespace CYVADOR {
 							if (rsp < 0)	break;
 							rsp = HSMS.D_GetITEM_A(ref smsg, ref rsp_info.err_list[i].cp_name);
 							if (rsp < 0)	break;
-							rsp = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+							rsp = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
 							if (rsp < 0)	break;
 						}
 					}

@@ -226,7 +226,7 @@ namespace CYVADOR
             if (retx < 0) goto error_r;
 
             // Format 8 is used for both HCACK and every CPACK, one element each.
-            retx = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.hc_ack, 1);
+            retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);
             if (retx < 0) goto error_r;
 
             retx = HSMS.D_PutITEM_L(ref smsg, rsp_info.err_count);
@@ -238,7 +238,7 @@ namespace CYVADOR
                 retx = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].cp_name);
                 if (retx < 0) goto error_r;
 
-                retx = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+                retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
                 if (retx < 0) goto error_r;
             }
 
@@ -393,7 +393,7 @@ namespace CYVADOR
             int retx = HSMS.D_GetITEM_LX(ref smsg, 2) ;
             if ( retx < 0 ) goto error_r ;
 
-            retx = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.hc_ack, 1);
+            retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.hc_ack, 1);
             if (retx < 0) goto error_r;
 
             retx = HSMS.D_GetITEM_L(ref smsg);
@@ -412,7 +412,7 @@ namespace CYVADOR
                 retx = HSMS.D_GetITEM_A(ref smsg, ref rsp_info.err_list[i].cp_name);
                 if (retx < 0) break;
 
-                retx = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.err_list[i].cp_ack, 1);
+                retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.err_list[i].cp_ack, 1);
                 if (retx < 0) break;
             }
             error_r:;

@@ -120,15 +120,15 @@ namespace CYVADOR
                     case 2:   // capacity
                         // Format 41 is used for every numeric attribute, and each holds exactly
                         // one element.
-                        retx = HSMS.D_GetItem(ref smsg, 41, ref info.attr_list[jj].capacity, 1);
+                        retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].capacity, 1);
                         break;
 
                     case 3:  // carAccessStatus
-                        retx = HSMS.D_GetItem(ref smsg, 41, ref info.attr_list[jj].car_access_status, 1);
+                        retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].car_access_status, 1);
                         break;
 
                     case 4:    // idStatus
-                        retx = HSMS.D_GetItem(ref smsg, 41, ref info.attr_list[jj].id_status, 1);
+                        retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].id_status, 1);
                         break;
 
                     case 5: // contentMap
@@ -149,11 +149,11 @@ namespace CYVADOR
                         break;
 
                     case 8:
-                        retx = HSMS.D_GetItem(ref smsg, 41, ref info.attr_list[jj].map_status, 1);
+                        retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].map_status, 1);
                         break;
 
                     case 9:
-                        retx = HSMS.D_GetItem(ref smsg, 41, ref info.attr_list[jj].subst_count, 1);
+                        retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].subst_count, 1);
                         break;
 
                     case 10: // factoryUsage
@@ -227,7 +227,7 @@ namespace CYVADOR
             info.slot_list = new int[count];
             for (int i = 0; i < count; i++)
             {
-                retx = HSMS.D_GetItem(ref smsg, 41, ref info.slot_list[i], 1);
+                retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.slot_list[i], 1);
                 if (retx < 0)
                     break;
             }
@@ -250,7 +250,7 @@ namespace CYVADOR
             if (retx < 0)
                 goto error_r;
 
-            retx = HSMS.D_PutItem(ref smsg, 41, ref erinfo.caack, 1);
+            retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.caack, 1);
             if (retx < 0)
                 goto error_r;
 
@@ -264,7 +264,7 @@ namespace CYVADOR
                 if (retx < 0)
                     break;
 
-                retx = HSMS.D_PutItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);
+                retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                 if (retx < 0)
                     break;
 
@@ -360,15 +360,15 @@ namespace CYVADOR
                         break;
 
                     case 2:   // capacity
-                        retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[i].capacity, 1);
+                        retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                         break;
 
                     case 3:  // carAccessStatus
-                        retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[i].car_access_status, 1);
+                        retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                         break;
 
                     case 4:
-                        retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[i].id_status, 1);
+                        retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                         break;
 
                     case 5:   // contentMap
@@ -384,11 +384,11 @@ namespace CYVADOR
                         break;
 
                     case 8:
-                        retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[i].map_status, 1);
+                        retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                         break;
 
                     case 9:
-                        retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[i].subst_count, 1);
+                        retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                         break;
 
                     case 10:   // factoryUsage
@@ -467,7 +467,7 @@ namespace CYVADOR
             {
                 for (int i = 0; i < info.attr_list[x].slot_map.count; i++)
                 {
-                    retx = HSMS.D_PutItem(ref smsg, 41, ref info.attr_list[x].slot_map.slot_list[i], 1);
+                    retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[x].slot_map.slot_list[i], 1);
                     if (retx < 0)
                         break;
                 }
@@ -519,7 +519,7 @@ namespace CYVADOR
                 retx = HSMS.D_GetITEM_LX(ref smsg, 2);
                 if (retx < 0) break;
 
-                retx = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);
+                retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);
                 if (retx < 0) break;
 
                 retx = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[i].errtext);

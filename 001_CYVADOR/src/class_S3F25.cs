@@ -37,7 +37,7 @@ namespace CYVADOR
                 ret = HSMS.D_GetITEM_A(ref smsg, ref info.action);
                 if (ret >= 0)
                 {
-                    ret = HSMS.D_GetItem(ref smsg, 41, ref info.port, 1);       //U1
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.port, 1);       //U1
                     if (ret >= 0)
                     {
                         ret = HSMS.D_GetITEM_L(ref smsg);
@@ -96,7 +96,7 @@ namespace CYVADOR
                             ret = HSMS.D_PutITEM_L(ref smsg, 2);
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);      //U1
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);      //U1
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);
@@ -121,7 +121,7 @@ namespace CYVADOR
                 ret = HSMS.D_PutITEM_A(ref smsg, info.action);                                              //<A action
                 if (ret >= 0)
                 {
-                    ret = HSMS.D_PutItem(ref smsg, 41, ref info.port, 1);       //U1
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.port, 1);       //U1
                     ret = HSMS.D_PutITEM_L(ref smsg, info.count);
                     if ((ret >= 0) && (info.count > 0))
                     {
@@ -186,7 +186,7 @@ namespace CYVADOR
                             ret = HSMS.D_GetITEM_LX(ref smsg, 2);                   //<L[2]item
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);      //U1
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);      //U1
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[i].errtext);

@@ -30,7 +30,7 @@ namespace CYVADOR
             ret = HSMS.D_GetITEM_LX(ref smsg, 2);                                       //<L[2]
             if (ret >= 0)
             {
-                ret = HSMS.D_GetItem(ref smsg, 41, ref info.mode, 1);       //U1
+                ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.mode, 1);       //U1
                 ret = HSMS.D_GetITEM_L(ref smsg);
                 if (ret >= 0)
                 {
@@ -88,7 +88,7 @@ namespace CYVADOR
                             ret = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN), ref rsp_info.err_list[i].port, 1);
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.err_list[i].errcode, 1);        //U1
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.err_list[i].errcode, 1);        //U1
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_PutITEM_A(ref smsg, rsp_info.err_list[i].errtext);
@@ -124,7 +124,7 @@ namespace CYVADOR
             int ret = HSMS.D_PutITEM_L(ref smsg, 2);                                                //<L[2]
             if (ret >= 0)
             {
-                ret = HSMS.D_PutItem(ref smsg, 41, ref info.mode, 1);       //U1
+                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.mode, 1);       //U1
                 if (ret >= 0)
                 {
                     ret = HSMS.D_PutITEM_L(ref smsg, info.count);
@@ -132,7 +132,7 @@ namespace CYVADOR
                     {
                         for (int i = 0; i < info.count; ++i)
                         {
-                            ret = HSMS.D_PutItem(ref smsg, 41, ref info.list[i], 1);      //U1
+                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.list[i], 1);      //U1
                             if (ret < 0)
                                 break;
                         }
@@ -187,10 +187,10 @@ namespace CYVADOR
                             ret = HSMS.D_GetITEM_LX(ref smsg, 3);
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list[i].port, 1);       //U1
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].port, 1);       //U1
                             if (ret < 0)
                                 break;
-                            ret = HSMS.D_GetItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);    //U1
+                            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);    //U1
                             if (ret < 0)
                                 break;
                             ret = HSMS.D_GetITEM_A(ref smsg, ref erinfo.err_list[i].errtext);

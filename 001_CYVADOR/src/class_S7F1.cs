@@ -17,7 +17,7 @@ namespace CYVADOR
                 rv = HSMS.D_GetITEM_A(ref smsg, ref info.ppid);
                 if (rv >= 0)
                 {
-                    rv = HSMS.D_GetItem(ref smsg, 44, ref info.length, 1);
+                    rv = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.length, 1);
                 }
             }
             if (rv < 0) return -1;
@@ -37,7 +37,7 @@ namespace CYVADOR
                 rv = HSMS.D_PutITEM_A(ref smsg, info.ppid);
                 if (rv >= 0)
                 {
-                    rv = HSMS.D_PutItem(ref smsg, 44, ref info.length, 1);
+                    rv = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.length, 1);
                 }
             }
             if (rv < 0) return -1;

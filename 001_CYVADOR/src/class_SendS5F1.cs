@@ -131,7 +131,7 @@ namespace CYVADOR
             { // S5F1.S5F2 정보 받음. 메시지 해석
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads the single-byte ACKC5 item, format code 8, from the reply.
-                r = HSMS.D_GetItem(ref rsmsg, 8, ref ack5, 1); // ACKC5
+                r = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack5, 1); // ACKC5
                 if (r < 0)
                 {
                     // A failed item read turns into end_status -1 for the callback.

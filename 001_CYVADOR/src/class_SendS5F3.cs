@@ -97,7 +97,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 // One-byte item with format code 8; if the read fails, ack5 keeps its initial
                 // value of 1.
-                r = HSMS.D_GetItem(ref rsmsg, 8, ref ack5, 1); // ACKC5
+                r = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack5, 1); // ACKC5
                 if (r < 0)
                 {
                     // Item read failure is reported as end_status -1.

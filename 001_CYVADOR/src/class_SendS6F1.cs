@@ -106,7 +106,7 @@ namespace CYVADOR
             { // S6F1.S6F2 정보 받음. 메시지 해석
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one byte with format code 8 from the reply.
-                r = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1); // S6F1.ackc5
+                r = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1); // S6F1.ackc5
                 if (r < 0)
                 {
                     // An item read failure becomes end_status -1.
@@ -160,7 +160,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 // The reply is read here directly, with no separate decode step; r is the result
                 // of the item read.
-                r = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1); // S6F1.ackc5
+                r = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1); // S6F1.ackc5
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
             }
             HSMS_LIB.free_DSHMSG(ref smsg);

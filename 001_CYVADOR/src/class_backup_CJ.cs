@@ -671,16 +671,16 @@ namespace CYVADOR
                             {
                                 if (info.value == IntPtr.Zero)
                                 {
-                                    ret = HSMS.D_PutItem(ref smsg, 28, ref zero_data, 1);
+                                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, ref zero_data, 1);
                                 }
                                 else
                                 {
-                                    ret = HSMS.D_PutItem(ref smsg, 28, info.value, 1);
+                                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, info.value, 1);
                                 }
                             }
                             else if (fmt == HSMS_LIB.TMP)
                             {
-                                ret = HSMS.D_PutItem(ref smsg, 28, info.value, 1);
+                                ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_I4, info.value, 1);
                             }
                             else if (info.value == IntPtr.Zero)
                             {
@@ -764,7 +764,7 @@ namespace CYVADOR
                                             // formats, the bounds are written as strings. For
                                             // other formats, each bound is written as one value of
                                             // the variable's format.
-                                            ret = HSMS.D_PutItem(ref smsg, 8, ref info.limit.limitid_list[i].limit_id, 1);
+                                            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref info.limit.limitid_list[i].limit_id, 1);
                                             if (ret < 0)
                                             {
                                                 break;
