@@ -268,7 +268,7 @@ namespace CYVADOR
             smsg.buffer = DSH_Malloc.AllocMem(4, 0x5b9d);
             HSMS.D_InitItemPut(ref smsg);
 
-            d = HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            d = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
 
             return d;
         }
@@ -280,7 +280,7 @@ namespace CYVADOR
         {
             int d;
             HSMS.D_InitItemGet(ref smsg);
-            d = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            d = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
 
             return d;
         }

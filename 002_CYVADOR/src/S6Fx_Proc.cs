@@ -92,7 +92,7 @@ namespace CYVADOR
 
             int ret = 0;
 
-            ret = HSMS.D_GetItem(ref smsg, 41, ref rsdc, 1);
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsdc, 1);
             if (ret < 0) return -1;
 
             return 0;
@@ -100,13 +100,13 @@ namespace CYVADOR
         public static int EncodeS6F24(ref DSHMSG smsg, int rsda)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 6, 24, 0, BUFF_SIZE);
-            HSMS.D_PutItem(ref smsg, 8, ref rsda, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsda, 1);
             return 0;
         }
         public static int EncodeS6F23(ref DSHMSG smsg, int rsdc)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 6, 23, 1, BUFF_SIZE);
-            int ret = HSMS.D_PutItem(ref smsg, 41, ref rsdc, 1);
+            int ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsdc, 1);
             if (ret < 0)
             {
                 // The buffer from setup_DSHMSG is released here so that a failed encode does not
@@ -121,7 +121,7 @@ namespace CYVADOR
         {
             rsda = 0;
             HSMS.D_InitItemGet(ref smsg);
-            int ret = HSMS.D_GetItem(ref smsg, 8, ref rsda, 1);
+            int ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsda, 1);
             if (ret < 0)
             {
                 return -1;

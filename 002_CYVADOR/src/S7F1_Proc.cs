@@ -12,7 +12,7 @@ namespace CYVADOR
             int off_ack = 0;
             DSHMSG ret_smsg = new DSHMSG();
             HSMS_LIB.setup_DSHMSG(ref ret_smsg, 7, 2, 0, 16);
-            HSMS.D_PutItem(ref ret_smsg, 8, ref off_ack, 1);
+            HSMS.D_PutItem(ref ret_smsg, HSMS.ICODE_B, ref off_ack, 1);
 
             int ret = EngAPI.SendResponse(ref ret_smsg, (uint)trid);
 

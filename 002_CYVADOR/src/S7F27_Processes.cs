@@ -77,12 +77,12 @@ namespace CYVADOR
                         {
                             break;
                         }
-                        ret = HSMS.D_GetItem(ref smsg, 41, ref list.err_list[i].ackc7a, 1);
+                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref list.err_list[i].ackc7a, 1);
                         if (ret < 0)
                         {
                             break;
                         }
-                        ret = HSMS.D_GetItem(ref smsg, 44, ref list.err_list[i].seqnum, 1);
+                        ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref list.err_list[i].seqnum, 1);
                         if (ret < 0)
                         {
                             break;
@@ -108,7 +108,7 @@ namespace CYVADOR
         public static int EncodeS7F28(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 28, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }
@@ -142,12 +142,12 @@ namespace CYVADOR
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, 41, ref list.err_list[i].ackc7a, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref list.err_list[i].ackc7a, 1);
                     if (ret < 0)
                     {
                         break;
                     }
-                    ret = HSMS.D_PutItem(ref smsg, 44, ref list.err_list[i].seqnum, 1);
+                    ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref list.err_list[i].seqnum, 1);
                     if (ret < 0)
                     {
                         break;
@@ -169,7 +169,7 @@ namespace CYVADOR
         {
             HSMS.D_InitItemGet(ref smsg);
             // The read result is ignored, so this always returns 0.
-            HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }

@@ -42,7 +42,7 @@ namespace CYVADOR
             int ret = 0;
 
             HSMS.D_InitItemGet(ref smsg);
-            ret = HSMS.D_GetItem(ref smsg, 44, ref length, 1);
+            ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref length, 1);
             if (ret < 0) return -1;
             return 0;
 
@@ -50,7 +50,7 @@ namespace CYVADOR
         public static int EncodeS7F30(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 30, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }
@@ -58,7 +58,7 @@ namespace CYVADOR
         {
             int ret = 0;
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 29, 1, 32);
-            ret = HSMS.D_PutItem(ref smsg, 44, ref length, 1);
+            ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref length, 1);
             if (ret < 0) return -1;
             return 0;
 
@@ -67,7 +67,7 @@ namespace CYVADOR
         {
             HSMS.D_InitItemGet(ref smsg);
             // The read result is ignored, so a malformed reply still returns 0.
-            HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }

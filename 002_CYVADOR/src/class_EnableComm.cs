@@ -177,7 +177,7 @@ namespace CYVADOR
                     ret = HSMS.D_GetITEM_LX(ref smsg, 2);
                     if (ret < 0) break;
 
-                    ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+                    ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
                     break;
                 }
 

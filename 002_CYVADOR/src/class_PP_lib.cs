@@ -28,7 +28,7 @@ namespace CYVADOR
                 }
                 // Item format 44 with a count of 1 writes the state as a single item, and the
                 // decoder reads it back the same way.
-                r = HSMS.D_PutItem(ref smsg, 44, ref info.state, 1);
+                r = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
                 break;
             }
             if (r < 0) return -1;
@@ -57,7 +57,7 @@ namespace CYVADOR
                     break;
                 }
 
-                r = HSMS.D_GetItem(ref smsg, 44, ref info.state, 1);
+                r = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U4, ref info.state, 1);
                 break;
             }
             if (r < 0) return -1;

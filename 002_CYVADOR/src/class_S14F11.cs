@@ -77,7 +77,7 @@ namespace CYVADOR
 				// The result of this list header is overwritten by the next put, so a failure here
 				// is not caught on its own.
 				retc=D_PutITEM_L(ref smsg, 2);
-				retc=D_PutItem(ref smsg, 41, ref erS14info.objack, 1);		if(retc<0) break;
+				retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);		if(retc<0) break;
 				// err_count must not exceed the length of err_list, and err_list must be non-null
 				// when err_count is above zero.
 				retc=D_PutITEM_L(ref smsg,erS14info.err_count);
@@ -85,7 +85,7 @@ namespace CYVADOR
 				{
 					// A break here leaves only the for loop; the outer break and the retc check
 					// below still end the encode.
-					retc=D_PutItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);		if(retc<0) break;
+					retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);		if(retc<0) break;
 				}
 				break;
@@ -142,7 +142,7 @@ namespace CYVADOR
 				retc=class_OBJ_lib.DecodeObject(ref smsg, ref erS14info.cj_info);		if(retc<0) break;
 
 				retc=D_GetITEM_LX(ref smsg, 2);		if(retc<0) break;
-				retc=D_GetItem(ref smsg, 41, ref erS14info.objack, 1);		if(retc<0) break;
+				retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);		if(retc<0) break;
 				retc=D_GetITEM_L(ref smsg);		if(retc<0) break;
 				Int32 count=retc;
 				erS14info.err_list=new TERR_INFO_LIST();
@@ -154,7 +154,7 @@ namespace CYVADOR
 				for(Int32 i=0;i<count;i++)
 				{
 					erS14info.err_list.err_list[i]=new TERR_INFO();
-					retc=D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);		if(retc<0) break;
+					retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.err_list.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_GetITEM_A(ref smsg, ref erS14info.err_list.err_list[i].errtext);		if(retc<0) break;
 				}
 				break;

@@ -88,7 +88,7 @@ namespace CYVADOR
 				retc=class_OBJ_lib.EncodeObjAttr(ref smsg, cjinfo);		if(retc<0) break;
 
 				retc=D_PutITEM_L(ref smsg, 2);
-				retc=D_PutItem(ref smsg, 41, ref erS14info.objack, 1);		if(retc<0) break;
+				retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);		if(retc<0) break;
 				if(erinfo==null)
 					ERR_COUNT=0;
 				else
@@ -97,7 +97,7 @@ namespace CYVADOR
 
 				for(Int32 i=0;i<ERR_COUNT;i++)
 				{
-					retc=D_PutItem(ref smsg, 41, ref erinfo.err_list[i].errcode, 1);		if(retc<0) break;
+					retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);		if(retc<0) break;
 				}
 				break;
@@ -155,7 +155,7 @@ namespace CYVADOR
 				retc=class_OBJ_lib.DecodeObject(ref smsg, ref erS14info.cj_info);		if(retc<0) break;
 
 				retc=D_GetITEM_LX(ref smsg, 2);		if(retc<0) break;
-				retc=D_GetItem(ref smsg, 41, ref erS14info.objack, 1);		if(retc<0) break;
+				retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.objack, 1);		if(retc<0) break;
 				retc=D_GetITEM_L(ref smsg);		if(retc<0) break;
 				Int32 count=retc;
 				erS14info.err_list=new TERR_INFO_LIST();
@@ -165,7 +165,7 @@ namespace CYVADOR
 				for(Int32 i=0;i<count;i++)
 				{
 					erS14info.err_list.err_list[i]=new TERR_INFO();
-					retc=D_GetItem(ref smsg, 41, ref erS14info.err_list.err_list[i].errcode, 1);		if(retc<0) break;
+					retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.err_list.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_GetITEM_A(ref smsg, ref erS14info.err_list.err_list[i].errtext);		if(retc<0) break;
 				}
 				break;

@@ -38,7 +38,7 @@ namespace CYVADOR
 			// still built before the check.
 			retc|=D_PutITEM_L(ref smsg, 5);
 			retc |= D_PutItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);
-			retc |= D_PutItem(ref smsg, 9, ref updt_flag, 1);
+			retc |= D_PutItem(ref smsg, HSMS.ICODE_BOOLEAN, ref updt_flag, 1);
 			retc|=D_PutITEM_A(ref smsg, info.rcpid);
 			retc|=D_PutITEM_L(ref smsg, info.para_count);
 			for(Int32 i=0;i<info.para_count;i++)
@@ -78,7 +78,7 @@ namespace CYVADOR
 			{
 				retc=D_GetITEM_LX(ref smsg, 5);		if(retc<0) break;
 				retc=D_GetItem(ref smsg, HSMS_LIB.get_dataid_format(), ref dataid, 1);		if(retc<0) break;
-				retc=D_GetItem(ref smsg, 9, ref updt_flag, 1);		if(retc<0) break;
+				retc=D_GetItem(ref smsg, HSMS.ICODE_BOOLEAN, ref updt_flag, 1);		if(retc<0) break;
 				retc=D_GetITEM_A(ref smsg, ref info.rcpid);		if(retc<0) break;
 				count=retc=D_GetITEM_L(ref smsg);		if(retc<0) break;
 				info.para_count=count;
@@ -129,7 +129,7 @@ namespace CYVADOR
 			{
 				HSMS_LIB.setup_DSHMSG(ref smsg, 15, 14, 0,BUFF_SIZE);
 				retc=D_PutITEM_L(ref smsg, 2);		if(retc<0) break;
-				retc=D_PutItem(ref smsg, 41, ref rsp_info.rmack, 1);		if(retc<0) break;
+				retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.rmack, 1);		if(retc<0) break;
 				retc=D_PutITEM_L(ref smsg, rsp_info.err_count);		if(retc<0) break;
 
 				for(Int32 i=0;i<rsp_info.err_count;i++)
@@ -168,7 +168,7 @@ namespace CYVADOR
 				D_InitItemGet(ref smsg);
 				retc=D_GetITEM_LX(ref smsg, 2);		if(retc<0) break;
 
-				retc=D_GetItem(ref smsg, 41, ref rsp_info.rmack, 1);		if(retc<0) break;
+				retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.rmack, 1);		if(retc<0) break;
 				retc=D_GetITEM_L(ref smsg);		if(retc<0) break;
 				rsp_info.err_count=retc;
 				// With no errors err_list is left as it was and is not set to an empty array.

@@ -17,8 +17,8 @@ namespace CYVADOR
                 HSMS_LIB.setup_DSHMSG(ref smsg, 1, 13, 1, BUFF_SIZE + mdln_size + softrev_size);	
                 
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
-                rc |= HSMS.D_PutItem(ref smsg, 16, mdln, mdln_size);
-                rc |= HSMS.D_PutItem(ref smsg, 16, softrev, softrev_size);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, mdln, mdln_size);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, softrev, softrev_size);
                 break;
             } // while
 
@@ -42,10 +42,10 @@ namespace CYVADOR
             {
                 HSMS_LIB.setup_DSHMSG(ref smsg, 1, 14, 0, BUFF_SIZE + mdln_size + softrev_size);		
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
-                rc |= HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
                 rc |= HSMS.D_PutITEM_L(ref smsg, 2);
-                rc |= HSMS.D_PutItem(ref smsg, 16, mdln, mdln_size);
-                rc |= HSMS.D_PutItem(ref smsg, 16, softrev, softrev_size);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, mdln, mdln_size);
+                rc |= HSMS.D_PutItem(ref smsg, HSMS.ICODE_A, softrev, softrev_size);
                 break;
             } // while
 

@@ -38,7 +38,7 @@ namespace CYVADOR
                         break;
                     }
 
-                    rc = HSMS.D_GetItem(ref smsg, 41, ref stream, 1);  //stream identifier
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref stream, 1);  //stream identifier
                     if (rc < 0) break;
 
                     m = rc = HSMS.D_GetITEM_L(ref smsg);               //# of functions
@@ -49,7 +49,7 @@ namespace CYVADOR
 
                     for(int j=0; j<total_func; j++)
                     {
-                        rc = HSMS.D_GetItem(ref smsg, 41, ref funct, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref funct, 1);
                         if (rc < 0) break;
                         rc = info.add_spool_SF(stream, funct);
                         if (rc < 0) break;
@@ -76,7 +76,7 @@ namespace CYVADOR
                 rc = HSMS.D_PutITEM_L(ref smsg, 2);
                 if (rc < 0) break;
 
-                rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.rsack, 1);
+                rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.rsack, 1);
                 if (rc < 0) break;
 
                 if (rsp_info.rsack == 0)
@@ -98,10 +98,10 @@ namespace CYVADOR
                     rc = HSMS.D_PutITEM_L(ref smsg, 3);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.stre_list[i].stream, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].stream, 1);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_PutItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref rsp_info.stre_list[i].strack, 1);
                     if (rc < 0) break;
 
                     rc = HSMS.D_PutITEM_L(ref smsg, rsp_info.stre_list[i].f_count);
@@ -109,7 +109,7 @@ namespace CYVADOR
 
                     for (int f = 0; f < rsp_info.stre_list[i].f_count; f++)
                     {
-                        rc = HSMS.D_PutItem(ref smsg, 41, ref rsp_info.stre_list[i].func_list[f], 1);
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].func_list[f], 1);
                         if (rc < 0) break;
                     }
 
@@ -151,7 +151,7 @@ namespace CYVADOR
                     rc = HSMS.D_PutITEM_L(ref smsg, 2);              //1 list data: stream - #of func - funct list
                     if (rc < 0) break;
 
-                    rc = HSMS.D_PutItem(ref smsg, 41, ref info.stre_list[i].stream, 1);
+                    rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.stre_list[i].stream, 1);
                     if (rc < 0) break;
 
                     rc = HSMS.D_PutITEM_L(ref smsg, info.stre_list[i].f_count);
@@ -159,7 +159,7 @@ namespace CYVADOR
 
                     for (int f=0;f<info.stre_list[i].f_count; f++)
                     {
-                         rc = HSMS.D_PutItem(ref smsg, 41, ref info.stre_list[i].func_list[f], 1);
+                         rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.stre_list[i].func_list[f], 1);
                          if (rc < 0) break;
                         
                     }
@@ -192,7 +192,7 @@ namespace CYVADOR
                 rc = HSMS.D_GetITEM_LX(ref smsg, 2);                  //List: RSSFA & list (stream err list)
                 if (rc < 0) break;
 
-                rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.rsack, 1);
+                rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.rsack, 1);
                 if (rc < 0) break;
 
                 rc = HSMS.D_GetITEM_L(ref smsg);
@@ -209,10 +209,10 @@ namespace CYVADOR
                     rc = HSMS.D_GetITEM_LX(ref smsg, 3);                  //List
                     if (rc < 0) break;
 
-                    rc = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.stre_list[i].stream, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].stream, 1);
                     if (rc < 0) break;
 
-                    rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_info.stre_list[i].strack, 1);
+                    rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_info.stre_list[i].strack, 1);
                     if (rc < 0) break;
 
                     rc = HSMS.D_GetITEM_L(ref smsg);
@@ -224,7 +224,7 @@ namespace CYVADOR
 
                     for (int f = 0; f < rsp_info.stre_list[i].f_count; f++ )
                     {
-                        rc = HSMS.D_GetItem(ref smsg, 41, ref rsp_info.stre_list[i].func_list[f], 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref rsp_info.stre_list[i].func_list[f], 1);
                         if (rc < 0) break;
                     }
 

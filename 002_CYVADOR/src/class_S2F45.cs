@@ -84,7 +84,7 @@ namespace CYVADOR
 						{
 							break;
 						}
-						result = HSMS.D_GetItem(ref smsg, 8, ref lmt_list.limit_list[i].limitid_list[j].limit_id, 1);
+						result = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref lmt_list.limit_list[i].limitid_list[j].limit_id, 1);
 						if (result < 0)
 						{
 							break;
@@ -139,7 +139,7 @@ namespace CYVADOR
 				{
 					break;
 				}
-				result = HSMS.D_PutItem(ref smsg, 8, ref list.vlaack, 1);
+				result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.vlaack, 1);
 				if (result < 0)
 				{
 					break;
@@ -161,7 +161,7 @@ namespace CYVADOR
 					{
 						break;
 					}
-					result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].lvack, 1);
+					result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].lvack, 1);
 					if (result < 0)
 					{
 						break;
@@ -178,12 +178,12 @@ namespace CYVADOR
 						{
 							break;
 						}
-						result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limit_id[j], 1);
+						result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[j], 1);
 						if (result < 0)
 						{
 							break;
 						}
-						result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limitack[j], 1);
+						result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitack[j], 1);
 						if (result < 0)
 						{
 							break;
@@ -257,7 +257,7 @@ namespace CYVADOR
 						{
 							break;
 						}
-						result = HSMS.D_PutItem(ref smsg, 8, ref list.limit_list[i].limitid_list[j].limit_id, 1);
+						result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitid_list[j].limit_id, 1);
 						if (result < 0)
 						{
 							break;
@@ -307,7 +307,7 @@ namespace CYVADOR
 				{
 					break;
 				}
-				result = HSMS.D_GetItem(ref smsg, 8, ref list.vlaack, 1);
+				result = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.vlaack, 1);
 				if (result < 0)
 				{
 					break;
@@ -332,7 +332,7 @@ namespace CYVADOR
 					{
 						break;
 					}
-					result = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].lvack, 1);
+					result = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].lvack, 1);
 					if (result < 0)
 					{
 						break;
@@ -347,12 +347,12 @@ namespace CYVADOR
 					{
 						list.limit_list[i].limit_id = new int[1];
 						list.limit_list[i].limitack = new int[1];
-						result = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].limit_id[0], 1);
+						result = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[0], 1);
 						if (result < 0)
 						{
 							break;
 						}
-						result = HSMS.D_GetItem(ref smsg, 8, ref list.limit_list[i].limitack[0], 1);
+						result = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limitack[0], 1);
 						if (result < 0)
 						{
 							break;

@@ -123,7 +123,7 @@ namespace CYVADOR
                         rc = HSMS.D_PutITEM_L(ref smsg, 3);
                         if (rc < 0) break;
 
-                        rc = HSMS.D_PutItem(ref smsg, 8, ref vinfo.limit.limitid_list[n].limit_id, 1);  //limit_id
+                        rc = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref vinfo.limit.limitid_list[n].limit_id, 1);  //limit_id
                         if (rc < 0) break;
 
                         if (vinfo.limit.limitid_list[n].upperdb == IntPtr.Zero)
@@ -280,7 +280,7 @@ namespace CYVADOR
                             break;
                         }
 
-                        rc = HSMS.D_GetItem(ref smsg, 8, ref rsp_list.limit_list[i].limitid_list[n].limit_id, 1);
+                        rc = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref rsp_list.limit_list[i].limitid_list[n].limit_id, 1);
                         if (rc < 0) break;
 
 

@@ -63,7 +63,7 @@ namespace CYVADOR
         public static int DecodeS7F4(ref DSHMSG smsg, ref int ack)
         {
             HSMS.D_InitItemGet(ref smsg);
-            int ret = HSMS.D_GetItem(ref smsg, 8, ref ack, 1);
+            int ret = HSMS.D_GetItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             if (ret < 0) return -1;
             return 0;
 
@@ -71,7 +71,7 @@ namespace CYVADOR
         public static int EncodeS7F4(ref DSHMSG smsg, int ack)
         {
             HSMS_LIB.setup_DSHMSG(ref smsg, 7, 4, 0, 16);
-            HSMS.D_PutItem(ref smsg, 8, ref ack, 1);
+            HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref ack, 1);
             return 0;
 
         }

@@ -71,7 +71,7 @@ namespace CYVADOR
 
                 // The acknowledge code is read as a single one-byte item into ack10; it stays 0
                 // when the exchange failed.
-                rett = HSMS.D_GetItem(ref rsmsg, 8, ref ack10, 1);
+                rett = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack10, 1);
                 if (rett < 0) end_status = -1;
             }
 

@@ -56,7 +56,7 @@ namespace CYVADOR
             {
                 HSMS.D_InitItemGet(ref rsmsg);
                 // A failed read of the single format 8 item turns the end status negative.
-                res = HSMS.D_GetItem(ref rsmsg, 8, ref ofla, 1);
+                res = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ofla, 1);
                 if (res < 0) end_status = -1;
             }
 

@@ -60,7 +60,7 @@ namespace CYVADOR
                 HSMS.D_InitItemGet(ref rsmsg);
                 // Reads one item of format 8 into ack; a read failure marks the whole request as
                 // failed.
-                res = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
+                res = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
                 if (res < 0) end_status = -1;
             }
 
@@ -96,7 +96,7 @@ namespace CYVADOR
             {
                 rsmsg = (DSHMSG)Marshal.PtrToStructure(rsp_ptr, typeof(DSHMSG));
                 HSMS.D_InitItemGet(ref rsmsg);
-                res = HSMS.D_GetItem(ref rsmsg, 8, ref ack, 1);
+                res = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref ack, 1);
                 HSMS_LIB.free_DSHMSG(ref rsmsg);
                 // A failed item read is returned as is; otherwise a successful send returns 0.
                 if (res >= 0) res = 0;

@@ -77,7 +77,7 @@ public class class_SendS2F33
                 if (end_status >= 0) 
                 {
                         HSMS.D_InitItemGet(ref rsmsg);
-                        st = HSMS.D_GetItem(ref rsmsg, 8, ref dat_ack, 1);
+                        st = HSMS.D_GetItem(ref rsmsg, HSMS.ICODE_B, ref dat_ack, 1);
                         // A reply without a readable ack item counts as a failed exchange.
                         if (st < 0) end_status = -1;
                 }
