@@ -152,7 +152,7 @@ public class class_DriverIF
         int length;
         int rec_ret;
         int rec_status = 0;
-        int sv_format;
+        int comm_state;
 
         DSHMSG smsg;
         smsg = new DSHMSG();
@@ -288,11 +288,11 @@ public class class_DriverIF
                         if (smsg.stream == 1 && smsg.function == 13)
                         {
                             EngAPI.setup_mdln_softrev_S1F13(ref smsg);
-                            // sv_format here holds the communication-state value, not a format
-                            // code. 5 means messages are passed on normally; any other value
-                            // answers the host with SxF0 instead. S1F13 is always passed on, and a
-                            // missing SVID (0xFFFFFFFF) or missing table entry counts as 5.
-                            sv_format = 5;
+                            // ST_COMMUNICATING means messages are passed on normally; any other
+                            // value answers the host with SxF0 instead. S1F13 is always passed on,
+                            // and a missing SVID (0xFFFFFFFF) or missing table entry counts as
+                            // ST_COMMUNICATING.
+                            comm_state = class_const.ST_COMMUNICATING;
                         }
                         else
                         {
@@ -301,23 +301,23 @@ public class class_DriverIF
                             sv_id = EngAPI.get_comm_state_svid();
                             if (sv_id == 0xFFFFFFFF)
                             {
-                                sv_format = 5;
+                                comm_state = class_const.ST_COMMUNICATING;
                             }
                             else
                             {
                                 TV_INFO inf_tab = EngAPI.M_SV.get_TV_INFO(sv_id);
                                 if (inf_tab != null) {
-                                sv_format = class_data_lib.get_numeric_value_by_format(inf_tab.value,
+                                comm_state = class_data_lib.get_numeric_value_by_format(inf_tab.value,
                                                         inf_tab.format);
                                 }else{
-                                sv_format = 5;
+                                comm_state = class_const.ST_COMMUNICATING;
                                 }
                             }
                         }
 
 
 
-                        if (sv_format != 5)
+                        if (comm_state != class_const.ST_COMMUNICATING)
                         {
                             if (check_if_sxf0(ref smsg, trid) == 0)
                             {
