@@ -501,7 +501,7 @@ namespace CYVADOR
             format_id = smsg.next ;
             // The CAACK is accepted in either format 8 or format 41, and any other format rejects
             // the reply.
-            bool validFormat = (format_id == 8 || format_id == 41) ;
+            bool validFormat = (format_id == HSMS.ICODE_B || format_id == HSMS.ICODE_U1) ;
             if ( validFormat == false ) { retx = -1; goto error_r ; }
 
             retx = HSMS.D_GetItem(ref smsg, format_id  , ref erinfo.caack, 1);

@@ -686,7 +686,7 @@ namespace CYVADOR
         public int set_ccode(string c_code)
         {
             // Text uses format 16, and ccode_size is the string's byte length.
-            ccode_fmt = 16;
+            ccode_fmt = HSMS.ICODE_A;
             ccode_size = class_str.get_str_byte_length(c_code);
             ccode = DSH_Malloc.StrToTasmMem(c_code, 1075);
 
@@ -865,7 +865,7 @@ namespace CYVADOR
         {
             clear();
 
-            para_fmt = 16;
+            para_fmt = HSMS.ICODE_A;
             para_size = class_str.get_str_byte_length(para);
             this.para = DSH_Malloc.StrToTasmMem(para, 1076);
 

@@ -19,7 +19,7 @@ namespace CYVADOR
                 int trid_format = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_TRID);
                 // Format 16 sends TRID as text; any other format sends it as a number converted
                 // from minfo.trid.
-                if (trid_format == 16)
+                if (trid_format == HSMS.ICODE_A)
                 {
                     ret = HSMS.D_PutITEM_A(ref smsg, (String)minfo.trid);
                 }
@@ -194,7 +194,7 @@ namespace CYVADOR
                     ret = -1;
                     break;
                 }
-                if (trid_format == 16)
+                if (trid_format == HSMS.ICODE_A)
                 {
                     ret = HSMS.D_GetITEM_A(ref smsg, ref trid);
                 }
