@@ -1355,12 +1355,12 @@ namespace CYVADOR
 			if(v_info.limit != null)
 				v_info.limit.clear();
 
-			// Formats 0, 9, 16 and 17 take no limit and return -1.
+			// Formats L, BOOLEAN, A and J take no limit and return -1.
 			switch(v_info.format) {
-				case 0:
-				case 9:
-				case 16:
-				case 17:
+				case HSMS.ICODE_L:
+				case HSMS.ICODE_BOOLEAN:
+				case HSMS.ICODE_A:
+				case HSMS.ICODE_J:
 					return -1;
 			}
 

@@ -50,44 +50,44 @@ namespace CYVADOR
             int icount = 0;
             switch (fmt)
             {
-                case 0:
+                case HSMS.ICODE_L:
                     icount = 0;
                     break;
-                case 8:
-                case 9:
+                case HSMS.ICODE_B:
+                case HSMS.ICODE_BOOLEAN:
                     icount = 1;
                     break;
-                case 0x10:
+                case HSMS.ICODE_A:
                     icount = 1;
                     break;
-                case 0x19:
+                case HSMS.ICODE_I1:
                     icount = 1;
                     break;
-                case 0x1A:
+                case HSMS.ICODE_I2:
                     icount = 2;
                     break;
-                case 0x1C:
+                case HSMS.ICODE_I4:
                     icount = 4;
                     break;
-                case 0x18:
+                case HSMS.ICODE_I8:
                     icount = 8;
                     break;
-                case 0x29:
+                case HSMS.ICODE_U1:
                     icount = 1;
                     break;
-                case 0x2A:
+                case HSMS.ICODE_U2:
                     icount = 2;
                     break;
-                case 0x2C:
+                case HSMS.ICODE_U4:
                     icount = 4;
                     break;
-                case 0x28:
+                case HSMS.ICODE_U8:
                     icount = 8;
                     break;
-                case 0x24:
+                case HSMS.ICODE_F4:
                     icount = 4;
                     break;
-                case 0x20:
+                case HSMS.ICODE_F8:
                     icount = 8;
                     break;
                 default:
