@@ -109,54 +109,54 @@ namespace CYVADOR
 
                 switch (info.attr_list[jj].attr_index)
                 {
-                    case 0:  // objtype
+                    case class_CACT_TAB.CA_ObjType:
                         retx = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[jj].objtype);
                         break;
 
-                    case 1:  // objid
+                    case class_CACT_TAB.CA_ObjId:
                         retx = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[jj].objid);
                         break;
 
-                    case 2:   // capacity
+                    case class_CACT_TAB.CA_Capacity:
                         // Format 41 is used for every numeric attribute, and each holds exactly
                         // one element.
                         retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].capacity, 1);
                         break;
 
-                    case 3:  // carAccessStatus
+                    case class_CACT_TAB.CA_CarrierAccessingStatus:
                         retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].car_access_status, 1);
                         break;
 
-                    case 4:    // idStatus
+                    case class_CACT_TAB.CA_CarrierIDStatus:
                         retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].id_status, 1);
                         break;
 
-                    case 5: // contentMap
+                    case class_CACT_TAB.CA_ContentMap:
                         retx = HSMS.D_GetITEM_L(ref smsg);
                         // An empty contentMap or slotMap list leaves the map object unset.
                         if (retx > 0)
                             retx = GetContentMap(ref smsg, ref info.attr_list[jj].content_map, retx) ;
                         break;
 
-                    case 6: // location
+                    case class_CACT_TAB.CA_LocationID:
                         retx = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[jj].location);
                         break;
 
-                    case 7: // slotMap
+                    case class_CACT_TAB.CA_SlotMap:
                         retx = HSMS.D_GetITEM_L(ref smsg);
                         if (retx > 0)
                             retx = GetSlotMap(ref smsg, ref info.attr_list[jj].slot_map, retx) ;
                         break;
 
-                    case 8:
+                    case class_CACT_TAB.CA_SlotMapStatus:
                         retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].map_status, 1);
                         break;
 
-                    case 9:
+                    case class_CACT_TAB.CA_SubStrateCount:
                         retx = HSMS.D_GetItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[jj].subst_count, 1);
                         break;
 
-                    case 10: // factoryUsage
+                    case class_CACT_TAB.CA_Usage:
                         retx = HSMS.D_GetITEM_A(ref smsg, ref info.attr_list[jj].usage);
                         break;
 
@@ -351,47 +351,47 @@ namespace CYVADOR
                 retx = -1;
                 switch (attr_count)
                 {
-                    case 0:
+                    case class_CACT_TAB.CA_ObjType:
                         retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].objtype);
                         break;
 
-                    case 1:
+                    case class_CACT_TAB.CA_ObjId:
                         retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].objid);
                         break;
 
-                    case 2:   // capacity
+                    case class_CACT_TAB.CA_Capacity:
                         retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].capacity, 1);
                         break;
 
-                    case 3:  // carAccessStatus
+                    case class_CACT_TAB.CA_CarrierAccessingStatus:
                         retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].car_access_status, 1);
                         break;
 
-                    case 4:
+                    case class_CACT_TAB.CA_CarrierIDStatus:
                         retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].id_status, 1);
                         break;
 
-                    case 5:   // contentMap
+                    case class_CACT_TAB.CA_ContentMap:
                         retx = DshPutContentMap(ref smsg, info, i);
                         break;
 
-                    case 6:   // location
+                    case class_CACT_TAB.CA_LocationID:
                         retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].location);
                         break;
 
-                    case 7:   // slotMap
+                    case class_CACT_TAB.CA_SlotMap:
                         retx = DshPutSlotMap(ref smsg, info, i);
                         break;
 
-                    case 8:
+                    case class_CACT_TAB.CA_SlotMapStatus:
                         retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].map_status, 1);
                         break;
 
-                    case 9:
+                    case class_CACT_TAB.CA_SubStrateCount:
                         retx = HSMS.D_PutItem(ref smsg, HSMS.ICODE_U1, ref info.attr_list[i].subst_count, 1);
                         break;
 
-                    case 10:   // factoryUsage
+                    case class_CACT_TAB.CA_Usage:
                         retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].usage);
                         break;
                 }
