@@ -291,7 +291,7 @@ namespace CYVADOR
             // A fresh DATAID is taken for stream 3 when encoding, which is separate from the
             // static field that decode fills.
             uint dataid = HSMS_LIB.get_dataid(3);
-            int attr_count;
+            int attrIndex;
             int format_id = HSMS_LIB.get_data_format(HSMS_LIB.X_FMT_PTN) ;
 
             HSMS_LIB.setup_DSHMSG(ref smsg, 3, 17, 1, BUFF_SIZE);
@@ -335,12 +335,12 @@ namespace CYVADOR
                 // The index is looked up before the name is written, but it is only checked
                 // afterwards. An unknown name therefore fails after the name is already in the
                 // message.
-                attr_count = class_CACT_TAB.get_cact_attrid_index(info.attr_list[i].attrid);
+                attrIndex = class_CACT_TAB.get_cact_attrid_index(info.attr_list[i].attrid);
                 retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].attrid);
                 if (retx < 0)
                     break;
 
-                if (attr_count < 0)
+                if (attrIndex < 0)
                 {
                     retx = -1;
                     break;
@@ -349,7 +349,7 @@ namespace CYVADOR
                 // retx is set to -1 beforehand, so an index the switch does not handle ends the
                 // encode as an error.
                 retx = -1;
-                switch (attr_count)
+                switch (attrIndex)
                 {
                     case class_CACT_TAB.CA_ObjType:
                         retx = HSMS.D_PutITEM_A(ref smsg, info.attr_list[i].objtype);
