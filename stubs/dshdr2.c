@@ -48,7 +48,7 @@ enum { EI_POLL_TRUE = 1, EI_ERROR = -1, EI_DVR_NOT_OPENED = -2,
 static int esize(int icode)
 {
 	switch (icode) {
-	case 0: return 0;
+	case ICODE_L: return 0;
 	case 8: case 9: case 16: case 17: case 25: case 41: return 1;
 	case 26: case 42: return 2;
 	case 28: case 36: case 44: return 4;
