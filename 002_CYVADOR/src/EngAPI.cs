@@ -829,99 +829,99 @@ namespace CYVADOR
 
         public static int set_EC_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(0, flag);
+            return class_backup.set_backup_flag(class_backup.BE_EC, flag);
         }
         public static int set_SV_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(1, flag);
+            return class_backup.set_backup_flag(class_backup.BE_SV, flag);
         }
         public static int set_DV_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(2, flag);
+            return class_backup.set_backup_flag(class_backup.BE_DV, flag);
         }
         public static int set_RP_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(3, flag);
+            return class_backup.set_backup_flag(class_backup.BE_RP, flag);
         }
         public static int set_CE_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(4, flag);
+            return class_backup.set_backup_flag(class_backup.BE_CE, flag);
         }
         public static int set_PP_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(5, flag);
+            return class_backup.set_backup_flag(class_backup.BE_PP, flag);
         }
         public static int set_FPP_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(6, flag);
+            return class_backup.set_backup_flag(class_backup.BE_FPP, flag);
         }
         public static int set_RCP_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(7, flag);
+            return class_backup.set_backup_flag(class_backup.BE_RCP, flag);
         }
         public static int set_CAR_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(8, flag);
+            return class_backup.set_backup_flag(class_backup.BE_CAR, flag);
         }
         public static int set_SUBST_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(9, flag);
+            return class_backup.set_backup_flag(class_backup.BE_SUBST, flag);
         }
         public static int set_PRJ_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(10, flag);
+            return class_backup.set_backup_flag(class_backup.BE_PRJ, flag);
         }
         public static int set_CJ_backuop_flag(int flag)
         {
-            return class_backup.set_backup_flag(11, flag);
+            return class_backup.set_backup_flag(class_backup.BE_CJ, flag);
         }
         public static int get_EC_backuop_flag()
         {
-            return class_backup.get_backup_flag(0);
+            return class_backup.get_backup_flag(class_backup.BE_EC);
         }
         public static int get_SV_backuop_flag()
         {
-            return class_backup.get_backup_flag(1);
+            return class_backup.get_backup_flag(class_backup.BE_SV);
         }
         public static int get_DV_backuop_flag()
         {
-            return class_backup.get_backup_flag(2);
+            return class_backup.get_backup_flag(class_backup.BE_DV);
         }
         public static int get_RP_backuop_flag()
         {
-            return class_backup.get_backup_flag(3);
+            return class_backup.get_backup_flag(class_backup.BE_RP);
         }
         public static int get_CE_backuop_flag()
         {
-            return class_backup.get_backup_flag(4);
+            return class_backup.get_backup_flag(class_backup.BE_CE);
         }
         public static int get_PP_backuop_flag()
         {
-            return class_backup.get_backup_flag(5);
+            return class_backup.get_backup_flag(class_backup.BE_PP);
         }
         public static int get_FPP_backuop_flag()
         {
-            return class_backup.get_backup_flag(6);
+            return class_backup.get_backup_flag(class_backup.BE_FPP);
         }
         public static int get_RCP_backuop_flag()
         {
-            return class_backup.get_backup_flag(7);
+            return class_backup.get_backup_flag(class_backup.BE_RCP);
         }
         public static int get_CAR_backuop_flag()
         {
-            return class_backup.get_backup_flag(8);
+            return class_backup.get_backup_flag(class_backup.BE_CAR);
         }
         public static int get_SUBST_backuop_flag()
         {
-            return class_backup.get_backup_flag(9);
+            return class_backup.get_backup_flag(class_backup.BE_SUBST);
         }
         public static int get_PRJ_backuop_flag()
         {
-            return class_backup.get_backup_flag(10);
+            return class_backup.get_backup_flag(class_backup.BE_PRJ);
         }
         public static int get_CJ_backuop_flag()
         {
-            return class_backup.get_backup_flag(11);
+            return class_backup.get_backup_flag(class_backup.BE_CJ);
         }
 
         /// <summary>
