@@ -86,11 +86,11 @@ namespace CYVADOR
             // place untouched.
             if (ret >= 0)
             {
-                // The backup files are rotated first, so that slot 0 is free for the new file. The
-                // number 11 selects the control-job backup set. Each backup class below uses its
-                // own number, and these numbers must stay distinct.
-                class_backup.shift_backup_file(11);
-                string name = class_backup.get_backup_file_name(11, 0);
+                // The backup files are rotated first, so that slot 0 is free for the new file.
+                // BE_CJ selects the control-job backup set. Each backup class below uses its own
+                // BE_ kind, and these kinds must stay distinct.
+                class_backup.shift_backup_file(class_backup.BE_CJ);
+                string name = class_backup.get_backup_file_name(class_backup.BE_CJ, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -157,8 +157,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(6);
-                string name = class_backup.get_backup_file_name(6, 0);
+                class_backup.shift_backup_file(class_backup.BE_FPP);
+                string name = class_backup.get_backup_file_name(class_backup.BE_FPP, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup FPP");
             }
@@ -218,8 +218,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(5);
-                string name = class_backup.get_backup_file_name(5, 0);
+                class_backup.shift_backup_file(class_backup.BE_PP);
+                string name = class_backup.get_backup_file_name(class_backup.BE_PP, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -283,8 +283,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(10);
-                string name = class_backup.get_backup_file_name(10, 0);
+                class_backup.shift_backup_file(class_backup.BE_PRJ);
+                string name = class_backup.get_backup_file_name(class_backup.BE_PRJ, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -349,8 +349,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(7);
-                string name = class_backup.get_backup_file_name(7, 0);
+                class_backup.shift_backup_file(class_backup.BE_RCP);
+                string name = class_backup.get_backup_file_name(class_backup.BE_RCP, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -398,8 +398,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(3);
-                string name = class_backup.get_backup_file_name(3, 0);
+                class_backup.shift_backup_file(class_backup.BE_RP);
+                string name = class_backup.get_backup_file_name(class_backup.BE_RP, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -470,8 +470,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(9);
-                string name = class_backup.get_backup_file_name(9, 0);
+                class_backup.shift_backup_file(class_backup.BE_SUBST);
+                string name = class_backup.get_backup_file_name(class_backup.BE_SUBST, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -527,8 +527,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(0);
-                string name = class_backup.get_backup_file_name(0, 0);
+                class_backup.shift_backup_file(class_backup.BE_EC);
+                string name = class_backup.get_backup_file_name(class_backup.BE_EC, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -574,8 +574,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(1);
-                string name = class_backup.get_backup_file_name(1, 0);
+                class_backup.shift_backup_file(class_backup.BE_SV);
+                string name = class_backup.get_backup_file_name(class_backup.BE_SV, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }
@@ -621,8 +621,8 @@ namespace CYVADOR
 
             if (ret >= 0)
             {
-                class_backup.shift_backup_file(2);
-                string name = class_backup.get_backup_file_name(2, 0);
+                class_backup.shift_backup_file(class_backup.BE_DV);
+                string name = class_backup.get_backup_file_name(class_backup.BE_DV, 0);
                 class_backup.write_backup_file(name, ref smsg);
                 disp_DSHMSG.disp_msg_detail(ref smsg, "backup");
             }

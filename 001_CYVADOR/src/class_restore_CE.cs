@@ -8,7 +8,7 @@ namespace CYVADOR
 
         public static int restore_info(int flag)
         {
-            if(class_backup.get_restore_flag(4) == 0)
+            if(class_backup.get_restore_flag(class_backup.BE_CE) == 0)
                 return 0;
 
 
@@ -25,7 +25,7 @@ namespace CYVADOR
             string fname;
         
             /* generate real backup file name if there are two backup versions */
-            fname = class_backup.get_effective_backup_file(4);
+            fname = class_backup.get_effective_backup_file(class_backup.BE_CE);
 
             if(fname == "")
             {

@@ -7,7 +7,7 @@ namespace CYVADOR
 
         public static int restore_info(int flag)
         {
-            if(class_backup.get_restore_flag(10) == 0)
+            if(class_backup.get_restore_flag(class_backup.BE_PRJ) == 0)
                 return 0;
 
             int r = 0;
@@ -20,7 +20,7 @@ namespace CYVADOR
             string fname;
         
             /* generate real backup file name if there are two backup versions */
-            fname = class_backup.get_effective_backup_file(10);
+            fname = class_backup.get_effective_backup_file(class_backup.BE_PRJ);
 
             if(fname == "")
             {

@@ -8,7 +8,7 @@ namespace CYVADOR
 
         public static int restore_info(int flag)
         {
-            if(class_backup.get_restore_flag(0) == 0)
+            if(class_backup.get_restore_flag(class_backup.BE_EC) == 0)
                 return 0;
 
             int r = 0;
@@ -24,7 +24,7 @@ namespace CYVADOR
             string fname;
         
             /* generate real backup file name if there are two backup versions */
-            fname = class_backup.get_effective_backup_file(0);
+            fname = class_backup.get_effective_backup_file(class_backup.BE_EC);
 
             if(fname == "")
             {
@@ -84,7 +84,7 @@ namespace CYVADOR
 
         public static int restore_info(int flag)
         {
-            if(class_backup.get_restore_flag(1) == 0)
+            if(class_backup.get_restore_flag(class_backup.BE_SV) == 0)
                 return 0;
 
             int r = 0;
@@ -100,7 +100,7 @@ namespace CYVADOR
              string fname;
         
             /* generate real backup file name if there are two backup versions */
-            fname = class_backup.get_effective_backup_file(1);
+            fname = class_backup.get_effective_backup_file(class_backup.BE_SV);
 
             if(fname == "")
             {
@@ -160,7 +160,7 @@ namespace CYVADOR
 
         public static int restore_info(int flag)
         {
-            if(class_backup.get_restore_flag(2) == 0)
+            if(class_backup.get_restore_flag(class_backup.BE_DV) == 0)
                 return 0;
 
             int r = 0;
@@ -176,7 +176,7 @@ namespace CYVADOR
              string fname;
         
             /* generate real backup file name if there are two backup versions */
-            fname = class_backup.get_effective_backup_file(2);
+            fname = class_backup.get_effective_backup_file(class_backup.BE_DV);
 
             if(fname == "")
             {

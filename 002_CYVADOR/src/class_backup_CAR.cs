@@ -63,10 +63,10 @@ namespace CYVADOR
             if (ret >= 0)
             {
                 //첫째, 백업 파일을 shift 한다.
-                class_backup.shift_backup_file(8);
+                class_backup.shift_backup_file(class_backup.BE_CAR);
 
                 //백업 파일명을 얻는다. (*.000)
-                string filename = class_backup.get_backup_file_name(8, 0);
+                string filename = class_backup.get_backup_file_name(class_backup.BE_CAR, 0);
 
                 //백업 파일을 저장한다.
                 class_backup.write_backup_file(filename, ref smsg);

@@ -64,15 +64,15 @@ namespace CYVADOR
 
             class_CJ.rls_mutex();
 
-            // Slot 11 selects the control job backup set, just as 8 selects carriers and 9
-            // substrates.
+            // BE_CJ selects the control job backup set, just as BE_CAR selects carriers and
+            // BE_SUBST substrates.
             if (ret >= 0)
             {
                 //첫째, 백업 파일을 shift 한다.
-                class_backup.shift_backup_file(11);
+                class_backup.shift_backup_file(class_backup.BE_CJ);
 
                 //백업 파일명을 얻는다. (*.000)
-                string filename = class_backup.get_backup_file_name(11, 0);
+                string filename = class_backup.get_backup_file_name(class_backup.BE_CJ, 0);
 
                 //백업 파일을 저장한다.
                 class_backup.write_backup_file(filename, ref smsg);

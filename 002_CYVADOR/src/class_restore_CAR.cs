@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores carrier entries from the backup file chosen by get_effective_backup_file(8).
+    /// Restores carrier entries from the backup file chosen by get_effective_backup_file(BE_CAR).
     /// </summary>
     class class_restore_CAR
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(8);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_CAR);
                 // An empty name means there is no backup, which is not an error.
                 if (fname == "")
                 {

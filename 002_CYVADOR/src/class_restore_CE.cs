@@ -25,7 +25,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(4);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_CE);
                 if (fname == "")
                 {
                     rtn = 0;

@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores control job entries from the backup file chosen by get_effective_backup_file(11).
+    /// Restores control job entries from the backup file chosen by get_effective_backup_file(BE_CJ).
     /// </summary>
     class class_restore_CJ
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(11);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_CJ);
                 if (fname == "")
                 {
                     rtn = 0;

@@ -28,7 +28,7 @@ namespace CYVADOR
 				// The do/while(false) exits only by break, so the buffer is freed on every path.
 				do {
 					string path;
-					path = class_backup.get_effective_backup_file(0);
+					path = class_backup.get_effective_backup_file(class_backup.BE_EC);
 
 					if (path == ""){
 						ei = 0;

@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores FPP entries from the backup file chosen by get_effective_backup_file(6).
+    /// Restores FPP entries from the backup file chosen by get_effective_backup_file(BE_FPP).
     /// </summary>
     class class_restore_FPP
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(6);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_FPP);
                 if (fname == "")
                 {
                     rtn = 0;

@@ -5,7 +5,7 @@ namespace CYVADOR
 {
     /// <summary>
     /// Restores process program entries from the backup file chosen by
-    /// get_effective_backup_file(5).
+    /// get_effective_backup_file(BE_PP).
     /// </summary>
     class class_restore_PP
     { 
@@ -24,7 +24,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(5);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_PP);
                 if (fname == "")
                 {
                     rtn = 0;

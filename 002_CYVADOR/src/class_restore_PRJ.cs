@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores process job entries from the backup file chosen by get_effective_backup_file(10).
+    /// Restores process job entries from the backup file chosen by get_effective_backup_file(BE_PRJ).
     /// </summary>
     class class_restore_PRJ
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(10);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_PRJ);
                 if (fname == "")
                 {
                     rtn = 0;

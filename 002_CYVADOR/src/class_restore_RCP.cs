@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores recipe entries from the backup file chosen by get_effective_backup_file(7).
+    /// Restores recipe entries from the backup file chosen by get_effective_backup_file(BE_RCP).
     /// </summary>
     class class_restore_RCP
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(7);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_RCP);
                 if (fname == "")
                 {
                     rtn = 0;

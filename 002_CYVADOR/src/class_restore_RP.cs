@@ -25,7 +25,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(3);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_RP);
                 if (fname == "")
                 {
                     rtn = 0;

@@ -4,7 +4,7 @@ using HSMSdotnet;
 namespace CYVADOR
 {
     /// <summary>
-    /// Restores substrate entries from the backup file chosen by get_effective_backup_file(9).
+    /// Restores substrate entries from the backup file chosen by get_effective_backup_file(BE_SUBST).
     /// </summary>
     public class class_restore_SUBST
     { 
@@ -23,7 +23,7 @@ namespace CYVADOR
             smsg.buffer = buff_ptr;
             while (true)
             {
-                string fname = class_backup.get_effective_backup_file(9);
+                string fname = class_backup.get_effective_backup_file(class_backup.BE_SUBST);
                 if (fname == "")
                 {
                     rtn = 0;

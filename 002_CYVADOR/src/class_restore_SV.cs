@@ -27,7 +27,7 @@ namespace CYVADOR
 				// The loop exits only by break, so the buffer is freed on every path.
 				do {
 					string path;
-					path = class_backup.get_effective_backup_file(1);
+					path = class_backup.get_effective_backup_file(class_backup.BE_SV);
 
 					if (path == ""){
 						ei = 0;
