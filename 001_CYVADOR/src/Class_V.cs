@@ -206,9 +206,9 @@ namespace CYVADOR
             ret=vinfo.set_value(value);
 
             // Limits are evaluated only when the store succeeded, the value changed, and
-            // get_control_side() is 1. The check gets the new value through vinfo and the previous
-            // one through last_value.
-            if (ret == 0 && flag == 1 && EngAPI.get_control_side() == 1)
+            // get_control_side() is SIDE_EQ. The check gets the new value through vinfo and the
+            // previous one through last_value.
+            if (ret == 0 && flag == 1 && EngAPI.get_control_side() == class_const.SIDE_EQ)
             {
                 class_LimitLib.do_v_limit_check(vinfo.vid, vinfo, vinfo.last_value);
             }

@@ -80,7 +80,7 @@ namespace CYVADOR
         static int step_no = 0;                 // on going process step
 
         // ~ thread manage flag ( for debug )
-        public static int control_side = 1;     // flag for control_host or equip side
+        public static int control_side = class_const.SIDE_EQ;     // flag for control_host or equip side
         public static int edit_mode = 0;        // 0 full engine, else definitions only (CalvoNor)
                                                 // variable mdln & softrev
 

@@ -284,7 +284,7 @@ namespace CYVADOR
             {
                 ctrl_state = EngAPI.get_control_side();
 
-                if (ctrl_state == 1)
+                if (ctrl_state == class_const.SIDE_EQ)
                 {
                     if (class_EngStatus.get_spool_state() == 4)
                     {

@@ -26,7 +26,7 @@ namespace CYVADOR
             activated = 0,
             mem_init_flag = 0,
             step_no = 0,
-            control_side = 1;   /* HOST=0,Equipment=1 */
+            control_side = class_const.SIDE_EQ;   /* HOST=0,Equipment=1 */
         /// <summary>
         /// Indexes type_name directly, so it must stay within 0..2.
         /// </summary>

@@ -149,7 +149,7 @@ namespace CYVADOR
                 side = EngAPI.get_control_side();
                 while (true)
                 {
-                    if (side == 1)
+                    if (side == class_const.SIDE_EQ)
                     {
                         if (class_EngStatus.get_spool_state() == (int)SPOOL_EXPORT.SPOOL_EXPORT_PROC)
                         {

@@ -168,8 +168,9 @@ namespace CYVADOR
         /// </summary>
         public static int CheckSpoolMsg(int stream, int function)
         {
-            // When get_control_side returns 0, no function is spooled, whatever the table holds.
-            if (EngAPI.get_control_side() == 0) return 0;
+            // When get_control_side returns SIDE_HOST, no function is spooled, whatever the table
+            // holds.
+            if (EngAPI.get_control_side() == class_const.SIDE_HOST) return 0;
 
             if (EngAPI.M_SPOOL.spool_tab.stre_list[stream] != null && EngAPI.M_SPOOL.spool_tab.stre_list[stream].f_count > 0)
             {
