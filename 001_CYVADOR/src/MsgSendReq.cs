@@ -278,13 +278,13 @@ namespace CYVADOR
             DSHMSG smsg;
             TMSG_MGR_INFO pinfo;
 
-            int ctrl_state;
+            int side;
 
             while (stop_flag == 0)
             {
-                ctrl_state = EngAPI.get_control_side();
+                side = EngAPI.get_control_side();
 
-                if (ctrl_state == class_const.SIDE_EQ)
+                if (side == class_const.SIDE_EQ)
                 {
                     if (class_EngStatus.get_spool_state() == 4)
                     {
