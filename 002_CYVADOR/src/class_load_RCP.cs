@@ -103,8 +103,8 @@ namespace CYVADOR
                         else
                         {
                             // Format and size apply only after a parameter-data record has set
-                            // current_cmd to 42. They go to the most recent attribute, tmp_vid.
-                            if (current_cmd == 42)
+                            // current_cmd to SCMD_PVAL. They go to the most recent attribute, tmp_vid.
+                            if (current_cmd == class_vconf.SCMD_PVAL)
                                 rcp_info.attr_list[tmp_vid].format = hval;
                         }
 						break;
@@ -117,7 +117,7 @@ namespace CYVADOR
                         }
                         else
                         {
-                            if (current_cmd == 42) { 
+                            if (current_cmd == class_vconf.SCMD_PVAL) { 
                                 rcp_info.attr_list[tmp_vid].asize = hval;
                                 // The attribute data is converted using the format stored so far,
                                 // so a format record must come before the size record. Otherwise
