@@ -163,9 +163,9 @@ namespace CYVADOR
 				this.free_count--;
 				this.id_count++;
 				this.v_info_tab[x] = new class_EC.TV_INFO(id);
-				this.v_info_tab[x].categ = 0;
+				this.v_info_tab[x].categ = TV_INFO.CATEG_EC;
 				this.vid_list[x] = id;
-				class_V.put_v_categ(id, 0);
+				class_V.put_v_categ(id, TV_INFO.CATEG_EC);
 			}
 			else
 			{
@@ -194,7 +194,7 @@ namespace CYVADOR
 				this.id_count++;
 				this.v_info_tab[x] = new class_EC.TV_INFO(id);
 				this.vid_list[x] = id;
-				class_V.put_v_categ(id, 0);
+				class_V.put_v_categ(id, TV_INFO.CATEG_EC);
 				class_EC.hash_tab.put_x_name(x, src_info.name);
 			}
 			else

@@ -247,11 +247,11 @@ namespace CYVADOR
 				free_count--;
 				id_count++;
 				v_info_tab[index] = new TV_INFO(id);
-				v_info_tab[index].categ = 1;
+				v_info_tab[index].categ = TV_INFO.CATEG_SV;
 
 				vid_list[index] = id;
 				// Category 1 is recorded in class_V as well as on the new entry.
-				class_V.put_v_categ(id, 1);
+				class_V.put_v_categ(id, TV_INFO.CATEG_SV);
 			}
 			else
 				index = -1;
@@ -279,7 +279,7 @@ namespace CYVADOR
 				id_count++;
 				v_info_tab[index] = new TV_INFO(id);
 				vid_list[index] = id;
-				class_V.put_v_categ(id, 1);
+				class_V.put_v_categ(id, TV_INFO.CATEG_SV);
 				hash_tab.put_x_name(index, src_info.name);
 			}
 			else
