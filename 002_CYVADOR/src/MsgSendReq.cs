@@ -155,7 +155,7 @@ namespace CYVADOR
                         {
                             // Comm state 5 counts as connected here; the spool is sent only when
                             // connected or when spooling control is 0.
-                            if ((class_EngStatus.get_comm_state() != 5) && (val != 0))
+                            if ((class_EngStatus.get_comm_state() != class_const.ST_COMMUNICATING) && (val != 0))
                             {
                                 break;
                             }
@@ -206,7 +206,7 @@ namespace CYVADOR
                                         val = 0;
                                     }
                                 }
-                                if ((class_EngStatus.get_comm_state() != 5) && (val != 0))
+                                if ((class_EngStatus.get_comm_state() != class_const.ST_COMMUNICATING) && (val != 0))
                                 {
                                     flg = 1;
                                 }
@@ -228,7 +228,7 @@ namespace CYVADOR
                                 {
                                     hsms_state = class_EngStatus.get_HSMS_comm_state();
                                     comm_state = class_EngStatus.get_comm_state();
-                                    if ((comm_state != 5) || (hsms_state != 0))
+                                    if ((comm_state != class_const.ST_COMMUNICATING) || (hsms_state != 0))
                                     {
                                         // Both branches end the request with status 1; spoolable
                                         // messages are also put on the spool queue when spooling
@@ -292,7 +292,7 @@ namespace CYVADOR
                             {
                                 if (spool_index == 0)
                                 {
-                                    if (comm_state != 5)
+                                    if (comm_state != class_const.ST_COMMUNICATING)
                                     {
                                         spool_flg = 0;
                                     }

@@ -41,7 +41,7 @@ namespace CYVADOR
             int comm_state = EngAPI.get_GEM_comm_state();
             // A comm state of 5 means the link is already enabled, so 1 is returned and no thread
             // is started.
-            if (comm_state == 5)
+            if (comm_state == class_const.ST_COMMUNICATING)
             {
                 return 1;
             }
@@ -61,7 +61,7 @@ namespace CYVADOR
         public static int class_EnableCommunication(class_CALLBACK.callback_enable callback, uint upara)
         {
             int comm_state = EngAPI.get_GEM_comm_state();
-            if (comm_state == 5)
+            if (comm_state == class_const.ST_COMMUNICATING)
             {
                 return 1;
             }
@@ -108,7 +108,7 @@ namespace CYVADOR
             while (stop_flag == 0 && enable_busy == 1)
             {
                 int comm_state = EngAPI.get_GEM_comm_state();
-                if (comm_state == 5)
+                if (comm_state == class_const.ST_COMMUNICATING)
                 {
                     break;
                 }
@@ -194,7 +194,7 @@ namespace CYVADOR
                 if (ret >= 0 && ack == 0)
                 {
                     /*--- set enable ---*/
-                    EngAPI.set_engine_comm_state(5);
+                    EngAPI.set_engine_comm_state(class_const.ST_COMMUNICATING);
 
                     if (callback_style_x == 0)
                     {
@@ -246,7 +246,7 @@ namespace CYVADOR
                 CancelEnable();
             }
             /*--- set disable ---*/
-            EngAPI.set_engine_comm_state(0);
+            EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
             callback_y(0, upara_y);
 
         }
@@ -262,7 +262,7 @@ namespace CYVADOR
                 CancelEnable();
             }
             /*--- set disable ---*/
-            EngAPI.set_engine_comm_state(0);
+            EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
             dshcallback_y(0, upara_y);
 
         }
@@ -317,7 +317,7 @@ namespace CYVADOR
             disable_stop_flag = 0;
 
             /*--- set disable ---*/
-            EngAPI.set_engine_comm_state(0);
+            EngAPI.set_engine_comm_state(class_const.ST_COMM_DISABLED);
             if (callback_style_y == 0)
             {
                 callback_y(0, upara_y);
