@@ -42,8 +42,8 @@ namespace CYVADOR
 			{
 				return -1;
 			}
-			int gEM_comm_state = EngAPI.GEM_comm_state;
-			if (gEM_comm_state == class_const.ST_COMMUNICATING)
+			int comm_state = EngAPI.GEM_comm_state;
+			if (comm_state == class_const.ST_COMMUNICATING)
 			{
 				return 1;
 			}
@@ -57,8 +57,8 @@ namespace CYVADOR
 
 		public static int class_EnableCommunication(class_CALLBACK.callback_enable callback, uint upara)
 		{
-			int gEM_comm_state = EngAPI.GEM_comm_state;
-			if (gEM_comm_state == class_const.ST_COMMUNICATING)
+			int comm_state = EngAPI.GEM_comm_state;
+			if (comm_state == class_const.ST_COMMUNICATING)
 			{
 				return 1;
 			}
@@ -104,12 +104,12 @@ namespace CYVADOR
 			EngAPI.OutLog(" <thread>  GEM communication thread start");
 			while (stop_flag == 0 && enable_busy == 1)
 			{
-				int gEM_comm_state = EngAPI.GEM_comm_state;
-				if (gEM_comm_state == class_const.ST_COMMUNICATING)
+				int comm_state = EngAPI.GEM_comm_state;
+				if (comm_state == class_const.ST_COMMUNICATING)
 				{
 					break;
 				}
-				if ((gEM_comm_state = EngAPI.HSMS_state) != 0)
+				if ((comm_state = EngAPI.HSMS_state) != 0)
 				{
 					Thread.Sleep(50);
 				}
