@@ -125,10 +125,10 @@ namespace CYVADOR
 
 		public void clear(uint id)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO != null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info != null)
 			{
-				tV_INFO.clear();
+				v_info.clear();
 			}
 		}
 
@@ -213,17 +213,17 @@ namespace CYVADOR
 		{
 			class_V.get_mutex();
 			int num;
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				num = -1;
 			}
 			else
 			{
-				num = class_EC.TV_INFO.copy(ref tV_INFO, src_info);
+				num = class_EC.TV_INFO.copy(ref v_info, src_info);
 				if (num == 0)
 				{
-					tV_INFO.valid = true;
+					v_info.valid = true;
 				}
 			}
 			class_V.rls_mutex();
@@ -239,14 +239,14 @@ namespace CYVADOR
 			dst_info.clear();
 			class_V.get_mutex();
 			int num;
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				num = -1;
 			}
 			else
 			{
-				num = class_EC.TV_INFO.copy(ref dst_info, tV_INFO);
+				num = class_EC.TV_INFO.copy(ref dst_info, v_info);
 			}
 			class_V.rls_mutex();
 			return num;
@@ -268,12 +268,12 @@ namespace CYVADOR
 
 		public int set_name(uint id, string name)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			tV_INFO.name = name;
+			v_info.name = name;
 			return 0;
 		}
 
@@ -293,12 +293,12 @@ namespace CYVADOR
 
 		public int set_format(uint id, int fmt)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			tV_INFO.format = fmt;
+			v_info.format = fmt;
 			return 0;
 		}
 
@@ -309,12 +309,12 @@ namespace CYVADOR
 
 		public int set_size(uint id, int sz)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			tV_INFO.asize = sz;
+			v_info.asize = sz;
 			return 0;
 		}
 
@@ -325,12 +325,12 @@ namespace CYVADOR
 
 		public int set_units(uint id, string units)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			tV_INFO.units = units;
+			v_info.units = units;
 			return 0;
 		}
 
@@ -814,14 +814,14 @@ namespace CYVADOR
 		{
 			int num = 0;
 			class_V.get_mutex();
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null || value == IntPtr.Zero)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null || value == IntPtr.Zero)
 			{
 				num = -1;
 			}
 			else
 			{
-				tV_INFO.nominal = class_data_lib.PtrToFormatData(value, tV_INFO.format, 1, 5515);
+				v_info.nominal = class_data_lib.PtrToFormatData(value, v_info.format, 1, 5515);
 			}
 			class_V.rls_mutex();
 			return num;
@@ -913,14 +913,14 @@ namespace CYVADOR
 		{
 			int num = 0;
 			class_V.get_mutex();
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null || value == IntPtr.Zero)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null || value == IntPtr.Zero)
 			{
 				num = -1;
 			}
 			else
 			{
-				tV_INFO.min = class_data_lib.PtrToFormatData(value, tV_INFO.format, 1, 5516);
+				v_info.min = class_data_lib.PtrToFormatData(value, v_info.format, 1, 5516);
 			}
 			class_V.rls_mutex();
 			return num;
@@ -1012,14 +1012,14 @@ namespace CYVADOR
 		{
 			int num = 0;
 			class_V.get_mutex();
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null || value == IntPtr.Zero)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null || value == IntPtr.Zero)
 			{
 				num = -1;
 			}
 			else
 			{
-				tV_INFO.max = class_data_lib.PtrToFormatData(value, tV_INFO.format, 1, 5517);
+				v_info.max = class_data_lib.PtrToFormatData(value, v_info.format, 1, 5517);
 			}
 			class_V.rls_mutex();
 			return num;
@@ -1108,13 +1108,13 @@ namespace CYVADOR
 		/// </summary>
 		public int get_size_min_max(uint id, ref int min_size, ref int max_size)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			min_size = tV_INFO.min_asize;
-			max_size = tV_INFO.max_asize;
+			min_size = v_info.min_asize;
+			max_size = v_info.max_asize;
 			return 0;
 		}
 
@@ -1123,12 +1123,12 @@ namespace CYVADOR
 		/// </summary>
 		public int check_val(uint id, IntPtr val)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			return class_V_ope.check_val_min_max(tV_INFO, val);
+			return class_V_ope.check_val_min_max(v_info, val);
 		}
 
 		/// <summary>
@@ -1170,28 +1170,28 @@ namespace CYVADOR
 
 		public int resize_V_array(uint id, int new_asize)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
-			return class_V_ope.resize_V_array(tV_INFO, new_asize);
+			return class_V_ope.resize_V_array(v_info, new_asize);
 		}
 
 		public int resize_V_Linklist(uint id, int new_size)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO == null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info == null)
 			{
 				return -1;
 			}
 			// Only entries with format 0 can be resized as link lists. Any other format returns
 			// -1.
-			if (tV_INFO.format != 0)
+			if (v_info.format != 0)
 			{
 				return -1;
 			}
-			return class_V_ope.resize_V_Linklist(tV_INFO, new_size);
+			return class_V_ope.resize_V_Linklist(v_info, new_size);
 		}
 
 		public int add_V_Linklist(uint id, uint link_id)
@@ -1203,8 +1203,8 @@ namespace CYVADOR
 
 		public int set_V_Linklist(uint id, uint link_id, int pos)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			return class_V_ope.add_V_Linklist(tV_INFO, link_id);
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			return class_V_ope.add_V_Linklist(v_info, link_id);
 		}
 
 		public int set_V_Linklist_all(uint id, uint[] vid_list, int size)
@@ -1247,10 +1247,10 @@ namespace CYVADOR
 		/// </summary>
 		public void delete(uint id)
 		{
-			class_EC.TV_INFO tV_INFO = this.get_TV_INFO(id);
-			if (tV_INFO != null)
+			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
+			if (v_info != null)
 			{
-				tV_INFO.clear();
+				v_info.clear();
 			}
 		}
 
