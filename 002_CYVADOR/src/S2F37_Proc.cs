@@ -5,11 +5,11 @@ namespace CYVADOR
         public static int S2F37_r_proc(ref DSHMSG smsg, int trid)
         {
             DSHMSG msg = default(DSHMSG);
-            int num = 0;
-            int num2 = 0;
+            int rsp = 0;
+            int erack = 0;
             TEDER_INFO teder_info = new TEDER_INFO();
-            num = class_S2F37.DecodeS2F37(ref smsg, ref teder_info);
-            if (num == 0)
+            rsp = class_S2F37.DecodeS2F37(ref smsg, ref teder_info);
+            if (rsp == 0)
             {
                 if (teder_info.count == 0)
                 {
@@ -26,11 +26,11 @@ namespace CYVADOR
                     {
                         if (EngAPI.M_CE.get_TCE_INFO(teder_info.id_list[j]) == null)
                         {
-                            num2 = 1;
+                            erack = 1;
                             break;
                         }
                     }
-                    if (num2 == 0)
+                    if (erack == 0)
                     {
                         for (int k = 0; k < teder_info.count; k++)
                         {
@@ -41,12 +41,12 @@ namespace CYVADOR
             }
             else
             {
-                num2 = 1;
+                erack = 1;
             }
-            class_S2F37.EncodeS2F38(ref msg, num2);
-            num = EngAPI.SendResponse(ref msg, (uint) trid);
+            class_S2F37.EncodeS2F38(ref msg, erack);
+            rsp = EngAPI.SendResponse(ref msg, (uint) trid);
             teder_info.clear();
-            return num;
+            return rsp;
         }
     }
 }

@@ -5,21 +5,21 @@ namespace CYVADOR
         public static int S3F25_r_proc(ref DSHMSG smsg, int trid)
         {
             DSHMSG msg = default(DSHMSG);
-            int num = 0;
-            int num2 = 0;
+            int error = 0;
+            int ret = 0;
             TPORT_INFO tport_info = new TPORT_INFO();
             TCACT_ERR_INFO info2 = new TCACT_ERR_INFO();
-            num2 = class_S3F25.DecodeS3F25(ref smsg, ref tport_info);
-            if (num2 < 0)
+            ret = class_S3F25.DecodeS3F25(ref smsg, ref tport_info);
+            if (ret < 0)
             {
-                num = 1;
-                info2.caack = num;
+                error = 1;
+                info2.caack = error;
             }
             class_S3F25.EncodeS3F26(ref msg, info2);
-            num2 = EngAPI.SendResponse(ref msg, (uint) trid);
+            ret = EngAPI.SendResponse(ref msg, (uint) trid);
             tport_info.Dispose();
             info2.Dispose();
-            return num2;
+            return ret;
         }
     }
 }
