@@ -44,7 +44,7 @@ namespace PrinoRix
 					err_info.err_list.err_list[0].errtext = c_tcj.cjid;
 
 				} else {
-					int objack	= formAckSet.get_ack_data(16);
+					int objack	= formAckSet.get_ack_data(formAckSet.ACK_S14F9);
 					err_info.objack = objack;
 					if(objack != 0) {
 						err_info.add_err_info(1, "intentional error");

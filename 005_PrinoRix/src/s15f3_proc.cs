@@ -38,7 +38,7 @@ namespace PrinoRix
 
 			} else {
 				disp_rcp_info.disp_TRCP_ACT_INFO(act_info);		// ÆÆÁÜÉÆ£ºÌö ò® ýËÏì æùîÁï§ g³ÝÙíö¾æ´..
-				act_code	= formAckSet.get_ack_data(18) ;			// Ânâ¥
+				act_code	= formAckSet.get_ack_data(formAckSet.ACK_S15F3) ;			// Ânâ¥
 				err_info.rmack = act_code;
 			}
 			

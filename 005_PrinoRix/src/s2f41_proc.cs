@@ -34,7 +34,7 @@ namespace PrinoRix
 
                 // Slot 3 of the acknowledge settings can force an error acknowledge for testing;
                 // any nonzero value is sent as 3.
-                hcack = formAckSet.get_ack_data(3);
+                hcack = formAckSet.get_ack_data(formAckSet.ACK_S2F41);
                 if (hcack != 0)
                 {
                     err_count = 3;

@@ -59,7 +59,7 @@ namespace PrinoRix
                             else
                             {
                                 // Slot 4 of the acknowledge settings can force a test error here.
-                                ack = formAckSet.get_ack_data(4); //** intentionary error
+                                ack = formAckSet.get_ack_data(formAckSet.ACK_S2F43); //** intentionary error
                                 sts = EngAPI.M_SPOOL.spool_tab.add_spool_SF(s, spool_info.stre_list[i].func_list[j]);
                             }
                         }

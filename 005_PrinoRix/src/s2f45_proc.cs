@@ -96,7 +96,7 @@ namespace PrinoRix
                 // applied.
                 vid_info.Dispose();
                 //**** TEST Intensional Error *****
-                if (lacd == 0) lacd = formAckSet.get_ack_data(5);
+                if (lacd == 0) lacd = formAckSet.get_ack_data(formAckSet.ACK_S2F45);
 
                 limit_err_list.vlaack = lacd;
             }

@@ -33,7 +33,7 @@ namespace PrinoRix
                 disp_erc_info.disp_TERCMD_INFO(erc_info);
 
                 // Slot 6 of the acknowledge settings decides the reply; 0 accepts the command.
-                hcack = formAckSet.get_ack_data(6);
+                hcack = formAckSet.get_ack_data(formAckSet.ACK_S2F49);
             }
             rc_err_info.hc_ack = hcack;
             // The decoded command is cleared before encoding; the reply needs only the

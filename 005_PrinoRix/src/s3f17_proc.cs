@@ -35,7 +35,7 @@ namespace PrinoRix
             else
             {
                 //**** TEST Intensional Error *****
-                aack = formAckSet.get_ack_data(7);
+                aack = formAckSet.get_ack_data(formAckSet.ACK_S3F17);
                 if (aack != 0)
                 {
                     error_obj = "Intentional error";

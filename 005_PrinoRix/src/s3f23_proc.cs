@@ -33,7 +33,7 @@ namespace PrinoRix
             else
             {
                 //**** TEST Intensional Error *****
-                aack = formAckSet.get_ack_data(8);
+                aack = formAckSet.get_ack_data(formAckSet.ACK_S3F23);
                 if (aack != 0)
                 {
                     error_obj = "Intentional error";

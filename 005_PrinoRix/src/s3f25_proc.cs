@@ -34,7 +34,7 @@ namespace PrinoRix
             else
             {
                 //**** TEST Intensional Error *****
-                aack = formAckSet.get_ack_data(9);
+                aack = formAckSet.get_ack_data(formAckSet.ACK_S3F25);
                 if (aack != 0)
                 {
                     error_obj = "Intentional error";

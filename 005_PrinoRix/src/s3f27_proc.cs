@@ -37,7 +37,7 @@ namespace PrinoRix
                 // into each error entry.
                 err_lcd = 1;
                 //**** TEST Intensional Error *****
-                aack = formAckSet.get_ack_data(10);
+                aack = formAckSet.get_ack_data(formAckSet.ACK_S3F27);
                 if (aack != 0)
                 {
                     error_obj = "Intentional error";

@@ -31,7 +31,7 @@ namespace PrinoRix
                 // Slot 13 of the acknowledge settings replaces eack even when storing failed, but
                 // a negative store status then sets it to 1.
                 ret = EngAPI.M_FPP.set(fpp_info.fppid, fpp_info);
-                eack = formAckSet.get_ack_data(13); //** intentionary error
+                eack = formAckSet.get_ack_data(formAckSet.ACK_S7F23); //** intentionary error
                 if (eack != 0)
                 {
                     OutLog("!! S7F24 Intentionary error");

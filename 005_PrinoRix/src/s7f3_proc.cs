@@ -31,7 +31,7 @@ namespace PrinoRix
                 // only if storing succeeded.
                 sts = EngAPI.M_PP.set(pp_info.ppid, pp_info);
                 if (sts < 0) eack = 1;
-                if (eack == 0) eack = formAckSet.get_ack_data(12); //** intentionary error
+                if (eack == 0) eack = formAckSet.get_ack_data(formAckSet.ACK_S7F3); //** intentionary error
                 if (eack != 0)
                 {
                     OutLog(" Intentionary error ack send");

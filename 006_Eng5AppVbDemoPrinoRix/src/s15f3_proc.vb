@@ -38,7 +38,7 @@ Public Shared Sub s15f3(ByVal trid As UInt32, ByRef smsg As CYVADOR.DSHMSG)
     Else
         disp_rcp_info.disp_TRCP_ACT_INFO(act_info)
         ' The value read from ack slot 18 goes into the reply.
-        ack = formAckSet.get_ack_data(18)
+        ack = formAckSet.get_ack_data(formAckSet.ACK_S15F3)
         err_info.rmack = ack
     End If
 

@@ -118,7 +118,7 @@ Friend Class s2f41_proc
             rc_ack = 1
         Else
             disp_rc_info.disp_TRCMD_INFO(rc_info)
-            rc_ack = formAckSet.get_ack_data(3)
+            rc_ack = formAckSet.get_ack_data(formAckSet.ACK_S2F41)
             ' Any nonzero form value is reported as ack 3 with three error entries.
             If rc_ack <> 0 Then
                 err_cnt = 3
@@ -204,7 +204,7 @@ Friend Class s2f43_proc
                             Exit For
                         End If
                         disp_spool.disp_DshSpool(spool_info)
-                        rsp_ack = formAckSet.get_ack_data(4)
+                        rsp_ack = formAckSet.get_ack_data(formAckSet.ACK_S2F43)
                         ' The pair is added whatever the form ack is. A nonzero ack stops the work
                         ' after the current stream's functions.
                         ret = CYVADOR.EngAPI.M_SPOOL.spool_tab.add_spool_SF(stream, spool_info.stre_list(i).func_list(j))
@@ -333,7 +333,7 @@ Friend Class s2f45_proc
             If rsp_ack = 0 Then
                 ' The form value is consulted only when every check passed. A nonzero value is
                 ' then reported as the error.
-                rsp_ack = CShort(formAckSet.get_ack_data(5))
+                rsp_ack = CShort(formAckSet.get_ack_data(formAckSet.ACK_S2F45))
             End If
             err_list.vlaack = rsp_ack
         End If
@@ -436,7 +436,7 @@ Friend Class s2f49_proc
             rsp_ack = 3
         Else
             disp_erc_info.disp_TERCMD_INFO(rc_info)
-            rsp_ack = formAckSet.get_ack_data(6)
+            rsp_ack = formAckSet.get_ack_data(formAckSet.ACK_S2F49)
         End If
 
         '--- set for response ---

@@ -31,7 +31,7 @@ Friend Class s3f17_proc
             errtext = "Decode error"
         Else
             '''' Intentional "NG" ''''
-            ack = formAckSet.get_ack_data(7) ' Intentional "OK" or "NG" '
+            ack = formAckSet.get_ack_data(formAckSet.ACK_S3F17) ' Intentional "OK" or "NG" '
 
             errtext = "Intentional error"
         End If
@@ -101,7 +101,7 @@ Friend Class s3f23_proc
             errtext = "Decode error"
         Else
             '''' Intentional "NO" ''''
-            ack = formAckSet.get_ack_data(8)
+            ack = formAckSet.get_ack_data(formAckSet.ACK_S3F23)
             errtext = "Intentional error"
         End If
 
@@ -153,7 +153,7 @@ Friend Class s3f25_proc
             errtext = "Decode error"
         Else
             '''' Intentional "NO" ''''
-            ack = formAckSet.get_ack_data(9)
+            ack = formAckSet.get_ack_data(formAckSet.ACK_S3F25)
             errtext = "Intentional error"
         End If
 
@@ -210,7 +210,7 @@ Friend Class s3f27_proc
             ' The reported port is always the first id after DSHID_PORTG_TOP, whatever ports were
             ' requested. After a decode failure it stays 0.
             portid = DSHCONST.DSHID_PORTG_TOP + 1
-            ack = formAckSet.get_ack_data(10)
+            ack = formAckSet.get_ack_data(formAckSet.ACK_S3F27)
             errtext = "Intentional error"
         End If
 

@@ -30,7 +30,7 @@ Class s7f23_proc
             index = EngAPI.M_FPP.set(fpp_info.fppid, fpp_info)
 
             ' チェック　省略
-            ackc7 = formAckSet.get_ack_data(13)
+            ackc7 = formAckSet.get_ack_data(formAckSet.ACK_S7F23)
             If ackc7 <> 0 Then
                 ' intentional error in s7f24 message
                 OutLog("!! S7F24 Intentionary error")

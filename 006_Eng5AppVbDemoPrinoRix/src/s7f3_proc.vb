@@ -46,7 +46,7 @@ Class s7f3_proc
             ' when an error ack is sent.
             If ackc7 = 0 Then
                 ' intentional error in s7f4 message
-                ackc7 = formAckSet.get_ack_data(12)
+                ackc7 = formAckSet.get_ack_data(formAckSet.ACK_S7F3)
                 If ackc7 <> 0 Then
                     OutLog(" Intentionary error ack send")
                 End If
