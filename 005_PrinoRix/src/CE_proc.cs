@@ -487,7 +487,7 @@ namespace PrinoRix {
 				ret = CYVADOR.class_V.set_value(vid , vinfo.value);
 				return ret;
 			} else {
-				if (vinfo.format == 0) {
+				if (vinfo.format == HSMS.ICODE_L) {
 					int n = vinfo.size;
 					// An empty list holds no match, so -1 lets the search go on with the next
 					// variable.

@@ -23,7 +23,7 @@ class disp_rc_info
 			            ". cp name = " + info.list[i].name);
 			// Format 0 marks a list value: the line shows its link_count, and its items follow
 			// below, one line each.
-			if(info.list[i].val_data.format == 0)
+			if(info.list[i].val_data.format == HSMS.ICODE_L)
 			{
 				val = info.list[i].val_data.link_count.ToString();
 			}
@@ -35,7 +35,7 @@ class disp_rc_info
 					info.list[i].val_data.size);
 			}
 			OutLog("         cp val  = " + val);
-			if (info.list[i].val_data.format == 0)
+			if (info.list[i].val_data.format == HSMS.ICODE_L)
 			{
 				// Items are read up to link_size, not link_count, so link_list must hold link_size
 				// entries.

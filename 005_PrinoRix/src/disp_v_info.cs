@@ -48,7 +48,7 @@ class disp_v_info
 		OutLog("");
 		
 		// Format 0 marks a list variable; its linked ids are expanded below the main fields.
-		if(info.format == 0)
+		if(info.format == HSMS.ICODE_L)
 		{
 			disp_linked_var(info.link_v_count, info.link_vid_list, 0);
 		}
@@ -82,7 +82,7 @@ class disp_v_info
 		OutLog("    units = " + info.units);
 		OutLog("");
 		
-		if(info.format == 0)
+		if(info.format == HSMS.ICODE_L)
 		{
 			disp_linked_var(info.link_v_count, info.link_vid_list, 0);
 		}
@@ -115,7 +115,7 @@ class disp_v_info
 		OutLog("    units = " + info.units);
 		OutLog("");
 		
-		if(info.format == 0)
+		if(info.format == HSMS.ICODE_L)
 		{
 			disp_linked_var(info.link_v_count, info.link_vid_list, 0);
 		}
@@ -149,7 +149,7 @@ class disp_v_info
 		OutLog("    units = " + info.units);
 		OutLog("");
 		
-		if(info.format == 0)
+		if(info.format == HSMS.ICODE_L)
 		{
 			disp_linked_var(info.link_v_count, info.link_vid_list, 0);
 		}
@@ -179,7 +179,7 @@ class disp_v_info
 
 				OutLog("         v value= " + val);
 
-				if(rsp_info.list[i].format == 0)
+				if(rsp_info.list[i].format == HSMS.ICODE_L)
 				{
 					disp_L_list_value(rsp_info.list[i], 1);
 				}
@@ -209,7 +209,7 @@ class disp_v_info
 
 			// For a list item the count shown is the definition's link_v_count, while recursion
 			// walks the item's own V_L_list.
-			if(tvv.format == 0)
+			if(tvv.format == HSMS.ICODE_L)
 				{val = var.link_v_count.ToString();}
 			else
 			{
@@ -219,7 +219,7 @@ class disp_v_info
 			OutLog(prex + i.ToString() + ". vid = " + tvv.vid.ToString() +
 			       "  " + var.name);
 			OutLog(prex + "         value = " + val);
-			if(tvv.format == 0)
+			if(tvv.format == HSMS.ICODE_L)
 				disp_L_list_value(tvv, lvl+1);
 
 			var.Dispose();
@@ -312,7 +312,7 @@ class disp_v_info
 		{
 			TV_INFO var = new TV_INFO(v_list[i]);
 
-			if(var.format == 0)
+			if(var.format == HSMS.ICODE_L)
 			{
 				val = var.link_v_count.ToString();
 			}
@@ -325,7 +325,7 @@ class disp_v_info
 			"  " + var.name);
 			OutLog(prex + "         value = " + val);
 			
-			if(var.format == 0)
+			if(var.format == HSMS.ICODE_L)
 			{
 				disp_linked_var(var.link_v_count, var.link_vid_list, lvl+1);
 			}

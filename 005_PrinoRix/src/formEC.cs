@@ -1300,7 +1300,7 @@ namespace PrinoRix
 
 			// Formats 0 and 16 are treated as L and A and are skipped. Other formats log every
 			// element, or report an empty value pointer.
-			if (ec_class.format == 0 || ec_class.format == 16)		// L, A
+			if (ec_class.format == HSMS.ICODE_L || ec_class.format == HSMS.ICODE_A)		// L, A
 			{
 				OutLog("!! this variable : L or A , no operation");
 			}

@@ -448,7 +448,7 @@ namespace PrinoRix
             get_idx();
             if (sv_class.valid == false) return;
             // Formats 0 and 16 are rejected as list or ASCII, as the log text says.
-            if (sv_class.format == 0 || sv_class.format == 16)
+            if (sv_class.format == HSMS.ICODE_L || sv_class.format == HSMS.ICODE_A)
             {
                 OutLog("!! this variable : L or A , no operation");
                 return;

@@ -452,7 +452,7 @@ namespace PrinoRix
                     OutLog( "!!! SVID : " + sv_id.ToString() + " not found");
                     return;
                 }
-                if (sv_t.format != 0)
+                if (sv_t.format != HSMS.ICODE_L)
                 {
                     lstSvId.Items.Add(svid_list[i].ToString());
                     lstSvIdName.Items.Add(svname_list[i]);

@@ -415,7 +415,7 @@ namespace PrinoRix
             int kosuu = v_class.asize;
 
             // Formats 0 and 16 are rejected before the value pointer is looked at.
-            if (v_class.format == 0 || v_class.format == 16)
+            if (v_class.format == HSMS.ICODE_L || v_class.format == HSMS.ICODE_A)
             {
                 OutLog("!! this variable : L or A , no operation");
             }

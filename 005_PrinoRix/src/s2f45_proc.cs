@@ -154,8 +154,8 @@ namespace PrinoRix
         static int check_limit_v_format(int format)
         {
             // Formats 0, 16, 17 and 9 are the ones refused for limits.
-            if ((format == 0) || (format == 16)
-                    || (format == 17) || (format == 9))
+            if ((format == HSMS.ICODE_L) || (format == HSMS.ICODE_A)
+                    || (format == HSMS.ICODE_J) || (format == HSMS.ICODE_BOOLEAN))
             {
                 return -1;
             }

@@ -183,7 +183,7 @@ Class CE_proc
             Return rc
         End If
         'Set Value is Listtype
-        If (vinfo.format = &H0) Then
+        If (vinfo.format = HSMS.ICODE_L) Then
             s = vinfo.size
             ' An empty list holds no match, so the search goes on with the next variable.
             If (s = 0) Then

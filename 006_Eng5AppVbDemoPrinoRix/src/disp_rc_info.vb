@@ -20,14 +20,14 @@ Friend Class disp_rc_info
             OutLog("      " & b.ToString() & ". cp name = " & info.list(b).name)
             ' A format of 0 marks a list value. Its line shows link_count, and the elements follow
             ' below. Any other format is decoded as a single value.
-            If info.list(b).val_data.format = 0 Then
+            If info.list(b).val_data.format = HSMS.ICODE_L Then
                 fstr = info.list(b).val_data.link_count.ToString()
             Else
                 fstr = class_dsh_lib.ptr_to_string_by_format(info.list(b).val_data.value, info.list(b).val_data.format, info.list(b).val_data.size)
             End If
             OutLog("         cp val  = " & fstr)
 
-            If info.list(b).val_data.format = 0 Then
+            If info.list(b).val_data.format = HSMS.ICODE_L Then
                 ''----- list element
                 For e = 0 To info.list(b).val_data.link_size - 1
                     fstr = class_dsh_lib.ptr_to_string_by_format(info.list(b).val_data.link_list(e).value, info.list(b).val_data.link_list(e).format, info.list(b).val_data.link_list(e).size)

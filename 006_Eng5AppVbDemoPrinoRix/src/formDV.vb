@@ -419,7 +419,7 @@ Public Partial Class formDV
 
         ' Formats 0 and 16 are the ones the log message calls L and A, and they have no flat
         ' array to read.
-        If dv_class.format = 0 OrElse dv_class.format = 16 Then
+        If dv_class.format = HSMS.ICODE_L OrElse dv_class.format = HSMS.ICODE_A Then
             OutLog("!! this variable : L or A , no operation")
             Return
         End If

@@ -554,7 +554,7 @@ Partial Public Class formEC
 
         ' By its log text, format codes 0 and 16 are list and ASCII, which have no numeric array
         ' to read.
-        If ec_class.format = 0 OrElse ec_class.format = 16 Then
+        If ec_class.format = HSMS.ICODE_L OrElse ec_class.format = HSMS.ICODE_A Then
             OutLog("!! this variable : L or A , no operation")
             Exit Sub
         End If

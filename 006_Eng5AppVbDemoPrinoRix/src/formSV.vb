@@ -523,7 +523,7 @@ Public Class formSV
         Dim size As Integer = sv_class.asize
 
         ' Formats 0 and 16 are rejected as list or ASCII, as the log text says.
-        If (sv_class.format = 0) Or (sv_class.format = 16) Then
+        If (sv_class.format = HSMS.ICODE_L) Or (sv_class.format = HSMS.ICODE_A) Then
             Me.OutLog("!! this variable : L or A , no operation")
             Return
         End If

@@ -465,7 +465,7 @@ Public Class formTRACE
                 Exit Sub
             End If
 
-            If svx.format <> 0 Then
+            If svx.format <> HSMS.ICODE_L Then
                 lstSvId.Items.Add(svid_list(i).ToString())
                 lstSvIdName.Items.Add(svname_list(i))
                 j = j + 1

@@ -325,7 +325,7 @@ Public Partial Class formV
     Private Sub get_array_value_by_format()
         Dim kosuu As Integer = v_class.asize
         ' Formats 0 and 16 are rejected before the value pointer is looked at.
-        If v_class.format = 0 OrElse v_class.format = 16 Then
+        If v_class.format = HSMS.ICODE_L OrElse v_class.format = HSMS.ICODE_A Then
             OutLog("!! this variable : L or A , no operation")
         ElseIf v_class.value = IntPtr.Zero Then
             OutLog(" !! no data")
