@@ -459,28 +459,28 @@ namespace PrinoRix
                                     // Each converted block is freed right after its
                                     // add_para_data_case_2 call, so every field gets its own
                                     // conversion and no pointer is reused.
-                                    IntPtr mem = class_dsh_lib.StringToFormatData(txtCpVal2.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    IntPtr mem = class_dsh_lib.StringToFormatData(txtCpVal2.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     //
                                     replace = txtCpVal3.Text;
-                                    mem = class_dsh_lib.StringToFormatData(txtCpVal3.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    mem = class_dsh_lib.StringToFormatData(txtCpVal3.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     //
                                     expected_duration = txtCpVal4.Text;
-                                    mem = class_dsh_lib.StringToFormatData(txtCpVal4.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    mem = class_dsh_lib.StringToFormatData(txtCpVal4.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     //
                                     no_blocking_time = txtCpVal5.Text;
-                                    mem = class_dsh_lib.StringToFormatData(txtCpVal5.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    mem = class_dsh_lib.StringToFormatData(txtCpVal5.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     //
                                     wait_timeout = txtCpVal6.Text;
-                                    mem = class_dsh_lib.StringToFormatData(txtCpVal6.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    mem = class_dsh_lib.StringToFormatData(txtCpVal6.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     break;
                                 }
@@ -518,13 +518,13 @@ namespace PrinoRix
                                     command_id = txtCpVal.Text;
                                     cmd_info.add_para_data_case_2(command_id);
                                     priority = txtCpVal2.Text;
-                                    IntPtr mem = class_dsh_lib.StringToFormatData(txtCpVal2.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    IntPtr mem = class_dsh_lib.StringToFormatData(txtCpVal2.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     //
                                     replace = txtCpVal3.Text;
-                                    mem = class_dsh_lib.StringToFormatData(txtCpVal3.Text, 42);
-                                    cmd_info.add_para_data_case_2(42, 1, mem);
+                                    mem = class_dsh_lib.StringToFormatData(txtCpVal3.Text, HSMS.ICODE_U2);
+                                    cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, mem);
                                     Marshal.FreeCoTaskMem(mem);
                                     break;
                                 }

@@ -429,28 +429,28 @@ Public Partial Class formS2F49
                         ' The same format code goes to the conversion and to the add call, with
                         ' one item. Each pointer is released with FreeCoTaskMem straight after its
                         ' add, so every conversion has exactly one free.
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal2.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal2.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
 
                         replace = txtCpVal3.Text
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal3.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal3.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
 
                         expected_duration = txtCpVal4.Text
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal4.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal4.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
 
                         no_blocking_time = txtCpVal5.Text
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal5.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal5.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
 
                         wait_timeout = txtCpVal6.Text
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal6.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal6.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
                     Case 1 'transferinfo
                         cmd_info.set_para_case_2(cp_name, 3)
@@ -472,12 +472,12 @@ Public Partial Class formS2F49
                         cmd_info.add_para_data_case_2(command_id)
                         priority = txtCpVal2.Text
                         Dim ptr As IntPtr
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal2.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal2.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
                         replace = txtCpVal3.Text
-                        ptr = class_dsh_lib.StringToFormatData(txtCpVal3.Text, 42)
-                        Call cmd_info.add_para_data_case_2(42, 1, ptr)
+                        ptr = class_dsh_lib.StringToFormatData(txtCpVal3.Text, HSMS.ICODE_U2)
+                        Call cmd_info.add_para_data_case_2(HSMS.ICODE_U2, 1, ptr)
                         Marshal.FreeCoTaskMem(ptr)
                     Case 1 'transferinfo
                         cmd_info.set_para_case_2(cp_name, 3)

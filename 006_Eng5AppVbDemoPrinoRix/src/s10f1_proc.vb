@@ -62,7 +62,7 @@ Friend Class s10f1_proc
             rmsg.buffer = buff
             rmsg.length = lgt
             Call CYVADOR.HSMS.D_InitItemPut(rmsg)
-            Call CYVADOR.HSMS.D_PutItem(rmsg, 8, ack, 1)
+            Call CYVADOR.HSMS.D_PutItem(rmsg, CYVADOR.HSMS.ICODE_B, ack, 1)
 
             ' Send response message
             rtn = CYVADOR.EngAPI.SendResponse(rmsg, trid)
