@@ -14,22 +14,23 @@ namespace PrinoRix {
 			 * 処理系毎にハードコードを部分修正
 			 -----------------------------*/
             if (fmt_index == 2) { // mingw
-                HSMS_LIB.set_data_format(0, 42);
-                HSMS_LIB.set_data_format(8, 42);
-                HSMS_LIB.set_data_format(9, 42);
-                HSMS_LIB.set_data_format(1, 42);
-                HSMS_LIB.set_data_format(2, 42);
-                HSMS_LIB.set_data_format(4, 42);
-                HSMS_LIB.set_data_format(3, 42);
-                HSMS_LIB.set_data_format(10, 42);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_ALID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_RPID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_CEID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_VID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_ECID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_SVID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_DVID, HSMS.ICODE_U2);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_DATAID, HSMS.ICODE_U2);
 
                 // This runs after the loop of 42 settings, so the CEID kind ends at 44 while every
                 // other kind stays at 42.
-                HSMS_LIB.set_data_format(9, 44);
+                HSMS_LIB.set_data_format(HSMS_LIB.DSH_FMT_CEID, HSMS_LIB.DSH_FMT_U4);
                 fm.OutLog("** data format after setting");
             } else {
-                foreach (int i in new int[] { 0, 8, 9, 1, 2, 4, 3, 10 })
-                    HSMS_LIB.set_data_format(i, 44);
+                foreach (int i in new int[] { HSMS_LIB.DSH_FMT_ALID, HSMS_LIB.DSH_FMT_RPID, HSMS_LIB.DSH_FMT_CEID, HSMS_LIB.DSH_FMT_VID,
+                                         HSMS_LIB.DSH_FMT_ECID, HSMS_LIB.DSH_FMT_SVID, HSMS_LIB.DSH_FMT_DVID, HSMS_LIB.DSH_FMT_DATAID })
+                    HSMS_LIB.set_data_format(i, HSMS_LIB.DSH_FMT_U4);
             }
 
 
@@ -45,72 +46,72 @@ namespace PrinoRix {
             fm.OutLog("");
             fm.OutLog("----- Data Format ------------------------\n");
 
-            int fmt =HSMS_LIB.get_data_format(1);
+            int fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_VID);
 			string str;
-			if (fmt == 44) {
+			if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
             fm.OutLog(" VID format    = " +str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(2);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_ECID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" ECID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(4);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_SVID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" SVID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(3);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_DVID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" DVID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(0);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_ALID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" ALID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(8);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_RPID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" RPID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(9);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_CEID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";
 			}
 			fm.OutLog(" CEID format   = " + str + fmt.ToString());
 
-			fmt =HSMS_LIB.get_data_format(10);
+			fmt =HSMS_LIB.get_data_format(HSMS_LIB.DSH_FMT_DATAID);
 			
-            if (fmt == 44) {
+            if (fmt == HSMS_LIB.DSH_FMT_U4) {
 				str = "U4 ";
 			} else {
 				str = "U2 ";

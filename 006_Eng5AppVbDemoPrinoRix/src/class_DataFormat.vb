@@ -6,18 +6,19 @@ Class class_DataFormat
     Public Shared Sub setup_data_format(ByVal fm As formMain, ByVal gem_class As CYVADOR.EngAPI, ByVal fmt_index As Integer)
 
         If (fmt_index = 2) Then
-            CYVADOR.HSMS_LIB.set_data_format(0, 42)
-            CYVADOR.HSMS_LIB.set_data_format(8, 42)
-            CYVADOR.HSMS_LIB.set_data_format(9, 42)
-            CYVADOR.HSMS_LIB.set_data_format(1, 42)
-            CYVADOR.HSMS_LIB.set_data_format(2, 42)
-            CYVADOR.HSMS_LIB.set_data_format(4, 42)
-            CYVADOR.HSMS_LIB.set_data_format(3, 42)
-            CYVADOR.HSMS_LIB.set_data_format(10, 42)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_ALID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_RPID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_CEID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_VID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_ECID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_SVID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_DVID, CYVADOR.HSMS.ICODE_U2)
+            CYVADOR.HSMS_LIB.set_data_format(CYVADOR.HSMS_LIB.DSH_FMT_DATAID, CYVADOR.HSMS.ICODE_U2)
             ' The log written next shows the formats as the library reports them after the calls.
             fm.OutLog("** data format after setting")
         Else
-            For Each kind As Integer In New Integer() {0, 8, 9, 1, 2, 4, 3, 10}
+            For Each kind As Integer In New Integer() {CYVADOR.HSMS_LIB.DSH_FMT_ALID, CYVADOR.HSMS_LIB.DSH_FMT_RPID, CYVADOR.HSMS_LIB.DSH_FMT_CEID, CYVADOR.HSMS_LIB.DSH_FMT_VID,
+                                                CYVADOR.HSMS_LIB.DSH_FMT_ECID, CYVADOR.HSMS_LIB.DSH_FMT_SVID, CYVADOR.HSMS_LIB.DSH_FMT_DVID, CYVADOR.HSMS_LIB.DSH_FMT_DATAID}
                 CYVADOR.HSMS_LIB.set_data_format(kind, CYVADOR.HSMS_LIB.DSH_FMT_U4)
             Next
         End If
