@@ -446,7 +446,7 @@ namespace PrinoRix
 			TOBJ_ATTR_INFO attr = new TOBJ_ATTR_INFO();
 			int	i;
 
-			attr.attr_index = 0;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_ID;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.cjid = kcjid;
 
@@ -457,7 +457,7 @@ namespace PrinoRix
 			/// attr_index 1 : Carrier Input Spec
 			string kcarid = cbCaridInput.Text;
 			
-			attr.attr_index = 1;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_INPUT_STREAM_SPEC;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.car_input_spec_list = new TOBJ_TEXT_INFO();
 
@@ -471,7 +471,7 @@ namespace PrinoRix
 			/// attr_index 2 : CurrentPrjobID
 			string kprjid = cbPrjidCurrent.Text;
 			
-			attr.attr_index = 2;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_CURR_PROCESS_JOB_STREAM;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.curr_prjob_list = new TOBJ_TEXT_INFO();
 
@@ -485,7 +485,7 @@ namespace PrinoRix
 			string	kdata_collect_plan;
 			
 			kdata_collect_plan = txtCollect.Text;
-			attr.attr_index = 3;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_DATA_COLLECTION_PLAN;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.data_collect_plan = kdata_collect_plan;
 
@@ -497,7 +497,7 @@ namespace PrinoRix
 				string kcarid_status = cbCaridStatus.Text;
 				int kmtrl_status = cbMtrlStatus.SelectedIndex;
 				
-				attr.attr_index = 4;
+				attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_MTRL_OUT_LIST;
 				attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 				
 				attr.mtrl_out_state_list = new TMTRL_OUT_STAT_LIST();
@@ -523,7 +523,7 @@ namespace PrinoRix
 				string src_carid = cbCaridSrc.Text;
 			    string dst_carid = cbCaridDst.Text;
 			    
-				attr.attr_index = 5;
+				attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_MTRL_OUT_SPEC;
 				attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 				
 				attr.mtrl_out_spec_list = new TMTRL_OUT_SPEC_LIST();
@@ -554,7 +554,7 @@ namespace PrinoRix
 			/// attr_index 6 : PauseEvent
 			uint kceid = ceid_list[cbCeid.SelectedIndex];
 			
-			attr.attr_index = 6;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_PAUSE_EVENT;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.pause_event_list = new TPAUSE_EVENT();
 
@@ -577,7 +577,7 @@ namespace PrinoRix
 			koutput_state = cbOutputStatus.SelectedIndex;
 			koutput_val = txtOutputVal.Text;
 
-			attr.attr_index = 7;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_PROCESSING_CONTROL_SPEC;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);			
 			
 		{
@@ -635,7 +635,7 @@ namespace PrinoRix
 			int kpo_mgmt;
 			
 			kpo_mgmt = cbOrderMgmt.SelectedIndex;
-			attr.attr_index = 8;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_PROCESSING_ORDER_MGMT;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.processing_order_mgmt = kpo_mgmt;
 
@@ -647,7 +647,7 @@ namespace PrinoRix
 			int kjob_start;
 			
 			kjob_start = cbJobStart.SelectedIndex;
-			attr.attr_index = 10;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_START_METHOD;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			attr.start_method = kjob_start;
 
@@ -662,7 +662,7 @@ namespace PrinoRix
 			kprjid_prj = cbPrjidState.Text;
 			kstate_prj = cbPrjState.SelectedIndex;
 
-			attr.attr_index = 9;
+			attr.attr_index = CYVADOR.OBJ_ATTR.CTRLJOB_PROCESS_START_STATE_LIST;
 			attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index);
 			
 		{

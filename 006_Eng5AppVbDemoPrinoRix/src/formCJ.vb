@@ -266,14 +266,14 @@ Public Partial Class formCJ
         ''' attr_index 0 : ObjID
         Dim attr As TOBJ_ATTR_INFO = New TOBJ_ATTR_INFO()
         Dim i As Integer
-        attr.attr_index = 0
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_CJID
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.cjid = kcjid
         obj_info.add_attr(attr)
         attr.clear()
         ''' attr_index 1 : Carrier Input Spec
         Dim kcarid As String = cbCaridInput.Text
-        attr.attr_index = 1
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_CAR_IN_SPEC_LIST
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.car_input_spec_list = New TOBJ_TEXT_INFO()
         attr.car_input_spec_list.text = attr.car_input_spec_list.text + kcarid
@@ -282,7 +282,7 @@ Public Partial Class formCJ
         attr.clear()
         ''' attr_index 2 : CurrentPrjobID
         Dim kprjid As String = cbPrjidCurrent.Text
-        attr.attr_index = 2
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_CURR_PRJOB_LIST
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.curr_prjob_list = New TOBJ_TEXT_INFO()
         attr.curr_prjob_list.text = attr.curr_prjob_list.text + kprjid
@@ -291,7 +291,7 @@ Public Partial Class formCJ
         ''' attr_index 3 : Set Data Collection Plan
         Dim kdata_collect_plan As String
         kdata_collect_plan = txtCollect.Text
-        attr.attr_index = 3
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_DC_PLAN
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.data_collect_plan = kdata_collect_plan
         obj_info.add_attr(attr)
@@ -299,7 +299,7 @@ Public Partial Class formCJ
         ''' attr_index 4 : Set MtrlOutByStatusReport
         Dim kcarid_status As String = cbCaridStatus.Text
         Dim kmtrl_status As Integer = cbMtrlStatus.SelectedIndex
-        attr.attr_index = 4
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_MTRL_OUT_STATE_LIST
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.mtrl_out_state_list = New TMTRL_OUT_STAT_LIST()
         attr.mtrl_out_state_list.mtr_list = New TMTRL_OUT_STAT(0) {}
@@ -315,7 +315,7 @@ Public Partial Class formCJ
         ''' attr_index 5 : List Of MtrlOutSpec
         Dim src_carid As String = cbCaridSrc.Text
         Dim dst_carid As String = cbCaridDst.Text
-        attr.attr_index = 5
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_MTRL_OUT_SPEC_LIST
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.mtrl_out_spec_list = New TMTRL_OUT_SPEC_LIST()
         attr.mtrl_out_spec_list.mtrs_list = New TMTRL_OUT_SPEC(-1) {}
@@ -334,7 +334,7 @@ Public Partial Class formCJ
         attr.clear()
         ''' attr_index 6 : PauseEvent
         Dim kceid As UInteger = ceid_list(cbCeid.SelectedIndex)
-        attr.attr_index = 6
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_PAUSE_EVENTS
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.pause_event_list = New TPAUSE_EVENT()
         attr.pause_event_list.ceid = attr.pause_event_list.ceid + kceid
@@ -351,7 +351,7 @@ Public Partial Class formCJ
         kctrl_value = txtControlVal.Text
         koutput_state = cbOutputStatus.SelectedIndex
         koutput_val = txtOutputVal.Text
-        attr.attr_index = 7
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_CTRL_SPEC_LIST
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         Dim one_cspec As TCTRL_SPEC
         one_cspec = New TCTRL_SPEC()
@@ -383,7 +383,7 @@ Public Partial Class formCJ
         ''' attr_index 8 : Processing Order Mgmt		///
         Dim kpo_mgmt As Integer
         kpo_mgmt = cbOrderMgmt.SelectedIndex
-        attr.attr_index = 8
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_PRCS_ORDER_MGMT
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.processing_order_mgmt = kpo_mgmt
         obj_info.add_attr(attr)
@@ -391,7 +391,7 @@ Public Partial Class formCJ
         ''' attr_index 10 : JobStartMethod		///
         Dim kjob_start As Integer
         kjob_start = cbJobStart.SelectedIndex
-        attr.attr_index = 10
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_START_METHOD
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         attr.start_method = kjob_start
         obj_info.add_attr(attr)
@@ -401,7 +401,7 @@ Public Partial Class formCJ
         Dim kstate_prj As Integer
         kprjid_prj = cbPrjidState.Text
         kstate_prj = cbPrjState.SelectedIndex
-        attr.attr_index = 9
+        attr.attr_index = CYVADOR.TCJ_INFO_DEFINE.IX_PRJOB_STATE
         attr.attrid = CYVADOR.class_ObjTab.GetSubstAttrIdByIndex(attr.attr_index)
         Dim one_prj_state As TPRJ_STATE
         one_prj_state = New TPRJ_STATE()
