@@ -1193,8 +1193,8 @@ namespace ElriVan
 				cj_info.attr_count = 0;
 
 				/* first attribute - CJ_OBJID */
-				obj_attr.attr_index = 0;
-				obj_attr.attrid = CYVADOR.class_ObjTab.GetCjObjAttrIdByIndex(0);
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_ObjID;
+				obj_attr.attrid = CYVADOR.class_ObjTab.GetCjObjAttrIdByIndex(CYVADOR.OBJECT_CONST.EN_ObjID);
 				obj_attr.cjid = job_info.ControlJobId;
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
@@ -1202,7 +1202,7 @@ namespace ElriVan
 				fs.WriteLine("CJ attr ObjID\n");
 				fs.Flush();
 
-				obj_attr.attr_index = 1;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_CarrierInputSpec;
 				obj_attr.car_input_spec_list = new CYVADOR.TOBJ_TEXT_INFO();
 				obj_attr.car_input_spec_list.text_count = 1;
 				obj_attr.car_input_spec_list.text_list = new string[1];
@@ -1211,7 +1211,7 @@ namespace ElriVan
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 2;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_CurrentPRJob;
 				obj_attr.curr_prjob_list = new CYVADOR.TOBJ_TEXT_INFO();
 				obj_attr.curr_prjob_list.text_count = 1;
 				obj_attr.curr_prjob_list.text_list = new string[1];
@@ -1221,12 +1221,12 @@ namespace ElriVan
 				// attribute 3 is added.
 				cj_info.add_attr(obj_attr);
 
-				obj_attr.attr_index = 3;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_DataCollectionPlan;
 				obj_attr.data_collection_plan = "PLAN1";
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 4;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_MtrlOutByStatus;
 				obj_attr.mtrl_out_state_list = new CYVADOR.TMTRL_OUT_STAT_LIST();
 				obj_attr.mtrl_out_state_list.count = 1;
 				obj_attr.mtrl_out_state_list.mtr_list = new CYVADOR.TMTRL_OUT_STAT[1];
@@ -1242,7 +1242,7 @@ namespace ElriVan
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 5;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_MtrlOutSpec;
 				obj_attr.mtrl_out_spec_list = new CYVADOR.TMTRL_OUT_SPEC_LIST();
 				obj_attr.mtrl_out_spec_list.count = 1;
 				obj_attr.mtrl_out_spec_list.mtrs_list = new CYVADOR.TMTRL_OUT_SPEC[1];
@@ -1263,7 +1263,7 @@ namespace ElriVan
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 6;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_PauseEvent;
 				obj_attr.pause_event_list = new CYVADOR.TPAUSE_EVENT();
 				obj_attr.pause_event_list.ce_count = 1;
 				obj_attr.pause_event_list.ceid_list = new uint[1];
@@ -1271,7 +1271,7 @@ namespace ElriVan
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 7;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_ProcessingCtrlSpec;
 				obj_attr.ctrl_spec_list = new CYVADOR.TCTRL_SPEC_LIST();
 				obj_attr.ctrl_spec_list.count = 1;
 
@@ -1305,12 +1305,12 @@ namespace ElriVan
 
 				obj_attr.clear();
 
-				obj_attr.attr_index = 8;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_ProcessingOrderMgmt;
 				obj_attr.processing_order_mgmt = 1;
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 9;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_PRJobStatusList;
 				obj_attr.prj_state_list = new CYVADOR.TPRJ_STATE_LIST();
 				int prj_size = 1;
 				int stt = 2;
@@ -1322,12 +1322,12 @@ namespace ElriVan
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 10;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_StartMethod;
 				obj_attr.start_method = 0;
 				cj_info.add_attr(obj_attr);
 				obj_attr.clear();
 
-				obj_attr.attr_index = 11;
+				obj_attr.attr_index = CYVADOR.OBJECT_CONST.EN_State;
 				obj_attr.state = 0;
 				cj_info.add_attr(obj_attr);
 
