@@ -922,9 +922,9 @@ namespace PrinoRix
             }
 
             int i;
-            CYVADOR.TCACT_INFO cact_info = new CYVADOR.TCACT_INFO(11, carid, port);
+            CYVADOR.TCACT_INFO cact_info = new CYVADOR.TCACT_INFO(CYVADOR.class_CACT_TAB.CA_ProceedWithCarrier, carid, port);
 
-            CYVADOR.TCACT_ATTR attr_part = new CYVADOR.TCACT_ATTR(5);
+            CYVADOR.TCACT_ATTR attr_part = new CYVADOR.TCACT_ATTR(CYVADOR.class_CACT_TAB.CA_ContentMap);
             attr_part.content_map = new CYVADOR.TCACT_CONTENT();
             i = 0;
             for (; i < car_class.slot_count; i++) {
@@ -934,20 +934,20 @@ namespace PrinoRix
             attr_part.clear();
 
             
-            attr_part.attr_index = 10;	// usage
+            attr_part.attr_index = CYVADOR.class_CACT_TAB.CA_Usage;	// usage
             attr_part.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(attr_part.attr_index);
             attr_part.usage = car_class.usage;
             cact_info.add_attr(attr_part);
             attr_part.clear();
             
 
-            attr_part.attr_index = 6;	// location
+            attr_part.attr_index = CYVADOR.class_CACT_TAB.CA_LocationID;	// location
             attr_part.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(attr_part.attr_index);
             attr_part.location = car_class.location;
             cact_info.add_attr(attr_part);
             attr_part.clear();
 
-            attr_part.attr_index = 7;
+            attr_part.attr_index = CYVADOR.class_CACT_TAB.CA_SlotMap;
             attr_part.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(attr_part.attr_index);
             attr_part.slot_map = new CYVADOR.TCACT_SLOT_INFO();
             i = 0;
@@ -993,7 +993,7 @@ namespace PrinoRix
                 return -1;
             }
 
-            CYVADOR.TCACT_INFO cact_info = new CYVADOR.TCACT_INFO(11, carid, port);
+            CYVADOR.TCACT_INFO cact_info = new CYVADOR.TCACT_INFO(CYVADOR.class_CACT_TAB.CA_ProceedWithCarrier, carid, port);
 
             CYVADOR.class_SendS3F17 sendObj = new CYVADOR.class_SendS3F17();
             CYVADOR.TCACT_ERR_INFO err_info = new CYVADOR.TCACT_ERR_INFO();

@@ -28,22 +28,22 @@ namespace PrinoRix
                 // usage. Any other value prints only the attrid line.
                 switch (info.attr_list[i].attr_index)
                 {
-                    case 0:
+                    case class_CACT_TAB.CA_ObjType:
                         OutLog("         objtype   = " + info.attr_list[i].objtype);
                         break;
-                    case 1:
+                    case class_CACT_TAB.CA_ObjId:
                         OutLog("         objid     = " + info.attr_list[i].objid);
                         break;
-                    case 2:
+                    case class_CACT_TAB.CA_Capacity:
                         OutLog("         capacity  = " + info.attr_list[i].capacity.ToString());
                         break;
-                    case 3:
+                    case class_CACT_TAB.CA_CarrierAccessingStatus:
                         OutLog("         access_status = " + info.attr_list[i].car_access_status.ToString());
                         break;
-                    case 4:
+                    case class_CACT_TAB.CA_CarrierIDStatus:
                         OutLog("         id_status = " + info.attr_list[i].id_status.ToString());
                         break;
-                    case 5:
+                    case class_CACT_TAB.CA_ContentMap:
                         OutLog("         contentnmap ");
                         OutLog("           count  = " + info.attr_list[i].content_map.count.ToString());
                         // lotid_list and substid_list are read at the same index, so both need at
@@ -54,10 +54,10 @@ namespace PrinoRix
                             OutLog("                substid = " + info.attr_list[i].content_map.substid_list[k]);
                         }
                         break;
-                    case 6:
+                    case class_CACT_TAB.CA_LocationID:
                         OutLog("         location  = " + info.attr_list[i].location);
                         break;
-                    case 7:
+                    case class_CACT_TAB.CA_SlotMap:
                         OutLog("         slotmap ");
                         OutLog("           count   = " + info.attr_list[i].slot_map.count.ToString());
                         // slot_list must hold at least count entries.
@@ -66,13 +66,13 @@ namespace PrinoRix
                             OutLog("             " + k.ToString() + ". slotid   =" + info.attr_list[i].slot_map.slot_list[k].ToString());
                         }
                         break;
-                    case 8:
+                    case class_CACT_TAB.CA_SlotMapStatus:
                         OutLog("         map_status= " + info.attr_list[i].map_status.ToString());
                         break;
-                    case 9:
+                    case class_CACT_TAB.CA_SubStrateCount:
                         OutLog("         subst count= " + info.attr_list[i].subst_count.ToString());
                         break;
-                    case 10:
+                    case class_CACT_TAB.CA_Usage:
                         OutLog("         usage     = " + info.attr_list[i].usage);
                         break;
                 }

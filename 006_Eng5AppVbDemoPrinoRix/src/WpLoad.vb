@@ -927,9 +927,9 @@ Public Class WpLoad
         ' ---- TCACT_INFO 初期化 ----
         Dim i As Integer
         Dim attr_count As Integer = 0
-        s3f17_class = New CYVADOR.TCACT_INFO(11, Me.carid, port)
+        s3f17_class = New CYVADOR.TCACT_INFO(CYVADOR.class_CACT_TAB.CA_ProceedWithCarrier, Me.carid, port)
         ' Attributes are added in the order content map, usage, location, slot map.
-        s3f17_attr = New CYVADOR.TCACT_ATTR(5)
+        s3f17_attr = New CYVADOR.TCACT_ATTR(CYVADOR.TCACT_INFO_DEFINE.TCACT_CONTENT_MAP)
         ' ---- TCACT_ATTR ----
         s3f17_attr.content_map = New CYVADOR.TCACT_CONTENT()
         i = 0
@@ -944,7 +944,7 @@ Public Class WpLoad
         attr_count = attr_count + 1
 
         ' ----  cact_attr 5 used 10 ----
-        s3f17_attr.attr_index = 10
+        s3f17_attr.attr_index = CYVADOR.TCACT_INFO_DEFINE.TCACT_USAGE
         s3f17_attr.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(s3f17_attr.attr_index)
         s3f17_attr.usage = Me.car_class.usage
         s3f17_class.add_attr(s3f17_attr)
@@ -952,7 +952,7 @@ Public Class WpLoad
         attr_count = attr_count + 1
 
         ' ----  cact_attr 11 used 6 ----
-        s3f17_attr.attr_index = 6
+        s3f17_attr.attr_index = CYVADOR.TCACT_INFO_DEFINE.TCACT_LOCATION
         s3f17_attr.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(s3f17_attr.attr_index)
         s3f17_attr.location = Me.car_class.location
         s3f17_class.add_attr(s3f17_attr)
@@ -960,7 +960,7 @@ Public Class WpLoad
         attr_count = attr_count + 1
 
         ' ----  cact_attr 12 used 7 ----
-        s3f17_attr.attr_index = 7
+        s3f17_attr.attr_index = CYVADOR.TCACT_INFO_DEFINE.TCACT_SLOT_MAP
         s3f17_attr.attrid = CYVADOR.class_CACT_TAB.get_cact_attrid_name(s3f17_attr.attr_index)
         s3f17_attr.slot_map = New CYVADOR.TCACT_SLOT_INFO()
         i = 0
@@ -1014,7 +1014,7 @@ Public Class WpLoad
             Return -1
         End If
         ' ---- TCACT_INFO 初期化 ----
-        s3f17_class = New CYVADOR.TCACT_INFO(11, carid, port)
+        s3f17_class = New CYVADOR.TCACT_INFO(CYVADOR.class_CACT_TAB.CA_ProceedWithCarrier, carid, port)
         ' -------- TCACT_INFO send ---------
         sender = New CYVADOR.class_SendS3F17()
         ret = New CYVADOR.TCACT_ERR_INFO
