@@ -263,7 +263,7 @@ namespace PrinoRix
             clear_cp_val();
             // For STAGE and TRANSFER, the selected parameter decides which group of fields
             // appears. Each group maps one to one onto the values that set_para_info reads.
-            int i1 = cbCpName.SelectedIndex;
+            int sel = cbCpName.SelectedIndex;
             switch (x)
             {
                 case 0:
@@ -283,7 +283,7 @@ namespace PrinoRix
                 case 5:
                     // STAGE has two parameters: STAGEINFO with six fields, then TRANSFERINFO with
                     // three.
-                    switch (i1)
+                    switch (sel)
                     {
                         case 0:
                             labV.Text = "stageid"; labV2.Text = "priority";
@@ -325,7 +325,7 @@ namespace PrinoRix
                 case 7:
                     // TRANSFER has three parameters, each with three fields: COMMANDINFO,
                     // TRANSFERINFO and STAGEIDLIST.
-                    switch (i1)
+                    switch (sel)
                     {
                         case 0:
                             labV.Text = "commandid"; labV2.Text = "priority";
@@ -380,23 +380,23 @@ namespace PrinoRix
             cmd_info.objspec = objspec;
             cmd_string = cbCmd.Text.Trim();
             cmd_info.rcmd = cmd_string;
-            int i1 = cbCpName.Items.Count;
-            if (i1 == 0) return;
+            int count = cbCpName.Items.Count;
+            if (count == 0) return;
             // Once every parameter has been added, further clicks add nothing until the command is
             // chosen again or the message is sent.
-            if (next >= i1)
+            if (next >= count)
             {          // 設定終わったら抜ける
                 return;
             }
-            int x = cbCpName.SelectedIndex;  // 選択中のﾊﾟﾗﾒｰﾀ番号
+            int sel = cbCpName.SelectedIndex;  // 選択中のﾊﾟﾗﾒｰﾀ番号
             OutLog("  ** para name = " + cbCpName.Text);
-            int i2 = set_para_info(cmd_index);
-            if (i2 == 0) OutLog("    *Add para OK " + next.ToString());
+            int ret = set_para_info(cmd_index);
+            if (ret == 0) OutLog("    *Add para OK " + next.ToString());
             else OutLog("  ?Add Error " + next.ToString());
             // next advances even when adding failed, so a failed parameter is not retried.
             next++;
             txtCountX.Text = next.ToString();
-            if (next >= i1)
+            if (next >= count)
             {          // 設定終わったら抜ける
                 return;
             }
@@ -408,15 +408,15 @@ namespace PrinoRix
         /** コマンド情報にCpを追加していく ******/
         private int set_para_info(int x)
         {
-            int i1 = 0;
-            byte[] aa = new byte[128];
-            byte[] bb = new byte[10];
+            int rc = 0;
+            byte[] userdata = new byte[128];
+            byte[] cp_val = new byte[10];
             // Assumes a selection exists. btnCpName_Click returns earlier when the list is empty.
-            int i2 = cbCpName.SelectedIndex;
+            int sel = cbCpName.SelectedIndex;
             string sname = "";
             if (cbCpName.Items.Count > 0)
             {
-                sname = cbCpName.Items[i2].ToString();
+                sname = cbCpName.Items[sel].ToString();
             }
             // Cases match cmd_index, using the same numbering as setup_cp_name and set_cp_val.
             switch (x)
@@ -443,7 +443,7 @@ namespace PrinoRix
                 case 4: break;
                 case 5:
                     {
-                        switch (i2)
+                        switch (sel)
                         {
                             case 0:
                                 {
@@ -508,7 +508,7 @@ namespace PrinoRix
                     }
                 case 7:
                     {
-                        switch (i2)
+                        switch (sel)
                         {
                             case 0:
                                 {
@@ -573,7 +573,7 @@ namespace PrinoRix
                         break;
                     }
             }
-            return i1;
+            return rc;
         }
         #endregion
         /// <summary>
@@ -601,11 +601,11 @@ namespace PrinoRix
         }
         private void btnSend_Click(object sender, EventArgs e)
         {
-            int i1 = cbCpName.Items.Count;
+            int count = cbCpName.Items.Count;
             // Convert.ToInt32 throws if txtCountX holds something other than a whole number.
-            int i2 = Convert.ToInt32(txtCountX.Text);
+            int added = Convert.ToInt32(txtCountX.Text);
             // Sending is refused until every parameter of the command has been added.
-            if (i1 != i2)
+            if (count != added)
             {           /* ﾊﾟﾗﾒｰﾀの設定が未完了 */
                 MessageBox.Show("!! 全ﾊﾟﾗﾒｰﾀの設定が未完了です。", "please set parameter", MessageBoxButtons.OK, 
                   MessageBoxIcon.Exclamation);

@@ -207,7 +207,7 @@ Public Partial Class formS2F49
         clear_cp_val()
         ' For STAGE and TRANSFER the layout depends on which name is selected, in the order
         ' setup_cp_name added them.
-        Dim y As Integer = cbCpName.SelectedIndex
+        Dim sel As Integer = cbCpName.SelectedIndex
         Select Case x
             Case 0
                 labV.Text = "commandid"
@@ -229,7 +229,7 @@ Public Partial Class formS2F49
             Case 4
                 'ﾊﾟﾗﾒｰﾀ無し
             Case 5 'stage...
-                Select Case y
+                Select Case sel
                     Case 0 'stageinfo...
                         labV.Text = "stageid"
                         labV2.Text = "priority"
@@ -279,7 +279,7 @@ Public Partial Class formS2F49
                 txtCpVal.Text = stage_id1
                 txtCpVal.Visible = True
             Case 7 'transfer...
-                Select Case y
+                Select Case sel
                     Case 0 'commandinfo
                         labV.Text = "commandid"
                         labV2.Text = "priority"
@@ -518,15 +518,15 @@ Public Partial Class formS2F49
     End Sub
 
     Private Sub btnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSend.Click
-        Dim x, y As Integer
+        Dim count, added As Integer
 
-        x = cbCpName.Items.Count
-        ' TryParse leaves y at 0 on non-numeric text. The check then passes only for commands with
-        ' no parameter names, such as PAUSE and RESUME.
-        Integer.TryParse(txtCountX.Text, y)
+        count = cbCpName.Items.Count
+        ' TryParse leaves added at 0 on non-numeric text. The check then passes only for commands
+        ' with no parameter names, such as PAUSE and RESUME.
+        Integer.TryParse(txtCountX.Text, added)
         ' Sending is allowed only when every listed name has been added. For example, the 3 names
         ' of TRANSFER need txtCountX to read 3.
-        If x <> y Then
+        If count <> added Then
             MessageBox.Show("!! 全ﾊﾟﾗﾒｰﾀの設定が未完了です。" & Microsoft.VisualBasic.ChrW(2), "please set parameter", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End If
