@@ -22,7 +22,7 @@ namespace PrinoRix
             TPRJ_ERR_INFO err_info = new TPRJ_ERR_INFO();
             TPRJ_INFO prj_info;
             string erred_prjid = "";
-            int esac = 1;
+            int errcode = 1;
             int sts = 0;
 
             // On a decode failure the error is recorded with an empty job ID, since none was read.
@@ -30,7 +30,7 @@ namespace PrinoRix
             if (sts < 0)
             {
                 rack = false;
-                err_info.add_err(esac, erred_prjid);
+                err_info.add_err(errcode, erred_prjid);
             }
             else
             {
@@ -43,8 +43,8 @@ namespace PrinoRix
                 if (prj_info == null)
                 {
                     rack = false;
-                    esac = 1;
-                    err_info.add_err(esac, erred_prjid);
+                    errcode = 1;
+                    err_info.add_err(errcode, erred_prjid);
                 }
                 else
                 {

@@ -45,9 +45,9 @@ Friend Class s14f9_proc
             Else
                 ' The ack setting in slot 16 can force a refusal. The job has already been stored
                 ' by then and stays in M_CJ.
-                Dim wk As Integer = formAckSet.get_ack_data(formAckSet.ACK_S14F9)
-                ack.objack = wk
-                If wk <> 0 Then ack.add_err_info(1, "intentional error")
+                Dim objack As Integer = formAckSet.get_ack_data(formAckSet.ACK_S14F9)
+                ack.objack = objack
+                If objack <> 0 Then ack.add_err_info(1, "intentional error")
             End If
         End If
         '

@@ -83,8 +83,8 @@ Friend Class s16f15_proc
         ' exists and is in the ready state. In any other state the jobs stay stored and nothing
         ' starts.
         If acka AndAlso prj_list.prj_count > 0 AndAlso DshWpInfo.wp_proc IsNot Nothing Then
-            Dim wkst As Integer = DshWpInfo.get_proc_state
-            If wkst = DshWpInfo.WPST_PROC_RDY Then
+            Dim proc_state As Integer = DshWpInfo.get_proc_state
+            If proc_state = DshWpInfo.WPST_PROC_RDY Then
                 ' Only the first job in the request drives the start. Its id is published as the
                 ' current recipe job status variable before the state moves to starting.
                 CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prj_list.prj_list(0).prjid)
