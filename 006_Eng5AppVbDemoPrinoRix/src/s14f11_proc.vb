@@ -49,7 +49,7 @@ Friend Class s14f11_proc
             Dim proc_state As Integer = DshWpInfo.get_proc_state()
             ' The work-process notice goes out only after a successful delete and only in state
             ' 16.
-            If proc_state = 16 Then
+            If proc_state = DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE Then
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
             End If
         End If

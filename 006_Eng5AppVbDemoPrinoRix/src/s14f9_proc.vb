@@ -67,7 +67,7 @@ Friend Class s14f9_proc
                 Dim proc_state As Integer = DshWpInfo.get_proc_state()
                 ' With a work process in state 10, the cjid goes to SV 8229 and the process is
                 ' notified. Without a work process the job is only displayed.
-                If proc_state = 10 Then
+                If proc_state = DshWpInfo.SOPE_WAIT_FOR_CJ Then
                     CYVADOR.EngAPI.M_SV.set_value(8229UI, cj.cjid)
                     DshWpInfo.set_cjid(cj.cjid)
                     DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S14F9, 0, 0, IntPtr.Zero, IntPtr.Zero)

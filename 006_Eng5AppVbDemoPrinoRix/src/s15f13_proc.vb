@@ -57,7 +57,7 @@ Friend Class s15f13_proc
             Dim proc_state As Integer = DshWpInfo.get_proc_state()
             ' Only on success and in state 101: the recipe id goes to SV 8226 and DshWpInfo, then
             ' the process is notified.
-            If proc_state = 101 Then
+            If proc_state = DshWpInfo.SOPE_WAIT_FOR_RCP Then
                 CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpinfo.rcpid)
                 DshWpInfo.set_rcpid(rcpinfo.rcpid)
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S15F13, 0, 0, IntPtr.Zero, IntPtr.Zero)
