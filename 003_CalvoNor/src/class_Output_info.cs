@@ -235,7 +235,7 @@ namespace CalvoNor
 	        }
 
            // write V-link id list
-	        if( vinfo.format == 0)   // L
+	        if( vinfo.format == HSMS.ICODE_L)
 	        {
 		        for( i = 0; i < vinfo.link_v_count; i++)
 		        {
