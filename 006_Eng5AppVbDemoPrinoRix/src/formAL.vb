@@ -187,7 +187,7 @@ Public Partial Class formAL
             s5f3_info.id += id_list(cbId.SelectedIndex)
             s5f3_info.enabled = cbOnOff.SelectedIndex
         End If
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = s5f3_class.SendS5F3(s5f3_info, cback_s5f3, 503)
             OutLog("  s5f3_class.send_s5f3() ei = " & ei.ToString())
         Else
@@ -237,7 +237,7 @@ Public Partial Class formAL
         For i = 0 To index - 1
             s5f5_info.id += alid_list(i)
         Next
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = s5f5_class.SendS5F5(s5f5_info, cback_s5f5, 505)
         Else
             ei = s5f5_class.SendS5F5_wait(s5f5_info, rsp_class)
@@ -272,7 +272,7 @@ Public Partial Class formAL
         al_flag = cbAlFlag.SelectedIndex ' 0:ﾌｸｷｭ, 1:ﾊｯｾｲ
         ' In mode 1 the blocking wait call runs on a new thread so the form stays responsive.
         ' The thread reads the static al_flag, so it uses the value set just above.
-        If fm.get_send_mode() = 1 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND_WAIT Then
             Dim thread As Thread = New Thread(New ParameterizedThreadStart(AddressOf s5f1_thread))
             thread.Start(id)
         Else
@@ -283,7 +283,7 @@ Public Partial Class formAL
                 sVal = "alarm ON"
             End If
             Dim s5f1_class As class_SendS5F1 = New class_SendS5F1()
-            If fm.get_send_mode() = 0 Then
+            If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
                 ' 501 is passed as upara and comes back to callback_s5f1 unchanged. Sends S5F3
                 ' and S5F5 use 503 and 505 in the same way.
                 val = s5f1_class.SendS5F1(id, al_flag, cback_s5f1, 501)

@@ -493,7 +493,7 @@ Public Partial Class formCJ
             ' Send mode 0 sends asynchronously and returns at once; the reply comes to
             ' callback_S14F9 with upara 1409. Any other mode blocks until the reply and fills
             ' errinfo9.
-            If fm.get_send_mode() = 0 Then
+            If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
                 ei = send_class.SendS14F9(obj_info, cback_s14f9, 1409)
             Else
                 ei = send_class.SendS14F9_wait(obj_info, errinfo9)
@@ -572,7 +572,7 @@ Public Partial Class formCJ
             errinfo11 = New TOBJ_S14_ERR_INFO()
             ' Mode 0 uses callback_S14F11 with upara 14011. The wait mode fills errinfo11
             ' directly.
-            If fm.get_send_mode() = 0 Then
+            If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
                 ei = send_class.SendS14F11(cjid, cback_s14f11, 14011)
                 OutLog("  send_class.send_s14f11() ei = " & ei.ToString())
                 If ei < 0 Then

@@ -265,7 +265,7 @@ Partial Public Class formEC
         Dim send_class As New class_SendS2F13
         ' Mode 0 sends asynchronously, and 213 comes back as upara in the callback. Any other mode
         ' blocks, and the response is shown and disposed here only when ei = 0.
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = send_class.SendS2F13(id_class, cback_s2f13, 213)
             OutLog("  send_class.send_S2F13() ei = " + ei.ToString)
         Else
@@ -316,7 +316,7 @@ Partial Public Class formEC
             ec_class.Dispose()
         Next
 
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = send_class.Send2F15(LinkID, cback_s2f15, 215)
             ' On a negative result go_flag is cleared here so the next timer tick can send again.
             If ei < 0 Then
@@ -363,7 +363,7 @@ Partial Public Class formEC
 
         Dim send_class As New class_SendS2F29
 
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = send_class.SendS2F29(id_class, cback_s2f29, 229)
             If ei < 0 Then
                 go_flag = 0

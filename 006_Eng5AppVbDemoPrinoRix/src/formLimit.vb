@@ -324,7 +324,7 @@ Partial Public Class formLIMIT
 
         ' Send mode 0 returns at once and the reply arrives through the shared callback. Any other
         ' mode blocks until the reply fills rsp_list.
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ' 245 comes back as upara in callback_S2F45, where it is only logged.
             ei = sendobj.SendS2F45(list, cback_s2f45, 245)
             OutLog("  send_class.send_S2f45() ei = " + ei.ToString)
@@ -368,7 +368,7 @@ Partial Public Class formLIMIT
             s2f47_list.count += 1
         Next
 
-        If fm.get_send_mode() = 0 Then
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ' 247 comes back as upara in callback_S2F47, where it is only logged.
             Dim ei As Integer = s2f47_sender.SendS2F47(s2f47_list, cback_s2f47, 247)
             OutLog("  send_class.send_S2f47() ei = " + ei.ToString)

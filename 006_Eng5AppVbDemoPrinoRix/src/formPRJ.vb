@@ -495,7 +495,7 @@ Partial Public Class formPRJ
         erinfo5 = New TPRJ_ERR_INFO
         ' Mode 0 returns at once and reports through the callback; otherwise the call blocks and
         ' fills erinfo5 directly.
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ' 1605 goes out as the user parameter; the callback does not read it.
             ret = send_class.SendS16F5(cmd_info, cback_s16f5, 1605)
             OutLog("  send_class.send_S16F5() ei = " + ret.ToString())
@@ -541,7 +541,7 @@ Partial Public Class formPRJ
 
         erinfo11 = New TPRJ_ERR_INFO
         Dim send_class As New CYVADOR.class_SendS16F11
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F11(obj_info, cback_s16f11, 1611)
             OutLog("  send_class.send_S16F11() ei = " + ret.ToString())
         Else
@@ -605,7 +605,7 @@ Partial Public Class formPRJ
 
         erinfo15 = New TMPRJ_ERR_INFO
 
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F15(list, cback_s16f15, 1615)
             OutLog("  send_class.send_S16F15() ei = " + ret.ToString)
         Else
@@ -643,7 +643,7 @@ Partial Public Class formPRJ
         ' The ID is read straight from cbId.Text instead of through get_id, so it is sent even
         ' when nothing is selected.
         id_list.[add](cbId.Text)
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F17(id_list, cback_s16f17, 1617)
             OutLog("  send_class.send_S16F17() ei = " + ret.ToString)
         Else
@@ -672,7 +672,7 @@ Partial Public Class formPRJ
         ' A fresh list is made for every blocking send so that an earlier result is never shown
         ' again.
         list19 = New TPRJ_STATE_LIST
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F19(cback_s16f19, 1619)
             OutLog("  send_class.send_S16F19() ei = " + ret.ToString)
         Else
@@ -698,7 +698,7 @@ Partial Public Class formPRJ
         Dim ret As Integer
         Dim send_class As New class_SendS16F21
 
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F21(cback_s16f21, 1621)
             OutLog("  send_class.send_S16F21() ei = " + ret.ToString)
         Else

@@ -151,7 +151,7 @@ Partial Public Class formPort
 		rsp_info = New TCACT_ERR_INFO()
            ' A send mode of 0 sends without waiting and gets the reply in the callback. Any other
            ' value blocks until the reply arrives.
-           If formMain.fm.get_send_mode() = 0 Then
+           If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
 
                'send async
                Dim ei As Integer = s3f25_info.SendS3F25(port_info, cback_s3f25, 315)
@@ -242,7 +242,7 @@ Partial Public Class formPort
            Dim s3f27_info As New class_SendS3F27()
 
            rspacc_info = New TACCESS_ERR_INFO()
-           If formMain.fm.get_send_mode() = 0 Then
+           If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
 
                'send async
                Dim ei As Integer = s3f27_info.SendS3F27(acc_info, cback_s3f27, 327)
@@ -324,7 +324,7 @@ Partial Public Class formPort
            Dim s3f23_info As New class_SendS3F23()
 
            grsp_info = New TCACT_ERR_INFO()
-           If formMain.fm.get_send_mode() = 0 Then
+           If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
 
                'send async
                Dim ei As Integer = s3f23_info.SendS3F23(gport_info, cback_s3f23, 323)

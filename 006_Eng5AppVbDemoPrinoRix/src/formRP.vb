@@ -170,7 +170,7 @@ Public Partial Class formRP
         End If
         Dim rpid As UInteger = id_list(cbId.SelectedIndex)
         Dim ei As Integer
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ' 619 is passed as upara and comes back in the callback, which logs it.
             ei = ss.SendS6F19(rpid, cback_s6f19, 619)
             OutLog("  s6f19_info.send() ei = " & ei)
@@ -288,7 +288,7 @@ Public Partial Class formRP
             OutLog("  !! not set all yet")
             Return
         End If
-        If formMain.fm.get_send_mode() = 0 Then
+        If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = send_info.SendS2F33(rp_list, cback_s2f33, 233)
             OutLog("  send_class.send_S2F33() ei = " & ei)
         Else

@@ -110,7 +110,7 @@ Partial Public Class formS2F41
 
         rsp_info = New CYVADOR.TRCMD_ERR_INFO()
 
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' In send mode 0 the reply is handled in callback_s2f41; ei reports only the send
             ' call itself.
             Dim ei As Integer = si.SendS2F41(cmd_info, cback_s2f41, 241UI)

@@ -537,7 +537,7 @@ Public Partial Class formS2F49
         Dim info As New class_SendS2F49
         ' Mode 0 sends and returns, and the reply is handled by callback_s2f49. Any other mode
         ' waits for the reply in rsp_info.
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             Dim ist As Integer = info.SendS2F49(cmd_info, cback_s2f49, 249UI)
             OutLog("  s2f49_info.sends2f49() ei = " & ist.ToString())
         Else

@@ -287,7 +287,7 @@ Public Class formSV
         Dim send_class As New class_SendS1F3
         ' Mode 0 sends asynchronously and reports through cback_s1f3. The other mode waits and
         ' shows the response here. The number 13 is passed as upara and logged by the callback.
-        If (formMain.fm.get_send_mode = 0) Then
+        If (formMain.fm.get_send_mode = COMMON_SEND_MODE.SEND) Then
             sts = send_class.SendS1F3(msg, cback_s1f3, 13)
             Me.OutLog("  send_class.send_S1F3() ei = " & sts.ToString())
         Else
@@ -341,7 +341,7 @@ Public Class formSV
         'send_S1F11
         Dim send_class As New class_SendS1F11
         Dim v_list As New TSV_NAME_LIST
-        If (formMain.fm.get_send_mode = 0) Then
+        If (formMain.fm.get_send_mode = COMMON_SEND_MODE.SEND) Then
             ' The number 111 is passed as upara and logged by callback_S1F11.
             sts = send_class.SendS1F11(msg, cback_s1f11, 111)
             Me.OutLog("  send_class.send_S1F11() ei = " & sts.ToString())
