@@ -658,10 +658,10 @@ namespace PrinoRix
         /// </summary>
         int send_s6f11_wait(UInt32 ceid)
         {
-            int res1 = 0;
+            int err_rsp = 0;
             class_SendS6F11 s6 = new CYVADOR.class_SendS6F11();
-            int ei = s6.SendS6F11_wait(ceid, ref res1);
-            if (ei == 0) ei = res1;
+            int ei = s6.SendS6F11_wait(ceid, ref err_rsp);
+            if (ei == 0) ei = err_rsp;
 
             TCE_INFO ce_info = new CYVADOR.TCE_INFO(ceid);
             if (ei == 0) {
@@ -690,9 +690,9 @@ namespace PrinoRix
         void send_monitor_msg(int wm, String wPar)
         {
             if (DshWpInfo.get_monitor_state() == -1) return;
-            IntPtr lpVUS = Marshal.StringToCoTaskMemAnsi(wPar);
-            WinAPI.SendMessage(h_monitor, wm, lpVUS, 0);
-            Marshal.FreeCoTaskMem(lpVUS);
+            IntPtr lpString = Marshal.StringToCoTaskMemAnsi(wPar);
+            WinAPI.SendMessage(h_monitor, wm, lpString, 0);
+            Marshal.FreeCoTaskMem(lpString);
         }
         /// <summary>
         /// Sends three texts as messages 3030, 3031 and 3032, with the port as lParam. Each buffer
@@ -701,24 +701,24 @@ namespace PrinoRix
         void send_monitor_pt_dock(int port, String pt_txt, String dock_txt, String work_txt)
         {
 
-            IntPtr lpVUS = Marshal.StringToCoTaskMemAnsi(pt_txt);
-            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, lpVUS, port);
-            Marshal.FreeCoTaskMem(lpVUS);
+            IntPtr lpString = Marshal.StringToCoTaskMemAnsi(pt_txt);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtPt, lpString, port);
+            Marshal.FreeCoTaskMem(lpString);
 
-            lpVUS = Marshal.StringToCoTaskMemAnsi(dock_txt);
-            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, lpVUS, port);
-            Marshal.FreeCoTaskMem(lpVUS);
+            lpString = Marshal.StringToCoTaskMemAnsi(dock_txt);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtDock, lpString, port);
+            Marshal.FreeCoTaskMem(lpString);
 
-            lpVUS = Marshal.StringToCoTaskMemAnsi(work_txt);
-            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, lpVUS, port);
-            Marshal.FreeCoTaskMem(lpVUS);
+            lpString = Marshal.StringToCoTaskMemAnsi(work_txt);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_txtWork, lpString, port);
+            Marshal.FreeCoTaskMem(lpString);
         }
         void disp_state(String str)
         {
             if (DshWpInfo.get_monitor_state() == -1) return;
-            IntPtr lpVUS = Marshal.StringToCoTaskMemAnsi(str);
-            WinAPI.SendMessage(h_monitor, wm_msg.WM_state, lpVUS, 0);
-            Marshal.FreeCoTaskMem(lpVUS);
+            IntPtr lpString = Marshal.StringToCoTaskMemAnsi(str);
+            WinAPI.SendMessage(h_monitor, wm_msg.WM_state, lpString, 0);
+            Marshal.FreeCoTaskMem(lpString);
         }
         /// <summary>
         /// Transfer status starts at 2 and all other load statuses start at 0. These are the values
@@ -839,8 +839,8 @@ namespace PrinoRix
         {
             TRCP_INFO rcp_info = new CYVADOR.TRCP_INFO();
 
-            IntPtr o1 = Marshal.AllocCoTaskMem(256);
-            IntPtr o2 = Marshal.AllocCoTaskMem(256);
+            IntPtr para = Marshal.AllocCoTaskMem(256);
+            IntPtr valu = Marshal.AllocCoTaskMem(256);
 
             String body = "";
 
