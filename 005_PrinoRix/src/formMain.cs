@@ -935,8 +935,8 @@ namespace PrinoRix
 			String cuur_dir = Environment.CurrentDirectory;
 			// The file is overwritten each time and holds only the index, with no line break.
 			strmW = new StreamWriter(side_file);
-			String ssit = cbSide.SelectedIndex.ToString();
-			strmW.Write(ssit);
+			String str = cbSide.SelectedIndex.ToString();
+			strmW.Write(str);
 			strmW.Close();
 				
 		}
@@ -1007,8 +1007,8 @@ namespace PrinoRix
 		private void save_backup()
 		{
 			strmW = new StreamWriter(backup_file);
-			String ssit = cbBackup.SelectedIndex.ToString();
-			strmW.Write(ssit);
+			String str = cbBackup.SelectedIndex.ToString();
+			strmW.Write(str);
 			strmW.Close();
 		}
 		private int read_backup()
@@ -1350,8 +1350,8 @@ namespace PrinoRix
 
 		private void btnCkBackup_Click_1(object sender, EventArgs e)
 		{
-			int rl = cbInfo.SelectedIndex;
-			class_ExamineBackupFile.ExamineBackupFile(this, rl, cbInfo.Items[cbInfo.SelectedIndex].ToString());
+			int opt = cbInfo.SelectedIndex;
+			class_ExamineBackupFile.ExamineBackupFile(this, opt, cbInfo.Items[cbInfo.SelectedIndex].ToString());
 		}
 		
 		private void btnS_Click(object sender, EventArgs e)
@@ -1686,10 +1686,10 @@ namespace PrinoRix
             msg.length = 6;
             msg.buffer = ptr;
 
-            IntPtr xx = HSMS.dsh_to_ptr(ref msg);
+            IntPtr msg_ptr = HSMS.dsh_to_ptr(ref msg);
 
             byte[] buf = new byte[100];
-            Marshal.Copy(xx, buf, 0, 32);
+            Marshal.Copy(msg_ptr, buf, 0, 32);
 
             byte[] x = new byte[10];
             x[0] = buf[0];
