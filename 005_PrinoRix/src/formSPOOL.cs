@@ -311,11 +311,11 @@ namespace PrinoRix {
 
             // The index selects the request type: 0 for the first entry in cbRsdc, 1 for the
             // second.
-            Int32 stre_n = this.cbRsdc.SelectedIndex;
+            Int32 rsdc = this.cbRsdc.SelectedIndex;
             class_SendS6F23 classS6F23 = new class_SendS6F23();
 
             // 623 comes back as upara in callback_S6F23.
-            Int32 ei = classS6F23.SendS6F23(stre_n, cback_s6f23, 623);
+            Int32 ei = classS6F23.SendS6F23(rsdc, cback_s6f23, 623);
         }
 
         private static Int32 callback_S6F23(Int32 end_status, Int32 rsda, UInt32 upara) {

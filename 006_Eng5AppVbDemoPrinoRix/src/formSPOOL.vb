@@ -221,12 +221,12 @@ Partial Public Class formSPOOL
 
         Dim ei As Integer
         ' Index 0 is the first item and 1 the second; Load selects the first.
-        Dim rtr As Integer = cbRsdc.SelectedIndex
+        Dim rsdc As Integer = cbRsdc.SelectedIndex
 
         Dim s6f23_class As New CYVADOR.class_SendS6F23()
 
         ' 623 serves the same purpose for S6F23 that 243 serves for S2F43.
-        ei = s6f23_class.SendS6F23(rtr, cback_s6f23, 623)
+        ei = s6f23_class.SendS6F23(rsdc, cback_s6f23, 623)
 
     End Sub
 
