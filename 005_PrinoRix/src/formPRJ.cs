@@ -1016,7 +1016,7 @@ namespace PrinoRix
 
 			Int32 i;
 			Int32 pr = Convert.ToInt32(cbPr.Text);
-			Int32 prpss = Convert.ToInt32(cbStart.Text);
+			Int32 start_flag = Convert.ToInt32(cbStart.Text);
 
 			Int32 ceid_count = 1;
 			// cbCeid items were added in the same order as ceid_list, so the selected index
@@ -1066,7 +1066,7 @@ namespace PrinoRix
 			recipe_id = cbRcpid.Text;
 
 			// The ID is taken from cbId.Text, which get_id has just checked is non-empty.
-			obj_info.init_set(cbId.Text, mf, pr, recipe_id, prpss);
+			obj_info.init_set(cbId.Text, mf, pr, recipe_id, start_flag);
 
 			// ﾚｼﾋﾟ情報設定
 			TRCP_INFO obj_info2 = new TRCP_INFO();
@@ -1182,9 +1182,9 @@ namespace PrinoRix
 			if (id == "") return;
 
 			cmd_info = new TPRJ_CMD_INFO(id, cbCmd.Text);
-			Int32 index5 = cbCount.SelectedIndex;
+			Int32 para_index = cbCount.SelectedIndex;
 			// Item 0 means no parameter and item 1 adds the single ParaCmd/ParaVal pair.
-			if (index5 > 0)
+			if (para_index > 0)
 			{
 				cmd_info.add_para(txtParacmd.Text, txtParavalue.Text);
 			}
