@@ -33,7 +33,7 @@ Class CE_proc
     '******************************
     Public Shared Function S6F11_Process(ByRef info As TCE_CONTENT) As Integer
         Dim rc As Integer
-        Dim wp As CYVADOR.TCE_INFO
+        Dim ce_class As CYVADOR.TCE_INFO
         Dim vid As UInteger
         If (info.ceid = 15799) Then
             Dim t As UInteger = info.ceid
@@ -48,7 +48,7 @@ Class CE_proc
         ElseIf WP_MSG.scan_ce_for_unload(info.ceid) = 1 Then
             trig_request = 3
         End If
-        wp = EngAPI.M_CE.get_TCE_INFO(info.ceid)
+        ce_class = EngAPI.M_CE.get_TCE_INFO(info.ceid)
         Dim cls_name As String
         Dim carid As String
         Dim cinfo As TCAR_INFO
@@ -175,7 +175,7 @@ Class CE_proc
     Private Shared Function scan_set_v(ByVal vinfo As TV_CONTENT, ByVal vid As UInteger) As Integer
         Dim i As Integer
         Dim s As Integer
-        Dim pl As IntPtr()
+        Dim ptr_list As IntPtr()
         ' The return code of set_value is passed back. A nonzero code makes the callers keep
         ' searching, the same as not found.
         If (vinfo.vid = vid) Then
@@ -189,11 +189,11 @@ Class CE_proc
             If (s = 0) Then
                 Return -1
             End If
-            ReDim pl(s - 1)
-            Marshal.Copy(vinfo.value, pl, 0, s)
+            ReDim ptr_list(s - 1)
+            Marshal.Copy(vinfo.value, ptr_list, 0, s)
             For i = 0 To s - 1
                 Dim cv As TV_CONTENT = vinfo.link_list(i)
-                Marshal.PtrToStructure(pl(i), cv)
+                Marshal.PtrToStructure(ptr_list(i), cv)
                 Dim rc As Integer = scan_set_v(cv, vid)
                 If rc = 0 Then
                     Return 0
