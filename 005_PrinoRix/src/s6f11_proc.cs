@@ -103,8 +103,8 @@ namespace PrinoRix
             string strtoday = dt.ToString("yyyyMMddHHmmss" + ms0);
 
             // Set the TOD (date and time)
-            CYVADOR.class_SendS2F31 t = new CYVADOR.class_SendS2F31();
-            t.SendS2F31(strtoday, cback_s2f31, 231);
+            CYVADOR.class_SendS2F31 cs2f31 = new CYVADOR.class_SendS2F31();
+            cs2f31.SendS2F31(strtoday, cback_s2f31, 231);
         }
 
         /// <summary>

@@ -38,7 +38,7 @@ Class s6f11_proc
         Dim acka As Integer = 0
         Dim ce_info As CYVADOR.TCE_INFO
         Dim sts As Integer = 0
-        Dim ws As Integer
+        Dim wp_msg As Integer
         fm = formMain.fm
 
         Dim ce_param As CYVADOR.TCE_CONTENT
@@ -85,11 +85,11 @@ Class s6f11_proc
         sts = CYVADOR.EngAPI.SendResponse(ackmsg, trid)
 
         'ceid
-        ws = CE_proc.S6F11_Process(ce_param)
+        wp_msg = CE_proc.S6F11_Process(ce_param)
         ' A nonzero result selects the wait procedure that receives message 1547.
-        If ws Then
+        If wp_msg Then
             ' call wait procedure
-            DshWpInfo.send_wp_msg(ws, DshWpInfo.REQ_MSG_S6F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
+            DshWpInfo.send_wp_msg(wp_msg, DshWpInfo.REQ_MSG_S6F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
         End If
 
 
