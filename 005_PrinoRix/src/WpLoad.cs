@@ -679,7 +679,7 @@ namespace PrinoRix
         /// </summary>
         void send_monitor_msg(int wm, int wPar)
         {
-            if (DshWpInfo.get_monitor_state() == -1) return;
+            if (DshWpInfo.get_monitor_state() == DshWpInfo.SOPE_INACTIVE) return;
 
             WinAPI.SendMessage(h_monitor, wm, wPar, 0);
         }
@@ -689,7 +689,7 @@ namespace PrinoRix
         /// </summary>
         void send_monitor_msg(int wm, String wPar)
         {
-            if (DshWpInfo.get_monitor_state() == -1) return;
+            if (DshWpInfo.get_monitor_state() == DshWpInfo.SOPE_INACTIVE) return;
             IntPtr lpString = Marshal.StringToCoTaskMemAnsi(wPar);
             WinAPI.SendMessage(h_monitor, wm, lpString, 0);
             Marshal.FreeCoTaskMem(lpString);
@@ -715,7 +715,7 @@ namespace PrinoRix
         }
         void disp_state(String str)
         {
-            if (DshWpInfo.get_monitor_state() == -1) return;
+            if (DshWpInfo.get_monitor_state() == DshWpInfo.SOPE_INACTIVE) return;
             IntPtr lpString = Marshal.StringToCoTaskMemAnsi(str);
             WinAPI.SendMessage(h_monitor, wm_msg.WM_state, lpString, 0);
             Marshal.FreeCoTaskMem(lpString);

@@ -367,7 +367,7 @@ namespace PrinoRix
 
         void disp_state(string str)
         {
-            if (DshWpInfo.get_monitor_state() == -1) return;
+            if (DshWpInfo.get_monitor_state() == DshWpInfo.SOPE_INACTIVE) return;
             IntPtr lpString = Marshal.StringToCoTaskMemAnsi(str);
             WinAPI.SendMessage(h_monitor, formMain.WM_DGV_STATE, lpString, (IntPtr)0);
             Marshal.FreeCoTaskMem(lpString);

@@ -94,7 +94,7 @@ namespace PrinoRix
 			this.Left = fm.Left+fm.Width ;
 
 			DshWpInfo.wp_monitor=this;
-			DshWpInfo.set_monitor_state(0);
+			DshWpInfo.set_monitor_state(DshWpInfo.SOPE_IDLE);
 			init_set();
 
 			disp_car_direction(0, 1);
@@ -122,7 +122,7 @@ namespace PrinoRix
 		/// </summary>
 		private void formEqSim_FormClosing(object sender, System.Windows.Forms.FormClosingEventArgs e)
 		{
-			DshWpInfo.set_monitor_state(-1);
+			DshWpInfo.set_monitor_state(DshWpInfo.SOPE_INACTIVE);
 			class_wp_ope.f_monitor=null;
 			formMain.fm.btnMonitor.Enabled=true;
 

@@ -657,7 +657,7 @@ Public Class WpLoad
     '-----------------------------------
     Private Sub send_monitor_msg(wm As Integer, wPar As Integer)
         ' When the monitor state is -1 no monitor message is sent.
-        If DshWpInfo.get_monitor_state = -1 Then
+        If DshWpInfo.get_monitor_state = DshWpInfo.SOPE_INACTIVE Then
             Exit Sub
         End If
         WinAPI.SendMessage(h_monitor, wm, wPar, 0)
@@ -668,7 +668,7 @@ Public Class WpLoad
     '------------------------------------
     Private Sub send_monitor_msg(wm As Integer, wPar As String)
         Dim ptr As IntPtr
-        If DshWpInfo.get_monitor_state = -1 Then
+        If DshWpInfo.get_monitor_state = DshWpInfo.SOPE_INACTIVE Then
             Exit Sub
         End If
         ' The text is freed as soon as SendMessage returns, so the receiver must copy it
@@ -699,7 +699,7 @@ Public Class WpLoad
     '　---------  State display ---------
     Private Sub disp_state(str As String)
         Dim ptr As IntPtr
-        If DshWpInfo.get_monitor_state = -1 Then
+        If DshWpInfo.get_monitor_state = DshWpInfo.SOPE_INACTIVE Then
             Exit Sub
         End If
         ptr = Marshal.StringToCoTaskMemAnsi(str)

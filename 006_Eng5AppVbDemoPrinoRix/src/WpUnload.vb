@@ -329,7 +329,7 @@ Public Class WpUnload
         Call Runtime.InteropServices.Marshal.FreeCoTaskMem(p_addr)
     End Sub
     Private Sub disp_state(ByVal str As String)
-        If DshWpInfo.get_monitor_state = -1 Then
+        If DshWpInfo.get_monitor_state = DshWpInfo.SOPE_INACTIVE Then
             Exit Sub
         End If
         Dim p_addr As IntPtr

@@ -31,7 +31,7 @@ Public Class formMonitor
         DshWpInfo.wp_monitor = Me
         ' Load registers this window in DshWpInfo with state 0. FormClosing undoes both with state
         ' -1.
-        DshWpInfo.set_monitor_state(0)
+        DshWpInfo.set_monitor_state(DshWpInfo.SOPE_IDLE)
 
         ' init_set disables the operator buttons. They are enabled again only by the messages
         ' handled in WndProc.
@@ -61,7 +61,7 @@ Public Class formMonitor
 
     Private Sub formEqSim_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 
-        DshWpInfo.set_monitor_state(-1)
+        DshWpInfo.set_monitor_state(DshWpInfo.SOPE_INACTIVE)
 
         class_wp_ope.f_monitor = Nothing
         formMain.fm.btnMonitor.Enabled = True
