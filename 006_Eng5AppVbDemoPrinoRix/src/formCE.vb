@@ -226,7 +226,7 @@ Partial Public Class formCE
 
         ' In send mode 0 the reply comes to callback_S2F37, with 237 passed as upara. In the other
         ' mode this call blocks until erack is filled.
-        If fm.get_send_mode() = 0
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND
             ei = cs2f37.SendS2F37(tieder_info, cback_s2f37, 237)
         Else
             ei = cs2f37.SendS2F37_wait(tieder_info, erack)
@@ -254,7 +254,7 @@ Partial Public Class formCE
         rspinfo = New TCE_CONTENT()
         Dim csnd As New class_SendS6F15()
         Dim ceid As UInteger = id_list(cbId.SelectedIndex)
-        If fm.get_send_mode() = 0
+        If fm.get_send_mode() = COMMON_SEND_MODE.SEND
             Dim ei As Integer = csnd.SendS6F15(ceid, cback_s6f15, 615)
         Else
             Dim ei As Integer = csnd.SendS6F15_wait(ceid, rspinfo)
@@ -367,7 +367,7 @@ Partial Public Class formCE
             Return
         End If
         class_s2f35 = New class_SendS2F35()
-        If (fm.get_send_mode() = 0)
+        If (fm.get_send_mode() = COMMON_SEND_MODE.SEND)
             Dim ei As Integer = class_s2f35.SendS2F35(cee_list, cback_s2f35, 235)
             OutLog("  send_class.send_S2F35() ei = " + ei.ToString())
         Else
@@ -415,7 +415,7 @@ Partial Public Class formCE
             Next
             tinfo.Dispose()
         Next
-        If (fm.get_send_mode() = 0)
+        If (fm.get_send_mode() = COMMON_SEND_MODE.SEND)
             Dim ei As Integer = class_s2f35.SendS2F35(ce_list, cback_s2f35, 0)
             OutLog("  send_class.send_S2F35() ei = " + ei.ToString())
         Else
@@ -439,7 +439,7 @@ Partial Public Class formCE
         ceid = id_list(cbId.SelectedIndex)
         ' In send mode 1 the wait call blocks, so it runs on its own thread to keep the window
         ' responsive. In send mode 0 the reply comes to callback_S6F11, with 611 passed as upara.
-        If (fm.get_send_mode() = 1)
+        If (fm.get_send_mode() = COMMON_SEND_MODE.SEND_WAIT)
             Dim thread1 As New Thread(AddressOf s6f11_thread)
             thread1.Start(ceid)
         Else

@@ -407,7 +407,7 @@ Public Partial Class formS3F17
 
         s3f17_info = New class_SendS3F17()
         '
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ei = s3f17_info.SendS3F17(obj_info, cback_s3f17, 317)
             OutLog("  s3f17_info.send_s3f17() ei = " + ei.ToString())
             If (ei <> 0 AndAlso cont_flag = 1) Then ready_flag = 1

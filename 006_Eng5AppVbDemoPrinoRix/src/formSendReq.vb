@@ -161,7 +161,7 @@ Partial Public Class formSendReq
         End If
 
         ' SendRequest() or SendRequest_wait()でメッセージ送信
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ret = SendReqSxFy.SendRequest(msg, cback_request_s5f1, 501)
             If (ret < 0) Then
@@ -254,7 +254,7 @@ Partial Public Class formSendReq
         End If
 
         ' ***** SendRequest() or SendRequest_wait()でメッセージ送信 *****
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ret = SendReqSxFy.SendRequest(sendmsg, cback_request_s7f5, 705)
             If (ret < 0) Then
@@ -361,7 +361,7 @@ Partial Public Class formSendReq
 
         ' Only asynchronous mode with timer_mode 1 repeats on the timer. Otherwise send_s6f11 runs
         ' once here, and a further round comes only through WM_btn when timer_mode is 0.
-        If (formMain.fm.get_send_mode() = 0 AndAlso timer_mode = 1) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND AndAlso timer_mode = 1) Then
             ' *** SendRequest()の場合：非同期ならタイマー処理
             busy_flag = 0
             ' A tick while a send is outstanding does nothing, so sends run at most ten per second
@@ -426,7 +426,7 @@ Partial Public Class formSendReq
             DshLog.log("  !! Message setup error" + vbLf)
         Else
             ' SendRequest()でメッセージ送信
-            If (formMain.fm.get_send_mode() = 0) Then
+            If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
                 ' *** SendRequest()の場合 ***
                 i = SendReqSxFy.SendRequest(sendmsg, cback_request_s6f11, 611)
                 If (i < 0) Then
@@ -565,7 +565,7 @@ Partial Public Class formSendReq
         sendmsg.length = 0
         sendmsg.buffer = System.IntPtr.Zero
 
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ' SendRequest()でメッセージ送信
             ret = SendReqSxFy.SendRequest(sendmsg, cback_request_s1f1, 101)   ' upara = 101
@@ -653,7 +653,7 @@ Partial Public Class formSendReq
         sendmsg.length = 0
         sendmsg.buffer = IntPtr.Zero
 
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ' SendRequest()でメッセージ送信
             ret = SendReqSxFy.SendRequest(sendmsg, cback_request_s2f17, 217)
@@ -730,7 +730,7 @@ Partial Public Class formSendReq
             Return
         End If
 
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ' SendRequest()でメッセージ送信
             ret = SendReqSxFy.SendRequest(sendmsg, cback_request_s1f13, 113)   ' upara = 113
@@ -843,7 +843,7 @@ Partial Public Class formSendReq
             Return
         End If
 
-        If (formMain.fm.get_send_mode() = 0) Then
+        If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
             ' *** SendRequest()の場合 ***
             ' SendRequest()でメッセージ送信
             ret = SendReqSxFy.SendRequest(sendmsg, cback_request_s2f31, 231)   ' upara = 231
