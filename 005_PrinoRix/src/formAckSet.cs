@@ -87,16 +87,16 @@ namespace PrinoRix
             // The stored value is the item position. In ack_items, " 3" gives 3 and the first item
             // gives 0. In the S16 boxes, 0 is False and 1 is True. SelectedIndex is -1 when no
             // item is chosen, and -1 is then stored.
-            ack_list[0] = cbS1F15.SelectedIndex;
-            ack_list[1] = cbS1F17.SelectedIndex;
-            ack_list[2] = cbS2F23.SelectedIndex;
-            ack_list[3] = cbS2F41.SelectedIndex;
-            ack_list[4] = cbS2F43.SelectedIndex;
-            ack_list[5] = cbS2F45.SelectedIndex;
-            ack_list[6] = cbS2F49.SelectedIndex;
-            ack_list[7] = cbS3F17.SelectedIndex;
-            ack_list[8] = cbS3F23.SelectedIndex;
-            ack_list[9] = cbS3F25.SelectedIndex;
+            ack_list[ACK_S1F15] = cbS1F15.SelectedIndex;
+            ack_list[ACK_S1F17] = cbS1F17.SelectedIndex;
+            ack_list[ACK_S2F23] = cbS2F23.SelectedIndex;
+            ack_list[ACK_S2F41] = cbS2F41.SelectedIndex;
+            ack_list[ACK_S2F43] = cbS2F43.SelectedIndex;
+            ack_list[ACK_S2F45] = cbS2F45.SelectedIndex;
+            ack_list[ACK_S2F49] = cbS2F49.SelectedIndex;
+            ack_list[ACK_S3F17] = cbS3F17.SelectedIndex;
+            ack_list[ACK_S3F23] = cbS3F23.SelectedIndex;
+            ack_list[ACK_S3F25] = cbS3F25.SelectedIndex;
             ack_list[ACK_S3F27] = cbS3F27.SelectedIndex;
             ack_list[ACK_S3F35] = cbS3F35.SelectedIndex;
             ack_list[ACK_S7F1]  = cbS7F1.SelectedIndex;
@@ -212,16 +212,16 @@ namespace PrinoRix
         {
             // A stored value beyond a box's items makes this setter throw
             // ArgumentOutOfRangeException, while -1 clears the selection.
-            cbS1F15.SelectedIndex = ack_list[0];
-            cbS1F17.SelectedIndex = ack_list[1];
-            cbS2F23.SelectedIndex = ack_list[2];
-            cbS2F41.SelectedIndex = ack_list[3];
-            cbS2F43.SelectedIndex = ack_list[4];
-            cbS2F45.SelectedIndex = ack_list[5];
-            cbS2F49.SelectedIndex = ack_list[6];
-            cbS3F17.SelectedIndex = ack_list[7];
-            cbS3F23.SelectedIndex = ack_list[8];
-            cbS3F25.SelectedIndex = ack_list[9];
+            cbS1F15.SelectedIndex = ack_list[ACK_S1F15];
+            cbS1F17.SelectedIndex = ack_list[ACK_S1F17];
+            cbS2F23.SelectedIndex = ack_list[ACK_S2F23];
+            cbS2F41.SelectedIndex = ack_list[ACK_S2F41];
+            cbS2F43.SelectedIndex = ack_list[ACK_S2F43];
+            cbS2F45.SelectedIndex = ack_list[ACK_S2F45];
+            cbS2F49.SelectedIndex = ack_list[ACK_S2F49];
+            cbS3F17.SelectedIndex = ack_list[ACK_S3F17];
+            cbS3F23.SelectedIndex = ack_list[ACK_S3F23];
+            cbS3F25.SelectedIndex = ack_list[ACK_S3F25];
             cbS3F27.SelectedIndex = ack_list[ACK_S3F27];
             cbS3F35.SelectedIndex = ack_list[ACK_S3F35];
             cbS7F1.SelectedIndex  = ack_list[ACK_S7F1];
