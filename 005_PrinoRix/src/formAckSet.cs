@@ -79,7 +79,7 @@ namespace PrinoRix
             class_formid.fAckSet = null;
             // Re-enabling the Ack button lets the main form open the dialog again.
             formMain.fm.btnAck.Enabled = true;
-            class_form_info.reset_form_info(ACK_S3F35);
+            class_form_info.reset_form_info(class_form_info.FX_ACKSET);
         }
 
         private void btnSet_Click(object sender, EventArgs e)

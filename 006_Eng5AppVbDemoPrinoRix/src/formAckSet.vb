@@ -73,7 +73,7 @@ Public Class formAckSet
     Private Sub formAckSet_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         save_ack_list()
         formMain.fm.btnAck.Enabled = True
-        class_form_info.reset_form_info(ACK_S3F35)
+        class_form_info.reset_form_info(class_form_info.FX_ACKSET)
     End Sub
 
     ''' <summary>
