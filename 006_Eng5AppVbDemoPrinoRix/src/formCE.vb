@@ -468,7 +468,7 @@ Partial Public Class formCE
             s6f11_count+=1
             ' This runs on the worker thread. Message 3005 makes WndProc copy s6f11_count into
             ' txtS6F11Count on the form's own thread, so no control is touched here.
-            WinAPI.SendMessage(h_ce, 3005, 0, 0)
+            WinAPI.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0)
             If (formMain.fm.get_ce_disp_mode() = 1) Then
                 cecon = New TCE_CONTENT()
                 ei = cecon.get_content(cinfo,cecon)
@@ -494,7 +494,7 @@ Partial Public Class formCE
             s6f11_count+=1
             ' The callback is Shared, so it reaches the form only through the Shared handle h_ce.
             ' WndProc then shows the count.
-            WinAPI.SendMessage(h_ce, 3005, 0, 0)
+            WinAPI.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0)
             If (formMain.fm.get_ce_disp_mode() = 1) Then
                 cecon = New TCE_CONTENT()
                 ei = cecon.get_content(cinfo,cecon)
@@ -568,12 +568,12 @@ Partial Public Class formCE
     <System.Security.Permissions.PermissionSet(System.Security.Permissions.SecurityAction.Demand, Name:="FullTrust")>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Select Case m.Msg
-            Case 3006
+            Case wm_msg.WM_bump_ceid_index
                 bump_ceid_index()
                 ' After advancing, this caches the id and name now selected.
                 next_ceid = id_list(Me.cbId.SelectedIndex)
                 next_ce_name = name_list(Me.cbId.SelectedIndex)
-            Case 3005
+            Case wm_msg.WM_s6f11_count
                 Me.txtS6F11Count.Text = s6f11_count.ToString()
             Case 3009       ' the table form closed (formDgv)
                 Me.btnShowDgv.Enabled = True
