@@ -77,7 +77,7 @@ namespace PrinoRix
             class_formid.fCE = null;
             fm.btnCe.Enabled = true;
             post_closing();
-            class_form_info.reset_form_info((int)WM_EQ4.FM_CLOSED_CE);
+            class_form_info.reset_form_info(class_form_info.FX_CE);
         }
 
         private void btnQuit_Click(object sender, EventArgs e)
@@ -578,7 +578,7 @@ namespace PrinoRix
             {
                 s6f11_count++;
                 // SendMessage hands the count update to the UI thread through WndProc.
-                WinAPI.SendMessage(h_ce, (int)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
+                WinAPI.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0);
                 // ｲﾍﾞﾝﾄ内容表示
                 if (formMain.fm.get_ce_disp_mode() == 1)
                 {
@@ -606,7 +606,7 @@ namespace PrinoRix
                 // Only successful sends are counted; the limit check in timer1_Tick compares
                 // against this count.
                 s6f11_count++;
-                WinAPI.SendMessage(h_ce, (int)WM_EQ4.FM_SET_CE_COUNNT, 0, 0);
+                WinAPI.SendMessage(h_ce, wm_msg.WM_s6f11_count, 0, 0);
                 // ｲﾍﾞﾝﾄ内容表示
                 if (formMain.fm.get_ce_disp_mode() == 1)
                 {
@@ -630,12 +630,12 @@ namespace PrinoRix
             //ハンドルされていないメッセージを受け取った時に呼び出される
             switch (m.Msg)
             {
-                case (int)WM_EQ4.FM_CE_LIST_INDEX_UP:
+                case wm_msg.WM_bump_ceid_index:
                     bump_ceid_index();
                     next_ceid = id_list[cbId.SelectedIndex];
                     next_ce_name = name_list[cbId.SelectedIndex];
                     break;
-                case (int)WM_EQ4.FM_SET_CE_COUNNT:
+                case wm_msg.WM_s6f11_count:
                     txtS6F11Count.Text = s6f11_count.ToString();
                     break;
                 case 3009:      // the table form closed (formDgv)
