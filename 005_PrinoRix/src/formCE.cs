@@ -737,7 +737,7 @@ namespace PrinoRix
         {
             f_dgv = new formDgv();
             f_dgv.f_caller = this;
-            f_dgv.set_XDGV(4);        // Ce 
+            f_dgv.set_XDGV(formDgv.XDGV_CE);
             btnShowDgv.Enabled = false;
             f_dgv.Show();
         }

@@ -595,7 +595,7 @@ Partial Public Class formCE
     Private Sub btnShowDgv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(4)
+        f_dgv.set_XDGV(formDgv.XDGV_CE)
         Me.btnShowDgv.Enabled = False
         f_dgv.Show()
     End Sub
