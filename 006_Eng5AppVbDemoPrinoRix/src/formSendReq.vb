@@ -140,7 +140,7 @@ Partial Public Class formSendReq
         msg.length = 1024
 
         D_InitItemPut(msg)                          ' データアイテム書き込み準備
-        ret = D_PutItem(msg, 0, IntPtr.Zero, 3)     ' L, 3
+        ret = D_PutItem(msg, DEF_LIST, IntPtr.Zero, 3)     ' L, 3
         If (ret >= 0) Then
             ' The alarm code byte sent is the stored ALCD plus the set/clear offset from the
             ' combo. Example: a stored ALCD of 5 gives 5 when cleared and 133 (0x85) when set, so
@@ -303,7 +303,7 @@ Partial Public Class formSendReq
 
         ret = 0
         ei = 0
-        ret = D_GetItem(rmsg, 0, IntPtr.Zero, 0)
+        ret = D_GetItem(rmsg, DEF_LIST, IntPtr.Zero, 0)
         ' S7F6 must begin with a two-item list (ppid, ppbody). Any other count is reported as a
         ' format error without reading further.
         If (ret <> 2) Then
@@ -397,29 +397,29 @@ Partial Public Class formSendReq
         sendmsg.length = 1024
 
         D_InitItemPut(sendmsg)
-        i = D_PutItem(sendmsg, 0, IntPtr.Zero, 3)           ' L, 3
+        i = D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 3)           ' L, 3
         ' Each result is OR-ed into i, so i ends negative if any put returned a negative value,
         ' because the sign bit survives the OR. Only the sign of i is meaningful afterwards, not
         ' its value.
         i = i Or D_PutItem(sendmsg, DEF_UI4, dataid, 1)     '   <U4 1100 >
         i = i Or D_PutItem(sendmsg, DEF_UI4, ceid, 1)       '   <U4 15794 >   CEID
-        i = i Or D_PutItem(sendmsg, 0, IntPtr.Zero, 1)      '   L, 1
-        i = i Or D_PutItem(sendmsg, 0, IntPtr.Zero, 2)      '     L, 2
+        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 1)      '   L, 1
+        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 2)      '     L, 2
         i = i Or D_PutItem(sendmsg, DEF_UI4, dval, 1)       '       <U4 15792 >
-        i = i Or D_PutItem(sendmsg, 0, IntPtr.Zero, 8)      '       L, 8
+        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 8)      '       L, 8
         rcv = "2010102722500352"
         i = i Or D_PutItem(sendmsg, DEF_ASCII, rcv, 16)     '         <A[16] "2010102722500352" >
         ack = 2
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         ack = 1
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         rcv = "CARID_01"
         i = i Or D_PutItem(sendmsg, DEF_ASCII, rcv, 8)      '         <A[8] "CARID_01" >
         ack = 0
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
-        i = i Or D_PutItem(sendmsg, 41, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
 
         If (i < 0) Then
             ' メッセージアイテム設定エラー
