@@ -52,7 +52,7 @@ Partial Public Class formSendReq
         ' open this one again.
         class_formid.fSendReq = Nothing
         fm.btnMsgSend.Enabled = True
-        class_form_info.reset_form_info(class_form_info.FormId.SendReq)
+        class_form_info.reset_form_info(class_form_info.FX_SEND_REQ)
     End Sub
 
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
