@@ -99,7 +99,7 @@ class disp_trace_info
 		CYVADOR.TV_INFO var = new TV_INFO(tvinfo.svid);
 		string sav;
 
-		if(tvinfo.format != 0)
+		if(tvinfo.format != HSMS.ICODE_L)
 		{
 			sav = class_dsh_lib.ptr_to_string_by_format(tvinfo.sv,
 				tvinfo.format, tvinfo.asize);

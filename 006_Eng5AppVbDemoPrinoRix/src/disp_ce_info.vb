@@ -92,7 +92,7 @@ Class disp_ce_info
         Dim vc as Integer
         ' Format 0 marks a list: its count children in link_list are logged recursively one
         ' level deeper. Any other format is turned into text from value using format and size.
-        If info.format = 0 Then
+        If info.format = CYVADOR.HSMS.ICODE_L Then
             vc = info.count
             For vi = 0 To vc - 1
                 Call disp_TV_CONTENT(info.link_list(vi), vi, lvl + 1)

@@ -93,7 +93,7 @@ Friend Class disp_trace_info
 
         ' A format of 0 marks a list item, which prints the list size. Any other format is decoded
         ' as one value.
-        If fmt <> 0 Then
+        If fmt <> CYVADOR.HSMS.ICODE_L Then
             ss = class_dsh_lib.ptr_to_string_by_format(tvinfo.sv, tvinfo.format, tvinfo.asize)
             ss = "           sval = " & ss
             Dim i As Integer
