@@ -38,7 +38,7 @@ Public Class class_dsh_lib
                 ptr = Marshal.AllocCoTaskMem(Marshal.SizeOf(GetType(Int16)))
                 Marshal.Copy(w, 0, ptr, 1)
 
-            Case 0
+            Case HSMS.SECS_FMT_LIST
 
             Case HSMS.SECS_FMT_i4, HSMS.SECS_FMT_u4
                 Dim w(0) As Integer
