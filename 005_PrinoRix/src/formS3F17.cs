@@ -147,25 +147,25 @@ namespace PrinoRix
             // Case numbers follow the order of the cbAttrId items.
             switch (index)
             {
-                case 0: attr.objtype = "Objtype"; break;
-                case 1: attr.objid = cbCarId.Text; break;
-                case 2: attr.capacity = cap; break;
-                case 3: attr.car_access_status = Convert.ToInt32(txtAccStatus.Text); break;
-                case 4: attr.id_status = Convert.ToInt32(txtIdStatus.Text); break;
-                case 5:
+                case class_CACT_TAB.CA_ObjType: attr.objtype = "Objtype"; break;
+                case class_CACT_TAB.CA_ObjId: attr.objid = cbCarId.Text; break;
+                case class_CACT_TAB.CA_Capacity: attr.capacity = cap; break;
+                case class_CACT_TAB.CA_CarrierAccessingStatus: attr.car_access_status = Convert.ToInt32(txtAccStatus.Text); break;
+                case class_CACT_TAB.CA_CarrierIDStatus: attr.id_status = Convert.ToInt32(txtIdStatus.Text); break;
+                case class_CACT_TAB.CA_ContentMap:
                     attr.content_map = new TCACT_CONTENT();
                     // A SubstCount above 25 throws ArgumentOutOfRangeException.
                     for (int i = 0; i < subst_count; i++)
                         attr.content_map.add_content(cbMid.Items[i].ToString(), cbSubstId.Items[i].ToString());
                     break;
-                case 6: attr.location = txtLocation.Text; break;
-                case 7:
+                case class_CACT_TAB.CA_LocationID: attr.location = txtLocation.Text; break;
+                case class_CACT_TAB.CA_SlotMap:
                     attr.slot_map = new TCACT_SLOT_INFO();
                     for (int i = 0; i < slot_count; i++) attr.slot_map.slot += i + 1;
                     break;
-                case 8: attr.map_status = Convert.ToInt32(txtMapStatus.Text); break;
-                case 9: attr.subst_count = Convert.ToInt32(txtSubstCount.Text); break;
-                case 10: attr.usage = txtUsage.Text; break;
+                case class_CACT_TAB.CA_SlotMapStatus: attr.map_status = Convert.ToInt32(txtMapStatus.Text); break;
+                case class_CACT_TAB.CA_SubStrateCount: attr.subst_count = Convert.ToInt32(txtSubstCount.Text); break;
+                case class_CACT_TAB.CA_Usage: attr.usage = txtUsage.Text; break;
                 default:
                     OutLog(" !! attr error ");
                     return;

@@ -311,22 +311,22 @@ Public Partial Class formS3F17
         ' Case numbers follow the order of the items in setup_attr. Reordering that list silently
         ' changes which field each attribute fills.
         Select Case index
-            Case 0  ' objtype
+            Case TCACT_INFO_DEFINE.TCACT_OBJTYPE  ' objtype
                 attr.objtype = obj_str
 
-            Case 1  ' objid ( carid )
+            Case TCACT_INFO_DEFINE.TCACT_OBJID  ' objid ( carid )
                 attr.objid = carid_str
 
-            Case 2  ' Capacity
+            Case TCACT_INFO_DEFINE.TCACT_CAPACITY  ' Capacity
                 attr.capacity = cap
 
-            Case 3 ' CarrierAccessingStatus
+            Case TCACT_INFO_DEFINE.TCACT_CAR_ACCESS_STATUS ' CarrierAccessingStatus
                 attr.car_access_status = Convert.ToInt32(txtAccStatus.Text)
 
-            Case 4 ' CarrierIDStatus
+            Case TCACT_INFO_DEFINE.TCACT_ID_STATUS ' CarrierIDStatus
                 attr.id_status = Convert.ToInt32(txtIdStatus.Text)
 
-            Case 5 ' ContentMap
+            Case TCACT_INFO_DEFINE.TCACT_CONTENT_MAP ' ContentMap
                 attr.content_map = New TCACT_CONTENT()
                 i = 0
                 ' Items are read by position from cbMid and cbSubstId, which hold 25 entries each.
@@ -338,10 +338,10 @@ Public Partial Class formS3F17
                     i = i + 1
                 End While
 
-            Case 6  ' Location
+            Case TCACT_INFO_DEFINE.TCACT_LOCATION  ' Location
                 attr.location = txtLocation.Text
 
-            Case 7 ' SlotMap
+            Case TCACT_INFO_DEFINE.TCACT_SLOT_MAP ' SlotMap
                 attr.slot_map = New TCACT_SLOT_INFO()
                 i = 0
                 While (i < slot_count)
@@ -349,13 +349,13 @@ Public Partial Class formS3F17
                     i = i + 1
                 End While
 
-            Case 8 ' SlotMapStatus
+            Case TCACT_INFO_DEFINE.TCACT_SLOTMAP_STATUS ' SlotMapStatus
                 attr.map_status = Convert.ToInt32(txtMapStatus.Text)
 
-            Case 9 ' SubstrateCount
+            Case TCACT_INFO_DEFINE.TCACT_SUBST_COUNT ' SubstrateCount
                 attr.subst_count = Convert.ToInt32(Me.txtSubstCount.Text)
 
-            Case 10    ' Usage
+            Case TCACT_INFO_DEFINE.TCACT_USAGE    ' Usage
                 attr.usage = Me.txtUsage.Text
 
             Case Else
