@@ -64,7 +64,7 @@ Friend Class s16f11_proc
             Dim proc_state As Integer = DshWpInfo.get_proc_state()
             ' Only on success and in state 9: the prjid goes to SV 8227 and the process is
             ' notified.
-            If proc_state = 9 Then
+            If proc_state = DshWpInfo.SOPE_WAIT_FOR_PRJ Then
                 CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, tPRJ.prjid)
                 DshWpInfo.set_prjid(tPRJ.prjid)
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_MSG_S16F11, 0, 0, IntPtr.Zero, IntPtr.Zero)
