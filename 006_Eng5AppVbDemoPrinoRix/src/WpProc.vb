@@ -67,7 +67,7 @@ Public Class WpProc
         eqid = DshWpInfo.eqid
         h_main = fm.Handle
         h_monitor = DshWpInfo.get_monitor_handle
-        Call set_state(101)
+        Call set_state(DshWpInfo.SOPE_WAIT_FOR_RCP)
         If fm.get_side = 0 Then
             thread = New System.Threading.Thread(AddressOf HOST_proc_thread)
         Else
@@ -100,7 +100,7 @@ Public Class WpProc
     Private Sub EQ_proc_thread()
         active_flag = 1
         Dim ret As Integer = 0
-        state = 101
+        state = DshWpInfo.SOPE_WAIT_FOR_RCP
         Dim immed As Integer = 0    '処理の即時実行フラグ1:immed exec=0
         car_class = New CYVADOR.TCAR_INFO
 
@@ -130,7 +130,7 @@ Public Class WpProc
             Select Case state
 
                 '-------------------------------------------- prj wait
-                Case 101
+                Case DshWpInfo.SOPE_WAIT_FOR_RCP
                     If qmsg.code = DshWpInfo.REQ_MSG_S15F13 Then
                         Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)  'run load
                         port = DshWpInfo.get_port
@@ -139,10 +139,10 @@ Public Class WpProc
                         rcpid = DshWpInfo.get_rcpid
                         Call CYVADOR.EngAPI.M_SV.set_value(8226UI, rcpid)
                         Call Me.send_monitor_msg(wm_msg.WM_rcpid, rcpid)
-                        Call Me.set_state(9)
+                        Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PRJ)
                     End If
                 '-------------------------------------------- prj ready
-                Case 9
+                Case DshWpInfo.SOPE_WAIT_FOR_PRJ
                     If qmsg.code = DshWpInfo.REQ_MSG_S16F11 Then
                         prjid = DshWpInfo.get_prjid
                         Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
@@ -155,7 +155,7 @@ Public Class WpProc
                         Call CYVADOR.EngAPI.M_SV.set_value(8228UI, prj_state)
                         ' The state moves on before the event goes out: the host's S14F9 may
                         ' come before the S6F12, and s14f9_proc takes it only in state 10.
-                        Call Me.set_state(10)
+                        Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_CJ)
                         '============== CE_PrJobPooled
                         ret = Me.send_s6f11_wait(15801UI)
                         ' error_abort raises abort_flag, so the While test ends the thread after
@@ -167,7 +167,7 @@ Public Class WpProc
                         Call Me.disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち")
                     End If
                 '-------------------------------------------- wait cj seup
-                Case 10
+                Case DshWpInfo.SOPE_WAIT_FOR_CJ
                     If qmsg.code = DshWpInfo.REQ_MSG_S14F9 Then
                         cjid = DshWpInfo.get_cjid
                         ' cj_state is 0 here on every carrier: that is its initial value, and case
@@ -182,20 +182,20 @@ Public Class WpProc
                             Call Me.error_abort("S6F11 send error CEID = CE_CJobSelected")
                             Exit Select
                         End If
-                        Call Me.set_state(11)
+                        Call Me.set_state(DshWpInfo.SOPE_CJ_READY)
                         ' State 11 needs no message, so it runs on the next pass without waiting.
                         immed = 1
                     End If
 
                 '-------------------------------------------- cj ready
-                Case 11
+                Case DshWpInfo.SOPE_CJ_READY
                     Call Me.disp_state(" Control Job Ready, 処理開始待ち")
-                    Call Me.set_state(12)
+                    Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_START)
                     Threading.Thread.Sleep(100)
                     immed = 1
 
                 '------------------------------------------- finish cj
-                Case 12
+                Case DshWpInfo.SOPE_WAIT_FOR_PROC_START
                     Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
                     cj_state = 3    'PROCESSING
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
@@ -234,11 +234,11 @@ Public Class WpProc
                     End If
                     ' Waits 1000 ms between the processing events and the move to state 13.
                     System.Threading.Thread.Sleep(1000)
-                    Call Me.set_state(13)
+                    Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_END)
                     Call Me.disp_state(" 処理終了")
                     immed = 1
 
-                Case 13
+                Case DshWpInfo.SOPE_WAIT_FOR_PROC_END
                     Call Me.send_monitor_msg(wm_msg.WM_btnProcEnd, 0)
                     Call WinAPI.SendMessage(h_monitor, wm_msg.WM_dir, 2, port)
                     load_car_access_status = 2
@@ -263,23 +263,23 @@ Public Class WpProc
                         Call Me.error_abort("S6F11 send error CEID = CE_PrJobComplete")
                         Exit Select
                     End If
-                    Call Me.set_state(14)
+                    Call Me.set_state(DshWpInfo.SOPE_PRJ_COMPLETE)
                     Call Me.disp_state(" PRJ COMPLETE")
                     immed = 1
 
 
-                Case 14
+                Case DshWpInfo.SOPE_PRJ_COMPLETE
                     ' State 14 passes straight to 15 with no message.
-                    Call Me.set_state(15)
+                    Call Me.set_state(DshWpInfo.SOPE_CJ_COMPLETE)
                     immed = 1
 
-                Case 15
+                Case DshWpInfo.SOPE_CJ_COMPLETE
                     cj_state = 5    'COMPLITED
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                     Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                     ' No immed here, so state 16 waits for a real message. Any code other than
                     ' 3595 leaves the state at 16. It is set before the event, as state 10 is.
-                    Call Me.set_state(16)
+                    Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE)
                     ret = Me.send_s6f11_wait(15826UI) '============== CE_CJobComplete
                     If ret <> 0 Then
                         Call Me.error_abort("S6F11 send error CEID = CE_CJobComplete")
@@ -287,7 +287,7 @@ Public Class WpProc
                     End If
                     Call Me.disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち")
                 '----------------------------------------------------------- id=16
-                Case 16
+                Case DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE
                     Select Case qmsg.code
                         Case DshWpInfo.REQ_MSG_S14F11
                             Call CYVADOR.EngAPI.M_CJ.delete(cjid)
@@ -307,7 +307,7 @@ Public Class WpProc
                             Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
                             ' The loop does not exit after a carrier; it goes back to 101 and
                             ' serves the next load.
-                            Call Me.set_state(101)
+                            Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_RCP)
                     End Select
             End Select
 
@@ -323,7 +323,7 @@ Public Class WpProc
         Call WP_MSG.setup_proc_ce_wp_tab()
         active_flag = 1
         Dim ret As Integer = 0
-        state = 101
+        state = DshWpInfo.SOPE_WAIT_FOR_RCP
         Dim immed As Integer = 0    '処理の即時実行フラグ1:immed exec=0
         car_class = New CYVADOR.TCAR_INFO
 
@@ -343,7 +343,7 @@ Public Class WpProc
             state = DshWpInfo.get_proc_state
             Select Case state
                 '-------------------------------------------- prj wait
-                Case 101
+                Case DshWpInfo.SOPE_WAIT_FOR_RCP
                     If qmsg.code = DshWpInfo.REQ_PROC Then   '----- S16F5
                         Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 1, 0)  'run load
                         port = DshWpInfo.get_port
@@ -361,20 +361,20 @@ Public Class WpProc
                             abort_flag = 1
                             Exit Select
                         End If
-                        Call Me.set_state(9)
+                        Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PRJ)
                         Call Me.disp_state(" Process Program Ready, ﾎｽﾄ Process Job待ち")
                         Threading.Thread.Sleep(100)
                         ' State 9 does not test qmsg, so it runs on the next pass without waiting.
                         immed = 1
                     End If
                 '-------------------------------------------- prj ready
-                Case 9
+                Case DshWpInfo.SOPE_WAIT_FOR_PRJ
                     prjid = DshWpInfo.get_prjid
                     Call CYVADOR.EngAPI.M_SV.set_value(CYVADOR.DSHCONST.SVID_CURR_RECIPE_PRJID, prjid)
                     Call Me.send_monitor_msg(wm_msg.WM_prjid, prjid)
                     ' The state is 10 before S16F11 is sent; if the send fails, the thread still
                     ' ends through abort_flag.
-                    Call Me.set_state(10)
+                    Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_CJ)
                     '-----------------------------------------------  S16F11
                     ret = Me.send_prj_info()
                     If ret < 0 Then
@@ -387,7 +387,7 @@ Public Class WpProc
                     Call Me.disp_state(" Process Job Ready, ﾎｽﾄ Control Job待ち")
 
                 '-------------------------------------------- wait cj seup
-                Case 10
+                Case DshWpInfo.SOPE_WAIT_FOR_CJ
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cjid = DshWpInfo.get_cjid
                         Dim ci As CYVADOR.TCJ_INFO = CYVADOR.EngAPI.M_CJ.get_TCJ_INFO(cjid)
@@ -407,12 +407,12 @@ Public Class WpProc
                             Exit Select
                         End If
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
-                        Call Me.set_state(11)
+                        Call Me.set_state(DshWpInfo.SOPE_CJ_READY)
                         Call Me.disp_state(" Control Job Ready")
                     End If
 
                 '-------------------------------------------- cj ready
-                Case 11
+                Case DshWpInfo.SOPE_CJ_READY
                     ' State 11 does not change here. Because the loop re-reads
                     ' DshWpInfo.get_proc_state, moving on to 12 depends on a state set through
                     ' DshWpInfo.
@@ -420,13 +420,13 @@ Public Class WpProc
                         Call Me.disp_state(" Control Job Ready, ﾎｽﾄ処理開始待ち")
                     End If
                 '------------------------------------------- finish prj
-                Case 12
+                Case DshWpInfo.SOPE_WAIT_FOR_PROC_START
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
                         cj_state = 3    'PROCESSING
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         Call Me.disp_state(" 処理中, 処理終了待ち")
-                        Call Me.set_state(13)
+                        Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_END)
                         ' Both process job transitions are written back to back, so the variable
                         ' passes through SETTINGUP before it reads PROCESSING.
                         prj_state = "SETTINGUP"
@@ -435,7 +435,7 @@ Public Class WpProc
                         Call CYVADOR.EngAPI.M_SV.set_value(8228UI, prj_state)
                     End If
                 '----------------------------------------------------------- id=13
-                Case 13
+                Case DshWpInfo.SOPE_WAIT_FOR_PROC_END
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" 処理終了")
                         Call Me.send_monitor_msg(wm_msg.WM_btnProcEnd, 1)
@@ -448,16 +448,16 @@ Public Class WpProc
                         prj_state = "PRJOBCOMPLETE"
                         Call CYVADOR.EngAPI.M_SV.set_value(8228UI, prj_state)
 
-                        Call Me.set_state(14)
+                        Call Me.set_state(DshWpInfo.SOPE_PRJ_COMPLETE)
                     End If
                 '-------------------------------------------- finis prj
-                Case 14
+                Case DshWpInfo.SOPE_PRJ_COMPLETE
                     ' Display only: the move to 15 comes through DshWpInfo, as with state 11.
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.disp_state(" PRJ COMPLETE")
                     End If
                 '-------------------------------------------- 
-                Case 15
+                Case DshWpInfo.SOPE_CJ_COMPLETE
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cj_state = 5    'COMPLITED
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
@@ -471,7 +471,7 @@ Public Class WpProc
                         Call Me.disp_state(" CJ COMPLETE, ﾎｽﾄ CJ削除要求待ち")
                     End If
                 '----------------------------------------------------------- id=16
-                Case 16
+                Case DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         cj_state = 0    'DEFINED
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
@@ -479,7 +479,7 @@ Public Class WpProc
                         Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)  'N down
                         Call DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_UNLOAD, 0, 0, Nothing, Nothing)
                         Call Me.disp_state(" CJ 削除完了, FOUP閉待ち")
-                        Call Me.set_state(101)
+                        Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_RCP)
                     End If
 
             End Select
