@@ -188,7 +188,7 @@ namespace PrinoRix
                         {
                             cjid = DshWpInfo.get_cjid();
                             // The control job is set to state 0 before it is reported as selected.
-                            EngAPI.M_CJ.set_state(cjid, 0);
+                            EngAPI.M_CJ.set_state(cjid, EQP_State.NOT_EXIST);
                             EngAPI.M_SV.set_value(8229, cjid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_CJ_INFO, cjid);
                             // cj_state is only written on later steps, so on the first run this

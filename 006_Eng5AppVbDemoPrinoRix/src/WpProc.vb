@@ -172,7 +172,7 @@ Public Class WpProc
                         cjid = DshWpInfo.get_cjid
                         ' cj_state is 0 here on every carrier: that is its initial value, and case
                         ' 16 resets it to 0 before returning to 101.
-                        Call CYVADOR.EngAPI.M_CJ.set_state(cjid, 0)
+                        Call CYVADOR.EngAPI.M_CJ.set_state(cjid, sim_const.ST_CJ_Queued)
                         Call CYVADOR.EngAPI.M_SV.set_value(8229UI, cjid)
                         Call Me.send_monitor_msg(wm_msg.WM_cjid, cjid)
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
@@ -197,7 +197,7 @@ Public Class WpProc
                 '------------------------------------------- finish cj
                 Case DshWpInfo.SOPE_WAIT_FOR_PROC_START
                     Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
-                    cj_state = 3    'PROCESSING
+                    cj_state = sim_const.ST_CJ_Executing
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                     Call Me.disp_state(" 処理中, 処理終了待ち")
                     ' The five events go out in a fixed order, each after its variable update. If
@@ -274,7 +274,7 @@ Public Class WpProc
                     immed = 1
 
                 Case DshWpInfo.SOPE_CJ_COMPLETE
-                    cj_state = 5    'COMPLITED
+                    cj_state = sim_const.ST_CJ_Completed
                     Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
                     Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                     ' No immed here, so state 16 waits for a real message. Any code other than
@@ -291,7 +291,7 @@ Public Class WpProc
                     Select Case qmsg.code
                         Case DshWpInfo.REQ_MSG_S14F11
                             Call CYVADOR.EngAPI.M_CJ.delete(cjid)
-                            cj_state = 0    'DEFINED
+                            cj_state = sim_const.ST_CJ_Queued
                             Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                             ret = Me.send_s6f11_wait(15827UI) '============== CE_CJobDeleted
                             If ret <> 0 Then
@@ -396,7 +396,7 @@ Public Class WpProc
                             abort_flag = 1
                             Exit Select
                         End If
-                        cj_state = 0    'DEFINED
+                        cj_state = sim_const.ST_CJ_Queued
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         Call CYVADOR.EngAPI.M_SV.set_value(8229UI, cjid)
                         Call Me.send_monitor_msg(wm_msg.WM_cjid, cjid)
@@ -423,7 +423,7 @@ Public Class WpProc
                 Case DshWpInfo.SOPE_WAIT_FOR_PROC_START
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
                         Call Me.send_monitor_msg(wm_msg.WM_btnProcStart, 0)
-                        cj_state = 3    'PROCESSING
+                        cj_state = sim_const.ST_CJ_Executing
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         Call Me.disp_state(" 処理中, 処理終了待ち")
                         Call Me.set_state(DshWpInfo.SOPE_WAIT_FOR_PROC_END)
@@ -459,7 +459,7 @@ Public Class WpProc
                 '-------------------------------------------- 
                 Case DshWpInfo.SOPE_CJ_COMPLETE
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
-                        cj_state = 5    'COMPLITED
+                        cj_state = sim_const.ST_CJ_Completed
                         Call CYVADOR.EngAPI.M_CJ.set_state(cjid, cj_state)
                         System.Threading.Thread.Sleep(20)   'event check
                         '-------------------------- S14F11
@@ -473,7 +473,7 @@ Public Class WpProc
                 '----------------------------------------------------------- id=16
                 Case DshWpInfo.SOPE_WAIT_FOR_CJ_DELETE
                     If qmsg.code = DshWpInfo.REQ_MSG_S6F11 Then
-                        cj_state = 0    'DEFINED
+                        cj_state = sim_const.ST_CJ_Queued
                         Call CYVADOR.EngAPI.M_SV.set_value(8230UI, cj_state)
 
                         Call WinAPI.SendMessage(h_main, wm_msg.WM_proc_lamp, 0, 0)  'N down
