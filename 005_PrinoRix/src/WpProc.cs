@@ -155,7 +155,7 @@ namespace PrinoRix
                             carid = DshWpInfo.get_carid();
                             send_monitor_pt_dock("", "", carid);
                             rcpid = DshWpInfo.get_rcpid();
-                            EngAPI.M_SV.set_value(8226, rcpid);
+                            EngAPI.M_SV.set_value((uint) SVID.CURR_RCP_ID, rcpid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_RCP_INFO, rcpid);
                             set_state(WP_SUB.EQ_PROC_READY_RECEIVED);
                             // RCP情報は、HOST側から送信するので、ここでは無し。S15F13
@@ -166,7 +166,7 @@ namespace PrinoRix
                         if (qmsg.code != DshWpInfo.REQ_MSG_S16F11) break;
                         {
                             prjid = DshWpInfo.get_prjid();
-                            EngAPI.M_SV.set_value(8227, prjid);
+                            EngAPI.M_SV.set_value((uint) SVID.CURR_PRJ_ID, prjid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_PRJ_INFO, prjid);
                             prj_state = "PRJOBPOOLED";
                             EngAPI.M_SV.set_value(8228, prj_state);
@@ -189,7 +189,7 @@ namespace PrinoRix
                             cjid = DshWpInfo.get_cjid();
                             // The control job is set to state 0 before it is reported as selected.
                             EngAPI.M_CJ.set_state(cjid, EQP_State.NOT_EXIST);
-                            EngAPI.M_SV.set_value(8229, cjid);
+                            EngAPI.M_SV.set_value((uint) SVID.CURR_CJ_ID, cjid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_CJ_INFO, cjid);
                             // cj_state is only written on later steps, so on the first run this
                             // reports its initial value 0.
@@ -386,7 +386,7 @@ namespace PrinoRix
                             send_monitor_pt_dock("", "", carid);
                             OutLog($"Proc carid={carid}");
                             rcpid = DshWpInfo.get_rcpid();
-                            EngAPI.M_SV.set_value(8226, rcpid);
+                            EngAPI.M_SV.set_value((uint) SVID.CURR_RCP_ID, rcpid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_RCP_INFO, rcpid);
 
                             // The recipe is sent before the step changes. A negative result ends
@@ -406,7 +406,7 @@ namespace PrinoRix
 
                     case WP_SUB.EQ_PROC_READY_RECEIVED:
                         prjid = DshWpInfo.get_prjid();
-                        EngAPI.M_SV.set_value(8227, prjid);
+                        EngAPI.M_SV.set_value((uint) SVID.CURR_PRJ_ID, prjid);
                         send_monitor_msg(WP_SUB.DSHWP_SET_PRJ_INFO, prjid);
                         // The step moves on before the process job is sent, so it stays advanced
                         // even if the send fails and the thread stops.
@@ -439,7 +439,7 @@ namespace PrinoRix
                                 cj_state = EQP_State.NOT_EXIST;
                                 EngAPI.M_CJ.set_state(cjid, cj_state);
                             }
-                            EngAPI.M_SV.set_value(8229, cjid);
+                            EngAPI.M_SV.set_value((uint) SVID.CURR_CJ_ID, cjid);
                             send_monitor_msg(WP_SUB.DSHWP_SET_CJ_INFO, cjid);
                             res = send_cj_info();        // CJ情報を保持し、OKを返す
                             if (res < 0)
