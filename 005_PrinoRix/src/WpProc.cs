@@ -544,16 +544,16 @@ namespace PrinoRix
             var cls = new class_SendS6F11();
             int ei = cls.SendS6F11_wait(ceid, ref errno);// CEID
             if (ei == 0) ei = errno;
-            var tc = new TCE_INFO(ceid);
+            var ce_info = new TCE_INFO(ceid);
             if (ei == 0)
             {
-                OutLog("  s6f11 ceid=" + ceid + "  " + tc.name);
+                OutLog("  s6f11 ceid=" + ceid + "  " + ce_info.name);
             }
             else
             {
-                OutLog("  s6f11 send error ei=" + ei + " ceid=" + ceid + "  " + tc.name);
+                OutLog("  s6f11 send error ei=" + ei + " ceid=" + ceid + "  " + ce_info.name);
             }
-            tc.Dispose();
+            ce_info.Dispose();
             return ei;
         }
 

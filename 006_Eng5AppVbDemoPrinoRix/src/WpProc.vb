@@ -491,28 +491,28 @@ Public Class WpProc
 #End Region
 #Region "send_s6f11"
     ''' <summary>
-    ''' Returns 0 only when the send call returns 0 and the stream value it fills is also 0.
-    ''' Otherwise the non-zero value is returned. Example: a call result of 0 with stream = 3
+    ''' Returns 0 only when the send call returns 0 and the errno value it fills is also 0.
+    ''' Otherwise the non-zero value is returned. Example: a call result of 0 with errno = 3
     ''' returns 3 and is logged as an error.
     ''' </summary>
     Private Function send_s6f11_wait(ByVal ceid As UInt32) As Integer
-        Dim stream As Integer = 0
-        Dim eq_name As CYVADOR.TCE_INFO
+        Dim errno As Integer = 0
+        Dim ce_info As CYVADOR.TCE_INFO
         Dim ret As Integer
         Dim class_send As New CYVADOR.class_SendS6F11
-        ret = class_send.SendS6F11_wait(ceid, stream)
+        ret = class_send.SendS6F11_wait(ceid, errno)
         If ret = 0 Then
-            ret = stream
+            ret = errno
         End If
         ' TCE_INFO is built only to put the event name in the log, and it is disposed before
         ' returning.
-        eq_name = New CYVADOR.TCE_INFO(ceid)
+        ce_info = New CYVADOR.TCE_INFO(ceid)
         If ret = 0 Then
-            Call OutLog("  s6f11 ceid=" & ceid.ToString & "  " & eq_name.name)
+            Call OutLog("  s6f11 ceid=" & ceid.ToString & "  " & ce_info.name)
         Else
-            Call OutLog("  s6f11 send error ei=" & ret.ToString & " ceid=" & ceid.ToString & "  " & eq_name.name)
+            Call OutLog("  s6f11 send error ei=" & ret.ToString & " ceid=" & ceid.ToString & "  " & ce_info.name)
         End If
-        eq_name.Dispose()
+        ce_info.Dispose()
         send_s6f11_wait = ret
     End Function
 #End Region
