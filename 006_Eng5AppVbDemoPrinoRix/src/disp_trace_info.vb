@@ -41,7 +41,7 @@ Friend Class disp_trace_info
         OutLog("    stime     = " & info.stime)
 
         Dim i As Integer
-        Dim ii As Integer
+        Dim ret As Integer
         Dim idx As Integer
 
         Dim ts_count As Integer = info.count
@@ -51,8 +51,8 @@ Friend Class disp_trace_info
         Dim tinfo As New CYVADOR.TTRACE_INFO
         ' The trace definition is looked up by trid. A negative result stops the method after one
         ' message line, and no samples are printed.
-        ii = CYVADOR.EngAPI.M_TRACE.get(info.trid, tinfo)
-        If ii < 0 Then
+        ret = CYVADOR.EngAPI.M_TRACE.get(info.trid, tinfo)
+        If ret < 0 Then
             OutLog("!!! this traceid not DllNotFoundException traceid = " & info.trid)
             tinfo.Dispose()
             Exit Sub
@@ -70,7 +70,7 @@ Friend Class disp_trace_info
             For ee = 0 To info.count - 1
                 If idx >= ts_count Then Exit For
 
-                ii = CYVADOR.EngAPI.M_SV.get(info.sv_list(idx).svid, vinfo)
+                ret = CYVADOR.EngAPI.M_SV.get(info.sv_list(idx).svid, vinfo)
                 OutLog("        " & ee.ToString & ". svid = " & vinfo.vid.ToString & "  " & vinfo.name)
                 ' vinfo is cleared after each use, so the next lookup starts from an empty object.
                 vinfo.clear()

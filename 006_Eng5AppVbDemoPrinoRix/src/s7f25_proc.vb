@@ -18,7 +18,7 @@ Class s7f25_proc
         OutLog(" S7F25 : Formatted Process Program Rcvd ")
 
         Dim rmsg As New DSHMSG()       ' response msg
-        Dim index As Integer = 0
+        Dim sts As Integer = 0
         Dim fpp_id As String = ""
 
 
@@ -27,27 +27,27 @@ Class s7f25_proc
 
         ' Only a return of exactly 0 counts as decoded. On any other return, the stored FPP is
         ' never looked up.
-        index = class_S7F25.DecodeS7F25(smsg, fpp_id)
+        sts = class_S7F25.DecodeS7F25(smsg, fpp_id)
 
-        If index = 0 Then
+        If sts = 0 Then
 
             '----- display formatted process pp  
 
             OutLog("----- S7F25 Information -----")
             OutLog("    fppid   = " & fpp_id)
 
-            index = EngAPI.M_FPP.get(fpp_id, fpp_info)
-            If (index < 0) Then
+            sts = EngAPI.M_FPP.get(fpp_id, fpp_info)
+            If (sts < 0) Then
                 ' A fresh object replaces anything a failed lookup may have left behind. The
                 ' request then gets S7F26 with the requested ID and an empty model, revision and
                 ' code list.
                 fpp_info.Dispose()
                 fpp_info = New TFPP_INFO()
-                index = -1
+                sts = -1
             End If
         End If
 
-        If index < 0 Then
+        If sts < 0 Then
             fpp_info.fppid = fpp_id
             fpp_info.mdln = ""
             fpp_info.softrev = ""
