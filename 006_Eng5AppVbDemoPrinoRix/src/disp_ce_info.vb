@@ -78,16 +78,16 @@ Class disp_ce_info
     ''' </summary>
     Public Shared Sub disp_TV_CONTENT(info as CYVADOR.TV_CONTENT, i as integer, lvl as integer)
         Dim v_info As New CYVADOR.TV_INFO(info.vid)
-        Dim bar AS String
-        bar = ""
+        Dim space AS String
+        space = ""
         dim j as integer
         for j=0 to lvl - 1
-            bar = "    " & bar
+            space = "    " & space
         Next
 
-        Call OutLog(bar & "    " & i.ToString & ". vid =" & info.vid.ToString & "  " & v_info.name)
-        Call OutLog(bar & "       format = " & info.format.ToString)
-        Call OutLog(bar & "       size   = " & info.size.ToString)
+        Call OutLog(space & "    " & i.ToString & ". vid =" & info.vid.ToString & "  " & v_info.name)
+        Call OutLog(space & "       format = " & info.format.ToString)
+        Call OutLog(space & "       size   = " & info.size.ToString)
         Dim vi As Integer
         Dim vc as Integer
         ' Format 0 marks a list: its count children in link_list are logged recursively one
@@ -100,7 +100,7 @@ Class disp_ce_info
         Else
             Dim v_val AS String
             v_val = class_dsh_lib.ptr_to_string_by_format(info.value, info.format, info.size)
-            Call OutLog(bar & "       v value= " & v_val)
+            Call OutLog(space & "       v value= " & v_val)
         End If
 
         v_info.Dispose()

@@ -40,7 +40,7 @@ Friend Class disp_spool
     ''' <remarks></remarks>
     Shared Sub disp_TSPOOL_INFO(info As CYVADOR.TSPOOL_INFO)
         OutLog("----- TSPOOL_INFO  Class Information -----")
-        Dim a As Integer = 1
+        Dim cnt As Integer = 1
         Dim b As Integer
         Dim f As Integer
         ' Here the slot index b is printed as the stream number, and only the first s_count slots
@@ -50,8 +50,8 @@ Friend Class disp_spool
                 Continue For
             End If
 
-            OutLog(" " & a.ToString & " stream  = S" & b.ToString)
-            a += 1
+            OutLog(" " & cnt.ToString & " stream  = S" & b.ToString)
+            cnt += 1
             For f = 0 To info.stre_list(b).f_count - 1
                 OutLog("      S" & b.ToString & "F" & info.stre_list(b).func_list(f))
             Next
