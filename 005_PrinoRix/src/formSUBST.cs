@@ -517,7 +517,7 @@ namespace PrinoRix
 			string lot_id		= txtLotId.Text;
 			string loc_id		= cbSubstLoc.Text;
 			string source		= cbSource.Text;
-			string detination	= cbDest.Text;
+			string destination	= cbDest.Text;
 			string batloc		= txtBatchLocID.Text;
 			string posinbatch	= txtPosInBatch.Text;
 			int state			= cbStatus.SelectedIndex;
@@ -532,7 +532,7 @@ namespace PrinoRix
 			obj_info.lotid			= lot_id;
 			obj_info.location		= loc_id;
 			obj_info.source			= source;
-			obj_info.destination	= detination;
+			obj_info.destination	= destination;
 			obj_info.batch_location	= batloc;
 			obj_info.pos_in_batch	= posinbatch;
 			obj_info.state			= state;

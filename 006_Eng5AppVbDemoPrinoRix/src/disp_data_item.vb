@@ -17,7 +17,7 @@ Public Class disp_data_item
         Dim uival(511) As UInteger  ' 512 uint
         Dim iival(511) As Integer   ' 512 int
         Dim luval(511) As ULong     ' 512 ulong
-        Dim livalc(511) As Long     ' 512 long
+        Dim lival(511) As Long     ' 512 long
         Dim fval(511) As Single     ' 512 float
         Dim dval(511) As Double     ' 512 double
         Dim bval(511) As Boolean
@@ -131,8 +131,8 @@ Public Class disp_data_item
 
             Case CYVADOR.DshFmt.FMT_U8
                 vstr = "U8"
-                Call Marshal.Copy(dptr, livalc, 0, size)
-                Call System.Buffer.BlockCopy(livalc, 0, luval, 0, size * 8)
+                Call Marshal.Copy(dptr, lival, 0, size)
+                Call System.Buffer.BlockCopy(lival, 0, luval, 0, size * 8)
                 For i As integer = 0 To valn - 1
                     dspv = dspv & luval(i).ToString()
                     dspv = dspv & " "
@@ -145,9 +145,9 @@ Public Class disp_data_item
 
             Case CYVADOR.DshFmt.FMT_I8
                 vstr = "I8"
-                Call Marshal.Copy(dptr, livalc, 0, size)
+                Call Marshal.Copy(dptr, lival, 0, size)
                 For i As integer = 0 To valn - 1
-                    dspv = dspv & livalc(i).ToString()
+                    dspv = dspv & lival(i).ToString()
                     dspv = dspv & " "
 
                     ln = (i + 1) And &HF
