@@ -380,12 +380,12 @@ Partial Public Class formSendReq
         Dim ceid As UInteger
         Dim ack As Byte
         Dim dataid As UInteger = 1100
-        Dim dval As UInteger
+        Dim rptid As UInteger
         Dim i As Integer
-        Dim rcv As String
+        Dim carrierid As String
 
         ceid = 15794                        ' CEID
-        dval = 15792
+        rptid = 15792
         ack = 0
         buf = Marshal.AllocCoTaskMem(1024)  ' アロケートして渡すメッセージ用
         Dim sendmsg As DSHMSG: sendmsg = New DSHMSG   ' 送信するメッセージパケット用
@@ -405,16 +405,16 @@ Partial Public Class formSendReq
         i = i Or D_PutItem(sendmsg, DEF_UI4, ceid, 1)       '   <U4 15794 >   CEID
         i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 1)      '   L, 1
         i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 2)      '     L, 2
-        i = i Or D_PutItem(sendmsg, DEF_UI4, dval, 1)       '       <U4 15792 >
+        i = i Or D_PutItem(sendmsg, DEF_UI4, rptid, 1)       '       <U4 15792 >
         i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 8)      '       L, 8
-        rcv = "2010102722500352"
-        i = i Or D_PutItem(sendmsg, DEF_ASCII, rcv, 16)     '         <A[16] "2010102722500352" >
+        carrierid = "2010102722500352"
+        i = i Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 16)     '         <A[16] "2010102722500352" >
         ack = 2
         i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         ack = 1
         i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
-        rcv = "CARID_01"
-        i = i Or D_PutItem(sendmsg, DEF_ASCII, rcv, 8)      '         <A[8] "CARID_01" >
+        carrierid = "CARID_01"
+        i = i Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 8)      '         <A[8] "CARID_01" >
         ack = 0
         i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
