@@ -535,8 +535,8 @@ namespace PrinoRix
             // during the wait; mode 0 uses the callback path.
             if (fm.get_send_mode() == 1)
             {
-                Thread tt = new Thread(new ParameterizedThreadStart(s6f11_thread));
-                tt.Start(ceid);
+                Thread thread1 = new Thread(new ParameterizedThreadStart(s6f11_thread));
+                thread1.Start(ceid);
             }
             else
             {
@@ -687,8 +687,8 @@ namespace PrinoRix
 
                 // The interval comes from the combo text in milliseconds; the padded items such as
                 // "   10" are trimmed before parsing.
-                int tt = Convert.ToInt32(cbInterval.Text.Trim());
-                timer1.Interval = tt;
+                int interval = Convert.ToInt32(cbInterval.Text.Trim());
+                timer1.Interval = interval;
                 timer1.Enabled = true;
             }
         }        
@@ -716,10 +716,10 @@ namespace PrinoRix
                 }
 
                 // リミットチェック
-                int tt = Convert.ToInt32(txtLimit.Text.Trim());
+                int limit = Convert.ToInt32(txtLimit.Text.Trim());
                 // A limit of 0 means unlimited; the loop stops only when the count equals the
                 // limit exactly, and going through the button handler resets its text and flags.
-                if (tt > 0 && tt == s6f11_count)
+                if (limit > 0 && limit == s6f11_count)
                 {
                     btnContS6F11_Click(sender, e);
                 }
