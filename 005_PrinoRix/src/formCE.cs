@@ -240,8 +240,7 @@ namespace PrinoRix
             int i = cbTarget.SelectedIndex;
             // Target index 0 sends one CEID (count 1, the selected id); any other index sends
             // count 0 with no id_list.
-            int a = (i == 0) ? (1) : (0);
-            int count = a;
+            int count = (i == 0) ? (1) : (0);
             CYVADOR.TEDER_INFO d_info = new TEDER_INFO();
             d_info.ceed = enable;
             d_info.count = count;
