@@ -383,7 +383,7 @@ namespace PrinoRix
 			// Stores the combo position, not the text. The index order of the items added in
 			// setup_state_list is the value sent to the engine, so reordering those items changes
 			// the stored codes. No selection gives -1.
-			obj_info.state = Convert.ToInt32(cbStatus.SelectedIndex);
+			obj_info.state = cbStatus.SelectedIndex;
 			OutLog("  obj_info.state(set) = " + obj_info.state.ToString());
 		}
 
@@ -394,7 +394,7 @@ namespace PrinoRix
 
 		private void btnSetIdStatus_Click(object sender, System.EventArgs e)
 		{
-			obj_info.id_status = Convert.ToInt32(cbIdStatus.SelectedIndex);
+			obj_info.id_status = cbIdStatus.SelectedIndex;
 			OutLog("  obj_info.id_status(set) = " + obj_info.id_status.ToString());
 		}
 
@@ -405,7 +405,7 @@ namespace PrinoRix
 
 		private void btnSetMateStat_Click(object sender, System.EventArgs e)
 		{
-			obj_info.material_status = Convert.ToInt32(cbMaterialStatus.SelectedIndex);
+			obj_info.material_status = cbMaterialStatus.SelectedIndex;
 			OutLog("  obj_info.material_status(set) = " + obj_info.material_status.ToString());
 		}
 
@@ -416,7 +416,7 @@ namespace PrinoRix
 
 		private void btnSetProcState_Click(object sender, System.EventArgs e)
 		{
-			obj_info.proc_state = Convert.ToInt32(cbProcState.SelectedIndex);
+			obj_info.proc_state = cbProcState.SelectedIndex;
 			OutLog("  obj_info.proc_state(set) = " + obj_info.proc_state.ToString());
 		}
 
@@ -427,7 +427,7 @@ namespace PrinoRix
 
 		private void btnSetLocStat_Click(object sender, System.EventArgs e)
 		{
-			obj_info.loc_state = Convert.ToInt32(cbLocState.SelectedIndex);
+			obj_info.loc_state = cbLocState.SelectedIndex;
 			OutLog("  obj_info.loc_state(set) = " + obj_info.loc_state.ToString());
 		}
 
@@ -438,7 +438,7 @@ namespace PrinoRix
 
 		private void btnSetType_Click(object sender, System.EventArgs e)
 		{
-			obj_info.type = Convert.ToInt32(cbType.SelectedIndex);
+			obj_info.type = cbType.SelectedIndex;
 			OutLog("  obj_info.type(set) = " + obj_info.type.ToString());
 		}
 
@@ -449,7 +449,7 @@ namespace PrinoRix
 
 		private void btnSetUsage_Click(object sender, System.EventArgs e)
 		{
-			obj_info.usage = Convert.ToInt32(cbUsage.SelectedIndex);
+			obj_info.usage = cbUsage.SelectedIndex;
 			OutLog("  obj_info.usage(set) = " + obj_info.usage.ToString());
 		}
 

@@ -264,7 +264,7 @@ Partial Public Class formSUBST
     Private Sub btnSetState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetState.Click
         ' SelectedIndex is -1 when nothing is selected, for example after free text is typed. That
         ' -1 is stored as is.
-        obj_info.state = Convert.ToInt32(Me.cbStatus.SelectedIndex)
+        obj_info.state = Me.cbStatus.SelectedIndex
         OutLog("  obj_info.state(set) = " & obj_info.state.ToString)
     End Sub
     Private Sub btnGetState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetState.Click
@@ -272,7 +272,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetIdStatus_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetIdStatus.Click
-        obj_info.id_status = Convert.ToInt32(Me.cbIdStatus.SelectedIndex)
+        obj_info.id_status = Me.cbIdStatus.SelectedIndex
         OutLog("  obj_info.id_status(set) = " & obj_info.id_status.ToString)
     End Sub
     Private Sub btnGetIdStatus_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetIdStatus.Click
@@ -280,7 +280,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetMateStat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetMateStat.Click
-        obj_info.material_status = Convert.ToInt32(Me.cbMaterialStatus.SelectedIndex)
+        obj_info.material_status = Me.cbMaterialStatus.SelectedIndex
         OutLog("  obj_info.material_status(set) = " & obj_info.material_status.ToString)
     End Sub
     Private Sub btnGetMateStat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetMateStat.Click
@@ -288,7 +288,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetProcState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetProcState.Click
-        obj_info.proc_state = Convert.ToInt32(Me.cbProcState.SelectedIndex)
+        obj_info.proc_state = Me.cbProcState.SelectedIndex
         OutLog("  obj_info.proc_state(set) = " & obj_info.proc_state.ToString)
     End Sub
     Private Sub btnGetProcState_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetProcState.Click
@@ -296,7 +296,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetLocStat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetLocStat.Click
-        obj_info.loc_state = Convert.ToInt32(Me.cbLocState.SelectedIndex)
+        obj_info.loc_state = Me.cbLocState.SelectedIndex
         OutLog("  obj_info.loc_state(set) = " & obj_info.loc_state.ToString)
     End Sub
     Private Sub btnGetLocStat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetLocStat.Click
@@ -304,7 +304,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetType_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetType.Click
-        obj_info.type = Convert.ToInt32(Me.cbType.SelectedIndex)
+        obj_info.type = Me.cbType.SelectedIndex
         OutLog("  obj_info.type(set) = " & obj_info.type.ToString)
     End Sub
     Private Sub btnGetType_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetType.Click
@@ -312,7 +312,7 @@ Partial Public Class formSUBST
     End Sub
 
     Private Sub btnSetUsage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSetUsage.Click
-        obj_info.usage = Convert.ToInt32(Me.cbUsage.SelectedIndex)
+        obj_info.usage = Me.cbUsage.SelectedIndex
         OutLog("  obj_info.usage(set) = " & obj_info.usage.ToString)
     End Sub
     Private Sub btnGetUsage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGetUsage.Click
