@@ -19,8 +19,6 @@ namespace PrinoRix
                         int     format,
                         int     size)
         {
-            string                  str;
-            str = "";
             
             // Each buffer holds 512 elements, so that is the largest item this method can show.
             byte[]                  cha_data = new byte[512];

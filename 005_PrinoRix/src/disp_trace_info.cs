@@ -58,7 +58,6 @@ class disp_trace_info
 			return;
 		}
 		
-		int report_grp_sz = for_repgsz.repgsz;
 
 		// sv_idx runs across all groups, so every sv_list entry is printed once; the inner loop is
 		// bounded by the same count, so all entries fall into group g-0.

@@ -566,10 +566,8 @@ Public Class WpProc
     ''' returns the send result. The response is disposed only when the send returns 0.
     ''' </summary>
     Private Function send_rcp_info() As Integer
-        Dim err_msg As String
         Call OutLog("===== send_s15f13_info() ")
         Dim ret As Integer
-        err_msg = ""
         ret = ElriVan.dsh_job_list.JOB_get_rcpid(DshWpInfo.job_index, rcpid)
         If ret < 0 Then
             Call OutLog("  !! rcpid not get")
@@ -597,7 +595,6 @@ Public Class WpProc
     ''' </summary>
     Private Function send_prj_info() As Integer
         Dim ret As Integer
-        Dim err_msg As String = ""
         Call OutLog("  send_prj_info() DshWpInfo.job_index=" & DshWpInfo.job_index.ToString)
         ret = ElriVan.dsh_job_list.JOB_get_prjid(DshWpInfo.job_index, prjid)
         If ret < 0 Then
@@ -624,8 +621,6 @@ Public Class WpProc
     ''' Reads cjid from the job list again, then sends S14F9. An objack other than 0 is logged.
     ''' </summary>
     Private Function send_cj_info() As Integer
-        Dim err_msg As String
-        err_msg = ""
         Call OutLog("  send_cj_info() DshWpInfo.job_index=" & DshWpInfo.job_index.ToString)
         Dim ret As Integer = ElriVan.dsh_job_list.JOB_get_cjid(DshWpInfo.job_index, cjid)
         If ret < 0 Then
@@ -652,8 +647,6 @@ Public Class WpProc
     ''' Reads cjid from the job list, then sends S14F11. An objack other than 0 is logged.
     ''' </summary>
     Private Function send_cj_delete() As Integer
-        Dim err_msg As String
-        err_msg = ""
         Call OutLog("  send_cj_delete() DshWpInfo.job_index=" & DshWpInfo.job_index.ToString)
         Dim ret As Integer = ElriVan.dsh_job_list.JOB_get_cjid(DshWpInfo.job_index, cjid)
         If ret < 0 Then

@@ -25,7 +25,6 @@ Class class_Network
         ' 0.
         ReDim ip_list(n - 1)
         For i As Integer = 0 To n - 1
-            Dim ia As IPAddress = ipAdrs(i)
             If ipAdrs(i).AddressFamily = System.Net.Sockets.AddressFamily.InterNetwork Then
                 ip_list(ip_count) = ipAdrs(i).ToString()
                 ip_count += 1

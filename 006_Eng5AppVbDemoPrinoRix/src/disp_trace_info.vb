@@ -47,7 +47,6 @@ Friend Class disp_trace_info
         Dim ts_count As Integer = info.count
         OutLog("    count     = " & ts_count.ToString)
 
-        Dim size As Integer
         Dim tinfo As New CYVADOR.TTRACE_INFO
         ' The trace definition is looked up by trid. A negative result stops the method after one
         ' message line, and no samples are printed.
@@ -57,7 +56,6 @@ Friend Class disp_trace_info
             tinfo.Dispose()
             Exit Sub
         End If
-        size = tinfo.repgsz
 
         idx = 0
         For i = 0 To ts_count - 1

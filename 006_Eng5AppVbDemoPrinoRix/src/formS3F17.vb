@@ -248,11 +248,9 @@ Public Partial Class formS3F17
         '----------------------
         '   開始指示
         '----------------------
-        Dim act_ind As Integer
         Dim port As Integer
         Dim carid As String
 
-        act_ind = cbAction.SelectedIndex
         ' Ports are numbered from 1: "Port-1" at index 0 becomes 1.
         port = cbPort.SelectedIndex + 1
         carid = cbCarId.Text
@@ -480,7 +478,6 @@ Public Partial Class formS3F17
             '
             cont_flag = 1
 
-            Dim str As String = cbInterval.Text
 
             ' The interval is in milliseconds. Index 4 from the load gives 1000. Text typed into
             ' the combo that is not numeric makes Convert throw here.
