@@ -122,10 +122,10 @@ Partial Public Class formSendReq
         Dim ret As Integer
 
         ' 0=復旧, 128=発生
-        Dim i As Integer: i = cbOnOff.SelectedIndex ' UI:0=復旧, 1=発生
+        Dim onoff As Integer: onoff = cbOnOff.SelectedIndex ' UI:0=復旧, 1=発生
         ' Maps the combo index to the engine's convention: index 0 stays 0 (cleared) and index 1
         ' becomes 128 (set). Adding a combo entry would need its own mapping here.
-        If (i = 1) Then i = 128                     ' DSH:0=復旧, 128=発生
+        If (onoff = 1) Then onoff = 128                     ' DSH:0=復旧, 128=発生
         Dim buf As IntPtr
         Dim msg As DSHMSG: msg = New DSHMSG
         Dim rmsg As DSHMSG: rmsg = New DSHMSG
@@ -145,7 +145,7 @@ Partial Public Class formSendReq
             ' The alarm code byte sent is the stored ALCD plus the set/clear offset from the
             ' combo. Example: a stored ALCD of 5 gives 5 when cleared and 133 (0x85) when set, so
             ' the stored code must keep bit 7 clear.
-            Dim alcd As Integer = al_class.alcd + i
+            Dim alcd As Integer = al_class.alcd + onoff
             ret = D_PutItem(msg, DEF_BIN, alcd, 1)  '   <B 0x80 >
             If (ret >= 0) Then
                 Dim alid As UInteger: alid = alid_list(cbAlid.SelectedIndex)
@@ -381,7 +381,7 @@ Partial Public Class formSendReq
         Dim ack As Byte
         Dim dataid As UInteger = 1100
         Dim rptid As UInteger
-        Dim i As Integer
+        Dim stat As Integer
         Dim carrierid As String
 
         ceid = 15794                        ' CEID
@@ -397,39 +397,39 @@ Partial Public Class formSendReq
         sendmsg.length = 1024
 
         D_InitItemPut(sendmsg)
-        i = D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 3)           ' L, 3
-        ' Each result is OR-ed into i, so i ends negative if any put returned a negative value,
-        ' because the sign bit survives the OR. Only the sign of i is meaningful afterwards, not
-        ' its value.
-        i = i Or D_PutItem(sendmsg, DEF_UI4, dataid, 1)     '   <U4 1100 >
-        i = i Or D_PutItem(sendmsg, DEF_UI4, ceid, 1)       '   <U4 15794 >   CEID
-        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 1)      '   L, 1
-        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 2)      '     L, 2
-        i = i Or D_PutItem(sendmsg, DEF_UI4, rptid, 1)       '       <U4 15792 >
-        i = i Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 8)      '       L, 8
+        stat = D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 3)           ' L, 3
+        ' Each result is OR-ed into stat, so stat ends negative if any put returned a negative
+        ' value, because the sign bit survives the OR. Only the sign of stat is meaningful
+        ' afterwards, not its value.
+        stat = stat Or D_PutItem(sendmsg, DEF_UI4, dataid, 1)     '   <U4 1100 >
+        stat = stat Or D_PutItem(sendmsg, DEF_UI4, ceid, 1)       '   <U4 15794 >   CEID
+        stat = stat Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 1)      '   L, 1
+        stat = stat Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 2)      '     L, 2
+        stat = stat Or D_PutItem(sendmsg, DEF_UI4, rptid, 1)       '       <U4 15792 >
+        stat = stat Or D_PutItem(sendmsg, DEF_LIST, IntPtr.Zero, 8)      '       L, 8
         carrierid = "2010102722500352"
-        i = i Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 16)     '         <A[16] "2010102722500352" >
+        stat = stat Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 16)     '         <A[16] "2010102722500352" >
         ack = 2
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         ack = 1
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
         carrierid = "CARID_01"
-        i = i Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 8)      '         <A[8] "CARID_01" >
+        stat = stat Or D_PutItem(sendmsg, DEF_ASCII, carrierid, 8)      '         <A[8] "CARID_01" >
         ack = 0
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
-        i = i Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
+        stat = stat Or D_PutItem(sendmsg, ICODE_U1, ack, 1)
 
-        If (i < 0) Then
+        If (stat < 0) Then
             ' メッセージアイテム設定エラー
             DshLog.log("  !! Message setup error" + vbLf)
         Else
             ' SendRequest()でメッセージ送信
             If (formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND) Then
                 ' *** SendRequest()の場合 ***
-                i = SendReqSxFy.SendRequest(sendmsg, cback_request_s6f11, 611)
-                If (i < 0) Then
+                stat = SendReqSxFy.SendRequest(sendmsg, cback_request_s6f11, 611)
+                If (stat < 0) Then
                     ' メッセージ送信失敗
                     DshLog.log("  !! SendRequest() error" + vbLf)
                 Else
@@ -444,9 +444,9 @@ Partial Public Class formSendReq
                 ' ready for a new start once the call returns.
                 button1.Enabled = True
                 button2.Enabled = False
-                i = SendReqSxFy.SendRequest_wait(sendmsg, rmsg)
-                OutLog("  S6F11 SendRequest_wait() ei=" + i.ToString + vbLf)
-                If (i = 0) Then
+                stat = SendReqSxFy.SendRequest_wait(sendmsg, rmsg)
+                OutLog("  S6F11 SendRequest_wait() ei=" + stat.ToString + vbLf)
+                If (stat = 0) Then
                     disp_s6f12(rmsg)
                     free_DSHMSG(rmsg)
                 End If
