@@ -215,11 +215,11 @@ Partial Public Class formCE
         Else
             cnt = 0
         End If
-        Dim tieder_info As New TEDER_INFO()
-        tieder_info.ceed = ceed
-        tieder_info.count = cnt
+        Dim teder_info As New TEDER_INFO()
+        teder_info.ceed = ceed
+        teder_info.count = cnt
         If (cnt > 0)
-            tieder_info.id_list = New UInteger() {id_list(cbId.SelectedIndex)}
+            teder_info.id_list = New UInteger() {id_list(cbId.SelectedIndex)}
         End If
         Dim cs2f37 As New class_SendS2F37()
         Dim ei As Integer
@@ -227,9 +227,9 @@ Partial Public Class formCE
         ' In send mode 0 the reply comes to callback_S2F37, with 237 passed as upara. In the other
         ' mode this call blocks until erack is filled.
         If fm.get_send_mode() = COMMON_SEND_MODE.SEND
-            ei = cs2f37.SendS2F37(tieder_info, cback_s2f37, 237)
+            ei = cs2f37.SendS2F37(teder_info, cback_s2f37, 237)
         Else
-            ei = cs2f37.SendS2F37_wait(tieder_info, erack)
+            ei = cs2f37.SendS2F37_wait(teder_info, erack)
             OutLog("  S2F37 send_wait() ei=" + ei.ToString())
             If (ei = 0) Then
                 OutLog("    erack = " + erack.ToString())
