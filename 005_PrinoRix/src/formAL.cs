@@ -548,7 +548,7 @@ namespace PrinoRix
             // 3009 arrives.
             f_dgv = new formDgv();
             f_dgv.f_caller = this;
-            f_dgv.set_XDGV(6);
+            f_dgv.set_XDGV(formDgv.XDGV_AL);
             btnShowDgv.Enabled = false;
             f_dgv.Show();
         }

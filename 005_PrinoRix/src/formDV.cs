@@ -287,7 +287,7 @@ namespace PrinoRix
             // form.
             f_dgv = new formDgv();       // DshDgv画面 表示
             f_dgv.f_caller = this;  //   このフォームを登録
-            f_dgv.set_XDGV(2);       //   窓の設定 = Bit1 
+            f_dgv.set_XDGV(formDgv.XDGV_DV);       //   窓の設定 = Bit1 
             btnShowDgv.Enabled = false;
             f_dgv.Show();
         }

@@ -1237,7 +1237,7 @@ namespace PrinoRix
 			f_dgv = new formDgv();
 			f_dgv.f_caller = this;
 			//--- DataGrdiViewの表示・非表示, なければ作る
-			f_dgv.set_XDGV(0);	//DVID型
+			f_dgv.set_XDGV(formDgv.XDGV_EC);	//DVID型
 			btnShowDgv.Enabled = false;
 			f_dgv.Show();
 		}

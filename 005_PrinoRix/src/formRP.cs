@@ -508,7 +508,7 @@ namespace PrinoRix
         {
             f_dgv = new formDgv();
             f_dgv.f_caller = this;
-            f_dgv.set_XDGV(5); // RP
+            f_dgv.set_XDGV(formDgv.XDGV_RP); // RP
             btnShowDgv.Enabled = false;
             f_dgv.Show();
         }

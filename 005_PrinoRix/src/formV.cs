@@ -340,7 +340,7 @@ namespace PrinoRix
         {
             f_dgv = new formDgv();
             f_dgv.f_caller = this;
-            f_dgv.set_XDGV(3);
+            f_dgv.set_XDGV(formDgv.XDGV_V);
             // The button stays disabled until message 3009 arrives.
             btnShowDgv.Enabled = false;
             f_dgv.Show();

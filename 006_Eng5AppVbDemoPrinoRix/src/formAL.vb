@@ -419,7 +419,7 @@ Public Partial Class formAL
         ' 3009 arrives.
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(6)
+        f_dgv.set_XDGV(formDgv.XDGV_AL)
         btnShowDgv.Enabled = False
         f_dgv.Show()
     End Sub

@@ -333,7 +333,7 @@ Public Partial Class formDV
     Private Sub btnShowDgv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(2)
+        f_dgv.set_XDGV(formDgv.XDGV_DV)
         ' Disabled so only one list window is open at a time, until message 3009 arrives.
         btnShowDgv.Enabled = False
         f_dgv.Show()

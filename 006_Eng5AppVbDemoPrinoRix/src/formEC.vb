@@ -502,7 +502,7 @@ Partial Public Class formEC
     Private Sub btnShowDgv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(0)
+        f_dgv.set_XDGV(formDgv.XDGV_EC)
         ' The button stays disabled until message 3009 (or a WM_btn message) re-enables it.
         Me.btnShowDgv.Enabled = False
 

@@ -377,7 +377,7 @@ Public Partial Class formRP
     Private Sub btnShowDgv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(5) ' RP
+        f_dgv.set_XDGV(formDgv.XDGV_RP) ' RP
         btnShowDgv.Enabled = False
         f_dgv.Show()
     End Sub

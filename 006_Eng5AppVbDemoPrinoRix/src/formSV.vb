@@ -459,7 +459,7 @@ Public Class formSV
     Private Sub btnShowDgv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(1)
+        f_dgv.set_XDGV(formDgv.XDGV_SV)
         btnShowDgv.Enabled = (False)
         f_dgv.Show()
     End Sub

@@ -272,7 +272,7 @@ Public Partial Class formV
     Private Sub btnShowDgv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnShowDgv.Click
         f_dgv = New formDgv()
         f_dgv.f_caller = Me
-        f_dgv.set_XDGV(3)
+        f_dgv.set_XDGV(formDgv.XDGV_V)
         ' The button stays disabled until message 3009 arrives.
         btnShowDgv.Enabled = False
         f_dgv.Show()
