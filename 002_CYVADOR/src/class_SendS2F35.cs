@@ -1,5 +1,6 @@
 using CYVADOR;
 using System;
+using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 
 namespace CYVADOR
@@ -73,12 +74,18 @@ public class class_SendS2F35
         }
 
         /// <summary>
-        /// This overload passes its own arguments straight back to itself, so any call to it
-        /// recurses without end.
+        /// The callback_ack made from each callback_S2F36, kept for as long as the caller keeps
+        /// that callback, because the save block holds it only as a native pointer.
+        /// </summary>
+        static private ConditionalWeakTable<class_CALLBACK.callback_S2F36, class_CALLBACK.callback_ack> ack_of_S2F36 =
+                new ConditionalWeakTable<class_CALLBACK.callback_S2F36, class_CALLBACK.callback_ack>();
+
+        /// <summary>
+        /// Sends through the callback_ack form, which the S2F36 ack reaches in the same way.
         /// </summary>
         public int SendS2F35(TCE_LIST info, class_CALLBACK.callback_S2F36 callback, uint upara)
         {
-            int st = SendS2F35(info, callback, upara);
+            int st = SendS2F35(info, ack_of_S2F36.GetValue(callback, cb => new class_CALLBACK.callback_ack(cb)), upara);
             return(st);
         }
 
