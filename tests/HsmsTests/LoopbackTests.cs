@@ -184,6 +184,12 @@ namespace HsmsTests
 		}
 
 		[Fact]
+		public void S2F35WithAnS2F36CallbackIsSentAndAnswered()
+		{
+			Assert.Equal("s2f35cb 0 0 0", e.Host.Ask("s2f35cb"));
+		}
+
+		[Fact]
 		public void AlarmManagementIsAnswered()
 		{
 			Assert.Equal("j79 s5f4=0 s5f6=1:1:4:Demo alarm s5f8=1:1:4:Demo alarm s5f6=1,2 s5f4=0 s5f8=0 s5f4=1", e.Host.Ask("j79"));

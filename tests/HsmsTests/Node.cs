@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | s2f35cb | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
@@ -121,6 +121,15 @@ namespace HsmsTests
 				rc = SendReqSxFy.SendRequest_wait(ref m, ref r);
 				var er = new TCACT_ERR_INFO();
 				return "s3f25 " + rc + " S" + r.stream + "F" + r.function + " " + class_S3F25.DecodeS3F26(ref r, ref er) + " " + er.caack;
+			}
+			if (c[0] == "s2f35cb")	// the S2F35 sender's callback_S2F36 form: CE 999 (no report in the cnf) linked to report 1
+			{
+				int st = 0x55, got = 0x55;
+				class_CALLBACK.callback_S2F36 cb = (s, a, u) => { got = a; st = s; return 0; };
+				rc = new class_SendS2F35().SendS2F35(new TCE_LIST { count = 1, ce_list = new[] { new TCE_LINK { ceid = 999, rp_count = 1, rp_list = new uint[] { 1 } } } }, cb, 0);
+				for (int i = 0; i < 100 && st == 0x55; i++) Thread.Sleep(100);
+				GC.KeepAlive(cb);
+				return "s2f35cb " + rc + " " + st + " " + got;
 			}
 			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
 			{
