@@ -74,8 +74,8 @@ namespace CYVADOR
 
             TRCP_S15F18_INFO rsp_info = new TRCP_S15F18_INFO();
 
-            // Unlike the other senders, a negative end_status skips the app callback entirely;
-            // only the save block is freed.
+            // As in the other senders, a negative end_status skips decoding and reaches the app
+            // callback with rsp_info as constructed.
             if (end_status >= 0)
             {
                 HSMS.D_InitItemGet(ref rsmsg);
@@ -86,15 +86,15 @@ namespace CYVADOR
                 // A reply that does not decode is reported as a failed exchange, with rsp_info as
                 // far as it was filled.
                 if (rett < 0) end_status = -1;
+            }
 
-                if (save.callback_class == null)
-                {
-                    save.callback_app.Invoke(end_status, rsp_info, save.upara);
-                }
-                else
-                {
-                    save.callback_class.Invoke(end_status, rsp_info, save_ptr);
-                }
+            if (save.callback_class == null)
+            {
+                save.callback_app.Invoke(end_status, rsp_info, save.upara);
+            }
+            else
+            {
+                save.callback_class.Invoke(end_status, rsp_info, save_ptr);
             }
 
             PRILAVEL_Malloc.FreeMemory(save_ptr);
