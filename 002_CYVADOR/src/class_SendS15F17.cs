@@ -27,7 +27,7 @@ namespace CYVADOR
             int rett = class_S15F17.EncodeS15F17(ref smsg, info);
             if (rett < 0) return -1;
 
-            rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_PROCESS_JOB, cback_S15F17, save_ptr); //送信要求発行
+            rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_RCP, cback_S15F17, save_ptr); //送信要求発行
 
             // The request message is released once send_req returns, in every branch that reaches
             // it.
@@ -61,7 +61,7 @@ namespace CYVADOR
             IntPtr save_ptr = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(save), MEM_KIND.MEM_S15F17_SAVE); //セーブコピーメモリ獲得
             Marshal.StructureToPtr(save, save_ptr, false);
 
-            rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_PROCESS_JOB, cback_S15F17, save_ptr); //送信要求発行
+            rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_RCP, cback_S15F17, save_ptr); //送信要求発行
 
             HSMS_LIB.free_DSHMSG(ref smsg);
 
@@ -121,7 +121,7 @@ namespace CYVADOR
             // given.
             IntPtr rsp_mem = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), MEM_KIND.MEM_S15F17_MSG);
 
-            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_PROCESS_JOB, null, IntPtr.Zero);
+            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_RCP, null, IntPtr.Zero);
 
             if (rett >= 0)
             {

@@ -68,7 +68,7 @@ namespace CYVADOR
 
         public int SendS15F3_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
-            int rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_PROCESS_JOB, cback_S15F3, save_ptr); //送信要求発行
+            int rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_RCP, cback_S15F3, save_ptr); //送信要求発行
 
             HSMS_LIB.free_DSHMSG(ref smsg);
 
@@ -129,7 +129,7 @@ namespace CYVADOR
             // given.
             IntPtr rsp_mem = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), MEM_KIND.MEM_S15F3_MSG);
 
-            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_PROCESS_JOB, null, IntPtr.Zero);
+            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_RCP, null, IntPtr.Zero);
 
             if (rett >= 0)
             {

@@ -60,7 +60,7 @@ namespace CYVADOR
 
         public int SendS15F5_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
-            int rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_PROCESS_JOB, cback_S15F5, save_ptr); //送信要求発行
+            int rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_RCP, cback_S15F5, save_ptr); //送信要求発行
 
             HSMS_LIB.free_DSHMSG(ref smsg);
             return rett;
@@ -117,7 +117,7 @@ namespace CYVADOR
             // One DSHMSG worth of unmanaged memory receives the reply, since no callback is given.
             IntPtr rsp_mem = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), MEM_KIND.MEM_S15F5_MSG);
 
-            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_PROCESS_JOB, null, IntPtr.Zero);
+            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_RCP, null, IntPtr.Zero);
 
             if (rett >= 0)
             {

@@ -47,8 +47,7 @@ namespace CYVADOR
 
         public int SendS15F7_go(ref DSHMSG smsg, IntPtr save_ptr)
         {
-            // Callback-form requests go to PROC_RCP, while SendS15F7_wait sends to
-            // PROC_PROCESS_JOB.
+            // The callback forms send to PROC_RCP, as SendS15F7_wait does.
             int rett = MsgSendReq.send_req(ref smsg, IntPtr.Zero, ENG_PROC_ID.PROC_RCP, cback_S15F7, save_ptr); //送信要求発行
 
             HSMS_LIB.free_DSHMSG(ref smsg);
@@ -102,7 +101,7 @@ namespace CYVADOR
 
             IntPtr rsp_mem = PRILAVEL_Malloc.AllocMem(Marshal.SizeOf(smsg), MEM_KIND.MEM_S15F7_MSG);
 
-            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_PROCESS_JOB, null, IntPtr.Zero);
+            rett = MsgSendReq.send_req(ref smsg, rsp_mem, ENG_PROC_ID.PROC_RCP, null, IntPtr.Zero);
 
             if (rett >= 0)
             {
