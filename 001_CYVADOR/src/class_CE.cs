@@ -169,8 +169,8 @@ namespace CYVADOR
 
         /// <summary>
         /// Same allocation as allocate_id, but it also registers the name in hash_tab and copies
-        /// name, enabled, report count and report names. src_info.rpname_list must hold rp_count
-        /// entries.
+        /// name, enabled, report count, report ids and report names. src_info.rpname_list must hold
+        /// rp_count entries.
         /// </summary>
         public int alloc_and_set(uint id, TCE_INFO src_info)
         {
@@ -209,6 +209,11 @@ namespace CYVADOR
 
                 for (i = 0; i < src_info.rp_count; i++)
                 {
+                    // A source without report ids, as the loader passes, leaves every id 0.
+                    if (src_info.rpid_list != null)
+                    {
+                        ce_info_tab[sl].rpid_list[i] = src_info.rpid_list[i];
+                    }
                     ce_info_tab[sl].rpname_list[i] = src_info.rpname_list[i];
                 }
             }

@@ -141,6 +141,8 @@ namespace CYVADOR
                 ce_info_tab[x].rpname_list = new string[src_info.rp_count];
                 for (int i = 0; i < src_info.rp_count; i++)
                 {
+                    // A source without report ids, as the loaders pass, leaves every id 0.
+                    if (src_info.rpid_list != null) ce_info_tab[x].rpid_list[i] = src_info.rpid_list[i];
                     ce_info_tab[x].rpname_list[i] = src_info.rpname_list[i];
                 }
             }
