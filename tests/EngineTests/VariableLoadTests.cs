@@ -52,6 +52,18 @@ namespace EngineTests
             Assert.Equal("1 1 7", c.rp_count + " " + c.rp_list[0].rpid + " " + c.rp_list[0].v_list.Length);
         }
 
+        // a CE allocated with its linked report ids keeps them
+        [Fact]
+        public void CeAllocatedWithReportsKeepsTheirIds()
+        {
+            EngAPI.Create_Var();
+            TCE_INFO ce = new TCE_INFO { ceid = 7, name = "CE7", rp_count = 1, rpid_list = new uint[] { 15792 }, rpname_list = new[] { "RP1" } };
+            Assert.True(EngAPI.M_CE.alloc_and_set(7, ce) >= 0);
+            uint[] ids = null;
+            Assert.Equal(1, EngAPI.M_CE.get_rp_list(7, ref ids));
+            Assert.Equal(15792u, ids[0]);
+        }
+
         // J21: a deleted trace leaves the trace id list
         [Fact]
         public void DeletedTraceLeavesTheIdList()
