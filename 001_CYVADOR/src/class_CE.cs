@@ -999,7 +999,7 @@ namespace CYVADOR
                     cinfo.rp_list[i].rpid = ce_info.rpid_list[i];
 
                     TRP_INFO rp_info = new TRP_INFO(ce_info.rpid_list[i]);
-                    int v_count = rp_info.v_count;
+                    int v_count = cinfo.rp_list[i].v_count = rp_info.v_count;
                     cinfo.rp_list[i].v_list = new TV_CONTENT[v_count];
                     for (int j = 0; j < v_count; j++)
                     {
@@ -1039,7 +1039,7 @@ namespace CYVADOR
         {
             int rc = 0;
 
-            int link_v_count = vinfo.link_v_count;
+            int link_v_count = cinfo.count = vinfo.link_v_count;
             cinfo.link_list = new TV_CONTENT[link_v_count];
             for (int i = 0; i < link_v_count; i++)
             {
