@@ -52,6 +52,9 @@ namespace CYVADOR
             {
                 rcp_eack.add_err(errcode, rcpid);
             }
+            info.rmack = rcp_eack.rmack;
+            info.err_count = rcp_eack.err_count;
+            info.err_list = rcp_eack.err_list;
 
             // A section code outside 1..3 falls back to 1, which keeps the encoder on a valid
             // parameter shape.
