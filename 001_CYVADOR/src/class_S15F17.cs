@@ -384,7 +384,7 @@ namespace CYVADOR
 
                                 if (ret < 0) break;
 
-                                m_info.attr_list[i].asize = ret /HSMS_LIB.get_data_fmt_size(fmt);
+                                m_info.attr_list[i].asize = ret;
 
                                 //copy data content
                                 m_info.attr_list[i].attrdata = class_data_lib.PtrToFormatData(data, fmt, m_info.attr_list[i].asize, 5505);

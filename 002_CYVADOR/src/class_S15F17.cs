@@ -347,9 +347,8 @@ namespace CYVADOR
                     if ((err = HSMS.D_GetItem(ref smsg, rsize, buf, buff_size)) < 0)
                         break;
 
-                    // A byte count over the element size gives elements; for example, 8 bytes of a
-                    // 4-byte format gives asize 2.
-                    m_info.attr_list[i].asize = err / HSMS_LIB.get_data_fmt_size(rsize);
+                    // D_GetItem returns the element count; for example, two U4 values give asize 2.
+                    m_info.attr_list[i].asize = err;
                     m_info.attr_list[i].attrdata = class_data_lib.PtrToFormatData(buf, rsize, m_info.attr_list[i].asize, 5505);
 
                     // Only counts attributes whose data was allocated, so cleanup frees only

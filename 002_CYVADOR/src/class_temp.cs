@@ -218,9 +218,8 @@ namespace CYVADOR
                         break;
                     }
 
-                    // The byte count is turned into an element count, e.g. 12 bytes of a 4-byte
-                    // format gives asize 3.
-                    attr.asize = ret/HSMS_LIB.get_data_fmt_size(format);
+                    // D_GetItem returns the element count, e.g. three U4 values give asize 3.
+                    attr.asize = ret;
                     attr.attrdata = class_data_lib.PtrToFormatData(temp_buff, format, 
                         attr.asize, SRC.TEMP);
 
