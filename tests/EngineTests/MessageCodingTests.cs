@@ -1,3 +1,4 @@
+using System;
 using System.Runtime.InteropServices;
 using CYVADOR;
 using Xunit;
@@ -52,6 +53,25 @@ namespace EngineTests
             TSPOOL_ERR_INFO got = new TSPOOL_ERR_INFO();
             Assert.Equal(0, class_S2F43.DecodeS2F44(ref m, ref got));
             Assert.Equal("1 1 7 2 3", got.rsack + " " + got.err_count + " " + got.stre_list[0].stream + " " + got.stre_list[0].strack + " " + got.stre_list[0].func_list[0]);
+        }
+
+        // a recipe reply's U4 attribute keeps its element count, as an S15F13 attribute does
+        [Fact]
+        public void RecipeReplyAttributeKeepsItsElementCount()
+        {
+            IntPtr p = Marshal.AllocHGlobal(8);
+            Marshal.WriteInt32(p, 7); Marshal.WriteInt32(p, 4, 9);
+            TRCP_S15F18_INFO sent = new TRCP_S15F18_INFO("BODY", 0);
+            sent.q_count = 1;
+            sent.g_secnm = new TRCP_SECNM("GEN");
+            sent.g_secnm.add_attr("TEMP", HSMS.ICODE_U4, 2, p);
+            Marshal.FreeHGlobal(p);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S15F17.EncodeS15F18(ref m, sent));
+            TRCP_S15F18_INFO got = new TRCP_S15F18_INFO();
+            Assert.Equal(0, class_S15F17.DecodeS15F18(ref m, ref got));
+            TRCP_ATTR a = got.g_secnm.attr_list[0];
+            Assert.Equal("2 9", a.asize + " " + (a.asize == 2 ? Marshal.ReadInt32(a.attrdata, 4) : 0));
         }
 
         // decoded twice: the second time compiled, over freed blocks of the value's size left unzeroed (as a running program leaves them)
