@@ -103,9 +103,8 @@ Friend Class disp_trace_info
             OutLog(ss)
 
         Else
-            ' The list size is taken from the TV_INFO built from the SVID, not from the sample
-            ' itself.
-            Dim lvcount As Integer = tinfo.link_v_count
+            ' The list size and items are taken from the sample itself.
+            Dim lvcount As Integer = tvinfo.link_count
             ss = lvcount.ToString()
             ss = "           L-size = " & ss
 
@@ -117,7 +116,7 @@ Friend Class disp_trace_info
 
             If lvcount > 0 Then
                 For i = 0 To lvcount - 1
-                    disp_a_trace_data(info, tvinfo, lvl + 1)
+                    disp_a_trace_data(info, tvinfo.link_list(i), lvl + 1)
                 Next
             End If
         End If
