@@ -149,6 +149,19 @@ Public Class HostTests
             ui.Click("formTRACE", b)
         Next
         Logged(mark, "# of SVID = (\d+)\n[\s\S]*trace_class.set\(\)  ei=0[\s\S]*# of SVID = \1\n", "trace_class.delete\(\)\n[\s\S]*trace_class.get\(\) ei = 0")
+        ' the list SV's samples show the values the list holds, one level in
+        Dim ids(4095) As UInteger, names(4095) As String
+        CYVADOR.EngAPI.M_SV.get_id_name_list(ids, names, 4096)
+        mark = Use("btnTrace", "formTRACE", "btnAlloc")
+        ui.Answer("7")
+        ui.Type("formTRACE", "txtDsper", "00000020")
+        ui.Type("formTRACE", "txtTotSmp", "1")
+        ui.Type("formTRACE", "txtRepgsz", "1")
+        ui.Pick("formTRACE", "cbSvId", Array.IndexOf(names, "SV_LinkList"))
+        For Each b As String In {"btnAddSvid", "btnSet", "btnS2F23", "btnQuit"}
+            ui.Click("formTRACE", b)
+        Next
+        Logged(mark, "\n\S+ \S+ {12}L-size = 2\n\S+ \S+ {14}sval = .*\n\S+ \S+ {14}sval = ")
     End Sub
 
     <Fact>
