@@ -267,6 +267,10 @@ Partial Public Class formEC
         ' blocks, and the response is shown and disposed here only when ei = 0.
         If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ei = send_class.SendS2F13(id_class, cback_s2f13, 213)
+            ' On a negative result go_flag is cleared here so the next timer tick can send again.
+            If ei < 0 Then
+                go_flag = 0
+            End If
             OutLog("  send_class.send_S2F13() ei = " + ei.ToString)
         Else
             rsp_info213 = New TV_VALUE_LIST
@@ -306,6 +310,7 @@ Partial Public Class formEC
         Dim send_class As New class_SendS2F15
         If vid_count = 0 Then
             OutLog("  !! no ID setting")
+            go_flag = 0
             Exit Sub
         End If
         For i = 0 To vid_count - 1

@@ -526,6 +526,7 @@ Partial Public Class formPRJ
 
         prjid = get_id()
         If prjid = "" Then
+            go_flag = 0
             Return
         End If
 
@@ -535,6 +536,7 @@ Partial Public Class formPRJ
         ret = EngAPI.M_PRJ.[get](prjid, obj_info)
         If ret < 0 Then
             OutLog("prj_info.get error")
+            go_flag = 0
             Return
         End If
 
@@ -544,6 +546,10 @@ Partial Public Class formPRJ
         If formMain.fm.get_send_mode() = COMMON_SEND_MODE.SEND Then
             ret = send_class.SendS16F11(obj_info, cback_s16f11, 1611)
             OutLog("  send_class.send_S16F11() ei = " + ret.ToString())
+            ' A negative result means no callback will come, so go_flag is cleared here.
+            If ret < 0 Then
+                go_flag = 0
+            End If
         Else
             ret = send_class.SendS16F11_wait(obj_info, erinfo11)
             OutLog("  S16F11 send_wait() ei = " + ret.ToString())
@@ -556,7 +562,7 @@ Partial Public Class formPRJ
 
     ''' <summary>
     ''' This is the repeat-send gate: the timer sets it to 1 before each S16F11, and
-    ''' callback_S16F11 (or the waiting send) sets it back to 0.
+    ''' callback_S16F11 (or the waiting send, or a try that sent nothing) sets it back to 0.
     ''' </summary>
     Private Shared go_flag As Integer = 0
     Private Shared Function callback_S16F11(ByVal end_status As Integer, ByVal errinfo As TPRJ_ERR_INFO, ByVal upara As UInteger) As Integer
@@ -723,8 +729,8 @@ Partial Public Class formPRJ
     Private Sub btnEnable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnable.Click
         ' Each new run counts sends again from zero.
         t_count = 0
-        ' The timer ticks every 1000 ms, but a tick sends only when the previous S16F11 reply has
-        ' cleared go_flag.
+        ' The timer ticks every 1000 ms, but a tick sends only when the previous S16F11 reply (or
+        ' a try that sent nothing) has cleared go_flag.
         timer1.Interval = 1000
         timer1.Enabled = True
         btnEnable.Enabled = False
