@@ -112,6 +112,13 @@ Public Class HostTests
         ' J16: an empty list asks for every EC
         Logged(Use("btnEc", "formEC", "btnReset", "btnS2F13", "btnQuit"), "S2F13 send_wait\(\) ei = 0\s+.*EC value list -----\s+.*vid count = 6\s")
         Repeats(Use("btnEc", "formEC", "btnAdd", "btnEnable"), "formEC", "btnDisable", "S2F13")
+        ' a repeat of S2F15 started with no IDs goes on once one is added
+        mark = Use("btnEc", "formEC", "btnReset")
+        ui.Pick("formEC", "cbSelMsg", 1)
+        ui.Click("formEC", "btnEnable")
+        Logged(mark, "!! no ID setting")
+        ui.Click("formEC", "btnAdd")
+        Repeats(mark, "formEC", "btnDisable", "S2F15")
     End Sub
 
     <Fact>
@@ -325,6 +332,13 @@ Public Class HostTests
                "S16F17 send_wait\(\) ei = 0\s+\S+ \S+ ----- TMPRJ_ERR_INFO Class - S16F18 -----\s+\S+ \S+\s+" & job,
                "S16F19 send_wait\(\) ei = 0", "S16F21 send_wait\(\) ei = 0", "S16F5 send_wait\(\) ei = 0")
         Repeats(Use("btnPrj", "formPRJ", "btnEnable"), "formPRJ", "btnDisable", "S16F11")
+        ' a repeat started with no job picked goes on once one is picked
+        mark = Use("btnPrj", "formPRJ")
+        ui.Pick("formPRJ", "cbId", -1)
+        ui.Click("formPRJ", "btnEnable")
+        Logged(mark, " no id available")
+        ui.Pick("formPRJ", "cbId", 0)
+        Repeats(mark, "formPRJ", "btnDisable", "S16F11")
     End Sub
 
     <Fact>
