@@ -870,16 +870,16 @@ Public Class WpLoad
         lotid = ""
         substid = ""
         state = 0
-        ' The count is reset so slots do not pile up across repeated calls.
-        Me.car_class.slot_count = 0
+        ' The new carrier starts with no slots.
+        car_class.slot_count = 0
 
         For i = 0 To slot_count - 1
             dsh_job_list.JOB_get_slot_info(job_index, i, slotid, lotid, substid, location)
-            Me.car_class.add_slot(slotid, Me.state, substid, lotid, location)
+            car_class.add_slot(slotid, state, substid, lotid, location)
         Next i
 
-        CYVADOR.EngAPI.M_CAR.[set](Me.carid, Me.car_class)
-        Me.car_class.Dispose()
+        CYVADOR.EngAPI.M_CAR.[set](carid, car_class)
+        car_class.Dispose()
 
     End Sub
 
