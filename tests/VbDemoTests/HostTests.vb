@@ -354,6 +354,22 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub WorkProcessLoadsTheCarrierOfTheJob()     ' J52 J53
+        Dim mark As Integer = ui.Log().Length
+        ui.Click("formMain", "btnWpStart")
+        d.Remote.Do("click formMain btnWpStart")
+        Assert.True(d.Remote.WaitLog("s6f11 ceid=15798", 90))
+        ' the carrier the host registers from the job holds its slots, each in state 0
+        Dim carid As String = Text.RegularExpressions.Regex.Match(Mid(ui.Log(), mark + 1), "carid=(\S+)").Groups(1).Value
+        Dim car As CYVADOR.TCAR_INFO = CYVADOR.EngAPI.M_CAR.get_TCAR_INFO(carid)
+        Assert.Equal(25, car.slot_count)
+        Assert.All(car.slot_list, Sub(x) Assert.Equal(0, x.state))
+        d.Remote.Do("click formMain btnLoadStop")
+        Assert.True(d.Remote.WaitLog("s6f11 ceid=15861", 60))
+        ui.Click("formMain", "btnWpStop")
+    End Sub
+
+    <Fact>
     Public Sub TerminalMessagesReachTheEquipment()
         Dim mark As Integer = Use("btnTermMsg", "formS10F1", "btnSendS10F3", "btnAdd", "btnSendS10F5", "btnCancel")
         Logged(mark, "S10F3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 0", "S10F5 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc10 = 0")
