@@ -89,8 +89,8 @@ class disp_trace_info
 	}
 
 	/// <summary>
-	/// Logs one trace value, indented two spaces per lvl; format 0 means a list, whose size comes
-	/// from the variable definition.
+	/// Logs one trace value, indented two spaces per lvl; format 0 means a list, whose size and
+	/// items come from the received value.
 	/// </summary>
 	public static void disp_a_trace_data(TTRACE_DATA info,
 		TTRACE_SV tvinfo, int lvl)
@@ -111,7 +111,7 @@ class disp_trace_info
 		}
 		else
 		{
-			int cnt = var.link_v_count;
+			int cnt = tvinfo.link_count;
 			sav = cnt.ToString();
 			sav = "           L-size = " + sav;
 			for(int i=0; i<lvl; i++)
@@ -121,7 +121,7 @@ class disp_trace_info
 			OutLog(sav);
 			if(cnt > 0)
 				for(int i=0; i<cnt; i++)
-					disp_a_trace_data(info, tvinfo, lvl+1);
+					disp_a_trace_data(info, tvinfo.link_list[i], lvl+1);
 		}
 		var.Dispose();
 	}
