@@ -963,6 +963,11 @@ namespace PrinoRix
 			if (formMain.fm.get_send_mode() == 0){
 				//--非同期
 				ei = send_class.SendS2F13(req_info, cback_s2f13, 213);
+				// A negative result means no callback will come, so go_flag is cleared here.
+				if (ei < 0)
+				{
+					go_flag = 0;
+				}
 				OutLog("  send_class.send_S2F13() ei = "+ei.ToString());
 			}else{
 				//--- 待合わせ
@@ -1005,10 +1010,11 @@ namespace PrinoRix
 			TVID_VAL_LIST	req_info	= new TVID_VAL_LIST();
 			class_SendS2F15 send_class	= new class_SendS2F15();
 
-			// With an empty ID list nothing is sent, and go_flag stays as it was.
+			// With an empty ID list nothing is sent, and go_flag is cleared so the timer goes on.
 			if (vid_count == 0)
 			{
 				OutLog("  !! no ID setting");
+				go_flag = 0;
 			}
 			else
 			{
