@@ -1230,13 +1230,18 @@ namespace PrinoRix
 		private void btnS16F11_Click(object sender, System.EventArgs e)
 		{
 			String id = get_id();
-			if (id == "") return;
+			if (id == "")
+			{
+				go_flag = 0;	// nothing sent: the repeat goes on
+				return;
+			}
 
 			TPRJ_INFO prj_info = new TPRJ_INFO();
 			Int32 ret = EngAPI.M_PRJ.get(id, ref prj_info);
 			if (ret < 0)
 			{
 				OutLog("prj_info.get error");
+				go_flag = 0;	// nothing sent: the repeat goes on
 			}
 			else
 			{
@@ -1246,6 +1251,7 @@ namespace PrinoRix
 				if (formMain.fm.get_send_mode() == 0)
 				{
 					ret = cSendS16F11.SendS16F11(prj_info, cback_s16f11,1611);
+					if (ret < 0) go_flag = 0;	// no callback will come: the repeat goes on
 					OutLog("  send_class.send_S16F11() ei = " + ret.ToString());
 				}
 				else
@@ -1268,8 +1274,8 @@ namespace PrinoRix
 				disp_prj_info.disp_TPRJ_ERR_INFO(12, errinfo);
 			}
 			errinfo.Dispose();
-			// go_flag goes back to 0 here (or after the waiting send). Repeated sending therefore moves on
-			// by one S16F11 per reply, not per tick.
+			// go_flag goes back to 0 here (or in btnS16F11_Click when no callback comes). Repeated
+			// sending therefore moves on by one S16F11 per reply, not per tick.
 			go_flag = 0;
 			return 0;
 		}
@@ -1465,7 +1471,8 @@ namespace PrinoRix
 			if (go_flag == 0)
 			{
 				// The flag is set before the send, so a tick that arrives during or after the send
-				// skips sending until callback_S16F11 clears it.
+				// skips sending until callback_S16F11 (or btnS16F11_Click, when no callback comes)
+				// clears it.
 				go_flag = 1;
 
 				t_count = t_count + 1;
