@@ -38,12 +38,32 @@ namespace PrinoRixTests
 			ui.Click(form, "btnQuit");
 		}
 
+		// Starts form's repeat after set, for a send that gets no answer (logged, if given): the repeat goes on.
+		void RepeatUnanswered(string button, string form, Action set, string logged)
+		{
+			int m = ui.Mark();
+			ui.Click("formMain", button);
+			set();
+			ui.Click(form, "btnEnable");
+			Assert.True(Ui.Wait(() => int.TryParse(ui.Text(form, "txtCount"), out var n) && n >= 3, 10) && ui.WaitLog(logged ?? "", m), form + " " + logged);
+			ui.Click(form, "btnDisable");
+			ui.Click(form, "btnQuit");
+		}
+
 		[Fact]
 		public void EngineAnswersVariableAndEventRequests()    // J16 J17 J20 J22 J24 J30 J33 J45, eq J62 J77 J78 J79 J80
 		{
 			Send("btnEc", "formEC", new[] { "btnAdd", "btnS2F13", "btnS2F15", "btnS2F29" }, "S2F13", "S2F15", "S2F29");
 			Repeat("btnEc", "formEC", "btnAdd", "S2F13");
 			Send("btnEc", "formEC", new[] { "btnReset", "btnS2F13" }, @"S2F13 send_wait\(\) ei = 0\n.*\n.*vid count = 6\n");     // J16: an empty list asks for every EC
+			RepeatUnanswered("btnEc", "formEC", () => ui.Pick("formEC", "cbSelMsg", 1), "!! no ID setting");   // S2F15 with no ID
+			int c = ui.Mark();                          // S2F13 refused while communication is disabled
+			ui.Pick("formMain", "cbBlock", 0);
+			ui.Click("formMain", "btnDisable");
+			RepeatUnanswered("btnEc", "formEC", () => ui.Pick("formEC", "cbSelMsg", 0), @"send_S2F13\(\) ei = -1");
+			ui.Click("formMain", "btnEnable");
+			Assert.True(ui.WaitLog(@"enable callback\(\) end_status = 0", c, 60));
+			ui.Pick("formMain", "cbBlock", 1);
 			Send("btnSv", "formSV", new[] { "btnAdd", "btnS1f3", "btnS1F11" }, "S1F3", "S1F11");
 			Repeat("btnSv", "formSV", "btnAdd", "S1F3", "btnCont", "btnCont");
 			int m = ui.Mark();                          // J17: the list SV alone, then every SV (an empty list)
@@ -215,6 +235,10 @@ namespace PrinoRixTests
 			ui.Pick("formTRACE", "cbId", ui.On(() => ids.Items.Count) - 1);
 			foreach (var b in new[] { "btnDel", "btnGet" }) ui.Click("formTRACE", b);
 			Assert.Matches(@"trace_class.delete\(\)\n(.|\n)*trace_class.get\(\) ei = 0", ui.Log().Substring(m));
+			int l = ui.Mark();                           // a trace of the list SV (SV_LinkList): its two items under its size
+			ui.Pick("formTRACE", "cbSvId", 28);
+			foreach (var b in new[] { "btnReset", "btnAddSvid", "btnSet", "btnS2F23" }) ui.Click("formTRACE", b);
+			Assert.True(ui.WaitLog(@"svid = 8254  SV_LinkList\s+\S+ \S+\s+L-size = 2\s+\S+ \S+\s+sval = \S+\s+\S+ \S+\s+sval = ", l, 60));
 			ui.Click("formTRACE", "btnQuit");
 			ui.Click("formMain", "btnRp");
 			var t = DateTime.Now;
@@ -268,6 +292,8 @@ namespace PrinoRixTests
 			Send("btnPrj", "formPRJ", new[] { "btnS16F11", "btnS16F15", "btnS16F5", "btnS16F17", "btnS16F19", "btnS16F21" },
 				"S16F11", "S16F15", "S16F5", "S16F17", @"S16F16 -----\n.*prj_count = 1\n.*prjid   = (\S+)\n(.|\n)*S16F18 -----\n.*prj_count = 1\n.*prjid   = \1\n.*acka      = true", "S16F19", "S16F21");
 			Repeat("btnPrj", "formPRJ", null, "S16F11");
+			RepeatUnanswered("btnPrj", "formPRJ", () => ui.Type("formPRJ", "cbId", "PRJ_NONE"), "prj_info.get error");   // a PRJID the host lacks
+			RepeatUnanswered("btnPrj", "formPRJ", () => ui.Type("formPRJ", "cbId", ""), null);   // no PRJID
 			Alloc("btnCj", "formCJ", "CJ_H2");
 			Send("btnCj", "formCJ", new[] { "btnS14F9", "btnS14F11", "btnS16F27" }, "S14F9", "S14F11", @"send_S16F27 Callback\(\) end_status = 0");
 			Repeat("btnCj", "formCJ", null, "S14F9", "btnCont", "btnCont");
