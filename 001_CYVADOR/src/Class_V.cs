@@ -884,6 +884,7 @@ namespace CYVADOR
             if (vinfo.value == (IntPtr)0) return -1;
             //check size
             if (size < vinfo.min_asize) return -1;
+            if (size > vinfo.asize) return -1;
             return 0;
         }
         /// <summary>

@@ -485,7 +485,8 @@ namespace CYVADOR
             if (vinfo.format != format)
                 return -1;
 
-            // Writes are limited by max_asize, whereas check_get_format limits reads by min_asize.
+            // Writes are limited by max_asize, whereas check_get_format limits reads by min_asize
+            // and asize.
             if (size > vinfo.max_asize)
                 return -1;               
 
@@ -1124,10 +1125,15 @@ namespace CYVADOR
                 return -1;
             }
 
-            // Reads need at least min_asize elements of room. A read of a size smaller than
-            // min_asize is refused, and so is a read before any value has been stored, when value
-            // is zero.
+            // Reads need at least min_asize elements of room and may not ask for more than the
+            // asize elements stored. A read of a size smaller than min_asize or larger than asize
+            // is refused, and so is a read before any value has been stored, when value is zero.
             if (size < vinfo.min_asize)
+            {
+                return -1;
+            }
+
+            if (size > vinfo.asize)
             {
                 return -1;
             }
