@@ -64,6 +64,16 @@ namespace EngineTests
             Assert.Equal(15792u, ids[0]);
         }
 
+        // 46.1: an array read asking for more elements than the variable holds is refused
+        [Fact]
+        public void ArrayReadPastItsElementsIsRefused()
+        {
+            string err = "";
+            Assert.Equal(0, Load(Cnf("eqinfo.fil"), ref err));
+            Assert.Equal(0, EngAPI.M_SV.resize_V_array(0x2002, 3));    // SV_ControlState, as formSV's btnSetArray
+            Assert.Equal(-1, EngAPI.M_SV.get_value(0x2002, new ushort[8], 8));
+        }
+
         // J21: a deleted trace leaves the trace id list
         [Fact]
         public void DeletedTraceLeavesTheIdList()
