@@ -1204,7 +1204,7 @@ namespace CYVADOR
 		public int set_V_Linklist(uint id, uint link_id, int pos)
 		{
 			class_EC.TV_INFO v_info = this.get_TV_INFO(id);
-			return class_V_ope.add_V_Linklist(v_info, link_id);
+			return class_V_ope.set_V_Linklist(v_info, link_id, pos);
 		}
 
 		public int set_V_Linklist_all(uint id, uint[] vid_list, int size)
