@@ -1304,7 +1304,7 @@ namespace CYVADOR
 		public int set_V_Linklist(uint id, uint link_id, int pos)
 		{
 			TV_INFO v_info = get_TV_INFO(id);
-			return class_V_ope.add_V_Linklist(v_info, link_id);
+			return class_V_ope.set_V_Linklist(v_info, link_id, pos);
 		}
 
 		public int set_V_Linklist_all(uint id, uint[] vid_list, int size)

@@ -1377,7 +1377,7 @@ namespace CYVADOR
     {
       TV_INFO v_top = this.get_TV_INFO (id);
 
-      return (class_V_ope.add_V_Linklist(v_top, link_id));
+      return (class_V_ope.set_V_Linklist(v_top, link_id, pos));
     }
 
     //
