@@ -911,7 +911,7 @@ namespace CYVADOR
             // covers only the copy.
             get_mutex();
 
-            class_data_lib.copy_memory(value, vinfo.value, size);
+            class_data_lib.copy_memory(vinfo.value, value, size);
             rls_mutex();
             return 0;
         }
@@ -923,7 +923,7 @@ namespace CYVADOR
             TV_INFO vinfo = get_TV_INFO(id);
             get_mutex();
 
-            class_data_lib.copy_memory(value, vinfo.value, size);
+            class_data_lib.copy_memory(vinfo.value, value, size);
             rls_mutex();
             return 0;
         }

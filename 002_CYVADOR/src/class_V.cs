@@ -1164,7 +1164,7 @@ namespace CYVADOR
             }
 
             TV_INFO vinfo = get_TV_INFO(id);
-            class_data_lib.copy_memory(value, vinfo.value, size);
+            class_data_lib.copy_memory(vinfo.value, value, size);
 
             return 0;
         }
@@ -1180,7 +1180,7 @@ namespace CYVADOR
             }
 
             TV_INFO vinfo = get_TV_INFO(id);
-            class_data_lib.copy_memory(value, vinfo.value, size);
+            class_data_lib.copy_memory(vinfo.value, value, size);
 
             return 0;
         }
