@@ -74,6 +74,22 @@ namespace EngineTests
             Assert.Equal(-1, EngAPI.M_SV.get_value(0x2002, new ushort[8], 8));
         }
 
+        // a BOOLEAN or I1 array read fills the caller's array (it wrote the array into the variable)
+        [Fact]
+        public void BoolAndI1ArrayReadsFillTheCallersArray()
+        {
+            string f = Path.GetTempFileName(), err = "";
+            File.WriteAllText(f, "SV: NAME00000003SV1ID  00002000FORM00000009SIZE00000001NOMI000000011\r\n"
+                + "SV: NAME00000003SV2ID  00002001FORM00000019SIZE00000001NOMI00000002-3\r\n");
+            Assert.Equal(0, Load(f, ref err));
+            File.Delete(f);
+            bool[] b = new bool[1];
+            sbyte[] c = new sbyte[1];
+            Assert.Equal(0, EngAPI.M_SV.get_value(0x2000, b, 1));
+            Assert.Equal(0, EngAPI.M_SV.get_value(0x2001, c, 1));
+            Assert.Equal("True -3", b[0] + " " + c[0]);
+        }
+
         // J21: a deleted trace leaves the trace id list
         [Fact]
         public void DeletedTraceLeavesTheIdList()
