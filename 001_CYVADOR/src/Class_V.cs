@@ -1054,8 +1054,9 @@ namespace CYVADOR
             if (vinfo.format == HSMS.ICODE_A) return -1;
 
             get_mutex();
+            int ret = vinfo.get_value(pos, value);
             rls_mutex();
-            return 0;
+            return ret;
 
         }
 

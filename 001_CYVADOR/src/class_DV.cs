@@ -1200,7 +1200,7 @@ namespace CYVADOR
         /// <returns>0成功。マイナスで失敗</returns>
         public int get_value(uint id, int pos, IntPtr value)
         {
-            return class_V.get_value(id, value, pos);
+            return class_V.get_value(id, pos, value);
         }
         /// <summary>
         /// 指定VIDから値を獲得する

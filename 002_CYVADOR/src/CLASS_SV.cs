@@ -815,12 +815,12 @@ namespace CYVADOR
 		}
 
 		/// <summary>
-		/// Same argument order as the positional set_value: pos before the pointer here, after it
-		/// in the call.
+		/// Same argument order as the positional set_value: pos before the pointer, here and in
+		/// the call.
 		/// </summary>
 		public int get_value(uint id, int pos, IntPtr value)
 		{
-			return class_V.get_value(id, value, pos);
+			return class_V.get_value(id, pos, value);
 		}
 
 		public int get_value(uint id, ref bool value, int pos)

@@ -808,7 +808,7 @@ namespace CYVADOR
 
     public int get_value(UInt32 id, int pos, IntPtr value)
     {
-      return class_V.get_value(id, value, pos);
+      return class_V.get_value(id, pos, value);
     }
 
     public int get_value(UInt32 id, ref bool value, int pos)

@@ -539,11 +539,11 @@ namespace CYVADOR
 		}
 		/// <summary>
 		/// pos comes before value so this overload does not clash with get_value(uint, IntPtr, int
-		/// size). class_V receives the arguments as (id, value, pos).
+		/// size). class_V receives the arguments in the same order.
 		/// </summary>
 		public int get_value(uint id, int pos, IntPtr value)
 		{
-			return class_V.get_value(id, value, pos);
+			return class_V.get_value(id, pos, value);
 		}
 		public int get_value(uint id, ref bool value, int pos)
 		{

@@ -1338,11 +1338,14 @@ namespace CYVADOR
         {
             TV_INFO vinfo = get_TV_INFO(id);
 
-            get_mutex();
+            if (vinfo == null)
+                return -1;
 
+            get_mutex();
+            Int32 logic = vinfo.get_value(pos, value);
             rls_mutex();
 
-            return 0;
+            return logic;
         }
         //----------------------------
         //
