@@ -90,6 +90,21 @@ namespace EngineTests
             Assert.Equal("True -3", b[0] + " " + c[0]);
         }
 
+        // the positional pointer read gives the one element at pos (it read pos elements from the start)
+        [Fact]
+        public void PointerReadAtAPositionGivesThatElement()
+        {
+            string err = "";
+            Assert.Equal(0, Load(Cnf("eqinfo.fil"), ref err));
+            Assert.Equal(0, EngAPI.M_EC.resize_V_array(7, 3));         // OBJ, U2
+            Assert.Equal(0, EngAPI.M_EC.set_value(7, new ushort[] { 2, 1, 0 }, 3));
+            IntPtr p = System.Runtime.InteropServices.Marshal.AllocHGlobal(8);
+            int rc = EngAPI.M_EC.get_value(7, 1, p);
+            short v = System.Runtime.InteropServices.Marshal.ReadInt16(p);
+            System.Runtime.InteropServices.Marshal.FreeHGlobal(p);
+            Assert.Equal("0 1", rc + " " + v);
+        }
+
         // J21: a deleted trace leaves the trace id list
         [Fact]
         public void DeletedTraceLeavesTheIdList()
