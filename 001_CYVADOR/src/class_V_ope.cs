@@ -1133,8 +1133,8 @@ namespace CYVADOR
         /// <returns>The result value of the operation.</returns>
         public static int set_V_Linklist(TV_INFO v_info, UInt32 xid, int pos)
         {
-            // This overwrites one slot directly. link_v_count is not changed, so a slot written
-            // here at or beyond the count is not counted as filled.
+            // This overwrites one slot directly. A write at link_v_count (the next free slot)
+            // extends the list count by one; a write below it keeps the count.
             if (v_info == null) { return (int)CyvaDorConstants.VAR_VALUE.V_PTR_NULL; }
             int result = (int)CyvaDorConstants.VAR_VALUE.Success;
             // Check the format of the V variable and return an error if it is not a linked list.
@@ -1148,6 +1148,7 @@ namespace CYVADOR
 
             // Add v_info in the specified position
             v_info.link_vid_list[pos] = xid;
+            if (pos == v_info.link_v_count) v_info.link_v_count++;
 
             return result;
         }
