@@ -1483,7 +1483,7 @@ namespace CYVADOR
             if (rc < (int)CyvaDorConstants.VAR_VALUE.Success) { return rc; }
             if (pos < 0 || pos >= vinfo.asize) { return (int)CyvaDorConstants.VAR_VALUE.V_OUT_OF_RANGE; }
             int fsize = HSMS_LIB.get_data_fmt_size(vinfo.format);
-            class_data_lib.copy_memory(value, vinfo.value + fsize * pos, fsize);
+            class_data_lib.copy_memory(vinfo.value + fsize * pos, value, fsize);
             return rc;
         }
         /// <summary>

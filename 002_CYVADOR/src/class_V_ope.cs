@@ -997,7 +997,7 @@ namespace CYVADOR
             if (rt < 0) return rt;
             if ((pos < 0) || (pos >= vinfo.asize)) return -3;
             int asize = HSMS_LIB.get_data_fmt_size(vinfo.format);
-            class_data_lib.copy_memory(value, vinfo.value + (asize * pos), asize);
+            class_data_lib.copy_memory(vinfo.value + (asize * pos), value, asize);
             return rt;
         }
 
