@@ -90,7 +90,7 @@ namespace EngineTests
             Assert.Equal("True -3", b[0] + " " + c[0]);
         }
 
-        // the positional pointer read gives the one element at pos (it read pos elements from the start)
+        // the positional pointer read gives the one element at pos (it read pos elements from the start), the write sets it
         [Fact]
         public void PointerReadAtAPositionGivesThatElement()
         {
@@ -101,8 +101,12 @@ namespace EngineTests
             IntPtr p = System.Runtime.InteropServices.Marshal.AllocHGlobal(8);
             int rc = EngAPI.M_EC.get_value(7, 1, p);
             short v = System.Runtime.InteropServices.Marshal.ReadInt16(p);
+            System.Runtime.InteropServices.Marshal.WriteInt16(p, 9);
+            int wc = EngAPI.M_EC.set_value(7, 2, p);                     // and the positional write sets that element
+            ushort[] all = new ushort[3];
+            EngAPI.M_EC.get_value(7, all, 3);
             System.Runtime.InteropServices.Marshal.FreeHGlobal(p);
-            Assert.Equal("0 1", rc + " " + v);
+            Assert.Equal("0 1 0 2,1,9", rc + " " + v + " " + wc + " " + string.Join(",", all));
         }
 
         // J21: a deleted trace leaves the trace id list
