@@ -793,7 +793,13 @@ namespace CYVADOR
         /// </summary>
         public int get_value(int pos, IntPtr value)
         {
-            return class_V_ope.get_value(this, pos, value);
+            // One element at pos; class_V_ope.get_value(this, value, pos) would take pos as the
+            // element count and read from the start.
+            if ((value == IntPtr.Zero) || (class_V.check_num_format(this.format) < 0)) return -1;
+            if ((pos < 0) || (pos >= this.asize)) return -3;
+            int fsize = HSMS_LIB.get_data_fmt_size(this.format);
+            class_data_lib.copy_memory(value, this.value + (fsize * pos), fsize);
+            return 0;
         }
 
         public int get_value(ref Boolean value, int pos)

@@ -1001,16 +1001,6 @@ namespace CYVADOR
             return rt;
         }
 
-        // pos   the one element at pos, read as set_value above writes it
-        public static int get_value(TV_INFO vinfo, int pos, IntPtr value)
-        {
-            if ((vinfo == null) || (value == IntPtr.Zero) || (class_V.check_num_format(vinfo.format) < 0)) return -1;
-            if ((pos < 0) || (pos >= vinfo.asize)) return -3;
-            int fsize = HSMS_LIB.get_data_fmt_size(vinfo.format);
-            class_data_lib.copy_memory(value, vinfo.value + (fsize * pos), fsize);
-            return 0;
-        }
-
 
         public static int set_value(TV_INFO vinfo, bool value, int pos)
         {
