@@ -92,6 +92,14 @@ namespace PrinoRix
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_LOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_PROC, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
                 DshWpInfo.send_wp_msg(DshWpInfo.ATTR_UNLOAD, DshWpInfo.REQ_STOP, 0, 0, IntPtr.Zero, IntPtr.Zero);
+                // Each worker ends after the step it is in, which may still write the shared WP state:
+                // a start made before they end would have its state overwritten. Their window messages
+                // are handled meanwhile.
+                while (WpLoad.active_flag + WpProc.active_flag + WpUnload.active_flag != 0)
+                {
+                    Application.DoEvents();
+                    Thread.Sleep(10);
+                }
             }
         }
     }

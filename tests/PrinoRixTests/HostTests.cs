@@ -150,8 +150,10 @@ namespace PrinoRixTests
 			Assert.Equal("", ui.Text("formMonitor", "txtAlarm"));
 			d.Remote.Do("click formMain btnLoadStop");
 			d.Remote.Do("click formMain btnWpStop");
+			int s = d.Remote.Mark();                    // the stop returns once the workers have ended: no event of theirs comes after it
 			ui.Click("formMain", "btnWpStop");
 			Assert.True(ui.Enabled("formMain", "btnWpStart"));
+			Assert.False(d.Remote.WaitLog("s6f11 ceid", s, 2));
 			ui.On(() => { ((System.Windows.Forms.Form)ui.Find("formMonitor", "")).Close(); return 0; });   // ﾓﾆﾀｰ画面 opens it again
 			ui.Click("formMain", "btnMonitor");
 			Assert.True(ui.IsOpen("formMonitor"));
