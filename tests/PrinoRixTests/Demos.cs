@@ -34,8 +34,10 @@ namespace PrinoRixTests
 			int port = ((IPEndPoint)l.LocalEndpoint).Port;
 			l.Stop();
 			Directory.CreateDirectory(Path.Combine(root, "cnf"));
+			// T3 at E37's 45 s: under Mono the log window's rebuild (its last 2500 lines, each 500 lines) holds the UI thread,
+			// and with it every handler that logs, for 10-20 s, past the shipped 10 s
 			foreach (var f in Directory.GetFiles(Path.Combine(repo, "cnf")))
-				File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), @"(?m)^PORT\s*=.*$", "PORT = " + port));
+				File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(Regex.Replace(File.ReadAllText(f), @"(?m)^PORT\s*=.*$", "PORT = " + port), @"(?m)^T3\s*=.*$", "T3        = 45"));
 			Directory.CreateDirectory(Path.Combine(root, "logmon2"));
 			foreach (var f in Directory.GetFiles(Path.Combine(Bin, "logmon2"))) File.Copy(f, Path.Combine(root, "logmon2", Path.GetFileName(f)));
 			foreach (var d in new[] { "eq", "host" })

@@ -45,8 +45,10 @@ Public MustInherit Class Demos
         Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
         l.Stop()
         Directory.CreateDirectory(Path.Combine(root, "cnf"))
+        ' T3 at E37's 45 s: under Mono the log window's rebuild (its last 2500 lines, each 500 lines) holds the UI thread,
+        ' and with it every handler that logs, for 10-20 s, past the shipped 10 s
         For Each f As String In Directory.GetFiles(Path.Combine(repo, "cnf"))
-            File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(File.ReadAllText(f), "(?m)^PORT\s*=.*$", "PORT = " & port))
+            File.WriteAllText(Path.Combine(root, "cnf", Path.GetFileName(f)), Regex.Replace(Regex.Replace(File.ReadAllText(f), "(?m)^PORT\s*=.*$", "PORT = " & port), "(?m)^T3\s*=.*$", "T3        = 45"))
         Next
         Directory.CreateDirectory(Path.Combine(root, "logmon2"))
         File.Copy(Path.Combine(Bin, "logmon2", "logmon2.exe"), Path.Combine(root, "logmon2", "logmon2.exe"))
