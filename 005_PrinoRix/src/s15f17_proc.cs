@@ -53,6 +53,9 @@ namespace PrinoRix
 			if(rmack != 0) {
 				err_info.add_err(errcode, rcpid);
 			}
+			rcp_18_info.rmack = err_info.rmack;
+			rcp_18_info.err_count = err_info.err_count;
+			rcp_18_info.err_list = err_info.err_list;
 			
 			//  3. Rcp body integrity control
 			if(q_count == 0) q_count = 1;

@@ -50,6 +50,9 @@ Friend Class s15f17_proc
         If rmack <> 0 Then
             err_info.add_err(err_param_num, rcpid)
         End If
+        rcp_data.rmack = err_info.rmack
+        rcp_data.err_count = err_info.err_count
+        rcp_data.err_list = err_info.err_list
         ' q_count is never below 1; a decoded total of 0 is sent as 1.
         If total = 0 Then total = 1
         rcp_data.q_count = total
