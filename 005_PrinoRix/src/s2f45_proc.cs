@@ -52,7 +52,7 @@ namespace PrinoRix
                         // VID가 정의되어 있는지 ?????
                         sts = class_V.get(err_vid, ref vid_info);
                         // A missing VID gives lvack 1 and stops the whole request.
-                        if (vid_info == null)
+                        if (sts < 0)
                         {
                             lacd = 1; //** no VID
                             lvack = 1;

@@ -295,7 +295,8 @@ Friend Class s2f45_proc
                 For i = 0 To d_limit_list.vid_count - 1
                     vid = d_limit_list.limit_list(i).vid
                     ret = CYVADOR.class_V.get(vid, v_info)
-                    If v_info Is Nothing Then
+                    If ret < 0 Then
+                        rsp_ack = 1
                         lv_ack = 1
                         Exit For
                     End If
