@@ -430,7 +430,7 @@ Public Partial Class formDV
     End Sub
 
     '------------------------------------------------------------------------------
-    '  list 配列サイズ変更 
+    '  配列サイズ変更 
     '------------------------------------------------------------------------------
     Private Sub btnChangeSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeSize.Click
         Dim id As UInteger
@@ -442,7 +442,7 @@ Public Partial Class formDV
 
         id = get_idx()
 
-        ircode = M_DV.resize_V_Linklist(id, new_asize)
+        ircode = M_DV.resize_V_array(id, new_asize)
         If ircode < 0 Then
             OutLog("!! dv_class.resize_array() error")
         End If
