@@ -371,6 +371,7 @@ namespace PrinoRix
             if (rev < 0) OutLog("  !! set error");
             else
             {
+                EngAPI.M_DV.set_value(id, ptr);
                 OutLog("  set OK");
             }
 

@@ -402,10 +402,11 @@ Public Partial Class formDV
                 Marshal.Copy(int4_list, 0, buffer_ptr, dv_class.asize)
         End Select
 
-        ' Only dv_class receives the array here; btnSetVal_Click also calls M_DV.set_value.
+        ' As in btnSetVal_Click, the engine's DV is written once dv_class accepts the array.
         If dv_class.set_value(buffer_ptr) < 0 Then
             OutLog("  !! set error")
         Else
+            M_DV.set_value(id, buffer_ptr)
             OutLog("  set OK")
         End If
 
