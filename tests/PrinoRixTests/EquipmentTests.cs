@@ -140,6 +140,17 @@ namespace PrinoRixTests
 				}
 				Quit("btn" + p[0], p[1]);
 			}
+			// formDV's 配列値設定 writes the DV's array (DV_Count, U4, resized to 100) in the engine
+			Open("btnDv", "formDV");
+			var dv = (ComboBox)ui.Find("formDV", "cbId");
+			ui.On(() => dv.SelectedIndex = dv.Items.IndexOf("DV_Count"));
+			ui.Click("formDV", "btnChangeSize");
+			ui.Click("formDV", "btnSetArrayVal");
+			var v = new CYVADOR.TV_INFO();
+			CYVADOR.class_V.get(2001, ref v);
+			Assert.Equal("100 5 104", v.asize + " " + System.Runtime.InteropServices.Marshal.ReadInt32(v.value) + " " + System.Runtime.InteropServices.Marshal.ReadInt32(v.value, 396));
+			CYVADOR.class_V.resize_V_array(2001, 1);
+			Quit("btnDv", "formDV");
 		}
 
 		static string Links()

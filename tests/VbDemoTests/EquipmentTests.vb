@@ -207,14 +207,15 @@ Public Class EquipmentTests
             End If
             ui.Click(p(1), "btnQuit")
         Next
-        ' formDV's 配列ｻｲｽﾞ変更 resizes the DV's value array (DV_Count, U4)
+        ' formDV's 配列ｻｲｽﾞ変更 resizes the DV's value array (DV_Count, U4), and 配列値設定 writes it
         ui.Click("formMain", "btnDv")
         Dim dv As ComboBox = Application.OpenForms("formDV").Controls.Find("cbId", True)(0)
         dv.Invoke(Sub() dv.SelectedIndex = dv.Items.IndexOf("DV_Count"))
         ui.Click("formDV", "btnChangeSize")
+        ui.Click("formDV", "btnSetArrayVal")
         Dim v As New CYVADOR.TV_INFO()
         CYVADOR.class_V.get(2001, v)
-        Assert.Equal(100, v.asize)
+        Assert.Equal("100 5 104", v.asize & " " & Runtime.InteropServices.Marshal.ReadInt32(v.value) & " " & Runtime.InteropServices.Marshal.ReadInt32(v.value, 396))
         CYVADOR.class_V.resize_V_array(2001, 1)
         ui.Click("formDV", "btnQuit")
     End Sub
