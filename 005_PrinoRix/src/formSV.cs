@@ -519,9 +519,10 @@ namespace PrinoRix
             }
 
             EngAPI.M_SV.resize_V_array(sv_class.vid, enabled_count);
+            EngAPI.M_SV.get(sv_class.vid, ref sv_class);
 
-            IntPtr ptr = Marshal.AllocCoTaskMem(new_asize * 4);
-            Marshal.Copy(ceid_list, 0, ptr, new_asize);
+            IntPtr ptr = Marshal.AllocCoTaskMem(enabled_count * 4);
+            Marshal.Copy(ceid_list, 0, ptr, enabled_count);
             if (sv_class.set_value(ptr) < 0) OutLog("  !! set error");
             else OutLog("  set OK");
             Marshal.FreeCoTaskMem(ptr);

@@ -584,10 +584,11 @@ Public Class formSV
         Next
 
         EngAPI.M_SV.resize_V_array(Me.sv_class.vid, enabled_count)
+        EngAPI.M_SV.get(sv_class.vid, sv_class)
 
         Dim ptr As IntPtr
-        ptr = Marshal.AllocCoTaskMem(new_asize * 4)
-        Marshal.Copy(ceid_list, 0, ptr, new_asize)
+        ptr = Marshal.AllocCoTaskMem(enabled_count * 4)
+        Marshal.Copy(ceid_list, 0, ptr, enabled_count)
 
         If (sv_class.set_value(ptr) < 0) Then
             Me.OutLog("  !! set error")
