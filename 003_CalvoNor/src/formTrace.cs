@@ -349,6 +349,7 @@ namespace CalvoNor
         private void dgvList_CellClick(object sender, DataGridViewCellEventArgs e)
         {
             // row_list starts at 0 and is updated only by clicks. Delete and edit act on this row.
+            if (e.RowIndex < 0) return;
             row_list = e.RowIndex;
         }
 
@@ -364,11 +365,13 @@ namespace CalvoNor
         /// </summary>
         private void dgvVid_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_vid = e.RowIndex;
         }
 
         private void dgvVid_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_vid = e.RowIndex;
         }
 
@@ -547,6 +550,7 @@ namespace CalvoNor
         private void dgvSelVid_CellClick(object sender, DataGridViewCellEventArgs e)
         {
             // row_sel_vid is the row in dgvSelVid that get_dgv_vid reads.
+            if (e.RowIndex < 0) return;
             row_sel_vid = e.RowIndex;
         }
 
