@@ -499,6 +499,7 @@ namespace CalvoNor
 
         private void dgvList_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             this.row_list = e.RowIndex;
         }
 

@@ -411,6 +411,7 @@ namespace CalvoNor
         #region event dgvList_CellClick : 一覧表のシングルクリック
         private void dgvList_CellClick(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_list = e.RowIndex;
         }
         #endregion
@@ -426,16 +427,19 @@ namespace CalvoNor
 
         private void dgvRpt_CellClick(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_rpid = e.RowIndex;
         }
 
         private void dgvRpt_CellDoubleClick(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_rpid = e.RowIndex;
         }
 
         private void dgvSelRpid_CellClick(object sender, System.Windows.Forms.DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_sel_vid = e.RowIndex;
             return;
         }

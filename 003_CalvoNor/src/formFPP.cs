@@ -68,6 +68,7 @@ namespace CalvoNor
 		private void dgvList_CellClick(object sender, DataGridViewCellEventArgs e)
 		{
 			// row_list holds the last clicked row and is the row used by delete and edit.
+			if (e.RowIndex < 0) return;
 			row_list = e.RowIndex;
 		}
 

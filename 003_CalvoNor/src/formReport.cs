@@ -497,6 +497,7 @@ namespace CalvoNor
         private void dgvList_CellClick(object sender, DataGridViewCellEventArgs e)
         {
             // A click on the column header gives a RowIndex of -1.
+            if (e.RowIndex < 0) return;
             row_list = e.RowIndex;
         }
 
@@ -509,17 +510,20 @@ namespace CalvoNor
 
         private void dgvVar_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_vid = e.RowIndex;
         }
 
         private void dgvVar_CellDoubleClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_L_vid = e.RowIndex;
         }
 
 
         private void dgvSelVid_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) return;
             row_sel_vid = e.RowIndex;
         }
 

@@ -347,6 +347,9 @@ namespace CalvoNor
 
         private void dgvList_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) {
+                return;
+            }
             row_dgv_list = e.RowIndex;
             col_dgv_list = e.ColumnIndex;
         }
@@ -1270,6 +1273,9 @@ namespace CalvoNor
 
         private void dgvNest_CellClick(object sender, DataGridViewCellEventArgs e)
         {
+            if (e.RowIndex < 0) {
+                return;
+            }
             row_nest = e.RowIndex;
             col_nest = e.ColumnIndex;
         }
