@@ -117,6 +117,15 @@ namespace CalvoNorTests
             typeof(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic | BindingFlags.Instance)
                 .Invoke(g, new object[] { new DataGridViewCellEventArgs(1, row) });
         }
+        // a click and a double-click on a column header: the grid's handlers get row -1, as .NET's grid gives them (Mono's raises none there)
+        static void ClickHeader(DataGridView g)
+        {
+            var events = (System.ComponentModel.EventHandlerList)typeof(System.ComponentModel.Component)
+                .GetProperty("Events", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(g);
+            foreach (var key in new[] { "CellClickEvent", "CellDoubleClickEvent" })
+                ((DataGridViewCellEventHandler)events[typeof(DataGridView).GetField(key, BindingFlags.NonPublic | BindingFlags.Static).GetValue(null)])
+                    ?.Invoke(g, new DataGridViewCellEventArgs(1, -1));
+        }
         static int Row(DataGridView g, string id) { return g.Rows.Cast<DataGridViewRow>().First(r => "" + r.Cells[1].Value == id).Index; }
         static void Pick(DataGridView g, string id) { ClickCell(g, Row(g, id)); }
 
@@ -192,13 +201,13 @@ namespace CalvoNorTests
                 Click(f, "btnOK");
                 Assert.Equal(1, m.changed);
                 var list = Ctl<DataGridView>(f, "dgvList");
-                Pick(list, "4"); Click(f, "btnEdit"); Click(f, "btnOK");         // a known EC: no second entry
+                Pick(list, "4"); ClickHeader(list); Click(f, "btnEdit"); Click(f, "btnOK");  // a known EC: no second entry
                 Pick(list, "301"); Click(f, "btnEdit");
                 Assert.Equal("2", def[2, 5].Value);                             // an L EC's nominal: its link count
                 var nest = Ctl<DataGridView>(f, "dgvNest");
                 Ctl<ListBox>(Top<formL_V>(), "lbVar").SelectedIndex = 0;          // the picker's first EC overwrites
                 ClickCell(nest, 2); Click(f, "btnReplace");                     // the empty row after the list,
-                ClickCell(nest, 0); Click(f, "btnReplace");                     // then ANIM, and PTNOM is deleted
+                ClickCell(nest, 0); ClickHeader(nest); Click(f, "btnReplace");  // then ANIM, and PTNOM is deleted
                 ClickCell(nest, 1); Click(f, "btnVDel");
                 Ctl<ListBox>(Top<formL_V>(), "lbVar").SelectedIndex = 1;          // an empty row well below the list:
                 ClickCell(nest, 6); Click(f, "btnReplace");                     // appended after the last entry
@@ -262,8 +271,9 @@ namespace CalvoNorTests
                 Click(f, "btnRpIns");
                 Click(f, "btnOK");
                 var list = Ctl<DataGridView>(f, "dgvList");
-                Pick(list, "15600"); Click(f, "btnEdit");           // an enabled CE stays enabled
-                ClickCell(rpt, 2); Pick(sel, "2"); Click(f, "btnReplace");      // after its one report, RP_Job appended
+                Pick(list, "15600"); ClickHeader(list); Click(f, "btnEdit");   // an enabled CE stays enabled
+                ClickCell(rpt, 2); Pick(sel, "2"); ClickHeader(rpt); ClickHeader(sel);
+                Click(f, "btnReplace");                             // after its one report, RP_Job appended
                 ClickCell(rpt, 0); Pick(sel, "15792"); Click(f, "btnRpIns");    // and RP_LoadPortClock inserted first
                 Click(f, "btnOK");
                 Click(f, "btnNew"); Set(f, "edtID", "16001"); Set(f, "edtName", "CE_Test2");  // a new CE starts with no reports
@@ -290,6 +300,7 @@ namespace CalvoNorTests
             Menu(m => {
                 Click(m, "btnReport");
                 var f = Top<formReport>();
+                ClickHeader(Ctl<DataGridView>(f, "dgvList"));
                 Click(f, "btnEdit");            // the first report of the list
                 var vars = Ctl<DataGridView>(f, "dgvVar");
                 while (vars[1, count].Value.ToString() != "") count++;
@@ -297,6 +308,7 @@ namespace CalvoNorTests
                 ClickCell(vars, count + 2);
                 var sel = Ctl<DataGridView>(f, "dgvSelVid");
                 vid = sel[1, 0].Value.ToString();
+                ClickHeader(vars); ClickHeader(sel);
                 Click(f, "btnReplace");
                 Click(f, "btnDV");                                  // then the last DV of the pick list
                 ClickCell(sel, EngAPI.M_DV.get_id_count() - 1);
@@ -354,6 +366,7 @@ namespace CalvoNorTests
                 Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
                 Click(f, "btnOK");
                 Pick(Ctl<DataGridView>(f, "dgvList"), "2");
+                ClickHeader(Ctl<DataGridView>(f, "dgvList"));
                 Click(f, "btnEdit");                                // the CE ids read back as set, "none" as blank
                 Assert.Equal("15862", Ctl<TextBox>(f, "edtCeon").Text);
                 Assert.Equal("", Ctl<TextBox>(f, "edtCeoff").Text);
@@ -394,6 +407,7 @@ namespace CalvoNorTests
                 ClickCell(vars, 6); ClickCell(sel, 5); rep = "" + sel[1, 5].Value;
                 Click(f, "btnReplace");
                 ClickCell(vars, 10); ClickCell(sel, 4); ins = "" + sel[1, 4].Value;
+                ClickHeader(vars); ClickHeader(sel);
                 Click(f, "btnRpIns");
                 Assert.Equal(new object[] { rep, "" + sel[2, 5].Value, ins, "" + sel[2, 4].Value },
                     new[] { vars[1, 1].Value, vars[2, 1].Value, vars[1, 2].Value, vars[2, 2].Value });
@@ -401,7 +415,7 @@ namespace CalvoNorTests
                 var list = Ctl<DataGridView>(f, "dgvList");
                 Pick(list, "TR02"); Click(f, "btnDel"); Click(f, "btnRestore");
                 Assert.Equal("Trace_Two", list[2, Row(list, "TR02")].Value);
-                Pick(list, "TR01"); Click(f, "btnDel");
+                Pick(list, "TR01"); ClickHeader(list); Click(f, "btnDel");
             });
             Reload();
             TTRACE_INFO tr = new TTRACE_INFO();
@@ -435,7 +449,7 @@ namespace CalvoNorTests
                 Click(f, "btnOK");
                 Click(f, "btnRefresh");
                 Assert.Equal("FPP02", list[2, 1].Value);
-                Pick(list, "FPP01"); Click(f, "btnDel");
+                Pick(list, "FPP01"); ClickHeader(list); Click(f, "btnDel");
             });
             Reload();
             TFPP_INFO fpp = new TFPP_INFO();
