@@ -544,7 +544,7 @@ namespace CYVADOR
                 if (flag != 0) continue;
                 flag = MsgSendReq.get_active_flag();
                 if (flag != 0) continue;
-                flag = MsgSendReq.get_active_flag();
+                flag = MsgSendReq.get_active_flag2();
                 if (flag != 0) continue;
                 flag = MsgRecvPri.get_active_flag();
                 if (flag != 0) continue;
