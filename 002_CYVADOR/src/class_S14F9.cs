@@ -97,6 +97,7 @@ namespace CYVADOR
 
 				for(Int32 i=0;i<ERR_COUNT;i++)
 				{
+					retc=D_PutITEM_L(ref smsg, 2);		if(retc<0) break;
 					retc=D_PutItem(ref smsg, HSMS.ICODE_U1, ref erinfo.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_PutITEM_A(ref smsg, erinfo.err_list[i].errtext);		if(retc<0) break;
 				}
@@ -165,6 +166,7 @@ namespace CYVADOR
 				for(Int32 i=0;i<count;i++)
 				{
 					erS14info.err_list.err_list[i]=new TERR_INFO();
+					retc=D_GetITEM_LX(ref smsg, 2);		if(retc<0) break;
 					retc=D_GetItem(ref smsg, HSMS.ICODE_U1, ref erS14info.err_list.err_list[i].errcode, 1);		if(retc<0) break;
 					retc=D_GetITEM_A(ref smsg, ref erS14info.err_list.err_list[i].errtext);		if(retc<0) break;
 				}
