@@ -944,7 +944,7 @@ namespace CYVADOR
                     }
                     for (int j = 0; j < list.ce_list[i].rp_count; j++)
                     { // can be empty array
-                        n = HSMS.D_PutItem(ref smsg, ce_format, ref list.ce_list[i].rp_list[j], 1);	// <u4>
+                        n = HSMS.D_PutItem(ref smsg, HSMS_LIB.get_RPID_format(), ref list.ce_list[i].rp_list[j], 1);	// <u4>
                         if (n < 0)
                         {
                             break;
