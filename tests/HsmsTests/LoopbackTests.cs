@@ -187,6 +187,11 @@ namespace HsmsTests
 		public void S2F35WithAnS2F36CallbackIsSentAndAnswered()
 		{
 			Assert.Equal("s2f35cb 0 0 0", e.Host.Ask("s2f35cb"));
+			// with the demos' U2 choice the report ids go in the RPID format (U2) the equipment reads them in, not the CEID's U4
+			Assert.Equal("fmt 42", e.Eq.Ask("fmt 2"));
+			Assert.Equal("fmt 42", e.Host.Ask("fmt 2"));
+			try { Assert.Equal("s2f35cb 0 0 0", e.Host.Ask("s2f35cb")); }
+			finally { e.Eq.Ask("fmt 4"); e.Host.Ask("fmt 4"); }
 		}
 
 		[Fact]

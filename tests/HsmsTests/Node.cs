@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | s2f35cb | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | s2f35cb | fmt 2|4 | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
@@ -130,6 +130,12 @@ namespace HsmsTests
 				for (int i = 0; i < 100 && st == 0x55; i++) Thread.Sleep(100);
 				GC.KeepAlive(cb);
 				return "s2f35cb " + rc + " " + st + " " + got;
+			}
+			if (c[0] == "fmt")	// the ID formats the demos set at their start (class_DataFormat): "fmt 2" their U2 choice (CEID stays U4), "fmt 4" all U4
+			{
+				foreach (int k in new[] { HSMS_LIB.DSH_FMT_ALID, HSMS_LIB.DSH_FMT_RPID, HSMS_LIB.DSH_FMT_VID, HSMS_LIB.DSH_FMT_ECID, HSMS_LIB.DSH_FMT_SVID, HSMS_LIB.DSH_FMT_DVID, HSMS_LIB.DSH_FMT_DATAID })
+					HSMS_LIB.set_data_format(k, c[1] == "2" ? HSMS.ICODE_U2 : HSMS.ICODE_U4);
+				return "fmt " + HSMS_LIB.get_RPID_format();
 			}
 			if (c[0] == "limit")	// a limit of the equipment's own (no min/max: S2F48 sends them empty)
 			{
