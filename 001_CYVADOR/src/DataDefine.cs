@@ -1108,7 +1108,7 @@ namespace CYVADOR
                     delete(tr_info_tab[i].trid);
                 }
             }
-            tr_info_tab = new TTRACE_INFO[0];
+            tr_info_tab = new TTRACE_INFO[max_count];
             id_count = 0;
         }
         public void delete(String id)

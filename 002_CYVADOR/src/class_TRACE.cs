@@ -222,7 +222,7 @@ namespace CYVADOR
                 ++i;
             }
 
-            tr_info_tab = new TTRACE_INFO[0];
+            tr_info_tab = new TTRACE_INFO[max_count];
 
             id_count = 0;
         }
