@@ -125,6 +125,8 @@ namespace EngineTests
                 EngAPI.M_TRACE.allocate_id(i.ToString());
             EngAPI.M_TRACE.delete("3");
             Assert.True(EngAPI.M_TRACE.allocate_id("X") >= 0);
+            EngAPI.M_TRACE.delete_all_id();         // and the table after delete_all_id takes a new trace
+            Assert.True(EngAPI.M_TRACE.allocate_id("Y") >= 0);
         }
 
         // a full substrate table refuses a new id, and takes it once an id is deleted
