@@ -117,7 +117,7 @@ namespace CYVADOR
 		}
 
 		//호스트쪽에서..
-		public static int DecodeS2F16(ref DSHMSG smsg, int ack)
+		public static int DecodeS2F16(ref DSHMSG smsg, ref int ack)
 		{
 			return HSMS_LIB.Decode_ack(ref smsg, ref ack);
 		}

@@ -147,7 +147,7 @@ namespace CYVADOR
         /// <param name="smsg"></param>
         /// <param name="ack"></param>
         /// <returns></returns>
-        public static int DecodeS2F16(ref DSHMSG smsg, int ack)
+        public static int DecodeS2F16(ref DSHMSG smsg, ref int ack)
         {
             return HSMS_LIB.Decode_ack(ref smsg, ref ack);
         }
