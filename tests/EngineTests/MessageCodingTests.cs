@@ -116,6 +116,17 @@ namespace EngineTests
             Assert.Equal("DEMO-EQUIPMENT-MODEL", class_data_lib.ptr_to_string_by_format(v.list[0].value, HSMS.ICODE_A, v.list[0].size));
         }
 
+        // an S2F16 decode gives the caller the equipment's ack
+        [Fact]
+        public void RefusedEcChangeReplyGivesItsAck()
+        {
+            DSHMSG m = new DSHMSG();
+            class_S2F15.EncodeS2F16(ref m, 2);
+            int ack = 0;
+            Assert.True(class_S2F15.DecodeS2F16(ref m, ref ack) >= 0);
+            Assert.Equal(2, ack);
+        }
+
         // J48/J66: a carrier action's slot map arrives with its slot count
         [Fact]
         public void CarrierActionSlotMapKeepsItsCount()
