@@ -172,17 +172,19 @@ namespace CYVADOR
                 DSH_Malloc.FreeMemory(limit_max);
                 limit_max = IntPtr.Zero;
             }
-            if (limitid_count > 0)
+            // Every entry's bounds are freed; a decode that failed part way leaves the entries
+            // after the failing one null, so the first null ends the filled ones.
+            for (int ix = 0; ix < limitid_count && limitid_list[ix] != null; ix++)
             {
-                if (limitid_list[0].upperdb != IntPtr.Zero)
+                if (limitid_list[ix].upperdb != IntPtr.Zero)
                 {
-                    DSH_Malloc.FreeMemory(limitid_list[0].upperdb);
-                    limitid_list[0].upperdb = IntPtr.Zero;
+                    DSH_Malloc.FreeMemory(limitid_list[ix].upperdb);
+                    limitid_list[ix].upperdb = IntPtr.Zero;
                 }
-                if (limitid_list[0].lowerdb != IntPtr.Zero)
+                if (limitid_list[ix].lowerdb != IntPtr.Zero)
                 {
-                    DSH_Malloc.FreeMemory(limitid_list[0].lowerdb);
-                    limitid_list[0].lowerdb = IntPtr.Zero;
+                    DSH_Malloc.FreeMemory(limitid_list[ix].lowerdb);
+                    limitid_list[ix].lowerdb = IntPtr.Zero;
                 }
             }
             limitid_count = 0;
