@@ -203,11 +203,11 @@ namespace CYVADOR
             }
             if (err[0] == 0)
             {
-                // Registration runs only when no field failed, and the method returns 0 either
-                // way.
-                EngAPI.M_TRACE.set(tr_info.trid, tr_info);
+                // Registration runs only when no field failed; a failed field or registration is
+                // returned as -1.
+                err[0] = EngAPI.M_TRACE.set(tr_info.trid, tr_info);
             }
-            return (0);
+            return (err[0]);
         }
         public static void OutLine(byte[] buff, Int32 pos, Int32 len)
         {
