@@ -16,15 +16,15 @@ namespace CYVADOR
         //		        Reset Spooling  
         public static int S2F43_r_proc(ref DSHMSG smsg, int trid)
         {
-            // Handles an S2F43 spool request: the whole spool table is rebuilt from the request,
-            // and the first stream/function pair that is rejected stops the loop and becomes the
-            // single entry of the S2F44 error list.
+            // Handles an S2F43 spool request: the whole spool table is rebuilt from an accepted
+            // request, and the first stream/function pair that is rejected stops the loop and
+            // becomes the single entry of the S2F44 error list.
             int s, f;
             int rsack = 0;
             DSHMSG rsp_smsg = new DSHMSG();
             int ret = 0;
             TSPOOL_INFO spool = new TSPOOL_INFO();
-            TSPOOL_ERR_INFO spool_err = new TSPOOL_ERR_INFO();
+            TSPOOL_ERR_INFO spool_err = new TSPOOL_ERR_INFO(0);
 
             // A failed decode skips the table update; rsack is 1 and the reply carries an empty
             // error list.
@@ -32,8 +32,10 @@ namespace CYVADOR
             if (ret != 0) spool_err.rsack = 1;
             if (ret == 0)
             {
-                // The table is cleared before any entry is checked, so a rejected pair leaves only
-                // the pairs accepted before it in the table.
+                // The table is cleared before any entry is checked; a rejected pair puts back the
+                // table the request found (clear gives the table a new stream array).
+                TSTRE_INFO[] old_list = EngAPI.M_SPOOL.spool_tab.stre_list;
+                int old_count = EngAPI.M_SPOOL.spool_tab.s_count;
                 EngAPI.M_SPOOL.clear();
 
                 for (int i = 0; i < spool.s_count; i++)
@@ -55,13 +57,8 @@ namespace CYVADOR
                             {
                                 // Only the first rejected pair is reported, because the inner loop
                                 // breaks right after it.
-                                spool_err.stre_list = new TSTRE_ERR_INFO[1];
-                                spool_err.stre_list[0] = new TSTRE_ERR_INFO();
-                                spool_err.stre_list[0].strack = 1; // unsupport stream
-                                spool_err.stre_list[0].stream = s; // unsupport stream
-                                spool_err.stre_list[0].f_count = 1;
-                                spool_err.stre_list[0].func_list = new int[1];
-                                spool_err.stre_list[0].func_list[0] = f;
+                                spool_err.set_strack(s, 1); // unsupport stream
+                                spool_err.add_err(s, f);
 
                                 rsack = 1; // Invlaid Spooled Stream or Function
                                 // This break leaves only the function loop; the check of rsack
@@ -76,6 +73,11 @@ namespace CYVADOR
                     spool_err.rsack = rsack;
                     if (rsack != 0)
                         break;
+                }
+                if (rsack != 0)
+                {
+                    EngAPI.M_SPOOL.spool_tab.stre_list = old_list;
+                    EngAPI.M_SPOOL.spool_tab.s_count = old_count;
                 }
             }
             // The reply is encoded and sent on every path, including a failed decode.

@@ -4,7 +4,7 @@ namespace CYVADOR
     {
         /// <summary>
         /// Configures spooling from S2F43; the current spool table is cleared before the new
-        /// entries are added.
+        /// entries are added, and put back when a pair is refused.
         /// </summary>
         public static int S2F43_r_proc ( ref DSHMSG smsg, int trid )
         {
@@ -21,9 +21,11 @@ namespace CYVADOR
 
             if ( ret == 0 )
             {
+                TSTRE_INFO[] old_list = EngAPI.M_SPOOL.spool_tab.stre_list;
+                int old_count = EngAPI.M_SPOOL.spool_tab.s_count;
                 EngAPI.M_SPOOL.clear();
                 // Stops at the first unsupported stream/function pair and reports that one pair
-                // with the UNSUPPORTED code; pairs added before it stay in the table.
+                // with the UNSUPPORTED code; the table the request found is then put back.
                 for ( int x = 0; x < reqlist.s_count; x++ )
                 {
                     int stream = reqlist.stre_list[x].stream;
@@ -36,6 +38,9 @@ namespace CYVADOR
                             if ( ret < 0 )
                             {
                                 ERlist.stre_list = new TSTRE_ERR_INFO[1];
+                                ERlist.stre_list[0] = new TSTRE_ERR_INFO();
+                                ERlist.stre_list[0].flag = 1;
+                                ERlist.err_count = 1;
                                 ERlist.stre_list[0].strack = (int)SPOOL_STRACK_CODE.UNSUPPORTED;
                                 ERlist.stre_list[0].stream = stream;
                                 ERlist.stre_list[0].f_count = 1;
@@ -51,6 +56,11 @@ namespace CYVADOR
                     ERlist.rsack = j;
 
                     if ( j != 0 ) break;
+                }
+                if ( j != 0 )
+                {
+                    EngAPI.M_SPOOL.spool_tab.stre_list = old_list;
+                    EngAPI.M_SPOOL.spool_tab.s_count = old_count;
                 }
             }
 
