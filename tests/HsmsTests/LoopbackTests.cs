@@ -224,6 +224,17 @@ namespace HsmsTests
 			Assert.Equal("s7f23e 0 0 0 2 X", e.Host.Ask("s7f23e"));	// an empty parameter is stored and sent back with the one after it
 		}
 
+		// a spool reset refused under restricted spooling names the refused pair and keeps the table the equipment had
+		[Fact]
+		public void RefusedSpoolResetKeepsTheSpoolTable()
+		{
+			Assert.Equal("spool 1", e.Eq.Ask("spool 1"));
+			Assert.Equal("s2f43 0 0", e.Host.Ask("s2f43 6 11"));
+			Assert.Equal("s2f43 0 1 S1F1 1", e.Host.Ask("s2f43 5 1 1 1"));
+			Assert.Equal("spool 0 S6F11", e.Eq.Ask("spool 0"));
+			Assert.Equal("s2f43 0 0", e.Host.Ask("s2f43"));	// spooling off again
+		}
+
 		// J82: the equipment's tables (an EC value, an FPP, a recipe) are written under the configured backup path and read back at the next start
 		[Fact]
 		public void BackupIsWrittenAndRestoredAtTheNextStart()

@@ -1,6 +1,6 @@
 // One engine per process for the loopback tests: "HsmsTests.exe eq|host" starts the equipment or host engine
 // in the current folder (the shipped cnf/ copied beside it) and answers each command line read from stdin
-// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | s2f35cb | fmt 2|4 | quit, or a group of
+// with one line: ec <ecid> <value> | clock | enabled [cancel] | disable | s1f3 <svid>... | s2f13 <ecid>... | s2f31 <time> | s7f23 | s7f23e | s3f25 | s2f35cb | fmt 2|4 | s2f43 <s> <f>... | spool <flag> | quit, or a group of
 // host requests (j77..j80) whose replies are decoded by the host-role classes and printed as name=value.
 // "eq restore" starts with the backup restored and without waiting for a host; "data", "bk", "rcp", "get", "para" and "limit" set and read tables.
 using System;
@@ -142,6 +142,22 @@ namespace HsmsTests
 				var li = new TLIMIT_INFO(0x203A);
 				li.add_limitid(1, class_data_lib.set_value_to_ptr(100), class_data_lib.set_value_to_ptr(10));
 				return "limit " + class_V.set_limit_info(0x203A, li);
+			}
+			if (c[0] == "spool")	// restricted spooling on or off (S2F43_Proc.SPOOL_FlAG, as a program sets it); the spool table's pairs
+			{
+				S2F43_Proc.SPOOL_FlAG = int.Parse(c[1]);
+				string t = "spool " + S2F43_Proc.SPOOL_FlAG;
+				foreach (var st in EngAPI.M_SPOOL.spool_tab.stre_list)
+					for (int k = 0; st != null && k < st.f_count; k++) t += " S" + st.stream + "F" + st.func_list[k];
+				return t;
+			}
+			if (c[0] == "s2f43")	// a spool reset of stream function pairs; the reply's ack and first refused pair
+			{
+				var sp = new TSPOOL_INFO();
+				for (int i = 1; i + 1 < c.Length; i += 2) sp.add_spool_SF(int.Parse(c[i]), int.Parse(c[i + 1]));
+				var er = new TSPOOL_ERR_INFO();
+				rc = new class_SendS2F43().SendS2F43_wait(sp, ref er);
+				return "s2f43 " + rc + " " + er.rsack + (er.err_count > 0 ? " S" + er.stre_list[0].stream + "F" + er.stre_list[0].func_list[0] + " " + er.stre_list[0].strack : "");
 			}
 			if (c[0].StartsWith("j")) return c[0] + Group(c[0]);
 			ids.id_list = c.Skip(1).Select(uint.Parse).ToArray();
