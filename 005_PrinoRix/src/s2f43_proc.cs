@@ -30,7 +30,9 @@ namespace PrinoRix
             {
                 disp_spool.disp_DshSpool(spool_info);
                 // The existing spool settings are dropped before the new set is applied, so the
-                // request replaces rather than merges.
+                // request replaces rather than merges; a refused request puts them back.
+                TSTRE_INFO[] old_list = EngAPI.M_SPOOL.spool_tab.stre_list;
+                int old_count = EngAPI.M_SPOOL.spool_tab.s_count;
                 EngAPI.M_SPOOL.clear();
                 EngAPI.M_SPOOL.spool_tab.s_count = spool_info.s_count;
                 for (int i = 0; i < spool_info.s_count; i++)
@@ -69,6 +71,11 @@ namespace PrinoRix
                     {
                         break; //** for i
                     }
+                }
+                if (ack != 0)
+                {
+                    EngAPI.M_SPOOL.spool_tab.stre_list = old_list;
+                    EngAPI.M_SPOOL.spool_tab.s_count = old_count;
                 }
             }
 

@@ -153,7 +153,7 @@ End Class
 
 ''' <summary>
 ''' Handles S2F43 (reset spooling). The spool table is rebuilt from the stream and function list in
-''' the request.
+''' the request, and put back as it was when the request is refused.
 ''' </summary>
 Friend Class s2f43_proc
 #Region "log"
@@ -183,8 +183,10 @@ Friend Class s2f43_proc
         ret = CYVADOR.class_S2F43.DecodeS2F43(smsg, spool_info)
 
         If ret = 0 Then
-            ' The table is emptied before the new list is checked. A rejected request therefore
-            ' leaves only the pairs added before the first bad one.
+            ' The table is emptied before the new list is checked. A rejected request puts back
+            ' the table it found (clear gives the table a new stream array).
+            Dim old_list As CYVADOR.TSTRE_INFO() = CYVADOR.EngAPI.M_SPOOL.spool_tab.stre_list
+            Dim old_count As Integer = CYVADOR.EngAPI.M_SPOOL.spool_tab.s_count
             CYVADOR.EngAPI.M_SPOOL.clear()
             Dim i As Integer = 0
             While i < spool_info.s_count
@@ -217,6 +219,10 @@ Friend Class s2f43_proc
                 End If
                 i = i + 1
             End While
+            If rsp_ack <> 0 Then
+                CYVADOR.EngAPI.M_SPOOL.spool_tab.stre_list = old_list
+                CYVADOR.EngAPI.M_SPOOL.spool_tab.s_count = old_count
+            End If
         End If
 
         CYVADOR.class_S2F43.EncodeS2F44(ackmsg, err_info)
