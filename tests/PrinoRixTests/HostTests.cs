@@ -331,7 +331,7 @@ namespace PrinoRixTests
 
 	public class SpoolDemos : Demos { public SpoolDemos() : base(0) { } }
 
-	// The spool reset on a host and equipment of its own (the equipment's handler rebuilds its table).
+	// The spool reset on a host and equipment of its own (the equipment's handler rebuilds its table, and keeps it when it refuses the reset).
 	public class SpoolTests : IClassFixture<SpoolDemos>
 	{
 		readonly SpoolDemos d;
@@ -348,9 +348,15 @@ namespace PrinoRixTests
 			Assert.True(d.Remote.WaitLog("S2F43 Reset Stream", r));
 			ui.Pick("formSPOOL", "cbStream", 4);          // S5F1: the equipment refuses every pair
 			ui.Click("formSPOOL", "btnAdd");
+			foreach (var c in new[] { "click formMain btnSpool", "pick formSPOOL cbStream 5", "pick formSPOOL cbFunction 5", "click formSPOOL btnAdd" })
+				d.Remote.Do(c);                         // the equipment's own table holds S6F11
 			m = ui.Mark();
 			ui.Click("formSPOOL", "btnS2F43");
 			Assert.True(ui.WaitLog(@"rsack   = 1\s+\S+ \S+\s+count   = 1\s+\S+ \S+\s+stream  = S5\s+\S+ \S+\s+strack  = 1[\s\S]+?  S5F1", m));
+			r = d.Remote.Mark();
+			foreach (var c in new[] { "click formSPOOL btnGet", "click formSPOOL btnQuit" })
+				d.Remote.Do(c);                         // the refused reset left it
+			Assert.True(d.Remote.WaitLog(@"S6 - Spool info -----\s+\S+ \S+\s+f count   = 1", r));
 			ui.Click("formSPOOL", "btnS6F23");           // the request type Load selects (転送要求) is accepted
 			Assert.True(ui.WaitLog(@"send_S6F23 Callback\(\) end_status = 0[\s\S]+rsda  = 0", m));
 			ui.Click("formSPOOL", "btnQuit");

@@ -494,6 +494,9 @@ Public Class HostTests
         ui.Pick("formSPOOL", "cbRsdc", 0)
         ui.Pick("formSPOOL", "cbStream", 2)           ' S7F1: a pair the equipment refuses: rsack 1, S7F1 strack 1
         ui.Click("formSPOOL", "btnAdd")
+        For Each c As String In {"click formMain btnSpool", "pick formSPOOL cbStream 1", "pick formSPOOL cbFunction 5", "click formSPOOL btnAdd"}
+            d.Remote.Do(c)                            ' the equipment's own table holds S6F11
+        Next
         Dim mark As Integer = ui.Log().Length
         For Each b As String In {"btnS2F43", "btnS6F23", "btnQuit"}
             ui.Click("formSPOOL", b)
@@ -502,5 +505,10 @@ Public Class HostTests
         Logged(mark, "S7F1[\s\S]+send_S2F43 Callback\(\) end_status = 0[\s\S]+?rsack   = 1\s+\S+ \S+\s+count   = 1\s+\S+ \S+\s+stream  = S7\s+\S+ \S+\s+strack  = 1[\s\S]+?  S7F1", "send_S6F23 Callback\(\) end_status = 0", "s5f3 send_wait\(\) ei = 0")
         Logged(mark, "s5f3 send_wait\(\) ei = 0\s+\S+ \S+\s+ackc5 = \d")
         Assert.True(d.Remote.WaitLog("S2F43 Reset Stream"))
+        mark = d.Remote.Log().Length
+        For Each c As String In {"click formSPOOL btnGet", "click formSPOOL btnReset", "click formSPOOL btnQuit"}
+            d.Remote.Do(c)                            ' the refused reset left it (then it is taken out again)
+        Next
+        Assert.Matches("S6 - Spool info -----\s+\S+ \S+\s+f count   = 1", d.Remote.Log().Substring(mark))
     End Sub
 End Class
