@@ -9,21 +9,9 @@ namespace CYVADOR
             int ack01 = 0;      // 기본 0 으로 Reply
 
             DSHMSG rsp_msg = new DSHMSG();
-            // A body shorter than 13 bytes gets the reply with model name and revision; a longer
-            // one gets the reply with an empty list.
-            if (smsg.length < 13)
-            {
-                rtn = EncodeS1F14_EQ(ref rsp_msg, ack01);
-            }
-            else
-            {
-                rtn = EncodeS1F14_HOST(ref rsp_msg, ack01);
-            }
 
             // TCP자동복구에서 S1F13/14 를 통해서 통신을 복구한다.
             int gem_state = EngAPI.get_GEM_comm_state();
-            // ack01 is set only after the reply has been encoded, so that change never reaches the
-            // message sent.
             if (gem_state != (int)GEM_comm_state.COMMUNICATING)
             {
                 // The state changes only when the enable flag is set and a callback is registered.
@@ -37,6 +25,17 @@ namespace CYVADOR
                     // The state is set to communicating before the callback runs.
                     class_EnableComm.callback_x(0, class_EnableComm.upara_x);
                 }
+            }
+
+            // Encoded after ack01 is settled, so a refusal reaches the reply. A body shorter than
+            // 13 bytes gets the reply with model name and revision; a longer one an empty list.
+            if (smsg.length < 13)
+            {
+                rtn = EncodeS1F14_EQ(ref rsp_msg, ack01);
+            }
+            else
+            {
+                rtn = EncodeS1F14_HOST(ref rsp_msg, ack01);
             }
 
             // S1F14(확립요구응답) 송신
