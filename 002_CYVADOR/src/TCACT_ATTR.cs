@@ -134,6 +134,7 @@ namespace CYVADOR
 			dst.location= src.location;
 			dst.map_status= src.map_status;
 			dst.subst_count= src.subst_count;
+			dst.slot_count= src.slot_count;
 			dst.usage= src.usage;
 
 			if(src.content_map != null) {
