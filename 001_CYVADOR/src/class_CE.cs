@@ -474,7 +474,7 @@ namespace CYVADOR
 
         /// <summary>
         /// Walks slots 0..id_count-1, which hold all events as get_id_list describes. free_count
-        /// and top_ptr are not changed here.
+        /// and top_ptr are reset, so the table is handed out from slot 0 again.
         /// </summary>
         public void delete_all_id()
         {
@@ -493,6 +493,8 @@ namespace CYVADOR
                 ce_info_tab[i] = null;
             }
             id_count = 0;
+            this.top_ptr = 0;
+            this.free_count = max_count;
 
             class_CE.rls_mutex();
         }

@@ -315,6 +315,9 @@ namespace CYVADOR
                 ce_info_tab[i] = null;
             }
             id_count = 0;
+            // The free chain is never relinked, so the table is handed out from index 0 again.
+            top_ptr = 0;
+            free_count = max_count;
             rls_mutex();
         }
         public void delete(UInt32 id)
