@@ -215,7 +215,7 @@ namespace CYVADOR
         public static extern int D_GetItem(ref DSHMSG msg, int icode, ref Double data, int size);
 
         [DllImport("dshdr2-64.dll", CharSet = CharSet.Ansi)]
-        public static extern int D_GetItem(ref DSHMSG msg, int icode, string data, int size);
+        public static extern int D_GetItem(ref DSHMSG msg, int icode, System.Text.StringBuilder data, int size);
 
         [DllImport("dshdr2-64.dll", CharSet = CharSet.Ansi)]
         public static extern int D_GetItem(ref DSHMSG msg, int icode, ref bool data, int size);
@@ -228,7 +228,7 @@ namespace CYVADOR
         /// picks the marshaling for the buffer by name instead of by overload.
         /// </summary>
         [DllImport("dshdr2-64.dll", EntryPoint = "D_GetItem", CharSet = CharSet.Ansi)]
-        public static extern int D_GetItem_A(ref DSHMSG msg, int icode, string data, int size);
+        public static extern int D_GetItem_A(ref DSHMSG msg, int icode, System.Text.StringBuilder data, int size);
         
         [DllImport("dshdr2-64.dll", EntryPoint = "D_GetItem", CharSet = CharSet.Ansi)]
         public static extern int D_GetItem_A(ref DSHMSG msg, int icode, IntPtr data, int size);

@@ -198,7 +198,7 @@ namespace CYVADOR
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_GetItem(ref DSHMSG msg, int icode, ref double data, int size);
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
-		public static extern int D_GetItem(ref DSHMSG msg, int icode, string data, int size);	// UPDATE 06.01.19
+		public static extern int D_GetItem(ref DSHMSG msg, int icode, System.Text.StringBuilder data, int size);	// UPDATE 06.01.19
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_GetItem(ref DSHMSG msg, int icode, ref bool data, int size);	// UPDATE 06.01.19
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
@@ -208,7 +208,7 @@ namespace CYVADOR
 		/// each item type its own name at the call site.
 		/// </summary>
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
-		public static extern int D_GetItem_A(ref DSHMSG msg, int icode, string data, int size);	// UPDATE 06.01.19 a+
+		public static extern int D_GetItem_A(ref DSHMSG msg, int icode, System.Text.StringBuilder data, int size);	// UPDATE 06.01.19 a+
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
 		public static extern int D_GetItem_A(ref DSHMSG msg, int icode, IntPtr data, int size);	// UPDATE 06.01.19 a+
 		[DllImport("dshdr2.dll", EntryPoint = "_D_GetItem@16", CharSet = CharSet.Ansi)]
