@@ -201,8 +201,9 @@ namespace CYVADOR
                     if (ret < 0)
                         break;
 
-                    // limit list error
-                    ret = HSMS.D_PutITEM_L(ref smsg, list.limit_list[i].lmt_count);  // <L n>
+                    // limit list error: each limit ID and ack pair goes flat in the list (one pair: L,2),
+                    // as DecodeS2F46 reads it
+                    ret = HSMS.D_PutITEM_L(ref smsg, 2 * list.limit_list[i].lmt_count);  // <L n>
                     if (ret < 0)
                         break;
                     // An entry with lmt_count 0 sends an empty list and no limit ID or ack pairs.
@@ -211,10 +212,6 @@ namespace CYVADOR
 
                     for (int j = 0; j < list.limit_list[i].lmt_count; j++)
                     {
-                        ret = HSMS.D_PutITEM_L(ref smsg, 2);  // {L,2
-                        if (ret < 0)
-                            break;
-
                         ret = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[j], 1);  // limitid
                         if (ret < 0)
                             break;
@@ -377,9 +374,8 @@ namespace CYVADOR
                     ret = HSMS.D_GetITEM_L(ref smsg);
                     if (ret < 0)
                         break;
-                    list.limit_list[i].lmt_count = ret;
-                    // Only the first pair is kept when the count is 2; the reply is read as
-                    // carrying at most one limit ID and ack per VID.
+                    list.limit_list[i].lmt_count = ret / 2;
+                    // An L,2 holds the one limit ID and ack of the VID (lmt_count 1); L,0 holds none.
                     if (ret == 2)
                     {
                         list.limit_list[i].limit_id = new int[1];

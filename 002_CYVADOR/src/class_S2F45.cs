@@ -166,18 +166,14 @@ namespace CYVADOR
 					{
 						break;
 					}
-					result = HSMS.D_PutITEM_L(ref smsg, list.limit_list[i].lmt_count);
+					// each limit ID and ack pair goes flat in the list (one pair: L,2), as DecodeS2F46 reads it
+					result = HSMS.D_PutITEM_L(ref smsg, 2 * list.limit_list[i].lmt_count);
 					if (result < 0)
 					{
 						break;
 					}
 					for (int j = 0; j < list.limit_list[i].lmt_count; j++)
 					{
-						result = HSMS.D_PutITEM_L(ref smsg, 2);
-						if (result < 0)
-						{
-							break;
-						}
 						result = HSMS.D_PutItem(ref smsg, HSMS.ICODE_B, ref list.limit_list[i].limit_id[j], 1);
 						if (result < 0)
 						{
@@ -342,7 +338,7 @@ namespace CYVADOR
 					{
 						break;
 					}
-					list.limit_list[i].lmt_count = result;
+					list.limit_list[i].lmt_count = result / 2;
 					if (result == 2)
 					{
 						list.limit_list[i].limit_id = new int[1];
