@@ -492,6 +492,7 @@ namespace CYVADOR
             {
                 lmt_err.err_count = 1;
                 lmt_err.limit_list = new TLIMIT_ERR_INFO[1];
+                lmt_err.limit_list[0] = new TLIMIT_ERR_INFO();
                 lmt_err.limit_list[0].vid = err_vid;
                 lmt_err.limit_list[0].lvack = lack;
             }

@@ -68,6 +68,7 @@ namespace CYVADOR
                 errlist.vlaack = j;
                 errlist.err_count = 1;
                 errlist.limit_list = new TLIMIT_ERR_INFO[1];
+                errlist.limit_list[0] = new TLIMIT_ERR_INFO();
                 errlist.limit_list[0].vid = chvid;
                 errlist.limit_list[0].lvack = ch;
             }
