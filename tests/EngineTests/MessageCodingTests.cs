@@ -143,6 +143,7 @@ namespace EngineTests
             TCACT_INFO got = new TCACT_INFO();
             Assert.Equal(0, class_S3F17.DecodeS3F17(ref m, ref got));
             Assert.Equal("SlotMap 25", got.attr_list[0].attrid + " " + got.attr_list[0].slot_map.count);
+            Assert.Equal(25, sent.attr_list[0].slot_count);     // 50.55: add_attr's copy keeps the slot count
         }
 
         // J46: a list-valued remote command parameter keeps its name
