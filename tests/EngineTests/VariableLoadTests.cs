@@ -62,6 +62,9 @@ namespace EngineTests
             uint[] ids = null;
             Assert.Equal(1, EngAPI.M_CE.get_rp_list(7, ref ids));
             Assert.Equal(15792u, ids[0]);
+            EngAPI.M_CE.delete_all_id();                // 50.56: the emptied table takes events from index 0 again
+            Assert.Equal(0, EngAPI.M_CE.allocate_id(8));
+            Assert.Equal(1, EngAPI.M_CE.get_id_list(new uint[4], 4));
         }
 
         // 46.1: an array read asking for more elements than the variable holds is refused
