@@ -114,6 +114,10 @@ namespace EngineTests
             TV_VALUE_LIST v = new TV_VALUE_LIST();
             DecodeOverUsedMemory(21, () => class_S2F13.DecodeS2F14(ref m, ref v));
             Assert.Equal("DEMO-EQUIPMENT-MODEL", class_data_lib.ptr_to_string_by_format(v.list[0].value, HSMS.ICODE_A, v.list[0].size));
+            HSMS.D_InitItemGet(ref m); HSMS.D_GetITEM_L(ref m);     // 50.68: read into the caller's text buffer, the item reaches it
+            var sb = new System.Text.StringBuilder(32);
+            Assert.Equal(20, HSMS.D_GetItem(ref m, HSMS.ICODE_A, sb, 32));
+            Assert.Equal("DEMO-EQUIPMENT-MODEL", sb.ToString());
         }
 
         // an S2F16 decode gives the caller the equipment's ack
