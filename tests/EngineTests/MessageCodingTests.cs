@@ -150,6 +150,23 @@ namespace EngineTests
             Assert.Equal(25, sent.attr_list[0].slot_count);     // 50.55: add_attr's copy keeps the slot count
         }
 
+        // 50.67: a limit error's limit ID and ack go in S2F46 as its decoder reads them, and a decoded reply encodes again
+        [Fact]
+        public void LimitErrorReplyKeepsItsLimitIdAndAck()
+        {
+            TLIMIT_ERR_INFO e = new TLIMIT_ERR_INFO { vid = 5, lvack = 4 };
+            e.add_err(3, 2);
+            TLIMIT_ERR_LIST sent = new TLIMIT_ERR_LIST(1), got = new TLIMIT_ERR_LIST();
+            sent.add_list(e);
+            DSHMSG m = new DSHMSG();
+            Assert.Equal(0, class_S2F45.EncodeS2F46(ref m, sent));
+            Assert.Equal(0, class_S2F45.DecodeS2F46(ref m, ref got));
+            Assert.Equal(0, class_S2F45.EncodeS2F46(ref m, got));
+            Assert.Equal(0, class_S2F45.DecodeS2F46(ref m, ref got));
+            TLIMIT_ERR_INFO g = got.limit_list[0];
+            Assert.Equal("1 5 4 1 3 2", got.vlaack + " " + g.vid + " " + g.lvack + " " + g.lmt_count + " " + g.limit_id[0] + " " + g.limitack[0]);
+        }
+
         // J46: a list-valued remote command parameter keeps its name
         [Fact]
         public void RemoteCommandListParameterKeepsItsName()
