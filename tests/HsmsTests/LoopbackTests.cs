@@ -174,7 +174,7 @@ namespace HsmsTests
 		public void StatusAndVariableQueriesAreAnswered()
 		{
 			Assert.Equal("limit 0", e.Eq.Ask("limit"));
-			Assert.Equal("j77 s1f2=DEMO01,REV001 s1f12=CommState s2f16=0 s2f14=77 s2f30=LCNOM,44,1,0, s2f40=0 s2f48=0,8250,(null),(null),100/10", e.Host.Ask("j77"));
+			Assert.Equal("j77 s1f2=DEMO01,REV001 s1f12=CommState s2f16=0 s2f14=77 s2f30=LCNOM,44,1,0, s2f40=0 s2f48=0,8250,(null),(null),100/10 s2f46=0,1,1:2", e.Host.Ask("j77"));
 		}
 
 		[Fact]

@@ -206,13 +206,18 @@ namespace HsmsTests
 				HSMS.D_GetItem(ref r, HSMS.ICODE_B, ref ack2, 1);
 				var lim = new TLIMIT_RSP_LIST();
 				int rc = new class_SendS2F47().SendS2F47_wait(Ids(0x203A), ref lim);
+				var lm = new TLIMIT_LIST();	// MDLN (A) takes no limits: refused, naming the VID with LVACK 2
+				lm.add(new TLIMIT_INFO(1));
+				var le = new TLIMIT_ERR_LIST();
+				int rc45 = new class_SendS2F45().SendS2F45_wait(lm, ref le);
 				var n = en.count > 0 ? en.name_list[0] : new TEC_NAME();
 				var l = lim.vid_count > 0 ? lim.limit_list[0] : new TLIMIT_RSP_INFO();
 				return string.Format(" s1f2={0},{1} s1f12={2} s2f16={3} s2f14={4} s2f30={5} s2f40={6} s2f48={7},{8}", s1, s2,
 					sv.count > 0 ? sv.name_list[0].name : "", ack, v.count > 0 ? class_data_lib.ptr_to_string_by_format(v.list[0].value, v.list[0].format, v.list[0].size) : "",
 					string.Join(",", n.name, n.format, n.asize, class_data_lib.ptr_to_string_by_format(n.nominal, n.format, n.asize), n.units ?? "?"), ack2, rc,
 					string.Join(",", l.vid, class_data_lib.ptr_to_string_by_format(l.limit_min, l.format, 1), class_data_lib.ptr_to_string_by_format(l.limit_max, l.format, 1),
-					l.limitid_count > 0 ? class_data_lib.ptr_to_string_by_format(l.limitid_list[0].upperdb, l.format, 1) + "/" + class_data_lib.ptr_to_string_by_format(l.limitid_list[0].lowerdb, l.format, 1) : ""));
+					l.limitid_count > 0 ? class_data_lib.ptr_to_string_by_format(l.limitid_list[0].upperdb, l.format, 1) + "/" + class_data_lib.ptr_to_string_by_format(l.limitid_list[0].lowerdb, l.format, 1) : ""))
+					+ " s2f46=" + rc45 + "," + le.vlaack + (le.err_count > 0 ? "," + le.limit_list[0].vid + ":" + le.limit_list[0].lvack : "");
 			}
 			if (g == "j78")
 			{
