@@ -233,7 +233,7 @@ namespace CalvoNor
             CYVADOR.EngAPI.Create_Var();
 
             // ﾌｧｲﾙが存在しない場合の処理
-            if (!File.Exists(fname))
+            if (fname != "" && !File.Exists(fname))
             {
                 // A missing definition file is replaced by a copy of EQINFO.txt from the same
                 // folder; without that template the run stops.
