@@ -485,10 +485,11 @@ namespace CalvoNorTests
         public void NewFileMakesTheMissingCnf()
         {
             bool done = false;
-            Start("new.cnf", "eqinfo.txt", f => { Click(f, "btnNew"); done = true; });
+            Start("new.cnf", "eqinfo.txt", f => { Click(f, "btnNew"); Click(f, "btnGo"); done = true; });
             ui.Run(() => done);
             Assert.Equal("", Ctl<TextBox>(vconf, "edtFile").Text);
             Assert.Contains("INFO_FILE", File.ReadAllText("new.cnf"));
+            Assert.Equal(1, ui.boxes);                      // Go with no variable file: the prompt to give one
         }
 
         [Fact]
