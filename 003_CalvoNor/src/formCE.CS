@@ -563,7 +563,7 @@ namespace CalvoNor
             init_dgvSelRpid();
             disp_rpid_list();
             dgvSelRpid[1, 0].Selected = true;
-            vid = Convert.ToUInt32(dgvSelRpid[1, 0].Value.ToString());
+            if (rpid_count > 0) vid = Convert.ToUInt32(dgvSelRpid[1, 0].Value.ToString());
         }
 
         private void init_dgvSelRpid()

@@ -730,8 +730,8 @@ namespace CalvoNor
 
             dgvSelVid[1, 0].Selected = true;
             row_sel_vid = 0;
-            // This assumes the reference grid has a first row holding a number.
-            vid = Convert.ToUInt32(dgvSelVid[1,0].Value.ToString());
+            // With no variables of the type the grid holds only its empty row, and vid is left as it was.
+            if (vid_count > 0) vid = Convert.ToUInt32(dgvSelVid[1,0].Value.ToString());
 
         }
 
