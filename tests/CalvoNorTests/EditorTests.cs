@@ -461,6 +461,19 @@ namespace CalvoNorTests
         }
 
         [Fact]
+        public void SourceWithNoDvOrReportOpensTheReportAndCeWindows()
+        {
+            File.WriteAllLines("eqinfo.txt", File.ReadAllLines("eqinfo.txt").Take(15));  // EC MDLN and SOFTREV only
+            Menu(m => {
+                Click(m, "btnReport");
+                Click(Top<formReport>(), "btnDV");
+                Assert.Equal("", "" + Ctl<DataGridView>(Top<formReport>(), "dgvSelVid")[1, 0].Value);
+                Click(m, "btnCE");
+                Assert.Equal("", "" + Ctl<DataGridView>(Top<formCE>(), "dgvSelRpid")[1, 0].Value);
+            });
+        }
+
+        [Fact]
         public void SourceWithAnErrorGivesTheCompilerResultAndNoMenu()
         {
             File.AppendAllText("eqinfo.txt", "\ndef_ec  EC_Bad{\n        ecid:     301\n        format:   X9[1]\n        }\n");
