@@ -1020,8 +1020,12 @@ namespace PrinoRix
 
 			Int32 ceid_count = 1;
 			// cbCeid items were added in the same order as ceid_list, so the selected index
-			// selects the matching numeric CEID. If nothing is selected the index is -1 and the
-			// array access throws.
+			// selects the matching numeric CEID. Nothing selected (no CEs) is refused.
+			if (cbCeid.SelectedIndex == -1)
+			{
+				OutLog(" !! ceid not set");
+				return -1;
+			}
 			UInt32 ceid = ceid_list[cbCeid.SelectedIndex];
 
 			Int32 mf;
