@@ -1033,9 +1033,9 @@ namespace PrinoRix
 
 			Int32 car_count = 0;
 			Int32 mid_count = 0;
-			// Both arrays hold 25 entries. A carrier count or MID count above 25 overruns them,
-			// and cbMid also only ever has 25 items.
-			String[] car_list = new String[25];
+			// car_list holds as many entries as cbCarid can list; mid_list holds 25, as many as
+			// cbMid's items.
+			String[] car_list = new String[MAX_ID];
 			String[] mid_list = new String[25];
 			String recipe_id= "";
 			// Every MF other than 14 takes the carrier path, including OTHERS (0).
@@ -1058,6 +1058,11 @@ namespace PrinoRix
 			else
 			{
 				mid_count = Convert.ToInt32(txtMidCount.Text);
+				if (mid_count > cbMid.Items.Count)
+				{
+					OutLog(" !! mid not set");
+					return -1;
+				}
 				for (i = 0; i < mid_count; i++)
 					mid_list[i] = cbMid.Items[i].ToString();
 			}
