@@ -131,7 +131,7 @@ namespace PrinoRix
             // -1 when none exist.
             if (f == 0)
             {
-                if (ptr == -1) ptr = 0;
+                ptr = 0;
                 if (id_count == 0) ptr = -1;
                 cbId.SelectedIndex = ptr;
             }
