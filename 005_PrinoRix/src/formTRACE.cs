@@ -425,9 +425,8 @@ namespace PrinoRix
         }
 
         /// <summary>
-        /// Fills the display lists with every SV whose format is non-zero. Only the lists and the
-        /// count field are filled; n_svid is not, so set_trinfo still sees the earlier pending
-        /// list.
+        /// Fills the display lists with every SV whose format is non-zero, and the pending list
+        /// (n_svid_list, n_svid) set_trinfo traces with the same SVs.
         /// </summary>
         private void btn_AllSet_Click(object sender, EventArgs e)
         {
@@ -438,6 +437,7 @@ namespace PrinoRix
 
             lstSvId.Items.Clear();
             lstSvIdName.Items.Clear();
+            n_svid = 0;
 
             j = 0;
             for (i = 0; i < svid_count; i++)
@@ -456,6 +456,9 @@ namespace PrinoRix
                 {
                     lstSvId.Items.Add(svid_list[i].ToString());
                     lstSvIdName.Items.Add(svname_list[i]);
+                    n_svid_list[n_svid] = svid_list[i];
+                    n_svname_list[n_svid] = svname_list[i];
+                    n_svid++;
                     j++;
                 }
                 sv_t.Dispose();
