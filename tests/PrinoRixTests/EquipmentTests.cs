@@ -216,6 +216,20 @@ namespace PrinoRixTests
 				ui.Click(form, "btnGetLotId");
 				Assert.True(ui.WaitLog(@"B not found\n.*obj_info.lot_id\(get\) = \n", m, 10));
 			}
+			if (form == "formPRJ")     // no CEID selected or 26 MIDs are refused; a job of 30 carriers (more than 25 exist) is set
+			{
+				ui.Pick(form, "cbCeid", -1);
+				ui.Click(form, set);
+				ui.Type(form, "txtMidCount", "26");
+				ui.On(() => Enumerable.Range(0, 30).Sum(i => CYVADOR.EngAPI.M_CAR.allocate_id("CAR_M" + i)));
+				ui.Click(form, "btnGetList");      // the CEID and carrier lists read again, the first CEID selected
+				ui.Click(form, set);
+				ui.Pick(form, "cbMF", 0);
+				ui.Type(form, "txtCarCount", "30");
+				ui.Click(form, set);
+				Assert.True(ui.WaitLog(@"!! ceid not set\n(.|\n)*!! mid not set\n(.|\n)*prjid          = " + id + @"\n.*\n.*\n.*carid_count    = 30\n", m));
+				ui.On(() => { foreach (var i in Enumerable.Range(0, 30)) CYVADOR.EngAPI.M_CAR.delete("CAR_M" + i); return 0; });
+			}
 			int r = d.Remote.Mark();
 			if (form == "formTRACE") ui.Click(form, "btnEnable");     // J21: the engine sends the samples, host J73
 			Assert.True(form != "formTRACE" || ui.WaitLog("trace enable\\(\\) ei = 0", m) && d.Remote.WaitLog("S6F1 : Trace Data", r, 60));
