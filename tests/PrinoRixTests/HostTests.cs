@@ -231,12 +231,13 @@ namespace PrinoRixTests
 			ui.Click("formTRACE", "btnS2F23");
 			Assert.True(ui.WaitLog(@"send_S2F23 Callback\(\) end_status = 0(.|\n)*S6F1 : Trace Data", m, 60));
 			Assert.True(d.Remote.WaitLog("S2F23 : Trace Condition Received", r));
-			foreach (var b in new[] { "btn_AllSet", "btnAddSvid", "btnSet", "btn_AllSet" }) ui.Click("formTRACE", b);   // a Set of one SV: All Set still lists every SV
-			Assert.Matches(@"# of SVID = (\d+)\n(.|\n)*trace_class.set\(\)  ei=0(.|\n)*# of SVID = \1\n", ui.Log().Substring(m));
+			foreach (var b in new[] { "btn_AllSet", "btnSet", "btnReset", "btnAddSvid", "btnSet", "btn_AllSet" }) ui.Click("formTRACE", b);   // All Set traces every SV listed; after a Set of one SV All Set still lists every SV
+			Assert.Matches(@"# of SVID = (\d+)\n(.|\n)*svid_count   = \1\n(.|\n)*svid_count   = 1\n(.|\n)*# of SVID = \1\n", ui.Log().Substring(m));
 			var ids = (System.Windows.Forms.ComboBox)ui.Find("formTRACE", "cbId");     // the last id deleted, Get takes the one now last
 			ui.Pick("formTRACE", "cbId", ui.On(() => ids.Items.Count) - 1);
-			foreach (var b in new[] { "btnDel", "btnGet" }) ui.Click("formTRACE", b);
+			foreach (var b in new[] { "btnDel", "btnGet", "btnGetList" }) ui.Click("formTRACE", b);
 			Assert.Matches(@"trace_class.delete\(\)\n(.|\n)*trace_class.get\(\) ei = 0", ui.Log().Substring(m));
+			Assert.Equal(0, ui.On(() => ids.SelectedIndex));    // Get List selects the first id again
 			int l = ui.Mark();                           // a trace of the list SV (SV_LinkList): its two items under its size
 			ui.Pick("formTRACE", "cbSvId", 28);
 			foreach (var b in new[] { "btnReset", "btnAddSvid", "btnSet", "btnS2F23" }) ui.Click("formTRACE", b);
