@@ -324,6 +324,10 @@ Partial Public Class formPRJ
         ' One collection event per job, so the CEID loop below adds exactly one entry.
         chcount = 1
 
+        If cbCeid.SelectedIndex = -1 Then
+            OutLog(" !! ceid not set")
+            Return -1
+        End If
         ceid = ceid_list(cbCeid.SelectedIndex)
         mf = get_MF()
 
