@@ -333,7 +333,7 @@ Partial Public Class formPRJ
 
         carcount = 0
         mid_count = 0
-        carid = New String(24) {}
+        carid = New String(MAX_ID - 1) {}
         mid = New String(24) {}
 
         recipe_id = ""
