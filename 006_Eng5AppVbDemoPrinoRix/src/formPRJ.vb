@@ -354,6 +354,10 @@ Partial Public Class formPRJ
             End While
         Else
             mid_count = Convert.ToInt32(txtMidCount.Text)
+            If mid_count > cbMid.Items.Count Then
+                OutLog(" !! mid not set")
+                Return -1
+            End If
             index = 0
             ' cbMid always holds 25 items, MID-0 to MID-24, and they are read from the start like
             ' the carriers.
