@@ -150,11 +150,9 @@ Public Class formTRACE
         '
         '
         If f = 0 Then
-            ' For f = 0 the selection is set again after the SVID load. With no IDs it stays at
-            ' -1.
-            If idx = -1 Then
-                idx = 0
-            End If
+            ' For f = 0 the first ID is selected again after the SVID load. With no IDs it stays
+            ' at -1.
+            idx = 0
             If id_count = 0 Then
                 idx = -1
             End If
