@@ -441,6 +441,7 @@ Public Class formTRACE
 
         lstSvId.Items.Clear()
         lstSvIdName.Items.Clear()
+        n_svid = 0
 
         Dim id As UInteger
         Dim i As Integer
@@ -448,9 +449,8 @@ Public Class formTRACE
 
         i = 0
 
-        ' Lists only SVIDs whose format is non-zero and stops at the first lookup failure. Only
-        ' the list boxes and SV-COUNT change; n_svid_list does not, so btnSet still uses the SVIDs
-        ' picked one by one.
+        ' Lists only SVIDs whose format is non-zero and stops at the first lookup failure. The
+        ' listed SVIDs also become the picked list (n_svid_list) that btnSet traces.
         While i < svid_count
             id = svid_list(i)
 
@@ -466,6 +466,9 @@ Public Class formTRACE
             If svx.format <> HSMS.ICODE_L Then
                 lstSvId.Items.Add(svid_list(i).ToString())
                 lstSvIdName.Items.Add(svname_list(i))
+                n_svid_list(n_svid) = svid_list(i)
+                n_svname_list(n_svid) = svname_list(i)
+                n_svid = n_svid + 1
                 j = j + 1
             End If
 
