@@ -339,6 +339,22 @@ Public Class HostTests
         Logged(mark, " no id available")
         ui.Pick("formPRJ", "cbId", 0)
         Repeats(mark, "formPRJ", "btnDisable", "S16F11")
+        ' a job of 26 carriers is set; 26 MIDs, or no CEID picked, are refused
+        Dim cars() As String = Enumerable.Range(0, 26).Select(Function(i) "CAR_M" & i).ToArray()
+        Array.ForEach(cars, Sub(c) CYVADOR.EngAPI.M_CAR.allocate_id(c))
+        mark = Use("btnPrj", "formPRJ", "btnAlloc")
+        ui.Answer("PRJ_H2")
+        ui.Type("formPRJ", "txtCarCount", "26")
+        ui.Click("formPRJ", "btnSetInfo")
+        ui.Pick("formPRJ", "cbMF", 1)
+        ui.Type("formPRJ", "txtMidCount", "26")
+        ui.Click("formPRJ", "btnSetInfo")
+        ui.Pick("formPRJ", "cbCeid", -1)
+        For Each b As String In {"btnSetInfo", "btnDelIno", "btnQuit"}
+            ui.Click("formPRJ", b)
+        Next
+        Array.ForEach(cars, AddressOf CYVADOR.EngAPI.M_CAR.delete)
+        Logged(mark, "carid_count    = 26\n[\s\S]* !! mid not set\n[\s\S]* !! ceid not set\n[\s\S]*obj_info.delete")
     End Sub
 
     <Fact>
