@@ -149,13 +149,13 @@ Public Class HostTests
             ui.Click("formTRACE", b)
         Next
         Logged(mark, "tiaack = 0", "S6F1 : Trace Data[\s\S]+smpln     = 4")
-        ' a Set of one SV: All Set still lists every SV; the id allocated last deleted, Get takes the one now last
-        mark = Use("btnTrace", "formTRACE", "btn_AllSet", "btnAddSvid", "btnSet", "btn_AllSet", "btnAlloc")
+        ' All Set then Set traces every SV listed, and All Set still lists them all; the id allocated last deleted, Get List and Get take the first
+        mark = Use("btnTrace", "formTRACE", "btn_AllSet", "btnSet", "btn_AllSet", "btnAlloc")
         ui.Answer("5B")
-        For Each b As String In {"btnDel", "btnGet", "btnQuit"}
+        For Each b As String In {"btnDel", "btnGetList", "btnGet", "btnQuit"}
             ui.Click("formTRACE", b)
         Next
-        Logged(mark, "# of SVID = (\d+)\n[\s\S]*trace_class.set\(\)  ei=0[\s\S]*# of SVID = \1\n", "trace_class.delete\(\)\n[\s\S]*trace_class.get\(\) ei = 0")
+        Logged(mark, "# of SVID = (\d+)\n[\s\S]*trace_class.set\(\)  ei=0\n[\s\S]*svid_count   = \1\n[\s\S]*# of SVID = \1\n", "trace_class.delete\(\)\n[\s\S]*trace_class.get\(\) ei = 0")
         ' the list SV's samples show the values the list holds, one level in
         Dim ids(4095) As UInteger, names(4095) As String
         CYVADOR.EngAPI.M_SV.get_id_name_list(ids, names, 4096)
