@@ -1294,7 +1294,7 @@ namespace CYVADOR
             this.svid = svid;
             this.format = fmt;
             this.asize = size;
-            this.sv = class_data_lib.PtrToFormatData(sv, fmt, 1, 5563);
+            this.sv = class_data_lib.PtrToFormatData(sv, fmt, size, 5563);
         }
 
         /// <summary>
@@ -1309,7 +1309,7 @@ namespace CYVADOR
             dst.svid = src.svid;
             dst.format = src.format;
             dst.asize = src.asize;
-            dst.sv = class_data_lib.PtrToFormatData(src.sv, src.format, 1, 5564);
+            dst.sv = class_data_lib.PtrToFormatData(src.sv, src.format, src.asize, 5564);
             return 0;
         }
 
