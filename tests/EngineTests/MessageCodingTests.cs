@@ -102,6 +102,12 @@ namespace EngineTests
             TTRACE_DATA d = new TTRACE_DATA();
             DecodeOverUsedMemory(17, () => class_S6F1.DecodeS6F1(ref m, ref d));
             Assert.Equal("2030010203040500", Marshal.PtrToStringAnsi(d.sv_list[0].sv));
+            TTRACE_DATA c = null;                                   // 52.76: a copy of the trace data, and an SV set and added to it, keep the SV id and all its text
+            TTRACE_DATA.copy(ref c, d);
+            TTRACE_SV s = new TTRACE_SV();
+            s.set(8200, d.sv_list[0].format, d.sv_list[0].sv, d.sv_list[0].asize);
+            c.add_sv(s);
+            Assert.Equal("8200 2030010203040500 2030010203040500", c.sv_list[1].svid + " " + Marshal.PtrToStringAnsi(c.sv_list[0].sv) + " " + Marshal.PtrToStringAnsi(c.sv_list[1].sv));
         }
 
         // J16/J77: an A value is read within its length (the VB demo shows it through the engine)
