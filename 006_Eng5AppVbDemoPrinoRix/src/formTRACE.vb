@@ -327,7 +327,7 @@ Public Class formTRACE
     '
     Private Function set_trinfo() As Integer
         ' Fills trace_class from the form. Returns 0 on success, or -1 on empty TOTSMP, REPGSZ or
-        ' SV-COUNT, zero REPGSZ, or no picked SVIDs.
+        ' SV-COUNT, TOTSMP or REPGSZ not a number, zero REPGSZ, or no picked SVIDs.
         Dim str As String
         Dim error_enable As Boolean = False
         Dim j As Integer
@@ -364,9 +364,11 @@ Public Class formTRACE
             str = "0" & str
         End While
 
-        ' Non-numeric text throws here; only empty text was rejected above.
-        totsmp = Convert.ToInt32(txtTotSmp.Text, 10)
-        repgsz = Convert.ToInt32(txtRepgsz.Text)
+        ' Text that is not a number is refused as empty text is above.
+        If Not Integer.TryParse(txtTotSmp.Text, totsmp) OrElse Not Integer.TryParse(txtRepgsz.Text, repgsz) Then
+            OutLog(" !!-1  設定した情報を確認してください。")
+            Return -1
+        End If
 
 
         ' The SVID count comes from the picked list, not from the SV-COUNT text.
