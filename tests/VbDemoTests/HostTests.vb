@@ -142,13 +142,16 @@ Public Class HostTests
         ui.Answer("5")
         ' two samples 0.2 s apart a report, four in all
         ui.Type("formTRACE", "txtDsper", "00000020")
-        ui.Type("formTRACE", "txtTotSmp", "4")
+        ui.Type("formTRACE", "txtTotSmp", "4x")
         ui.Type("formTRACE", "txtRepgsz", "2")
         Dim mark As Integer = ui.Log().Length
+        ' a sample count that is no number is refused
+        ui.Click("formTRACE", "btnSet")
+        ui.Type("formTRACE", "txtTotSmp", "4")
         For Each b As String In {"btnAddSvid", "btnSet", "btnS2F23", "btnQuit"}
             ui.Click("formTRACE", b)
         Next
-        Logged(mark, "tiaack = 0", "S6F1 : Trace Data[\s\S]+smpln     = 4")
+        Logged(mark, " !!-1 ", "tiaack = 0", "S6F1 : Trace Data[\s\S]+smpln     = 4")
         ' All Set then Set traces every SV listed, and All Set still lists them all; the id allocated last deleted, Get List and Get take the first
         mark = Use("btnTrace", "formTRACE", "btn_AllSet", "btnSet", "btn_AllSet", "btnAlloc")
         ui.Answer("5B")
