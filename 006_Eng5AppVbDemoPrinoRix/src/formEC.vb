@@ -98,6 +98,7 @@ Partial Public Class formEC
         Dim ii As Integer
 
         ec_class.clear()
+        If cbId.SelectedIndex < 0 Then Return UNDEFID
         Dim ecid As UInteger = id_list(cbId.SelectedIndex)
         ii = EngAPI.M_EC.get(ecid, ec_class)
         If Not ec_class.valid Then
@@ -243,6 +244,7 @@ Partial Public Class formEC
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
         ' Duplicates are accepted; the same ECID can be queued more than once.
+        If cbId.SelectedIndex < 0 Then Exit Sub
         Dim ecid As UInteger = id_list(cbId.SelectedIndex)
         lstId.Items.Add(cbId.Text)
         vid_list(vid_count) = ecid
