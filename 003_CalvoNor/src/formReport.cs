@@ -423,9 +423,13 @@ namespace CalvoNor
 
             rp_info.name = str_name;
 
-            // Convert.ToUInt32 throws on text that is not a non-negative number or that exceeds
-            // uint. Zero is rejected separately.
-            rp_info.rpid = Convert.ToUInt32(str_id);
+            // Text that is not a non-negative number within uint ("abc", "-1") is refused here.
+            // Zero is rejected separately.
+            if (!uint.TryParse(str_id, out rp_info.rpid))
+            {
+                MessageBox.Show("IDに数字以外の文字が含まれています。");
+                return;
+            }
             if (rp_info.rpid == 0)
             {
                 MessageBox.Show("レポートIDの値を 0 以外の値にしてください。");
