@@ -297,6 +297,8 @@ namespace CalvoNorTests
         {
             string vid = null, last = null, ins = null, app = null;
             int count = 0;
+            uint[] ids = new uint[8];
+            string[] names = new string[8];
             Menu(m => {
                 Click(m, "btnReport");
                 var f = Top<formReport>();
@@ -329,11 +331,16 @@ namespace CalvoNorTests
                 Set(f, "edtName", "RP_Del");
                 Click(f, "btnOK");
                 Pick(Ctl<DataGridView>(f, "dgvList"), "3"); Click(f, "btnDel");
+                int boxes = ui.boxes, n = EngAPI.M_RP.get_id_name_list(ids, names, 8);
+                foreach (var bad in new[] { "abc", "-1" }) {      // a report ID not a number: refused with a message, nothing written
+                    Set(f, "edtID", bad);
+                    Click(f, "btnOK");
+                }
+                Assert.Equal(boxes + 2, ui.boxes);
+                Assert.Equal(n, EngAPI.M_RP.get_id_name_list(ids, names, 8));
             });
             Reload();
             TRP_INFO rp = new TRP_INFO();
-            uint[] ids = new uint[8];
-            string[] names = new string[8];
             EngAPI.M_RP.get_id_name_list(ids, names, 8);
             Assert.Equal(0, EngAPI.M_RP.get(ids[0], ref rp));
             Assert.Equal(count + 4, rp.v_count);
