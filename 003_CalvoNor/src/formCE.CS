@@ -352,7 +352,11 @@ namespace CalvoNor
             }
 
             ce_info.name = name;
-            ce_info.ceid = Convert.ToUInt32(tr_str);
+            if (!uint.TryParse(tr_str, out ce_info.ceid))
+            {
+                MessageBox.Show("IDに数字以外の文字が含まれています。");
+                return;
+            }
 
             if (ce_info.ceid == 0)
             {
