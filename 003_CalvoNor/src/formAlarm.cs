@@ -373,7 +373,7 @@ namespace CalvoNor
 
 
             string str = edtID.Text; ;
-            uint alid;
+            uint alid, ceid;
 
             if (!uint.TryParse(str, out alid))
             {
@@ -395,13 +395,13 @@ namespace CalvoNor
                 return ret_i;
             }
             str = edtCeoff.Text.Trim(); ;
-            if (str != "" && !class_lib.check_num_string(str))
+            if (str != "" && !uint.TryParse(str, out ceid))
             {
                 System.Windows.Forms.MessageBox.Show("CEOffの値が間違っています。");
                 return ret_i;
             }
             str = edtCeon.Text.Trim(); ;
-            if (str != "" && !class_lib.check_num_string(str))
+            if (str != "" && !uint.TryParse(str, out ceid))
             {
                 System.Windows.Forms.MessageBox.Show("CEOnの値が間違っています。");
                 return ret_i;
