@@ -279,6 +279,13 @@ namespace CalvoNorTests
                 Click(f, "btnNew"); Set(f, "edtID", "16001"); Set(f, "edtName", "CE_Test2");  // a new CE starts with no reports
                 ClickCell(rpt, 0); Click(f, "btnReplace"); Click(f, "btnOK");
                 Pick(list, "999"); Click(f, "btnDel");
+                int boxes = ui.boxes, n = EngAPI.M_CE.get_id_count();
+                foreach (var bad in new[] { "abc", "-1" }) {      // a CE ID not a number: refused with a message, nothing written
+                    Set(f, "edtID", bad);
+                    Click(f, "btnOK");
+                }
+                Assert.Equal(boxes + 2, ui.boxes);
+                Assert.Equal(n, EngAPI.M_CE.get_id_count());
             });
             Reload();
             uint[] list = new uint[8];
@@ -381,6 +388,9 @@ namespace CalvoNorTests
                 Click(f, "btnEdit");
                 Assert.Equal("", Ctl<TextBox>(f, "edtCeon").Text);
                 Click(f, "btnDel");
+                int boxes = ui.boxes;
+                Set(f, "edtCeoff", "-1"); Click(f, "btnOK");        // a CE ID not a number: refused with a message, nothing written
+                Assert.Equal(boxes + 1, ui.boxes);
             });
             Assert.DoesNotContain("ce_off", File.ReadAllText("eqinfo.txt"));
             Reload();
