@@ -743,12 +743,13 @@ namespace PrinoRix
 
 		/// <summary>
 		/// Clears ec_class before reading so fields from the previous ID cannot survive a failed
-		/// read. Returns UNDEFID when the engine marks the entry invalid; otherwise returns the
-		/// selected ID.
+		/// read. Returns UNDEFID when no ID is selected (no EC defined) or the engine marks the
+		/// entry invalid; otherwise returns the selected ID.
 		/// </summary>
 		private uint get_id()
 		{
 			ec_class.clear();
+			if (cbId.SelectedIndex < 0) return UNDEFID;
 			uint	id			= id_list[cbId.SelectedIndex];
 			int		ret_code	= EngAPI.M_EC.get(id, ref ec_class);
 			if (!ec_class.valid){
@@ -935,6 +936,7 @@ namespace PrinoRix
 		private void btnAdd_Click(object sender, System.EventArgs e)
 		{
 			// Appends the selected ID. vid_list holds at most MAX_ID (512) entries.
+			if (cbId.SelectedIndex < 0) return;
 			uint	id			= id_list[cbId.SelectedIndex];
 			lstId.Items.Add(cbId.Text);
 			vid_list[vid_count] = id;				//	使用しないかも
