@@ -1,6 +1,7 @@
 // The demo alone (equipment role, no host): the licence gate and a missing start file.
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Xunit;
@@ -49,8 +50,20 @@ namespace PrinoRixTests
 			Assert.DoesNotContain("Engine Started", ui.Log());
 			Assert.False(ui.Enabled("formMain", "btnStop"));
 			File.WriteAllText(cnf, text);                 // the file put back, the start goes on
+			string vf = Path.Combine(ui.Dir, "..", "cnf", "eqinfo.fil");   // with a variable file that defines no EC
+			File.WriteAllLines(vf, File.ReadAllLines(vf).Where(l => !l.StartsWith("EC:")));
 			ui.Start(1);
 			Assert.True(ui.WaitLog("Engine Started successfully"));
+			ui.Click("formMain", "btnEc");               // the EC window opens and its buttons find no ID
+			foreach (var b in new[] { "btnGetVal", "btnGetList" }) ui.Click("formEC", b);
+			Assert.True(ui.WaitLog("----- ECID List -----"));
+			ui.Click("formMain", "btnStop");             // as host, ECIDﾘｽﾄAdd adds nothing
+			int m = ui.Mark();
+			ui.Start(0);
+			Assert.True(ui.WaitLog("Engine Started successfully", m));
+			ui.Click("formMain", "btnEc");
+			ui.Click("formEC", "btnAdd");
+			Assert.Equal(0, ui.On(() => ((ListBox)ui.Find("formEC", "lstId")).Items.Count));
 			Done(ui);
 		}
 	}
