@@ -349,10 +349,13 @@ namespace PrinoRix
             while (str.Length < 8)
                 str = "0" + str;
 
-            // Convert.ToInt32 throws FormatException on non-numeric text and OverflowException
-            // past Int32 range; only empty fields were checked above.
-            ival = System.Convert.ToInt32(txtTotSmp.Text, 10);
-            repv = System.Convert.ToInt32(txtRepgsz.Text);
+            // Text that is not a number in Int32 range (surrounding spaces allowed) is refused
+            // as the empty fields are above.
+            if (!int.TryParse(txtTotSmp.Text, out ival) || !int.TryParse(txtRepgsz.Text, out repv))
+            {
+                OutLog( " !!-1  設定した情報を確認してください。" );
+                return -1;
+            }
 
             // The SVID count comes from the operator-built list, not from the SV-COUNT text field,
             // which is checked only for being non-empty.
