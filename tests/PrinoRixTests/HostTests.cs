@@ -238,8 +238,13 @@ namespace PrinoRixTests
 			foreach (var b in new[] { "btnDel", "btnGet", "btnGetList" }) ui.Click("formTRACE", b);
 			Assert.Matches(@"trace_class.delete\(\)\n(.|\n)*trace_class.get\(\) ei = 0", ui.Log().Substring(m));
 			Assert.Equal(0, ui.On(() => ids.SelectedIndex));    // Get List selects the first id again
-			int l = ui.Mark();                           // a trace of the list SV (SV_LinkList): its two items under its size
-			ui.Pick("formTRACE", "cbSvId", 28);
+			int l = ui.Mark();                           // a TOTSMP that is no number is refused, one padded with spaces is taken
+			string tot = ui.Text("formTRACE", "txtTotSmp");
+			ui.Type("formTRACE", "txtTotSmp", "x");
+			ui.Click("formTRACE", "btnSet");
+			Assert.Contains(" !!-1  ", ui.Log().Substring(l));
+			ui.Type("formTRACE", "txtTotSmp", " " + tot + " ");
+			ui.Pick("formTRACE", "cbSvId", 28);          // a trace of the list SV (SV_LinkList): its two items under its size
 			foreach (var b in new[] { "btnReset", "btnAddSvid", "btnSet", "btnS2F23" }) ui.Click("formTRACE", b);
 			Assert.True(ui.WaitLog(@"svid = 8254  SV_LinkList\s+\S+ \S+\s+L-size = 2\s+\S+ \S+\s+sval = \S+\s+\S+ \S+\s+sval = ", l, 60));
 			ui.Click("formTRACE", "btnQuit");
