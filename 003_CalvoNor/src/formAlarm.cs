@@ -374,6 +374,7 @@ namespace CalvoNor
 
             string str = edtID.Text; ;
             uint alid, ceid;
+            int alcd;
 
             if (!uint.TryParse(str, out alid))
             {
@@ -389,7 +390,7 @@ namespace CalvoNor
             }
 
             str = edtAlcd.Text;
-            if (!class_lib.check_num_string(str))
+            if (!int.TryParse(str, out alcd))
             {
                 System.Windows.Forms.MessageBox.Show("ALCDの値が間違っています。");
                 return ret_i;
