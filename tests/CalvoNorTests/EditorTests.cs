@@ -390,7 +390,8 @@ namespace CalvoNorTests
                 Click(f, "btnDel");
                 int boxes = ui.boxes;
                 Set(f, "edtCeoff", "-1"); Click(f, "btnOK");        // a CE ID not a number: refused with a message, nothing written
-                Assert.Equal(boxes + 1, ui.boxes);
+                Set(f, "edtCeoff", ""); Set(f, "edtAlcd", "1.5"); Click(f, "btnOK");    // an ALCD not a whole number: the same
+                Assert.Equal(boxes + 2, ui.boxes);
             });
             Assert.DoesNotContain("ce_off", File.ReadAllText("eqinfo.txt"));
             Reload();
