@@ -289,6 +289,7 @@ namespace CalvoNor
         private int ck_prop()
         {
             int err_flag = -1;
+            int n;
 
             string s = edtID.Text.Trim();
             // The "TR_" prefix that reset_all_tr_info puts in the box counts as no ID entered.
@@ -318,15 +319,15 @@ namespace CalvoNor
                 goto ERR;
             }
             s = edtTotSmp.Text.Trim();
-            // totsmp must be numeric and greater than 0. dsper and repgsz are only checked for
-            // numeric text.
-            if ((s == "") || class_lib.check_num_string(s) == false || Convert.ToInt32(s) <= 0)
+            // totsmp must be a whole number greater than 0, repgsz a whole number. dsper is only
+            // checked for numeric text.
+            if ((s == "") || int.TryParse(s, out n) == false || Convert.ToInt32(s) <= 0)
             {
                 MessageBox.Show("totsmpが設定されていません。");
                 goto ERR;
             }
             s = edtRepgsz.Text.Trim();
-            if ((s == "") || class_lib.check_num_string(s) == false)
+            if ((s == "") || int.TryParse(s, out n) == false)
             {
                 MessageBox.Show("repgszが設定されていません。");
                 goto ERR;
