@@ -429,6 +429,10 @@ namespace CalvoNorTests
                 Click(f, "btnRpIns");
                 Assert.Equal(new object[] { rep, "" + sel[2, 5].Value, ins, "" + sel[2, 4].Value },
                     new[] { vars[1, 1].Value, vars[2, 1].Value, vars[1, 2].Value, vars[2, 2].Value });
+                int boxes = ui.boxes;
+                Set(f, "edtRepgsz", "1.5"); Click(f, "btnOK");     // a repgsz not a whole number: refused with a message
+                Assert.Equal(boxes + 1, ui.boxes);
+                Set(f, "edtRepgsz", "1");
                 Click(f, "btnOK");
                 var list = Ctl<DataGridView>(f, "dgvList");
                 Pick(list, "TR02"); Click(f, "btnDel"); Click(f, "btnRestore");
